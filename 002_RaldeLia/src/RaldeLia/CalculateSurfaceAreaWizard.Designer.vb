@@ -1,0 +1,210 @@
+Namespace RaldeLia
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class CalculateSurfaceAreaWizard
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(CalculateSurfaceAreaWizard))
+        Me.Wizard1 = New NorlaTro.Wizard
+        Me.WizardPage1 = New NorlaTro.WizardPage
+        Me.fraOption = New System.Windows.Forms.GroupBox
+        Me.opNew = New System.Windows.Forms.RadioButton
+        Me.opSame = New System.Windows.Forms.RadioButton
+        Me.cmdResultShape = New System.Windows.Forms.Button
+        Me.txtResult = New System.Windows.Forms.TextBox
+        Me.cmbLay = New System.Windows.Forms.ComboBox
+        Me.labS2 = New System.Windows.Forms.Label
+        Me.labS0 = New System.Windows.Forms.Label
+        Me.Wizard1.SuspendLayout()
+        Me.WizardPage1.SuspendLayout()
+        Me.fraOption.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'Wizard1
+        '
+        Me.Wizard1.Controls.Add(Me.WizardPage1)
+        Me.Wizard1.HelpTitle = "Calculate Surface Area Wizard"
+        Me.Wizard1.Location = New System.Drawing.Point(12, 12)
+        Me.Wizard1.MaximumSize = New System.Drawing.Size(460, 290)
+        Me.Wizard1.MinimumSize = New System.Drawing.Size(460, 290)
+        Me.Wizard1.Name = "Wizard1"
+        Me.Wizard1.Pages.Add(Me.WizardPage1)
+        Me.Wizard1.Size = New System.Drawing.Size(460, 290)
+        Me.Wizard1.StartItemIndex = 0
+        Me.Wizard1.TabIndex = 0
+        '
+        'WizardPage1
+        '
+        Me.WizardPage1.BackEnabled = True
+        Me.WizardPage1.Controls.Add(Me.fraOption)
+        Me.WizardPage1.Controls.Add(Me.cmdResultShape)
+        Me.WizardPage1.Controls.Add(Me.txtResult)
+        Me.WizardPage1.Controls.Add(Me.cmbLay)
+        Me.WizardPage1.Controls.Add(Me.labS2)
+        Me.WizardPage1.Controls.Add(Me.labS0)
+        Me.WizardPage1.FinishEnabled = True
+        Me.WizardPage1.HelpText = "If you choose Update existing layer, the tool will add a SHAPE_AREA field and wri" & _
+            "te the surface area to this new field. If you choose Create new layer, the tool " & _
+            "will create a new SHAPE_AREA field in the new layer."
+        Me.WizardPage1.Location = New System.Drawing.Point(0, 50)
+        Me.WizardPage1.Name = "WizardPage1"
+        Me.WizardPage1.NextEnabled = False
+        Me.WizardPage1.Size = New System.Drawing.Size(285, 200)
+        Me.WizardPage1.TabIndex = 21
+        Me.WizardPage1.TabStop = False
+        '
+        'fraOption
+        '
+        Me.fraOption.Controls.Add(Me.opNew)
+        Me.fraOption.Controls.Add(Me.opSame)
+        Me.fraOption.Location = New System.Drawing.Point(15, 77)
+        Me.fraOption.Name = "fraOption"
+        Me.fraOption.Size = New System.Drawing.Size(254, 49)
+        Me.fraOption.TabIndex = 24
+        Me.fraOption.TabStop = False
+        Me.fraOption.Text = "Option"
+        Me.fraOption.Visible = False
+        '
+        'opNew
+        '
+        Me.opNew.AutoSize = True
+        Me.opNew.Checked = True
+        Me.opNew.Location = New System.Drawing.Point(145, 19)
+        Me.opNew.Name = "opNew"
+        Me.opNew.Size = New System.Drawing.Size(85, 17)
+        Me.opNew.TabIndex = 1
+        Me.opNew.TabStop = True
+        Me.opNew.Text = "Create new"
+        Me.opNew.UseVisualStyleBackColor = True
+        '
+        'opSame
+        '
+        Me.opSame.AutoSize = True
+        Me.opSame.Location = New System.Drawing.Point(16, 19)
+        Me.opSame.Name = "opSame"
+        Me.opSame.Size = New System.Drawing.Size(89, 17)
+        Me.opSame.TabIndex = 0
+        Me.opSame.Text = "Update same"
+        Me.opSame.UseVisualStyleBackColor = True
+        '
+        'cmdResultShape
+        '
+        Me.cmdResultShape.BackColor = System.Drawing.SystemColors.Control
+        Me.cmdResultShape.Cursor = System.Windows.Forms.Cursors.Default
+        Me.cmdResultShape.Font = New System.Drawing.Font("MS Sans Serif", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.cmdResultShape.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.cmdResultShape.Image = CType(resources.GetObject("cmdResultShape.Image"), System.Drawing.Image)
+        Me.cmdResultShape.Location = New System.Drawing.Point(244, 162)
+        Me.cmdResultShape.Name = "cmdResultShape"
+        Me.cmdResultShape.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.cmdResultShape.Size = New System.Drawing.Size(25, 21)
+        Me.cmdResultShape.TabIndex = 19
+        Me.cmdResultShape.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        Me.cmdResultShape.UseVisualStyleBackColor = False
+        Me.cmdResultShape.Visible = False
+        '
+        'txtResult
+        '
+        Me.txtResult.AcceptsReturn = True
+        Me.txtResult.BackColor = System.Drawing.SystemColors.Window
+        Me.txtResult.Cursor = System.Windows.Forms.Cursors.IBeam
+        Me.txtResult.Enabled = False
+        Me.txtResult.Font = New System.Drawing.Font("MS Sans Serif", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txtResult.ForeColor = System.Drawing.SystemColors.WindowText
+        Me.txtResult.Location = New System.Drawing.Point(15, 163)
+        Me.txtResult.MaxLength = 0
+        Me.txtResult.Name = "txtResult"
+        Me.txtResult.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.txtResult.Size = New System.Drawing.Size(223, 20)
+        Me.txtResult.TabIndex = 18
+        Me.txtResult.Visible = False
+        '
+        'cmbLay
+        '
+        Me.cmbLay.BackColor = System.Drawing.SystemColors.Window
+        Me.cmbLay.Cursor = System.Windows.Forms.Cursors.Default
+        Me.cmbLay.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cmbLay.Font = New System.Drawing.Font("MS Sans Serif", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.cmbLay.ForeColor = System.Drawing.SystemColors.WindowText
+        Me.cmbLay.Location = New System.Drawing.Point(15, 36)
+        Me.cmbLay.Name = "cmbLay"
+        Me.cmbLay.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.cmbLay.Size = New System.Drawing.Size(254, 22)
+        Me.cmbLay.TabIndex = 17
+        '
+        'labS2
+        '
+        Me.labS2.BackColor = System.Drawing.SystemColors.Control
+        Me.labS2.Cursor = System.Windows.Forms.Cursors.Default
+        Me.labS2.Font = New System.Drawing.Font("MS Sans Serif", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.labS2.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.labS2.Location = New System.Drawing.Point(15, 143)
+        Me.labS2.Name = "labS2"
+        Me.labS2.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.labS2.Size = New System.Drawing.Size(254, 17)
+        Me.labS2.TabIndex = 16
+        Me.labS2.Text = "Save result to Shapefile/Personal Geodatabase"
+        Me.labS2.Visible = False
+        '
+        'labS0
+        '
+        Me.labS0.BackColor = System.Drawing.SystemColors.Control
+        Me.labS0.Cursor = System.Windows.Forms.Cursors.Default
+        Me.labS0.Font = New System.Drawing.Font("MS Sans Serif", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.labS0.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.labS0.Location = New System.Drawing.Point(12, 16)
+        Me.labS0.Name = "labS0"
+        Me.labS0.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.labS0.Size = New System.Drawing.Size(220, 17)
+        Me.labS0.TabIndex = 15
+        Me.labS0.Text = "1. &Choose a layer to process:"
+        '
+        'CalculateSurfaceAreaWizard
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(484, 308)
+        Me.Controls.Add(Me.Wizard1)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.KeyPreview = True
+        Me.Name = "CalculateSurfaceAreaWizard"
+        Me.Text = "Calculate Surface Area Wizard"
+        Me.Wizard1.ResumeLayout(False)
+        Me.WizardPage1.ResumeLayout(False)
+        Me.WizardPage1.PerformLayout()
+        Me.fraOption.ResumeLayout(False)
+        Me.fraOption.PerformLayout()
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents Wizard1 As NorlaTro.Wizard
+    Friend WithEvents WizardPage1 As NorlaTro.WizardPage
+    Public WithEvents cmdResultShape As System.Windows.Forms.Button
+    Public WithEvents txtResult As System.Windows.Forms.TextBox
+    Public WithEvents cmbLay As System.Windows.Forms.ComboBox
+    Public WithEvents labS2 As System.Windows.Forms.Label
+    Public WithEvents labS0 As System.Windows.Forms.Label
+    Friend WithEvents fraOption As System.Windows.Forms.GroupBox
+    Friend WithEvents opNew As System.Windows.Forms.RadioButton
+    Friend WithEvents opSame As System.Windows.Forms.RadioButton
+End Class
+End Namespace

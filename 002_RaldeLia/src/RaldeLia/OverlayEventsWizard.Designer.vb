@@ -1,0 +1,272 @@
+Namespace RaldeLia
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class OverlayEventsWizard
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(OverlayEventsWizard))
+        Me.Wizard1 = New NorlaTro.Wizard
+        Me.WizardPage1 = New NorlaTro.WizardPage
+        Me.cmdResultShape = New System.Windows.Forms.Button
+        Me.txtResult = New System.Windows.Forms.TextBox
+        Me.cmbLay = New System.Windows.Forms.ComboBox
+        Me.labS1 = New System.Windows.Forms.Label
+        Me.labS0 = New System.Windows.Forms.Label
+        Me.WizardPage2 = New NorlaTro.WizardPage
+        Me.cmbLay1 = New System.Windows.Forms.ComboBox
+        Me.labS2 = New System.Windows.Forms.Label
+        Me.GroupBox3 = New System.Windows.Forms.GroupBox
+        Me.op2 = New System.Windows.Forms.RadioButton
+        Me.op1 = New System.Windows.Forms.RadioButton
+        Me.op0 = New System.Windows.Forms.RadioButton
+        Me.Wizard1.SuspendLayout()
+        Me.WizardPage1.SuspendLayout()
+        Me.WizardPage2.SuspendLayout()
+        Me.GroupBox3.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'Wizard1
+        '
+        Me.Wizard1.Controls.Add(Me.WizardPage1)
+        Me.Wizard1.Controls.Add(Me.WizardPage2)
+        Me.Wizard1.HelpTitle = "Linear referencing - Overlay Events"
+        Me.Wizard1.Location = New System.Drawing.Point(12, 12)
+        Me.Wizard1.MaximumSize = New System.Drawing.Size(460, 290)
+        Me.Wizard1.MinimumSize = New System.Drawing.Size(460, 290)
+        Me.Wizard1.Name = "Wizard1"
+        Me.Wizard1.Pages.Add(Me.WizardPage1)
+        Me.Wizard1.Pages.Add(Me.WizardPage2)
+        Me.Wizard1.Size = New System.Drawing.Size(460, 290)
+        Me.Wizard1.StartItemIndex = 0
+        Me.Wizard1.TabIndex = 0
+        '
+        'WizardPage1
+        '
+        Me.WizardPage1.BackEnabled = True
+        Me.WizardPage1.Controls.Add(Me.cmdResultShape)
+        Me.WizardPage1.Controls.Add(Me.txtResult)
+        Me.WizardPage1.Controls.Add(Me.cmbLay)
+        Me.WizardPage1.Controls.Add(Me.labS1)
+        Me.WizardPage1.Controls.Add(Me.labS0)
+        Me.WizardPage1.FinishEnabled = True
+        Me.WizardPage1.HelpText = "..."
+        Me.WizardPage1.Location = New System.Drawing.Point(0, 50)
+        Me.WizardPage1.Name = "WizardPage1"
+        Me.WizardPage1.NextEnabled = False
+        Me.WizardPage1.Size = New System.Drawing.Size(285, 200)
+        Me.WizardPage1.TabIndex = 21
+        Me.WizardPage1.TabStop = False
+        '
+        'cmdResultShape
+        '
+        Me.cmdResultShape.BackColor = System.Drawing.SystemColors.Control
+        Me.cmdResultShape.Cursor = System.Windows.Forms.Cursors.Default
+        Me.cmdResultShape.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.cmdResultShape.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.cmdResultShape.Image = CType(resources.GetObject("cmdResultShape.Image"), System.Drawing.Image)
+        Me.cmdResultShape.Location = New System.Drawing.Point(244, 154)
+        Me.cmdResultShape.Name = "cmdResultShape"
+        Me.cmdResultShape.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.cmdResultShape.Size = New System.Drawing.Size(25, 21)
+        Me.cmdResultShape.TabIndex = 19
+        Me.cmdResultShape.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        Me.cmdResultShape.UseVisualStyleBackColor = False
+        Me.cmdResultShape.Visible = False
+        '
+        'txtResult
+        '
+        Me.txtResult.AcceptsReturn = True
+        Me.txtResult.BackColor = System.Drawing.SystemColors.Window
+        Me.txtResult.Cursor = System.Windows.Forms.Cursors.IBeam
+        Me.txtResult.Enabled = False
+        Me.txtResult.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txtResult.ForeColor = System.Drawing.SystemColors.WindowText
+        Me.txtResult.Location = New System.Drawing.Point(15, 155)
+        Me.txtResult.MaxLength = 0
+        Me.txtResult.Name = "txtResult"
+        Me.txtResult.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.txtResult.Size = New System.Drawing.Size(223, 20)
+        Me.txtResult.TabIndex = 18
+        Me.txtResult.Visible = False
+        '
+        'cmbLay
+        '
+        Me.cmbLay.BackColor = System.Drawing.SystemColors.Window
+        Me.cmbLay.Cursor = System.Windows.Forms.Cursors.Default
+        Me.cmbLay.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cmbLay.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.cmbLay.ForeColor = System.Drawing.SystemColors.WindowText
+        Me.cmbLay.Location = New System.Drawing.Point(15, 60)
+        Me.cmbLay.Name = "cmbLay"
+        Me.cmbLay.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.cmbLay.Size = New System.Drawing.Size(254, 22)
+        Me.cmbLay.TabIndex = 17
+        '
+        'labS1
+        '
+        Me.labS1.BackColor = System.Drawing.SystemColors.Control
+        Me.labS1.Cursor = System.Windows.Forms.Cursors.Default
+        Me.labS1.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.labS1.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.labS1.Location = New System.Drawing.Point(6, 125)
+        Me.labS1.Name = "labS1"
+        Me.labS1.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.labS1.Size = New System.Drawing.Size(266, 17)
+        Me.labS1.TabIndex = 16
+        Me.labS1.Text = "Result"
+        Me.labS1.Visible = False
+        '
+        'labS0
+        '
+        Me.labS0.BackColor = System.Drawing.SystemColors.Control
+        Me.labS0.Cursor = System.Windows.Forms.Cursors.Default
+        Me.labS0.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.labS0.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.labS0.Location = New System.Drawing.Point(6, 29)
+        Me.labS0.Name = "labS0"
+        Me.labS0.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.labS0.Size = New System.Drawing.Size(221, 17)
+        Me.labS0.TabIndex = 15
+        Me.labS0.Text = "Overlapped event layer"
+        '
+        'WizardPage2
+        '
+        Me.WizardPage2.BackEnabled = True
+        Me.WizardPage2.Controls.Add(Me.cmbLay1)
+        Me.WizardPage2.Controls.Add(Me.labS2)
+        Me.WizardPage2.Controls.Add(Me.GroupBox3)
+        Me.WizardPage2.FinishEnabled = True
+        Me.WizardPage2.HelpText = "..."
+        Me.WizardPage2.Location = New System.Drawing.Point(0, 50)
+        Me.WizardPage2.Name = "WizardPage2"
+        Me.WizardPage2.NextEnabled = False
+        Me.WizardPage2.Size = New System.Drawing.Size(285, 200)
+        Me.WizardPage2.TabIndex = 23
+        Me.WizardPage2.TabStop = False
+        '
+        'cmbLay1
+        '
+        Me.cmbLay1.BackColor = System.Drawing.SystemColors.Window
+        Me.cmbLay1.Cursor = System.Windows.Forms.Cursors.Default
+        Me.cmbLay1.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.cmbLay1.ForeColor = System.Drawing.SystemColors.WindowText
+        Me.cmbLay1.Location = New System.Drawing.Point(16, 37)
+        Me.cmbLay1.Name = "cmbLay1"
+        Me.cmbLay1.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.cmbLay1.Size = New System.Drawing.Size(254, 22)
+        Me.cmbLay1.TabIndex = 36
+        Me.cmbLay1.Visible = False
+        '
+        'labS2
+        '
+        Me.labS2.BackColor = System.Drawing.SystemColors.Control
+        Me.labS2.Cursor = System.Windows.Forms.Cursors.Default
+        Me.labS2.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.labS2.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.labS2.Location = New System.Drawing.Point(7, 16)
+        Me.labS2.Name = "labS2"
+        Me.labS2.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.labS2.Size = New System.Drawing.Size(263, 18)
+        Me.labS2.TabIndex = 35
+        Me.labS2.Text = "First event layer"
+        Me.labS2.Visible = False
+        '
+        'GroupBox3
+        '
+        Me.GroupBox3.Controls.Add(Me.op2)
+        Me.GroupBox3.Controls.Add(Me.op1)
+        Me.GroupBox3.Controls.Add(Me.op0)
+        Me.GroupBox3.Location = New System.Drawing.Point(10, 92)
+        Me.GroupBox3.Name = "GroupBox3"
+        Me.GroupBox3.Size = New System.Drawing.Size(263, 85)
+        Me.GroupBox3.TabIndex = 34
+        Me.GroupBox3.TabStop = False
+        Me.GroupBox3.Text = "Result type"
+        '
+        'op2
+        '
+        Me.op2.AutoSize = True
+        Me.op2.Location = New System.Drawing.Point(37, 62)
+        Me.op2.Name = "op2"
+        Me.op2.Size = New System.Drawing.Size(78, 17)
+        Me.op2.TabIndex = 27
+        Me.op2.Text = "Similarity"
+        Me.op2.UseVisualStyleBackColor = True
+        '
+        'op1
+        '
+        Me.op1.AutoSize = True
+        Me.op1.Location = New System.Drawing.Point(37, 42)
+        Me.op1.Name = "op1"
+        Me.op1.Size = New System.Drawing.Size(105, 17)
+        Me.op1.TabIndex = 26
+        Me.op1.Text = "Split partition"
+        Me.op1.UseVisualStyleBackColor = True
+        '
+        'op0
+        '
+        Me.op0.AutoSize = True
+        Me.op0.Checked = True
+        Me.op0.Location = New System.Drawing.Point(37, 19)
+        Me.op0.Name = "op0"
+        Me.op0.Size = New System.Drawing.Size(82, 17)
+        Me.op0.TabIndex = 25
+        Me.op0.TabStop = True
+        Me.op0.Text = "Intersection"
+        Me.op0.UseVisualStyleBackColor = True
+        '
+        'OverlayEventsWizard
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(484, 308)
+        Me.Controls.Add(Me.Wizard1)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.KeyPreview = True
+        Me.Name = "OverlayEventsWizard"
+        Me.Text = "Linear referencing - Overlay Events"
+        Me.Wizard1.ResumeLayout(False)
+        Me.WizardPage1.ResumeLayout(False)
+        Me.WizardPage1.PerformLayout()
+        Me.WizardPage2.ResumeLayout(False)
+        Me.GroupBox3.ResumeLayout(False)
+        Me.GroupBox3.PerformLayout()
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents Wizard1 As NorlaTro.Wizard
+    Friend WithEvents WizardPage1 As NorlaTro.WizardPage
+    Public WithEvents cmdResultShape As System.Windows.Forms.Button
+    Public WithEvents txtResult As System.Windows.Forms.TextBox
+    Public WithEvents cmbLay As System.Windows.Forms.ComboBox
+    Public WithEvents labS1 As System.Windows.Forms.Label
+    Public WithEvents labS0 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents op1 As System.Windows.Forms.RadioButton
+    Friend WithEvents op0 As System.Windows.Forms.RadioButton
+    Friend WithEvents op2 As System.Windows.Forms.RadioButton
+    Public WithEvents cmbLay1 As System.Windows.Forms.ComboBox
+    Public WithEvents labS2 As System.Windows.Forms.Label
+    Friend WithEvents WizardPage2 As NorlaTro.WizardPage
+
+End Class
+End Namespace

@@ -1,0 +1,260 @@
+Namespace RaldeLia
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class PointsToPointsZMWizard
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(PointsToPointsZMWizard))
+        Me.Wizard1 = New NorlaTro.Wizard
+        Me.WizardPage1 = New NorlaTro.WizardPage
+        Me.cmbM = New System.Windows.Forms.ComboBox
+        Me.labM = New System.Windows.Forms.Label
+        Me.chkM = New System.Windows.Forms.CheckBox
+        Me.cmbZ = New System.Windows.Forms.ComboBox
+        Me.labZ = New System.Windows.Forms.Label
+        Me.chkZ = New System.Windows.Forms.CheckBox
+        Me.cmdResultShape = New System.Windows.Forms.Button
+        Me.txtResult = New System.Windows.Forms.TextBox
+        Me.cmbLay = New System.Windows.Forms.ComboBox
+        Me.labS1 = New System.Windows.Forms.Label
+        Me.labS0 = New System.Windows.Forms.Label
+        Me.Wizard1.SuspendLayout()
+        Me.WizardPage1.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'Wizard1
+        '
+        Me.Wizard1.Controls.Add(Me.WizardPage1)
+        Me.Wizard1.HelpTitle = "ET GeoWizards ..."
+        Me.Wizard1.Location = New System.Drawing.Point(12, 12)
+        Me.Wizard1.MaximumSize = New System.Drawing.Size(460, 290)
+        Me.Wizard1.MinimumSize = New System.Drawing.Size(460, 290)
+        Me.Wizard1.Name = "Wizard1"
+        Me.Wizard1.Pages.Add(Me.WizardPage1)
+        Me.Wizard1.Size = New System.Drawing.Size(460, 290)
+        Me.Wizard1.StartItemIndex = 0
+        Me.Wizard1.TabIndex = 0
+        '
+        'WizardPage1
+        '
+        Me.WizardPage1.BackEnabled = True
+        Me.WizardPage1.Controls.Add(Me.cmbM)
+        Me.WizardPage1.Controls.Add(Me.labM)
+        Me.WizardPage1.Controls.Add(Me.chkM)
+        Me.WizardPage1.Controls.Add(Me.cmbZ)
+        Me.WizardPage1.Controls.Add(Me.labZ)
+        Me.WizardPage1.Controls.Add(Me.chkZ)
+        Me.WizardPage1.Controls.Add(Me.cmdResultShape)
+        Me.WizardPage1.Controls.Add(Me.txtResult)
+        Me.WizardPage1.Controls.Add(Me.cmbLay)
+        Me.WizardPage1.Controls.Add(Me.labS1)
+        Me.WizardPage1.Controls.Add(Me.labS0)
+        Me.WizardPage1.FinishEnabled = True
+        Me.WizardPage1.HelpText = "Specify a Results Feature Class and proper projection as parameters"
+        Me.WizardPage1.Location = New System.Drawing.Point(0, 50)
+        Me.WizardPage1.Name = "WizardPage1"
+        Me.WizardPage1.NextEnabled = False
+        Me.WizardPage1.Size = New System.Drawing.Size(285, 200)
+        Me.WizardPage1.TabIndex = 21
+        Me.WizardPage1.TabStop = False
+        '
+        'cmbM
+        '
+        Me.cmbM.BackColor = System.Drawing.SystemColors.Window
+        Me.cmbM.Cursor = System.Windows.Forms.Cursors.Default
+        Me.cmbM.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cmbM.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.cmbM.ForeColor = System.Drawing.SystemColors.WindowText
+        Me.cmbM.Location = New System.Drawing.Point(135, 172)
+        Me.cmbM.Name = "cmbM"
+        Me.cmbM.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.cmbM.Size = New System.Drawing.Size(134, 22)
+        Me.cmbM.TabIndex = 36
+        Me.cmbM.Visible = False
+        '
+        'labM
+        '
+        Me.labM.BackColor = System.Drawing.SystemColors.Control
+        Me.labM.Cursor = System.Windows.Forms.Cursors.Default
+        Me.labM.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.labM.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.labM.Location = New System.Drawing.Point(57, 176)
+        Me.labM.Name = "labM"
+        Me.labM.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.labM.Size = New System.Drawing.Size(72, 15)
+        Me.labM.TabIndex = 35
+        Me.labM.Text = "M Attribute"
+        Me.labM.Visible = False
+        '
+        'chkM
+        '
+        Me.chkM.AutoSize = True
+        Me.chkM.Location = New System.Drawing.Point(18, 175)
+        Me.chkM.Name = "chkM"
+        Me.chkM.Size = New System.Drawing.Size(35, 17)
+        Me.chkM.TabIndex = 34
+        Me.chkM.Text = "M"
+        Me.chkM.UseVisualStyleBackColor = True
+        Me.chkM.Visible = False
+        '
+        'cmbZ
+        '
+        Me.cmbZ.BackColor = System.Drawing.SystemColors.Window
+        Me.cmbZ.Cursor = System.Windows.Forms.Cursors.Default
+        Me.cmbZ.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cmbZ.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.cmbZ.ForeColor = System.Drawing.SystemColors.WindowText
+        Me.cmbZ.Location = New System.Drawing.Point(135, 134)
+        Me.cmbZ.Name = "cmbZ"
+        Me.cmbZ.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.cmbZ.Size = New System.Drawing.Size(134, 22)
+        Me.cmbZ.TabIndex = 33
+        Me.cmbZ.Visible = False
+        '
+        'labZ
+        '
+        Me.labZ.BackColor = System.Drawing.SystemColors.Control
+        Me.labZ.Cursor = System.Windows.Forms.Cursors.Default
+        Me.labZ.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.labZ.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.labZ.Location = New System.Drawing.Point(57, 138)
+        Me.labZ.Name = "labZ"
+        Me.labZ.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.labZ.Size = New System.Drawing.Size(72, 15)
+        Me.labZ.TabIndex = 32
+        Me.labZ.Text = "Z Attribute"
+        Me.labZ.Visible = False
+        '
+        'chkZ
+        '
+        Me.chkZ.AutoSize = True
+        Me.chkZ.Location = New System.Drawing.Point(18, 137)
+        Me.chkZ.Name = "chkZ"
+        Me.chkZ.Size = New System.Drawing.Size(33, 17)
+        Me.chkZ.TabIndex = 31
+        Me.chkZ.Text = "Z"
+        Me.chkZ.UseVisualStyleBackColor = True
+        Me.chkZ.Visible = False
+        '
+        'cmdResultShape
+        '
+        Me.cmdResultShape.BackColor = System.Drawing.SystemColors.Control
+        Me.cmdResultShape.Cursor = System.Windows.Forms.Cursors.Default
+        Me.cmdResultShape.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.cmdResultShape.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.cmdResultShape.Image = CType(resources.GetObject("cmdResultShape.Image"), System.Drawing.Image)
+        Me.cmdResultShape.Location = New System.Drawing.Point(244, 92)
+        Me.cmdResultShape.Name = "cmdResultShape"
+        Me.cmdResultShape.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.cmdResultShape.Size = New System.Drawing.Size(25, 21)
+        Me.cmdResultShape.TabIndex = 19
+        Me.cmdResultShape.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        Me.cmdResultShape.UseVisualStyleBackColor = False
+        Me.cmdResultShape.Visible = False
+        '
+        'txtResult
+        '
+        Me.txtResult.AcceptsReturn = True
+        Me.txtResult.BackColor = System.Drawing.SystemColors.Window
+        Me.txtResult.Cursor = System.Windows.Forms.Cursors.IBeam
+        Me.txtResult.Enabled = False
+        Me.txtResult.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txtResult.ForeColor = System.Drawing.SystemColors.WindowText
+        Me.txtResult.Location = New System.Drawing.Point(18, 92)
+        Me.txtResult.MaxLength = 0
+        Me.txtResult.Name = "txtResult"
+        Me.txtResult.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.txtResult.Size = New System.Drawing.Size(220, 20)
+        Me.txtResult.TabIndex = 18
+        Me.txtResult.Visible = False
+        '
+        'cmbLay
+        '
+        Me.cmbLay.BackColor = System.Drawing.SystemColors.Window
+        Me.cmbLay.Cursor = System.Windows.Forms.Cursors.Default
+        Me.cmbLay.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cmbLay.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.cmbLay.ForeColor = System.Drawing.SystemColors.WindowText
+        Me.cmbLay.Location = New System.Drawing.Point(18, 36)
+        Me.cmbLay.Name = "cmbLay"
+        Me.cmbLay.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.cmbLay.Size = New System.Drawing.Size(251, 22)
+        Me.cmbLay.TabIndex = 17
+        '
+        'labS1
+        '
+        Me.labS1.BackColor = System.Drawing.SystemColors.Control
+        Me.labS1.Cursor = System.Windows.Forms.Cursors.Default
+        Me.labS1.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.labS1.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.labS1.Location = New System.Drawing.Point(15, 72)
+        Me.labS1.Name = "labS1"
+        Me.labS1.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.labS1.Size = New System.Drawing.Size(254, 17)
+        Me.labS1.TabIndex = 16
+        Me.labS1.Text = "Output"
+        Me.labS1.Visible = False
+        '
+        'labS0
+        '
+        Me.labS0.BackColor = System.Drawing.SystemColors.Control
+        Me.labS0.Cursor = System.Windows.Forms.Cursors.Default
+        Me.labS0.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.labS0.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.labS0.Location = New System.Drawing.Point(15, 16)
+        Me.labS0.Name = "labS0"
+        Me.labS0.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.labS0.Size = New System.Drawing.Size(177, 17)
+        Me.labS0.TabIndex = 15
+        Me.labS0.Text = "Choose Input Layer"
+        '
+        'PointsToPointsZMWizard
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(484, 308)
+        Me.Controls.Add(Me.Wizard1)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.KeyPreview = True
+        Me.Name = "PointsToPointsZMWizard"
+        Me.Text = "Spatial Join: M or Z to M or Z"
+        Me.Wizard1.ResumeLayout(False)
+        Me.WizardPage1.ResumeLayout(False)
+        Me.WizardPage1.PerformLayout()
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents Wizard1 As NorlaTro.Wizard
+    Friend WithEvents WizardPage1 As NorlaTro.WizardPage
+    Public WithEvents cmdResultShape As System.Windows.Forms.Button
+    Public WithEvents txtResult As System.Windows.Forms.TextBox
+    Public WithEvents cmbLay As System.Windows.Forms.ComboBox
+    Public WithEvents labS1 As System.Windows.Forms.Label
+    Public WithEvents labS0 As System.Windows.Forms.Label
+    Public WithEvents cmbM As System.Windows.Forms.ComboBox
+    Public WithEvents labM As System.Windows.Forms.Label
+    Friend WithEvents chkM As System.Windows.Forms.CheckBox
+    Public WithEvents cmbZ As System.Windows.Forms.ComboBox
+    Public WithEvents labZ As System.Windows.Forms.Label
+    Friend WithEvents chkZ As System.Windows.Forms.CheckBox
+End Class
+End Namespace

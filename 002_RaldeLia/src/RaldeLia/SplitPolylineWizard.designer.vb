@@ -1,0 +1,409 @@
+Namespace RaldeLia
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class SplitPolylineWizard
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(SplitPolylineWizard))
+        Dim DataGridViewCellStyle1 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle
+        Me.Wizard1 = New NorlaTro.Wizard
+        Me.WizardPage1 = New NorlaTro.WizardPage
+        Me.cmdResultShape = New System.Windows.Forms.Button
+        Me.txtResult = New System.Windows.Forms.TextBox
+        Me.cmbLay = New System.Windows.Forms.ComboBox
+        Me.labS1 = New System.Windows.Forms.Label
+        Me.labS0 = New System.Windows.Forms.Label
+        Me.WizardPage2 = New NorlaTro.WizardPage
+        Me.lblUnits = New System.Windows.Forms.Label
+        Me.txtTolerance = New System.Windows.Forms.TextBox
+        Me.labS3 = New System.Windows.Forms.Label
+        Me.cmbLay1 = New System.Windows.Forms.ComboBox
+        Me.labS2 = New System.Windows.Forms.Label
+        Me.WizardPage3 = New NorlaTro.WizardPage
+        Me.Label3 = New System.Windows.Forms.Label
+        Me.pFlexGrid = New System.Windows.Forms.DataGridView
+        Me.Column1 = New System.Windows.Forms.DataGridViewTextBoxColumn
+        Me.Column2 = New System.Windows.Forms.DataGridViewTextBoxColumn
+        Me.PairedField = New System.Windows.Forms.DataGridViewTextBoxColumn
+        Me.DataGridViewTextBoxColumn1 = New System.Windows.Forms.DataGridViewTextBoxColumn
+        Me.DataGridViewTextBoxColumn2 = New System.Windows.Forms.DataGridViewTextBoxColumn
+        Me.DataGridViewTextBoxColumn3 = New System.Windows.Forms.DataGridViewTextBoxColumn
+        Me.lstOptions = New System.Windows.Forms.ListBox
+        Me.lstFields = New System.Windows.Forms.ListBox
+        Me.Wizard1.SuspendLayout()
+        Me.WizardPage1.SuspendLayout()
+        Me.WizardPage2.SuspendLayout()
+        Me.WizardPage3.SuspendLayout()
+        CType(Me.pFlexGrid, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SuspendLayout()
+        '
+        'Wizard1
+        '
+        Me.Wizard1.Controls.Add(Me.WizardPage1)
+        Me.Wizard1.Controls.Add(Me.WizardPage2)
+        Me.Wizard1.Controls.Add(Me.WizardPage3)
+        Me.Wizard1.HelpTitle = "SplitPolylineSplitPolyline"
+        Me.Wizard1.Location = New System.Drawing.Point(12, 12)
+        Me.Wizard1.MaximumSize = New System.Drawing.Size(460, 290)
+        Me.Wizard1.MinimumSize = New System.Drawing.Size(460, 290)
+        Me.Wizard1.Name = "Wizard1"
+        Me.Wizard1.Pages.Add(Me.WizardPage1)
+        Me.Wizard1.Pages.Add(Me.WizardPage2)
+        Me.Wizard1.Pages.Add(Me.WizardPage3)
+        Me.Wizard1.Size = New System.Drawing.Size(460, 290)
+        Me.Wizard1.StartItemIndex = 0
+        Me.Wizard1.TabIndex = 0
+        '
+        'WizardPage1
+        '
+        Me.WizardPage1.BackEnabled = True
+        Me.WizardPage1.Controls.Add(Me.cmdResultShape)
+        Me.WizardPage1.Controls.Add(Me.txtResult)
+        Me.WizardPage1.Controls.Add(Me.cmbLay)
+        Me.WizardPage1.Controls.Add(Me.labS1)
+        Me.WizardPage1.Controls.Add(Me.labS0)
+        Me.WizardPage1.FinishEnabled = True
+        Me.WizardPage1.HelpText = "WGTESplit_polyline_help"
+        Me.WizardPage1.Location = New System.Drawing.Point(0, 50)
+        Me.WizardPage1.Name = "WizardPage1"
+        Me.WizardPage1.NextEnabled = False
+        Me.WizardPage1.Size = New System.Drawing.Size(285, 200)
+        Me.WizardPage1.TabIndex = 21
+        Me.WizardPage1.TabStop = False
+        '
+        'cmdResultShape
+        '
+        Me.cmdResultShape.BackColor = System.Drawing.SystemColors.Control
+        Me.cmdResultShape.Cursor = System.Windows.Forms.Cursors.Default
+        Me.cmdResultShape.Font = New System.Drawing.Font("MS Sans Serif", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.cmdResultShape.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.cmdResultShape.Image = CType(resources.GetObject("cmdResultShape.Image"), System.Drawing.Image)
+        Me.cmdResultShape.Location = New System.Drawing.Point(244, 139)
+        Me.cmdResultShape.Name = "cmdResultShape"
+        Me.cmdResultShape.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.cmdResultShape.Size = New System.Drawing.Size(25, 21)
+        Me.cmdResultShape.TabIndex = 27
+        Me.cmdResultShape.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        Me.cmdResultShape.UseVisualStyleBackColor = False
+        Me.cmdResultShape.Visible = False
+        '
+        'txtResult
+        '
+        Me.txtResult.AcceptsReturn = True
+        Me.txtResult.BackColor = System.Drawing.SystemColors.Window
+        Me.txtResult.Cursor = System.Windows.Forms.Cursors.IBeam
+        Me.txtResult.Enabled = False
+        Me.txtResult.Font = New System.Drawing.Font("MS Sans Serif", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txtResult.ForeColor = System.Drawing.SystemColors.WindowText
+        Me.txtResult.Location = New System.Drawing.Point(15, 140)
+        Me.txtResult.MaxLength = 0
+        Me.txtResult.Name = "txtResult"
+        Me.txtResult.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.txtResult.Size = New System.Drawing.Size(223, 20)
+        Me.txtResult.TabIndex = 26
+        Me.txtResult.Visible = False
+        '
+        'cmbLay
+        '
+        Me.cmbLay.BackColor = System.Drawing.SystemColors.Window
+        Me.cmbLay.Cursor = System.Windows.Forms.Cursors.Default
+        Me.cmbLay.Font = New System.Drawing.Font("MS Sans Serif", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.cmbLay.ForeColor = System.Drawing.SystemColors.WindowText
+        Me.cmbLay.Location = New System.Drawing.Point(15, 60)
+        Me.cmbLay.Name = "cmbLay"
+        Me.cmbLay.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.cmbLay.Size = New System.Drawing.Size(254, 22)
+        Me.cmbLay.TabIndex = 25
+        '
+        'labS1
+        '
+        Me.labS1.BackColor = System.Drawing.SystemColors.Control
+        Me.labS1.Cursor = System.Windows.Forms.Cursors.Default
+        Me.labS1.Font = New System.Drawing.Font("MS Sans Serif", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.labS1.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.labS1.Location = New System.Drawing.Point(15, 105)
+        Me.labS1.Name = "labS1"
+        Me.labS1.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.labS1.Size = New System.Drawing.Size(254, 17)
+        Me.labS1.TabIndex = 24
+        Me.labS1.Text = "Specify an output layer name:"
+        Me.labS1.Visible = False
+        '
+        'labS0
+        '
+        Me.labS0.BackColor = System.Drawing.SystemColors.Control
+        Me.labS0.Cursor = System.Windows.Forms.Cursors.Default
+        Me.labS0.Font = New System.Drawing.Font("MS Sans Serif", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.labS0.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.labS0.Location = New System.Drawing.Point(15, 25)
+        Me.labS0.Name = "labS0"
+        Me.labS0.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.labS0.Size = New System.Drawing.Size(213, 17)
+        Me.labS0.TabIndex = 23
+        Me.labS0.Text = "Specify an input polyline layer name:"
+        '
+        'WizardPage2
+        '
+        Me.WizardPage2.BackEnabled = True
+        Me.WizardPage2.Controls.Add(Me.lblUnits)
+        Me.WizardPage2.Controls.Add(Me.txtTolerance)
+        Me.WizardPage2.Controls.Add(Me.labS3)
+        Me.WizardPage2.Controls.Add(Me.cmbLay1)
+        Me.WizardPage2.Controls.Add(Me.labS2)
+        Me.WizardPage2.FinishEnabled = False
+        Me.WizardPage2.HelpText = "WGTESplit_polyline_help"
+        Me.WizardPage2.Location = New System.Drawing.Point(0, 50)
+        Me.WizardPage2.Name = "WizardPage2"
+        Me.WizardPage2.NextEnabled = False
+        Me.WizardPage2.Size = New System.Drawing.Size(285, 200)
+        Me.WizardPage2.TabIndex = 23
+        Me.WizardPage2.TabStop = False
+        '
+        'lblUnits
+        '
+        Me.lblUnits.AutoSize = True
+        Me.lblUnits.Location = New System.Drawing.Point(136, 143)
+        Me.lblUnits.Name = "lblUnits"
+        Me.lblUnits.Size = New System.Drawing.Size(33, 13)
+        Me.lblUnits.TabIndex = 34
+        Me.lblUnits.Text = "Units"
+        Me.lblUnits.Visible = False
+        '
+        'txtTolerance
+        '
+        Me.txtTolerance.Location = New System.Drawing.Point(15, 140)
+        Me.txtTolerance.Name = "txtTolerance"
+        Me.txtTolerance.Size = New System.Drawing.Size(115, 20)
+        Me.txtTolerance.TabIndex = 33
+        Me.txtTolerance.Visible = False
+        '
+        'labS3
+        '
+        Me.labS3.BackColor = System.Drawing.SystemColors.Control
+        Me.labS3.Cursor = System.Windows.Forms.Cursors.Default
+        Me.labS3.Font = New System.Drawing.Font("MS Sans Serif", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.labS3.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.labS3.Location = New System.Drawing.Point(15, 105)
+        Me.labS3.Name = "labS3"
+        Me.labS3.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.labS3.Size = New System.Drawing.Size(254, 17)
+        Me.labS3.TabIndex = 32
+        Me.labS3.Text = "Specify a search radius (optional)"
+        Me.labS3.Visible = False
+        '
+        'cmbLay1
+        '
+        Me.cmbLay1.BackColor = System.Drawing.SystemColors.Window
+        Me.cmbLay1.Cursor = System.Windows.Forms.Cursors.Default
+        Me.cmbLay1.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cmbLay1.Font = New System.Drawing.Font("MS Sans Serif", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.cmbLay1.ForeColor = System.Drawing.SystemColors.WindowText
+        Me.cmbLay1.Location = New System.Drawing.Point(15, 60)
+        Me.cmbLay1.Name = "cmbLay1"
+        Me.cmbLay1.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.cmbLay1.Size = New System.Drawing.Size(254, 22)
+        Me.cmbLay1.TabIndex = 31
+        '
+        'labS2
+        '
+        Me.labS2.BackColor = System.Drawing.SystemColors.Control
+        Me.labS2.Cursor = System.Windows.Forms.Cursors.Default
+        Me.labS2.Font = New System.Drawing.Font("MS Sans Serif", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.labS2.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.labS2.Location = New System.Drawing.Point(15, 25)
+        Me.labS2.Name = "labS2"
+        Me.labS2.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.labS2.Size = New System.Drawing.Size(254, 17)
+        Me.labS2.TabIndex = 30
+        Me.labS2.Text = "Specify a target layer:"
+        '
+        'WizardPage3
+        '
+        Me.WizardPage3.BackEnabled = False
+        Me.WizardPage3.Controls.Add(Me.Label3)
+        Me.WizardPage3.Controls.Add(Me.pFlexGrid)
+        Me.WizardPage3.FinishEnabled = False
+        Me.WizardPage3.HelpText = "WGTESplit_polyline_help"
+        Me.WizardPage3.Location = New System.Drawing.Point(0, 50)
+        Me.WizardPage3.Name = "WizardPage3"
+        Me.WizardPage3.NextEnabled = False
+        Me.WizardPage3.Size = New System.Drawing.Size(285, 200)
+        Me.WizardPage3.TabIndex = 24
+        Me.WizardPage3.TabStop = False
+        '
+        'Label3
+        '
+        Me.Label3.BackColor = System.Drawing.SystemColors.Control
+        Me.Label3.Cursor = System.Windows.Forms.Cursors.Default
+        Me.Label3.Font = New System.Drawing.Font("MS Sans Serif", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label3.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.Label3.Location = New System.Drawing.Point(15, 18)
+        Me.Label3.Name = "Label3"
+        Me.Label3.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.Label3.Size = New System.Drawing.Size(264, 17)
+        Me.Label3.TabIndex = 20
+        Me.Label3.Text = "Specify field(s) to transfer from the lines to the polyline layer:"
+        '
+        'pFlexGrid
+        '
+        Me.pFlexGrid.AllowUserToAddRows = False
+        Me.pFlexGrid.AllowUserToDeleteRows = False
+        Me.pFlexGrid.AllowUserToResizeRows = False
+        Me.pFlexGrid.ColumnHeadersHeight = 20
+        Me.pFlexGrid.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.DisableResizing
+        Me.pFlexGrid.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.Column1, Me.Column2, Me.PairedField})
+        DataGridViewCellStyle1.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
+        DataGridViewCellStyle1.BackColor = System.Drawing.SystemColors.Window
+        DataGridViewCellStyle1.Font = New System.Drawing.Font("Microsoft Sans Serif", 6.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        DataGridViewCellStyle1.ForeColor = System.Drawing.SystemColors.ControlText
+        DataGridViewCellStyle1.SelectionBackColor = System.Drawing.SystemColors.Highlight
+        DataGridViewCellStyle1.SelectionForeColor = System.Drawing.SystemColors.HighlightText
+        DataGridViewCellStyle1.WrapMode = System.Windows.Forms.DataGridViewTriState.[False]
+        Me.pFlexGrid.DefaultCellStyle = DataGridViewCellStyle1
+        Me.pFlexGrid.EditMode = System.Windows.Forms.DataGridViewEditMode.EditOnEnter
+        Me.pFlexGrid.Location = New System.Drawing.Point(6, 42)
+        Me.pFlexGrid.MultiSelect = False
+        Me.pFlexGrid.Name = "pFlexGrid"
+        Me.pFlexGrid.RowHeadersVisible = False
+        Me.pFlexGrid.RowTemplate.Height = 18
+        Me.pFlexGrid.RowTemplate.Resizable = System.Windows.Forms.DataGridViewTriState.[False]
+        Me.pFlexGrid.Size = New System.Drawing.Size(273, 140)
+        Me.pFlexGrid.TabIndex = 21
+        '
+        'Column1
+        '
+        Me.Column1.HeaderText = "Line Field"
+        Me.Column1.Name = "Column1"
+        Me.Column1.ReadOnly = True
+        Me.Column1.Resizable = System.Windows.Forms.DataGridViewTriState.[False]
+        Me.Column1.Width = 80
+        '
+        'Column2
+        '
+        Me.Column2.HeaderText = "Transfer Method"
+        Me.Column2.Name = "Column2"
+        Me.Column2.ReadOnly = True
+        Me.Column2.Resizable = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.Column2.Width = 170
+        '
+        'PairedField
+        '
+        Me.PairedField.HeaderText = "Polyline Field"
+        Me.PairedField.Name = "PairedField"
+        Me.PairedField.ReadOnly = True
+        Me.PairedField.Visible = False
+        Me.PairedField.Width = 80
+        '
+        'DataGridViewTextBoxColumn1
+        '
+        Me.DataGridViewTextBoxColumn1.HeaderText = "Line Field"
+        Me.DataGridViewTextBoxColumn1.Name = "DataGridViewTextBoxColumn1"
+        Me.DataGridViewTextBoxColumn1.ReadOnly = True
+        Me.DataGridViewTextBoxColumn1.Resizable = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.DataGridViewTextBoxColumn1.Width = 80
+        '
+        'DataGridViewTextBoxColumn2
+        '
+        Me.DataGridViewTextBoxColumn2.HeaderText = "Transfer Method"
+        Me.DataGridViewTextBoxColumn2.Name = "DataGridViewTextBoxColumn2"
+        Me.DataGridViewTextBoxColumn2.ReadOnly = True
+        Me.DataGridViewTextBoxColumn2.Resizable = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.DataGridViewTextBoxColumn2.Width = 150
+        '
+        'DataGridViewTextBoxColumn3
+        '
+        Me.DataGridViewTextBoxColumn3.HeaderText = "Polyline Field"
+        Me.DataGridViewTextBoxColumn3.Name = "DataGridViewTextBoxColumn3"
+        Me.DataGridViewTextBoxColumn3.ReadOnly = True
+        Me.DataGridViewTextBoxColumn3.Visible = False
+        Me.DataGridViewTextBoxColumn3.Width = 80
+        '
+        'lstOptions
+        '
+        Me.lstOptions.Font = New System.Drawing.Font("Microsoft Sans Serif", 6.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lstOptions.FormattingEnabled = True
+        Me.lstOptions.ItemHeight = 12
+        Me.lstOptions.Location = New System.Drawing.Point(110, 268)
+        Me.lstOptions.Name = "lstOptions"
+        Me.lstOptions.Size = New System.Drawing.Size(43, 16)
+        Me.lstOptions.TabIndex = 22
+        Me.lstOptions.Visible = False
+        '
+        'lstFields
+        '
+        Me.lstFields.Font = New System.Drawing.Font("Microsoft Sans Serif", 6.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lstFields.FormattingEnabled = True
+        Me.lstFields.ItemHeight = 12
+        Me.lstFields.Location = New System.Drawing.Point(110, 291)
+        Me.lstFields.Name = "lstFields"
+        Me.lstFields.Size = New System.Drawing.Size(43, 16)
+        Me.lstFields.TabIndex = 23
+        Me.lstFields.Visible = False
+        '
+        'SplitPolylineWizard
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(484, 308)
+        Me.Controls.Add(Me.lstOptions)
+        Me.Controls.Add(Me.lstFields)
+        Me.Controls.Add(Me.Wizard1)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.KeyPreview = True
+        Me.Name = "SplitPolylineWizard"
+        Me.Text = "Split Polylines with Lines"
+        Me.Wizard1.ResumeLayout(False)
+        Me.WizardPage1.ResumeLayout(False)
+        Me.WizardPage1.PerformLayout()
+        Me.WizardPage2.ResumeLayout(False)
+        Me.WizardPage2.PerformLayout()
+        Me.WizardPage3.ResumeLayout(False)
+        CType(Me.pFlexGrid, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents Wizard1 As NorlaTro.Wizard
+    Friend WithEvents WizardPage1 As NorlaTro.WizardPage
+    Friend WithEvents WizardPage2 As NorlaTro.WizardPage
+    Friend WithEvents DataGridViewTextBoxColumn1 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn2 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn3 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Public WithEvents cmdResultShape As System.Windows.Forms.Button
+    Public WithEvents txtResult As System.Windows.Forms.TextBox
+    Public WithEvents cmbLay As System.Windows.Forms.ComboBox
+    Public WithEvents labS1 As System.Windows.Forms.Label
+    Public WithEvents labS0 As System.Windows.Forms.Label
+    Public WithEvents cmbLay1 As System.Windows.Forms.ComboBox
+    Public WithEvents labS2 As System.Windows.Forms.Label
+    Friend WithEvents WizardPage3 As NorlaTro.WizardPage
+    Public WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents pFlexGrid As System.Windows.Forms.DataGridView
+    Friend WithEvents Column1 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Column2 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents PairedField As System.Windows.Forms.DataGridViewTextBoxColumn
+    Public WithEvents labS3 As System.Windows.Forms.Label
+    Friend WithEvents lblUnits As System.Windows.Forms.Label
+    Friend WithEvents txtTolerance As System.Windows.Forms.TextBox
+    Friend WithEvents lstOptions As System.Windows.Forms.ListBox
+    Friend WithEvents lstFields As System.Windows.Forms.ListBox
+End Class
+End Namespace

@@ -1,0 +1,43 @@
+Namespace a
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class ET_Snap_Shape
+    Inherits System.Windows.Forms.Form
+
+    'Form reemplaza a Dispose para limpiar la lista de componentes.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Requerido por el Diseñador de Windows Forms
+    Private components As System.ComponentModel.IContainer
+
+    Friend WithEvents Wizard1 As NorlaTro.Wizard
+    Friend WithEvents WizardPage1 As NorlaTro.WizardPage
+    Friend WithEvents WizardPage2 As NorlaTro.WizardPage
+    Public WithEvents cmdResultShape As System.Windows.Forms.Button
+    Public WithEvents txtResult As System.Windows.Forms.TextBox
+    Public WithEvents cmbLay As System.Windows.Forms.ComboBox
+    Public WithEvents labS1 As System.Windows.Forms.Label
+    Public WithEvents labS0 As System.Windows.Forms.Label
+    Public WithEvents cmd1 As System.Windows.Forms.Button
+    Public WithEvents cmd0 As System.Windows.Forms.Button
+    Public WithEvents lst2 As System.Windows.Forms.ListBox
+    Public WithEvents lst1 As System.Windows.Forms.ListBox
+    Public WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents lstOptions As System.Windows.Forms.ListBox
+    Friend WithEvents DataGridViewTextBoxColumn1 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn2 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn3 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents lstFields As System.Windows.Forms.ListBox
+    Public WithEvents Label1 As System.Windows.Forms.Label
+    Public WithEvents cmd4 As System.Windows.Forms.Button
+    Public WithEvents cmd3 As System.Windows.Forms.Button
+End Class
+End Namespace

@@ -1,0 +1,27 @@
+Namespace a
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class REM_CONTOUR_POLYGON_ISLANDS_WIZARD_info
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal Disposing As Boolean)
+        If Disposing Then
+            If Not (components Is Nothing) Then
+                components.Dispose()
+            End If
+        End If
+        MyBase.Dispose(Disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    Public ToolTip1 As System.Windows.Forms.ToolTip
+    Public WithEvents picLogo As System.Windows.Forms.PictureBox
+    Public WithEvents Command1 As System.Windows.Forms.Button
+    Public WithEvents labRes As System.Windows.Forms.Label
+    Friend WithEvents panelLogo As System.Windows.Forms.Panel
+    Friend WithEvents chkLog As System.Windows.Forms.CheckBox
+End Class
+End Namespace
