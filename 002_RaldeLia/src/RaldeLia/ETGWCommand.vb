@@ -12,8 +12,7 @@ Namespace RaldeLia
 ''' and ClassId hold the same value and must stay equal.
 ''' </summary>
 <ComClass(ETGWCommand.ClassId, ETGWCommand.InterfaceId, ETGWCommand.EventsId), _
- ProgId("VelriVan.ETGWCommand"), ClassInterface(ClassInterfaceType.None), _
- Guid("2258066f-27c7-4cc4-8ffc-d321a661dc6a")> _
+ ProgId("VelriVan.ETGWCommand")> _
 Public NotInheritable Class ETGWCommand
     Inherits BaseCommand
     Implements IToolControl
@@ -98,7 +97,7 @@ Public NotInheritable Class ETGWCommand
             Dim f_hwnd As Integer = m_mainForm.Handle.ToInt32
             ' The value returned is the host panel's handle, not the form's, so the panel is the
             ' window placed on the toolbar.
-            Dim h As Integer = m_mainForm.HostPanel.Handle.ToInt32
+            Dim h As Integer = m_mainForm.panCYVOVO.Handle.ToInt32
             Return h
         End Get
     End Property

@@ -7,8 +7,7 @@ Namespace RaldeLia
 ''' <summary>
 ''' Help command. Its name from STR297 is the key the menu and toolbar use to place it.
 ''' </summary>
-<Guid("fa57b444-4fd7-4892-93f8-6d9f08378016"), ComClass(ETGWHelp.ClassId, ETGWHelp.InterfaceId, ETGWHelp.EventsId), ProgId("VelriVan.ETGWHelp"), _
- ClassInterface(ClassInterfaceType.None)> _
+<ComClass(ETGWHelp.ClassId, ETGWHelp.InterfaceId, ETGWHelp.EventsId), ProgId("VelriVan.ETGWHelp")> _
 Public NotInheritable Class ETGWHelp
     Inherits BaseCommand
 #Region "COM GUIDs"

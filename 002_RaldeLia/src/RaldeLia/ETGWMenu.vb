@@ -6,7 +6,6 @@ Namespace RaldeLia
 ''' Menu whose items are command names resolved when ArcMap loads it. The order of AddItem calls is
 ''' the order shown.
 ''' </summary>
-<ClassInterface(ClassInterfaceType.None), Guid("560ded33-ec28-4c41-8f4a-28d30d2e789d")> _
 <ComClass(ETGWMenu.ClassId, ETGWMenu.InterfaceId, ETGWMenu.EventsId), _
  ProgId("VelriVan.ETGWMenu")> _
 Public NotInheritable Class ETGWMenu

@@ -8,8 +8,7 @@ Namespace RaldeLia
 ''' <summary>
 ''' Command that opens the purchase page in the system's default handler for that address.
 ''' </summary>
-<Guid("a2005cb9-f452-472b-9e15-36b052c0fa9c"), ComClass(ETGWPurchase.ClassId, ETGWPurchase.InterfaceId, ETGWPurchase.EventsId), ProgId("VelriVan.ETGWPurchase"), _
- ClassInterface(ClassInterfaceType.None)> _
+<ComClass(ETGWPurchase.ClassId, ETGWPurchase.InterfaceId, ETGWPurchase.EventsId), ProgId("VelriVan.ETGWPurchase")> _
 Public NotInheritable Class ETGWPurchase
     Inherits BaseCommand
 

@@ -8,8 +8,7 @@ Imports ESRI.ArcGIS.esriSystem
 Imports etgw_100_92
 Namespace RaldeLia
 <ComClass(ETGWRegister.ClassId, ETGWRegister.InterfaceId, ETGWRegister.EventsId), _
- Guid("5d8c6a22-cf8e-42b3-8999-f503102f9a7d"), ProgId("VelriVan.ETGWRegister"), _
- ClassInterface(ClassInterfaceType.None)> _
+ ProgId("VelriVan.ETGWRegister")> _
 Public NotInheritable Class ETGWRegister
     Inherits BaseCommand
 

@@ -11,8 +11,7 @@ Namespace RaldeLia
 ''' m_isPropertyCreated.
 ''' </summary>
 <ComClass(ETGWRequest.ClassId, ETGWRequest.InterfaceId, ETGWRequest.EventsId), _
- Guid("207b9e81-3f1a-4238-a7f2-d044055b3a01"), ProgId("VelriVan.ETGWRequest"), _
- ClassInterface(ClassInterfaceType.None)> _
+ ProgId("VelriVan.ETGWRequest")> _
 Public NotInheritable Class ETGWRequest
     Inherits BaseCommand
 

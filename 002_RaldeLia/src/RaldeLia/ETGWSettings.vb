@@ -7,8 +7,7 @@ Namespace RaldeLia
 ''' <summary>
 ''' Command that opens the settings form modally.
 ''' </summary>
-<ProgId("VelriVan.ETGWSettings"), Guid("365D7217-8802-4bdf-985A-59EDF76295AE"), ComClass(ETGWSettings.ClassId, ETGWSettings.InterfaceId, ETGWSettings.EventsId), _
- ClassInterface(ClassInterfaceType.None)> _
+<ProgId("VelriVan.ETGWSettings"), ComClass(ETGWSettings.ClassId, ETGWSettings.InterfaceId, ETGWSettings.EventsId)> _
 Public NotInheritable Class ETGWSettings
     Inherits BaseCommand
 

@@ -5,8 +5,7 @@ Namespace RaldeLia
 ''' <summary>
 ''' Toolbar with the help command, a separator, then one more command, each found by command name.
 ''' </summary>
-<Guid("8d95e2b8-46cc-46a5-91a1-e877cd1535e0"), ClassInterface(ClassInterfaceType.None), _
- ComClass(ETGWToolbar.ClassId, ETGWToolbar.InterfaceId, ETGWToolbar.EventsId), _
+<ComClass(ETGWToolbar.ClassId, ETGWToolbar.InterfaceId, ETGWToolbar.EventsId), _
  ProgId("VelriVan.ETGWToolbar")> _
 Public NotInheritable Class ETGWToolbar
     Inherits BaseToolbar

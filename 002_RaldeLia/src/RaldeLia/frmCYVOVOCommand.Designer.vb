@@ -31,7 +31,7 @@ Partial Class frmCYVOVOCommand
         'cmdCYVOVORun
         '
         Me.cmdCYVOVORun.AutoSize = True
-        Me.cmdCYVOVORun.BackgroundImage = Global.My.Resources.Resources.cyvovo_command3
+        Me.cmdCYVOVORun.BackgroundImage = Global.My.Resources.Resources.etgw_command3
         Me.cmdCYVOVORun.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Center
         Me.cmdCYVOVORun.FlatAppearance.BorderColor = System.Drawing.SystemColors.Control
         Me.cmdCYVOVORun.FlatStyle = System.Windows.Forms.FlatStyle.Flat
@@ -49,7 +49,7 @@ Partial Class frmCYVOVOCommand
         '
         'panCYVOVO
         '
-        Me.panCYVOVO.BackgroundImage = Global.My.Resources.Resources.cyvovo_command3
+        Me.panCYVOVO.BackgroundImage = Global.My.Resources.Resources.etgw_command3
         Me.panCYVOVO.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Center
         Me.panCYVOVO.Cursor = System.Windows.Forms.Cursors.Hand
         Me.panCYVOVO.Location = New System.Drawing.Point(107, 47)

@@ -17,6 +17,30 @@ Partial Class REM_POLYGON_WIZARDS_LOG
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
 
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container
+        Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
+        Me.logTB = New System.Windows.Forms.TextBox
+        Me.Panel1 = New System.Windows.Forms.Panel
+        Me.cmdClear = New System.Windows.Forms.Button
+        Me.cmdClose = New System.Windows.Forms.Button
+        Me.logTB.Multiline = True
+        Me.logTB.ReadOnly = True
+        Me.logTB.ScrollBars = System.Windows.Forms.ScrollBars.Both
+        Me.logTB.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.cmdClear.Location = New System.Drawing.Point(8, 6)
+        Me.cmdClose.Location = New System.Drawing.Point(96, 6)
+        Me.Panel1.Controls.Add(Me.cmdClear)
+        Me.Panel1.Controls.Add(Me.cmdClose)
+        Me.Panel1.Dock = System.Windows.Forms.DockStyle.Bottom
+        Me.Panel1.Height = 36
+        Me.ClientSize = New System.Drawing.Size(480, 360)
+        Me.Controls.Add(Me.logTB)
+        Me.Controls.Add(Me.Panel1)
+        Me.CancelButton = Me.cmdClose
+    End Sub
+
     Public ToolTip1 As System.Windows.Forms.ToolTip
     Public WithEvents cmdClear As System.Windows.Forms.Button
     Public WithEvents cmdClose As System.Windows.Forms.Button

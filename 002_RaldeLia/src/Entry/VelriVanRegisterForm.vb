@@ -1,0 +1,6 @@
+Namespace RaldeLia
+    ''' <summary>The registration dialog (commercial key) of ETGWRegister.</summary>
+    Public Class VelriVanRegisterForm
+        Inherits Form
+    End Class
+End Namespace

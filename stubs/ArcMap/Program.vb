@@ -1,0 +1,90 @@
+' Stand-in for the host program's start and main window: the focus map's layers, the registered
+' commands as buttons on the toolbar area (a toolbar control's own window in its place), and the
+' registered menus and toolbars with their items.
+Imports System.Reflection
+Imports ESRI.ArcGIS.ADF.BaseClasses
+Imports ESRI.ArcGIS.SystemUI
+
+Public Module Program
+    <STAThread()>
+    Public Sub Main(ByVal args As String())
+        Application.EnableVisualStyles()
+        Dim host As New Host
+        For Each path In args
+            host.AddShapefile(path)
+        Next
+        host.Register(Assembly.Load("RaldeLia"))
+        host.Load()
+        Application.Run(New HostWindow(host))
+    End Sub
+End Module
+
+Public Class HostWindow
+    Inherits Form
+
+    ' Each button or item, with the command it presses.
+    Private ReadOnly m_pressers As New Dictionary(Of Object, ICommand)
+
+    Public Sub New(ByVal loaded As Host)
+        Text = "ArcMap"
+        Size = New Size(900, 600)
+        Dim layers As New ListBox With {.Dock = DockStyle.Fill}
+        Dim map = loaded.Application.MxDocument.FocusMap
+        For i = 0 To map.LayerCount - 1
+            layers.Items.Add(map.Layer(i).Name)
+        Next
+        Controls.Add(layers)
+
+        Dim area As New FlowLayoutPanel With {.Dock = DockStyle.Top, .AutoSize = True}
+        For Each cmd In loaded.Commands
+            Dim window = Host.ToolWindow(cmd)
+            If window Is Nothing Then
+                window = New Button With {.Text = Host.Label(cmd, cmd.Caption), .AutoSize = True}
+                AddHandler window.Click, Sub() Press(cmd)
+            End If
+            area.Controls.Add(window)
+            m_pressers(window) = cmd
+        Next
+        Controls.Add(area)
+
+        Dim menus As New MenuStrip
+        For Each bar In loaded.Bars
+            Dim items As ToolStripItemCollection
+            If TypeOf bar Is BaseToolbar Then
+                Dim strip As New ToolStrip
+                strip.Items.Add(New ToolStripLabel(Host.Label(bar, bar.Caption)))
+                items = strip.Items
+                Controls.Add(strip)
+            Else
+                Dim menu As New ToolStripMenuItem(Host.Label(bar, bar.Caption))
+                menus.Items.Add(menu)
+                items = menu.DropDownItems
+            End If
+            For Each def In Host.Items(bar)
+                If def.Group Then items.Add(New ToolStripSeparator)
+                Dim cmd = loaded.CommandNamed(def.ID)
+                If cmd Is Nothing Then
+                    items.Add("(missing) " & def.ID).Enabled = False
+                Else
+                    Dim item = items.Add(Host.Label(cmd, cmd.Caption))
+                    AddHandler item.Click, Sub() Press(cmd)
+                    m_pressers(item) = cmd
+                End If
+            Next
+        Next
+        Controls.Add(menus)
+        MainMenuStrip = menus
+        ShowEnabled()
+    End Sub
+
+    Private Sub Press(ByVal cmd As ICommand)
+        cmd.OnClick()
+        ShowEnabled()
+    End Sub
+
+    Private Sub ShowEnabled()
+        For Each pair In m_pressers
+            pair.Key.Enabled = pair.Value.Enabled
+        Next
+    End Sub
+End Class

@@ -1,0 +1,17 @@
+' Stand-in for the host's layers, ESRI.ArcGIS.Carto.ILayer, IFeatureLayer and FeatureLayerClass: a
+' named layer over a feature class.
+Namespace ESRI.ArcGIS.Carto
+    Public Interface ILayer
+        Property Name() As String
+    End Interface
+
+    Public Interface IFeatureLayer
+        Inherits ILayer
+    End Interface
+
+    Public Class FeatureLayerClass
+        Implements IFeatureLayer
+
+        Public Property Name() As String = "" Implements ILayer.Name
+    End Class
+End Namespace

@@ -1,0 +1,34 @@
+' Stand-in for the host's map, ESRI.ArcGIS.Carto.IMap and its class MapClass: a named map that keeps
+' its layers in drawing order (the newest layer on top, at index 0, as the host adds them).
+Namespace ESRI.ArcGIS.Carto
+    Public Interface IMap
+        Property Name() As String
+        ReadOnly Property LayerCount() As Integer
+        ReadOnly Property Layer(ByVal index As Integer) As ILayer
+        Sub AddLayer(ByVal layer As ILayer)
+    End Interface
+
+    Public Class MapClass
+        Implements IMap
+
+        Private ReadOnly m_layers As New List(Of ILayer)
+
+        Public Property Name() As String = "Layers" Implements IMap.Name
+
+        Public ReadOnly Property LayerCount() As Integer Implements IMap.LayerCount
+            Get
+                Return m_layers.Count
+            End Get
+        End Property
+
+        Public ReadOnly Property Layer(ByVal index As Integer) As ILayer Implements IMap.Layer
+            Get
+                Return m_layers(index)
+            End Get
+        End Property
+
+        Public Sub AddLayer(ByVal layer As ILayer) Implements IMap.AddLayer
+            m_layers.Insert(0, layer)
+        End Sub
+    End Class
+End Namespace

@@ -1,0 +1,17 @@
+' Stand-in for the host's ESRI.ArcGIS.esriSystem.IName (a name object that stands for another
+' object), UID (a class or interface key, UIDClass) and ITrackCancel (the progress and cancel tracker
+' that a geoprocessing tool is given).
+Namespace ESRI.ArcGIS.esriSystem
+    Public Interface IName
+    End Interface
+
+    Public Interface ITrackCancel
+    End Interface
+
+    Public Class UID
+    End Class
+
+    Public Class UIDClass
+        Inherits UID
+    End Class
+End Namespace
