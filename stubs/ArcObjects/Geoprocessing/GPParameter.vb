@@ -1,0 +1,53 @@
+' Stand-in for the host's tool parameters: ESRI.ArcGIS.Geoprocessing.IGPParameter, IGPParameterEdit,
+' esriGPParameterDirection, esriGPParameterType and the class GPParameter (GPParameterClass), which
+' keeps what a tool sets on it.
+Imports ESRI.ArcGIS.Geodatabase
+
+Namespace ESRI.ArcGIS.Geoprocessing
+    Public Enum esriGPParameterDirection
+        esriGPParameterDirectionInput = 0
+        esriGPParameterDirectionOutput = 1
+    End Enum
+
+    Public Enum esriGPParameterType
+        esriGPParameterTypeRequired = 0
+        esriGPParameterTypeOptional = 1
+        esriGPParameterTypeDerived = 2
+    End Enum
+
+    Public Interface IGPParameter
+        ReadOnly Property Name() As String
+        ReadOnly Property DisplayName() As String
+        ReadOnly Property DataType() As IGPDataType
+        ReadOnly Property Value() As IGPValue
+        ReadOnly Property Direction() As esriGPParameterDirection
+        ReadOnly Property ParameterType() As esriGPParameterType
+        ReadOnly Property Enabled() As Boolean
+    End Interface
+
+    Public Interface IGPParameterEdit
+        Property Name() As String
+        Property DisplayName() As String
+        Property DataType() As IGPDataType
+        Property Value() As IGPValue
+        Property Direction() As esriGPParameterDirection
+        Property ParameterType() As esriGPParameterType
+        Property Enabled() As Boolean
+    End Interface
+
+    Public Class GPParameter
+        Implements IGPParameter, IGPParameterEdit
+
+        Public Property Name() As String = "" Implements IGPParameter.Name, IGPParameterEdit.Name
+        Public Property DisplayName() As String = "" Implements IGPParameter.DisplayName, IGPParameterEdit.DisplayName
+        Public Property DataType() As IGPDataType Implements IGPParameter.DataType, IGPParameterEdit.DataType
+        Public Property Value() As IGPValue Implements IGPParameter.Value, IGPParameterEdit.Value
+        Public Property Direction() As esriGPParameterDirection Implements IGPParameter.Direction, IGPParameterEdit.Direction
+        Public Property ParameterType() As esriGPParameterType Implements IGPParameter.ParameterType, IGPParameterEdit.ParameterType
+        Public Property Enabled() As Boolean = True Implements IGPParameter.Enabled, IGPParameterEdit.Enabled
+    End Class
+
+    Public Class GPParameterClass
+        Inherits GPParameter
+    End Class
+End Namespace

@@ -1,0 +1,96 @@
+' Stand-in for the host's ESRI.ArcGIS.Geoprocessing.IGPUtilities and GPUtilities (GPUtilitiesClass):
+' the helpers a tool calls on its parameter values. A feature layer or feature class value is decoded
+' from its text, a dataset path (a shapefile); the host's checks on parameter values run in
+' InternalValidate.
+Imports ESRI.ArcGIS.DataSourcesFile
+Imports ESRI.ArcGIS.esriSystem
+Imports ESRI.ArcGIS.Geodatabase
+
+Namespace ESRI.ArcGIS.Geoprocessing
+    Public Interface IGPUtilities
+        Function InternalValidate(ByVal paramInfo As IArray, ByVal paramValues As IArray, ByVal updateValues As Boolean, ByVal validateValues As Boolean, ByVal envMgr As IGPEnvironmentManager) As IGPMessages
+        Function UnpackGPValue(ByVal value As Object) As IGPValue
+        Sub PackGPValue(ByVal value As IGPValue, ByVal param As IGPParameter)
+        Sub DecodeFeatureLayer(ByVal value As IGPValue, ByRef featureClass As IFeatureClass, ByRef queryFilter As IQueryFilter)
+        Function DecodeDETable(ByVal value As IGPValue) As IDETable
+        Function Exists(ByVal value As IGPValue) As Boolean
+        Sub Delete(ByVal value As IGPValue)
+    End Interface
+
+    Public Class GPUtilities
+        Implements IGPUtilities
+
+        ''' <summary>
+        ''' The host's checks, one message for each parameter in order: a required value that is
+        ''' empty, an input dataset that does not exist, or an output dataset that exists while the
+        ''' environment does not allow overwriting it, gives an error; any other value an empty message.
+        ''' </summary>
+        Public Function InternalValidate(ByVal paramInfo As IArray, ByVal paramValues As IArray, ByVal updateValues As Boolean, ByVal validateValues As Boolean, ByVal envMgr As IGPEnvironmentManager) As IGPMessages Implements IGPUtilities.InternalValidate
+            Dim messages As New GPMessages
+            Dim settings = TryCast(envMgr, IGeoProcessorSettings)
+            For i = 0 To paramInfo.Count - 1
+                Dim info As IGPParameter = paramInfo.Element(i)
+                Dim value = UnpackGPValue(paramValues.Element(i))
+                messages.Add(New GPMessage)
+                If Not validateValues Then Continue For
+                If value Is Nothing OrElse value.IsEmpty() Then
+                    If info.ParameterType = esriGPParameterType.esriGPParameterTypeRequired Then messages.ReplaceError(i, 735, info.DisplayName & ": Value is required")
+                ElseIf Not IsDataset(value) Then
+                    Continue For
+                ElseIf info.Direction = esriGPParameterDirection.esriGPParameterDirectionInput AndAlso Not Exists(value) Then
+                    messages.ReplaceError(i, 732, info.DisplayName & ": Dataset " & value.GetAsText() & " does not exist or is not supported")
+                ElseIf info.Direction = esriGPParameterDirection.esriGPParameterDirectionOutput AndAlso Exists(value) AndAlso Not (settings IsNot Nothing AndAlso settings.OverwriteOutput) Then
+                    messages.ReplaceError(i, 725, info.DisplayName & ": Dataset " & value.GetAsText() & " already exists.")
+                End If
+            Next
+            Return messages
+        End Function
+
+        ''' <summary>The value of a parameter or of a model variable, or the value itself.</summary>
+        Public Function UnpackGPValue(ByVal value As Object) As IGPValue Implements IGPUtilities.UnpackGPValue
+            If TypeOf value Is IGPParameter Then Return DirectCast(value, IGPParameter).Value
+            If TypeOf value Is IGPVariable Then Return DirectCast(value, IGPVariable).Value
+            Return TryCast(value, IGPValue)
+        End Function
+
+        Public Sub PackGPValue(ByVal value As IGPValue, ByVal param As IGPParameter) Implements IGPUtilities.PackGPValue
+            DirectCast(param, IGPParameterEdit).Value = value
+        End Sub
+
+        ''' <summary>The feature class that a feature layer or feature class value names; no filter.</summary>
+        Public Sub DecodeFeatureLayer(ByVal value As IGPValue, ByRef featureClass As IFeatureClass, ByRef queryFilter As IQueryFilter) Implements IGPUtilities.DecodeFeatureLayer
+            featureClass = Open(value)
+            queryFilter = Nothing
+        End Sub
+
+        ''' <summary>A data element describing the dataset a value names: its path, fields and shape type.</summary>
+        Public Function DecodeDETable(ByVal value As IGPValue) As IDETable Implements IGPUtilities.DecodeDETable
+            Dim fc = Open(value)
+            If fc Is Nothing Then Return Nothing
+            Dim element As New DEFeatureClass With {.Fields = fc.Fields, .ShapeType = fc.ShapeType}
+            element.SetAsText(value.GetAsText())
+            Return element
+        End Function
+
+        Public Function Exists(ByVal value As IGPValue) As Boolean Implements IGPUtilities.Exists
+            Return IsDataset(value) AndAlso Not value.IsEmpty() AndAlso ShapefileWorkspace.Exists(value.GetAsText())
+        End Function
+
+        Public Sub Delete(ByVal value As IGPValue) Implements IGPUtilities.Delete
+            If Exists(value) Then ShapefileWorkspace.Delete(value.GetAsText())
+        End Sub
+
+        Private Shared Function IsDataset(ByVal value As IGPValue) As Boolean
+            Return TypeOf value Is GPFeatureLayer OrElse TypeOf value Is DEFeatureClass
+        End Function
+
+        Private Function Open(ByVal value As IGPValue) As IFeatureClass
+            If Not Exists(value) Then Return Nothing
+            Return ShapefileWorkspace.Open(value.GetAsText())
+        End Function
+    End Class
+
+    Public Class GPUtilitiesClass
+        Inherits GPUtilities
+    End Class
+End Namespace
