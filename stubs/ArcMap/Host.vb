@@ -5,6 +5,8 @@ Imports System.Reflection
 Imports System.Runtime.InteropServices
 Imports ESRI.ArcGIS.ADF.CATIDs
 Imports ESRI.ArcGIS.Carto
+Imports ESRI.ArcGIS.DataSourcesFile
+Imports ESRI.ArcGIS.Geodatabase
 Imports ESRI.ArcGIS.SystemUI
 
 Public Class Host
@@ -15,8 +17,11 @@ Public Class Host
     Private ReadOnly m_classes As New Dictionary(Of Guid, Type)
 
     Public Sub AddShapefile(ByVal path As String)
+        Dim folder = IO.Path.GetDirectoryName(IO.Path.GetFullPath(path))
+        Dim workspace As IFeatureWorkspace = New ShapefileWorkspaceFactory().OpenFromFile(folder, 0)
         Dim layer As New FeatureLayerClass
         layer.Name = IO.Path.GetFileNameWithoutExtension(path)
+        layer.FeatureClass = workspace.OpenFeatureClass(IO.Path.GetFileName(path))
         Application.MxDocument.FocusMap.AddLayer(layer)
     End Sub
 

@@ -1,5 +1,7 @@
 ' Stand-in for the host's layers, ESRI.ArcGIS.Carto.ILayer, IFeatureLayer and FeatureLayerClass: a
 ' named layer over a feature class.
+Imports ESRI.ArcGIS.Geodatabase
+
 Namespace ESRI.ArcGIS.Carto
     Public Interface ILayer
         Property Name() As String
@@ -7,11 +9,13 @@ Namespace ESRI.ArcGIS.Carto
 
     Public Interface IFeatureLayer
         Inherits ILayer
+        Property FeatureClass() As IFeatureClass
     End Interface
 
     Public Class FeatureLayerClass
         Implements IFeatureLayer
 
         Public Property Name() As String = "" Implements ILayer.Name
+        Public Property FeatureClass() As IFeatureClass Implements IFeatureLayer.FeatureClass
     End Class
 End Namespace
