@@ -1,7 +1,8 @@
-' Stand-in for the host's application object (ArcMap's AppRef: IApplication, IMxApplication) and its
-' document (IMxDocument) with the map in focus.
+' Stand-in for the host's application object (ArcMap's AppRef: IApplication, IMxApplication) with its
+' editor extension, and its document (IMxDocument) with the map in focus.
 Imports ESRI.ArcGIS.ArcMapUI
 Imports ESRI.ArcGIS.Carto
+Imports ESRI.ArcGIS.Editor
 Imports ESRI.ArcGIS.Framework
 
 Public Class MxApplication
@@ -14,6 +15,12 @@ Public Class MxApplication
     End Property
 
     Public ReadOnly Property MxDocument() As New MxDocument
+
+    Private ReadOnly m_editor As New EditorClass
+
+    Public Function FindExtensionByName(ByVal extensionName As String) As Object Implements IApplication.FindExtensionByName
+        Return If(extensionName = "ESRI Object Editor", m_editor, Nothing)
+    End Function
 End Class
 
 Public Class MxDocument

@@ -3,6 +3,7 @@
 Namespace ESRI.ArcGIS.Framework
     Public Interface IApplication
         ReadOnly Property Document() As Object
+        Function FindExtensionByName(ByVal extensionName As String) As Object
     End Interface
 End Namespace
 
