@@ -16,6 +16,10 @@ Public Class Host
     ' The registered classes by class id, as the registry's CLSID keys hold them.
     Private ReadOnly m_classes As New Dictionary(Of Guid, Type)
 
+    Public Sub New()
+        ESRI.ArcGIS.Framework.AppRef.Running = Application
+    End Sub
+
     Public Sub AddShapefile(ByVal path As String)
         Dim folder = IO.Path.GetDirectoryName(IO.Path.GetFullPath(path))
         Dim workspace As IFeatureWorkspace = New ShapefileWorkspaceFactory().OpenFromFile(folder, 0)

@@ -74,6 +74,19 @@ Public Class ConvexHullToolTests
     End Sub
 
     <Fact>
+    Public Sub Execute_TakesItsInputAsALayerOfTheHostsFocusMap()
+        Dim source = MakeShapefile("towns", Factory.CreatePoint(Pt(0, 0)), Factory.CreatePoint(Pt(4, 0)), Factory.CreatePoint(Pt(0, 4)))
+        Dim host As New ArcMap.Host
+        host.AddShapefile(source)
+        Dim output = Path.Combine(m_folder, "towns_hull.shp")
+
+        Dim messages = RunTool("towns", output, False)
+
+        Assert.Equal(0, Errors(messages))
+        Assert.True(HullOf(source).EqualsTopologically(Shapefile.ReadAllGeometries(output).Single()))
+    End Sub
+
+    <Fact>
     Public Sub Execute_ReportsAnErrorAndLeavesAnExistingOutputWithoutOverwrite()
         Dim input = MakeShapefile("points", Factory.CreatePoint(Pt(0, 0)), Factory.CreatePoint(Pt(4, 0)), Factory.CreatePoint(Pt(0, 4)))
         Dim output = MakeShapefile("existing", Factory.CreatePoint(Pt(100, 100)))

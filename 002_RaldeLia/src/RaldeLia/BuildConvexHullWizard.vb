@@ -210,10 +210,10 @@ Public Class BuildConvexHullWizard
         Me.Close()
 
         ' pMap came from pDoc.FocusMap. Neither reference may be used after these releases.
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(pDoc)
+        ComObjects.Release(pDoc)
 
 
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(pMap)
+        ComObjects.Release(pMap)
 
     End Sub
 

@@ -78,5 +78,15 @@ Namespace RaldeLia
             If geographic IsNot Nothing Then Return geographic.CoordinateUnit.Name
             Return "Unknown"
         End Function
+
+        ''' <summary>The geometry type of a feature layer's class.</summary>
+        Public Function ET_CheckFeatureGeometry(ByVal layer As IFeatureLayer) As esriGeometryType
+            Return layer.FeatureClass.ShapeType
+        End Function
+
+        ''' <summary>The name of a geometry type: "Polygon" for esriGeometryPolygon.</summary>
+        Public Function ET_CheckGeometryTypeNumberName(ByVal type As esriGeometryType) As String
+            Return type.ToString().Replace("esriGeometry", "")
+        End Function
     End Module
 End Namespace

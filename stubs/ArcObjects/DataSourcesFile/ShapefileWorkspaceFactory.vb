@@ -63,7 +63,7 @@ Namespace ESRI.ArcGIS.DataSourcesFile
                 Dim shapeField = NewField("Shape", esriFieldType.esriFieldTypeGeometry, 0, 0)
                 Dim def As New GeometryDef
                 def.GeometryType_2 = GeometryTypeOf(reader.ShapeType)
-                If Not String.IsNullOrEmpty(reader.Projection) Then def.SpatialReference_2 = New SpatialReference(reader.Projection)
+                If Not String.IsNullOrEmpty(reader.Projection) Then def.SpatialReference_2 = SpatialReference.FromWkt(reader.Projection)
                 shapeField.GeometryDef_2 = def
                 fields.AddField(shapeField)
                 For i = 0 To reader.Fields.Count - 1

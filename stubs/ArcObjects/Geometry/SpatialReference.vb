@@ -1,17 +1,69 @@
 ' Stand-in for the host's ESRI.ArcGIS.Geometry.ISpatialReference and its coordinate system classes:
-' a spatial reference keeps the coordinate system text of a shapefile's .prj file.
+' a spatial reference keeps the coordinate system text of a shapefile's .prj file; a projected one
+' names its linear unit, a geographic one its angular unit, as that text gives them.
+Imports System.Text.RegularExpressions
+
 Namespace ESRI.ArcGIS.Geometry
     Public Interface ISpatialReference
     End Interface
 
-    Public Class SpatialReference
-        Implements ISpatialReference
+    Public Interface ISpatialReference2
+        Inherits ISpatialReference
+    End Interface
 
-        Public Sub New(ByVal wkt As String)
+    Public Class SpatialReference
+        Implements ISpatialReference2
+
+        Protected Sub New(ByVal wkt As String)
             Me.Wkt = wkt
         End Sub
 
+        ''' <summary>The spatial reference of a .prj text: projected (PROJCS), else geographic.</summary>
+        Public Shared Function FromWkt(ByVal wkt As String) As SpatialReference
+            If wkt.TrimStart().StartsWith("PROJCS", StringComparison.OrdinalIgnoreCase) Then Return New ProjectedCoordinateSystem(wkt)
+            Return New GeographicCoordinateSystem(wkt)
+        End Function
+
         ''' <summary>The coordinate system as well-known text, as a .prj file holds it.</summary>
         Public ReadOnly Property Wkt() As String
+
+        ''' <summary>The name of the last top-level UNIT of the text: the coordinate system's own unit.</summary>
+        Protected ReadOnly Property UnitName() As String
+            Get
+                Dim units = Regex.Matches(Wkt, "UNIT\[""([^""]*)""")
+                Return If(units.Count = 0, "", units(units.Count - 1).Groups(1).Value)
+            End Get
+        End Property
+
+        Private Class Unit
+            Implements ILinearUnit, IAngularUnit
+            Public Property Name() As String Implements IUnit.Name
+        End Class
+
+        Private Class ProjectedCoordinateSystem
+            Inherits SpatialReference
+            Implements IProjectedCoordinateSystem
+            Public Sub New(ByVal wkt As String)
+                MyBase.New(wkt)
+            End Sub
+            Public ReadOnly Property CoordinateUnit() As ILinearUnit Implements IProjectedCoordinateSystem.CoordinateUnit
+                Get
+                    Return New Unit With {.Name = UnitName}
+                End Get
+            End Property
+        End Class
+
+        Private Class GeographicCoordinateSystem
+            Inherits SpatialReference
+            Implements IGeographicCoordinateSystem
+            Public Sub New(ByVal wkt As String)
+                MyBase.New(wkt)
+            End Sub
+            Public ReadOnly Property CoordinateUnit() As IAngularUnit Implements IGeographicCoordinateSystem.CoordinateUnit
+                Get
+                    Return New Unit With {.Name = UnitName}
+                End Get
+            End Property
+        End Class
     End Class
 End Namespace

@@ -1,6 +1,6 @@
 ' Stand-in for the host's ESRI.ArcGIS.Geoprocessing.IGPUtilities and GPUtilities (GPUtilitiesClass):
 ' the helpers a tool calls on its parameter values. A feature layer or feature class value is decoded
-' from its text, a dataset path (a shapefile); the host's checks on parameter values run in
+' from its text, a layer name of the running application's focus map or a dataset path (a shapefile); the host's checks on parameter values run in
 ' InternalValidate.
 Imports ESRI.ArcGIS.DataSourcesFile
 Imports ESRI.ArcGIS.esriSystem
@@ -84,7 +84,20 @@ Namespace ESRI.ArcGIS.Geoprocessing
             Return TypeOf value Is GPFeatureLayer OrElse TypeOf value Is DEFeatureClass
         End Function
 
+        ''' <summary>The feature layer of this name in the running application's focus map, if any.</summary>
+        Private Shared Function LayerNamed(ByVal name As String) As ESRI.ArcGIS.Carto.IFeatureLayer
+            If ESRI.ArcGIS.Framework.AppRef.Running Is Nothing Then Return Nothing
+            Dim map = CType(ESRI.ArcGIS.Framework.AppRef.Running.Document, ESRI.ArcGIS.ArcMapUI.IMxDocument).FocusMap
+            For i = 0 To map.LayerCount - 1
+                Dim layer = TryCast(map.Layer(i), ESRI.ArcGIS.Carto.IFeatureLayer)
+                If layer IsNot Nothing AndAlso layer.Name = name Then Return layer
+            Next
+            Return Nothing
+        End Function
+
         Private Function Open(ByVal value As IGPValue) As IFeatureClass
+            Dim layer = LayerNamed(value.GetAsText())
+            If layer IsNot Nothing Then Return layer.FeatureClass
             If Not Exists(value) Then Return Nothing
             Return ShapefileWorkspace.Open(value.GetAsText())
         End Function
