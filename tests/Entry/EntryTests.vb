@@ -22,7 +22,7 @@ Public Class EntryTests
 
     <Fact>
     Public Sub ToolControl_RunButtonOpensTheToolsDialog()
-        Dim opened = CloseWhenOpen(GetType(frmToolsMnaagement))
+        Dim opened = CloseWhenOpen(GetType(GeoWizards.UI_Wizard))
         m_mainForm.Show()
         Try
             m_mainForm.cmdCYVOVORun.PerformClick()

@@ -183,7 +183,7 @@ Public Class HostTests
         Assert.False(GetType(BaseCommand).GetField("m_enabled", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(cmd))
         Assert.True(window.Enabled)
         Dim click = GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance)
-        Assert.IsType(Of frmToolsMnaagement)(PressAndClose(Sub() click.Invoke(window, {EventArgs.Empty}), GetType(frmToolsMnaagement)))
+        Assert.IsType(Of GeoWizards.UI_Wizard)(PressAndClose(Sub() click.Invoke(window, {EventArgs.Empty}), GetType(GeoWizards.UI_Wizard)))
     End Sub
 End Class
 End Namespace

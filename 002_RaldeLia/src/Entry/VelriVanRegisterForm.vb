@@ -1,6 +1,6 @@
 Namespace RaldeLia
     ''' <summary>The registration dialog (commercial key) of ETGWRegister.</summary>
-    Public Class VelriVanRegisterForm
-        Inherits Form
+    Friend Class VelriVanRegisterForm
+        Inherits Global.a.REM_VERTICES_WIZARD_REMOVE_NULL_ARCS_CONTAINER
     End Class
 End Namespace

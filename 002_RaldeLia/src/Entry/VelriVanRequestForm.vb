@@ -1,6 +1,6 @@
 Namespace RaldeLia
     ''' <summary>The key request dialog of ETGWRequest.</summary>
-    Public Class VelriVanRequestForm
-        Inherits Form
+    Friend Class VelriVanRequestForm
+        Inherits Global.a.rem_vertices_wizard_incubator_dialog
     End Class
 End Namespace

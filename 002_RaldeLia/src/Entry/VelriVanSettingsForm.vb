@@ -1,6 +1,6 @@
 Namespace RaldeLia
     ''' <summary>The settings dialog of ETGWSettings.</summary>
-    Public Class VelriVanSettingsForm
-        Inherits Form
+    Friend Class VelriVanSettingsForm
+        Inherits Global.a.ServerSettingsForm
     End Class
 End Namespace

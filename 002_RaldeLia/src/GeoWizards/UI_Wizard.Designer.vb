@@ -106,7 +106,6 @@ Partial Class UI_Wizard
         '
         'pnlWizards
         '
-        Me.pnlWizards.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Inherit
         Me.pnlWizards.Controls.Add(Me.bndPoints)
         Me.pnlWizards.Controls.Add(Me.bndConvert)
         Me.pnlWizards.Controls.Add(Me.bndPolygons)
@@ -194,7 +193,7 @@ Partial Class UI_Wizard
         Me.dgvWizards.AllowUserToDeleteRows = False
         Me.dgvWizards.AllowUserToResizeColumns = False
         Me.dgvWizards.AllowUserToResizeRows = False
-        Me.dgvWizards.ColumnHeadersHeight = 2
+        Me.dgvWizards.ColumnHeadersHeight = 4
         Me.dgvWizards.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.DisableResizing
         Me.dgvWizards.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.wizName, Me.wizRun})
         Me.dgvWizards.EditMode = System.Windows.Forms.DataGridViewEditMode.EditProgrammatically

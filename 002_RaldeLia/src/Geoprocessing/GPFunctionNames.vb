@@ -1,5 +1,7 @@
 ' The tools' name objects by index, in the factory's numbering (LORBEVANFactory.GetFunctionName):
-' one concept that the tools reach as GPFunctionNames.CreateFunctionName and GPToolNames.GetToolName.
+' one concept that the tools reach as GPFunctionNames.CreateFunctionName, GetFunctionName, GetGPFullName,
+' Processing_Torbi
+' and GPToolNames.GetToolName.
 ' A name holds the key by which the factory's GetFunction creates the tool.
 Imports ESRI.ArcGIS.Geoprocessing
 
@@ -34,6 +36,23 @@ Namespace RaldeLia
 
         Public Function CreateFunctionName(ByVal index As Integer) As IGPName
             Return New GPFunctionName With {.Name = Keys(index)}
+        End Function
+
+        ' The same name object as the tools also reach it (GetFunctionName, GetGPFunctionName).
+        Public Function GetFunctionName(ByVal index As Integer) As IGPName
+            Return CreateFunctionName(index)
+        End Function
+
+        Public Function GetGPFunctionName(ByVal index As Integer) As IGPName
+            Return CreateFunctionName(index)
+        End Function
+
+        Public Function GetGPFullName(ByVal index As Integer) As IGPName
+            Return CreateFunctionName(index)
+        End Function
+
+        Public Function Processing_Torbi(ByVal index As Integer) As IGPName
+            Return CreateFunctionName(index)
         End Function
     End Module
 

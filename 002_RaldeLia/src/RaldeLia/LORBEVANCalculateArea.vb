@@ -183,6 +183,10 @@ Public Class LORBEVANCalculateArea
         End Get
     End Property
 
+    Private Function IGPFunction_Validate(ByVal paramvalues As IArray, ByVal updateValues As Boolean, ByVal envMgr As IGPEnvironmentManager) As IGPMessages Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.Validate
+        Return m_GPUtils.InternalValidate(IGPFunction_ParameterInfo, paramvalues, updateValues, True, envMgr)
+    End Function
+
     ''' <summary>
     ''' Função que executa o cálculo da área
     ''' </summary>

@@ -188,6 +188,10 @@ Public Class LORBEVANCalculateLength
         End Get
     End Property
 
+    Private Function IGPFunction_Validate(ByVal paramvalues As IArray, ByVal updateValues As Boolean, ByVal envMgr As IGPEnvironmentManager) As IGPMessages Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.Validate
+        Return m_GPUtils.InternalValidate(IGPFunction_ParameterInfo, paramvalues, updateValues, True, envMgr)
+    End Function
+
     ''' <summary>
     ''' Função que executa o cálculo do comprimento
     ''' </summary>

@@ -41,7 +41,7 @@ Public Class LORBEVANPolygonToPoints
 
     Private ReadOnly Property IGPFunction_FullName() As ESRI.ArcGIS.esriSystem.IName Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.FullName
         Get
-            Return CType(LORBEVANFunctions.GetFunctionName(16), esriSystem.IName)
+            Return CType(LORBEVANFunctions.GetFunctionName(16), ESRI.ArcGIS.esriSystem.IName)
         End Get
     End Property
 

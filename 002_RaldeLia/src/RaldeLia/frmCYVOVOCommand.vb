@@ -13,8 +13,8 @@ Public Class frmCYVOVOCommand
 
         ' Each click builds a new dialog and shows it modally, so this handler returns only after
         ' it closes.
-        Dim frmCYVOVO As frmToolsMnaagement
-        frmCYVOVO = New frmToolsMnaagement
+        Dim frmCYVOVO As GeoWizards.UI_Wizard
+        frmCYVOVO = New GeoWizards.UI_Wizard
         Dim result As DialogResult
         If Not (frmCYVOVO Is Nothing) And Not frmCYVOVO.Disposing Then
             result = frmCYVOVO.ShowDialog()
@@ -37,8 +37,8 @@ Public Class frmCYVOVOCommand
                 Exit Sub
             End If
 
-            Dim frmCYVOVO As frmToolsMnaagement
-            frmCYVOVO = New frmToolsMnaagement
+            Dim frmCYVOVO As GeoWizards.UI_Wizard
+            frmCYVOVO = New GeoWizards.UI_Wizard
             Dim result2 As DialogResult
             If Not (frmCYVOVO Is Nothing) And Not frmCYVOVO.Disposing Then
                 result2 = frmCYVOVO.ShowDialog()

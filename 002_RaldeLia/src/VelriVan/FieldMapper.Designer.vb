@@ -20,6 +20,65 @@ Partial Friend Class FieldMapper
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
 
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.labS0 = New System.Windows.Forms.Label
+        Me.cmbLay = New System.Windows.Forms.ComboBox
+        Me.labS1 = New System.Windows.Forms.Label
+        Me.cmbLay1 = New System.Windows.Forms.ComboBox
+        Me.Label2 = New System.Windows.Forms.Label
+        Me.lst1 = New System.Windows.Forms.ListBox
+        Me.lst2 = New System.Windows.Forms.ListBox
+        Me.cmd0 = New System.Windows.Forms.Button
+        Me.cmd1 = New System.Windows.Forms.Button
+        Me.Label1 = New System.Windows.Forms.Label
+        Me.lstOptions = New System.Windows.Forms.ListBox
+        Me.lstFields = New System.Windows.Forms.ListBox
+        Me.cmd3 = New System.Windows.Forms.Button
+        Me.cmd4 = New System.Windows.Forms.Button
+        Me.Wizard1 = New NorlaTro.Wizard
+        Me.WizardPage1 = New NorlaTro.WizardPage
+        Me.WizardPage2 = New NorlaTro.WizardPage
+        Me.Wizard1.SetBounds(12, 12, 460, 290)
+        Me.labS0.SetBounds(8, 16, 260, 16)
+        Me.WizardPage1.Controls.Add(Me.labS0)
+        Me.cmbLay.SetBounds(8, 36, 260, 21)
+        Me.WizardPage1.Controls.Add(Me.cmbLay)
+        Me.labS1.SetBounds(8, 61, 260, 16)
+        Me.WizardPage1.Controls.Add(Me.labS1)
+        Me.cmbLay1.SetBounds(8, 81, 260, 21)
+        Me.WizardPage1.Controls.Add(Me.cmbLay1)
+        Me.WizardPage1.NextEnabled = True
+        Me.WizardPage1.FinishEnabled = False
+        Me.Wizard1.Pages.Add(Me.WizardPage1)
+        Me.Label2.SetBounds(8, 16, 260, 16)
+        Me.WizardPage2.Controls.Add(Me.Label2)
+        Me.lst1.SetBounds(8, 36, 125, 56)
+        Me.WizardPage2.Controls.Add(Me.lst1)
+        Me.lst2.SetBounds(137, 36, 125, 56)
+        Me.WizardPage2.Controls.Add(Me.lst2)
+        Me.cmd0.SetBounds(8, 96, 28, 21)
+        Me.WizardPage2.Controls.Add(Me.cmd0)
+        Me.cmd1.SetBounds(40, 96, 28, 21)
+        Me.WizardPage2.Controls.Add(Me.cmd1)
+        Me.Label1.SetBounds(8, 121, 260, 16)
+        Me.WizardPage2.Controls.Add(Me.Label1)
+        Me.lstOptions.SetBounds(8, 141, 125, 56)
+        Me.WizardPage2.Controls.Add(Me.lstOptions)
+        Me.lstFields.SetBounds(137, 141, 125, 56)
+        Me.WizardPage2.Controls.Add(Me.lstFields)
+        Me.cmd3.SetBounds(8, 201, 28, 21)
+        Me.WizardPage2.Controls.Add(Me.cmd3)
+        Me.cmd4.SetBounds(40, 201, 28, 21)
+        Me.WizardPage2.Controls.Add(Me.cmd4)
+        Me.WizardPage2.BackEnabled = True
+        Me.WizardPage2.NextEnabled = False
+        Me.WizardPage2.FinishEnabled = True
+        Me.Wizard1.Pages.Add(Me.WizardPage2)
+        Me.ClientSize = New System.Drawing.Size(500, 320)
+        Me.Controls.Add(Me.Wizard1)
+    End Sub
+
     Friend WithEvents Wizard1 As NorlaTro.Wizard
     Friend WithEvents WizardPage1 As NorlaTro.WizardPage
     Friend WithEvents WizardPage2 As NorlaTro.WizardPage

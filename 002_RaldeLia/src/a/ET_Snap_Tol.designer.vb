@@ -18,6 +18,59 @@ Partial Class ET_Snap_Tol
     'Requerido por el Diseñador de Windows Forms
     Private components As System.ComponentModel.IContainer
 
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.labS0 = New System.Windows.Forms.Label
+        Me.cmbLay = New System.Windows.Forms.ComboBox
+        Me.labS1 = New System.Windows.Forms.Label
+        Me.txtResult = New System.Windows.Forms.TextBox
+        Me.cmdResultShape = New System.Windows.Forms.Button
+        Me.Label3 = New System.Windows.Forms.Label
+        Me.pFlexGrid = New System.Windows.Forms.DataGridView
+        Me.lstOptions = New System.Windows.Forms.ListBox
+        Me.lstFields = New System.Windows.Forms.ListBox
+        Me.Column1 = New System.Windows.Forms.DataGridViewTextBoxColumn
+        Me.Column2 = New System.Windows.Forms.DataGridViewTextBoxColumn
+        Me.Column3 = New System.Windows.Forms.DataGridViewTextBoxColumn
+        Me.Column4 = New System.Windows.Forms.DataGridViewTextBoxColumn
+        Me.Wizard1 = New NorlaTro.Wizard
+        Me.WizardPage1 = New NorlaTro.WizardPage
+        Me.WizardPage2 = New NorlaTro.WizardPage
+        Me.Wizard1.SetBounds(12, 12, 460, 290)
+        Me.labS0.SetBounds(8, 16, 260, 16)
+        Me.WizardPage1.Controls.Add(Me.labS0)
+        Me.cmbLay.SetBounds(8, 36, 260, 21)
+        Me.WizardPage1.Controls.Add(Me.cmbLay)
+        Me.labS1.SetBounds(8, 61, 260, 16)
+        Me.WizardPage1.Controls.Add(Me.labS1)
+        Me.txtResult.SetBounds(8, 81, 200, 20)
+        Me.WizardPage1.Controls.Add(Me.txtResult)
+        Me.cmdResultShape.SetBounds(212, 81, 28, 21)
+        Me.cmdResultShape.Text = "..."
+        Me.WizardPage1.Controls.Add(Me.cmdResultShape)
+        Me.WizardPage1.NextEnabled = True
+        Me.WizardPage1.FinishEnabled = False
+        Me.Wizard1.Pages.Add(Me.WizardPage1)
+        Me.Label3.SetBounds(8, 16, 260, 16)
+        Me.WizardPage2.Controls.Add(Me.Label3)
+        Me.pFlexGrid.SetBounds(8, 36, 260, 90)
+        Me.WizardPage2.Controls.Add(Me.pFlexGrid)
+        Me.lstOptions.SetBounds(8, 130, 125, 56)
+        Me.WizardPage2.Controls.Add(Me.lstOptions)
+        Me.lstFields.SetBounds(137, 130, 125, 56)
+        Me.WizardPage2.Controls.Add(Me.lstFields)
+        Me.WizardPage2.BackEnabled = True
+        Me.WizardPage2.NextEnabled = False
+        Me.WizardPage2.FinishEnabled = True
+        Me.Wizard1.Pages.Add(Me.WizardPage2)
+        Me.pFlexGrid.Columns.Add(Me.Column1)
+        Me.pFlexGrid.Columns.Add(Me.Column2)
+        Me.pFlexGrid.Columns.Add(Me.Column3)
+        Me.pFlexGrid.Columns.Add(Me.Column4)
+        Me.ClientSize = New System.Drawing.Size(500, 320)
+        Me.Controls.Add(Me.Wizard1)
+    End Sub
+
     Friend WithEvents Wizard1 As NorlaTro.Wizard
     Friend WithEvents WizardPage1 As NorlaTro.WizardPage
     Friend WithEvents DataGridViewTextBoxColumn1 As System.Windows.Forms.DataGridViewTextBoxColumn

@@ -63,5 +63,84 @@ Partial Friend Class Form8
         AddHandler Me.cmd3.Click, AddressOf cmd3_Click
         AddHandler Me.pFlexGrid.CellClick, AddressOf pFlexGrid_CellClick
     End Sub
+
+    Private Sub Form8_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
+        If e.KeyCode = Keys.F1 Then Wizard1_HelpClick()
+    End Sub
+
+    ''' <summary>The choices are made: the dialog ends with OK, its controls holding them for the caller.</summary>
+    Private Sub Wizard1_FinishClick()
+        Me.DialogResult = DialogResult.OK
+        Me.Close()
+    End Sub
+
+    ''' <summary>The second page lists the layer's fields to choose from; the third has a row for each chosen one.</summary>
+    Private Sub Wizard1_OnMoveNext(ByVal page As NorlaTro.WizardPage)
+        If page Is WizardPage2 Then
+            RaldeLia.DialogLists.ListFields(lst1, cmbLay.Text)
+            lst2.Items.Clear()
+            WizardPage2.NextEnabled = False
+        ElseIf page Is WizardPage3 Then
+            pFlexGrid.Rows.Clear()
+            For Each item In lst2.Items
+                pFlexGrid.Rows.Add(item)
+            Next
+        End If
+    End Sub
+
+    Private Sub Wizard1_CancelClick()
+        Me.Close()
+    End Sub
+
+    Private Sub Wizard1_HelpClick()
+        ShowHelpTopic(Me.Handle.ToInt32, "")
+    End Sub
+
+    Private Sub cmdResultShape_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Dim record As RaldeLia.OutputDataset = Nothing
+        If RaldeLia.OutputDataset.Choose("", record, Me) Then txtResult.Text = record.fullName
+        cmbLay_SelectedIndexChanged(sender, e)
+    End Sub
+
+    ''' <summary>Next needs a layer and an output.</summary>
+    Private Sub cmbLay_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
+        WizardPage1.NextEnabled = cmbLay.SelectedIndex >= 0 AndAlso txtResult.Text <> ""
+    End Sub
+
+    Private Sub cmd0_Click(ByVal sender As Object, ByVal e As EventArgs)
+        RaldeLia.DialogLists.MoveItems(lst1, lst2)
+        WizardPage2.NextEnabled = lst2.Items.Count > 0
+    End Sub
+
+    Private Sub cmd1_Click(ByVal sender As Object, ByVal e As EventArgs)
+        RaldeLia.DialogLists.MoveItems(lst2, lst1)
+        WizardPage2.NextEnabled = lst2.Items.Count > 0
+    End Sub
+
+    Private Sub cmd3_Click(ByVal sender As Object, ByVal e As EventArgs)
+        RaldeLia.DialogLists.MoveItems(lst1, lst2, True)
+        WizardPage2.NextEnabled = lst2.Items.Count > 0
+    End Sub
+
+    Private Sub cmd4_Click(ByVal sender As Object, ByVal e As EventArgs)
+        RaldeLia.DialogLists.MoveItems(lst2, lst1, True)
+        WizardPage2.NextEnabled = False
+    End Sub
+
+    Private Sub lst1_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
+        cmd0.Enabled = lst1.SelectedIndex >= 0
+    End Sub
+
+    Private Sub lst2_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
+        cmd1.Enabled = lst2.SelectedIndex >= 0
+    End Sub
+
+    Private Sub pFlexGrid_CellClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs)
+        RaldeLia.DialogLists.ShowAtCell(lstOptions, pFlexGrid, e.RowIndex, e.ColumnIndex)
+    End Sub
+
+    Private Sub lstOptions_Click(ByVal sender As Object, ByVal e As EventArgs)
+        RaldeLia.DialogLists.PickForCell(lstOptions)
+    End Sub
 End Class
 End Namespace

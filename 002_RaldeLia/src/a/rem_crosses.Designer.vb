@@ -17,6 +17,30 @@ Partial Class rem_crosses
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
 
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container
+        Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
+        Me.picLogo = New System.Windows.Forms.PictureBox
+        Me.Frame1 = New System.Windows.Forms.GroupBox
+        Me.txtPreview = New System.Windows.Forms.TextBox
+        Me.Command1 = New System.Windows.Forms.Button
+        Me.picLogo.SetBounds(8, 8, 48, 48)
+        Me.Frame1.SetBounds(64, 8, 320, 200)
+        Me.txtPreview.Multiline = True
+        Me.txtPreview.ReadOnly = True
+        Me.txtPreview.ScrollBars = System.Windows.Forms.ScrollBars.Both
+        Me.txtPreview.SetBounds(8, 16, 304, 176)
+        Me.Frame1.Controls.Add(Me.txtPreview)
+        Me.Command1.SetBounds(304, 216, 80, 24)
+        Me.Command1.Text = "OK"
+        Me.Command1.DialogResult = System.Windows.Forms.DialogResult.OK
+        Me.ClientSize = New System.Drawing.Size(392, 248)
+        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.picLogo, Me.Frame1, Me.Command1})
+        Me.AcceptButton = Me.Command1
+        Me.CancelButton = Me.Command1
+    End Sub
+
     Public ToolTip1 As System.Windows.Forms.ToolTip
     Public WithEvents picLogo As System.Windows.Forms.PictureBox
     Public WithEvents Command1 As System.Windows.Forms.Button

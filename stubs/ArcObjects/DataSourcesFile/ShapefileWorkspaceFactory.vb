@@ -1,7 +1,8 @@
 ' Stand-in for the host's ESRI.ArcGIS.DataSourcesFile.ShapefileWorkspaceFactory and its shapefile
 ' workspace: a folder of shapefiles. A feature class opened from it is read into memory from its
-' .shp/.dbf/.prj (NetTopologySuite.IO.Esri.Shapefile); one created in it is written out, and written
-' again each time a feature is stored.
+' .shp/.dbf/.prj (NetTopologySuite.IO.Esri.Shapefile); one created in it is written out; either is
+' written again each time a feature is stored or its fields change. Shapes with Z values and M values are read and written with the
+' shapefile's Z and M shape types.
 Imports System.IO
 Imports ESRI.ArcGIS.Geodatabase
 Imports ESRI.ArcGIS.Geometry
@@ -63,13 +64,15 @@ Namespace ESRI.ArcGIS.DataSourcesFile
                 Dim shapeField = NewField("Shape", esriFieldType.esriFieldTypeGeometry, 0, 0)
                 Dim def As New GeometryDef
                 def.GeometryType_2 = GeometryTypeOf(reader.ShapeType)
+                def.HasZ_2 = reader.ShapeType.HasZ()
+                def.HasM_2 = reader.ShapeType.HasM()
                 If Not String.IsNullOrEmpty(reader.Projection) Then def.SpatialReference_2 = SpatialReference.FromWkt(reader.Projection)
                 shapeField.GeometryDef_2 = def
                 fields.AddField(shapeField)
                 For i = 0 To reader.Fields.Count - 1
                     fields.AddField(FieldOf(reader.Fields(i)))
                 Next
-                Dim result As New FeatureClass(fields, Nothing)
+                Dim result As New FeatureClass(fields, Sub(fc) Write(fc, shp))
                 Dim oid = 0
                 While reader.Read()
                     Dim feature As New Feature(result)
@@ -103,7 +106,8 @@ Namespace ESRI.ArcGIS.DataSourcesFile
                 columns.Add(i)
                 dbfFields.Add(DbfFieldOf(f))
             Next
-            Dim options As New ShapefileWriterOptions(ShapeTypeOf(fc.ShapeType), dbfFields.ToArray())
+            Dim def = fc.Fields.Field(fc.Fields.FindField(fc.ShapeFieldName)).GeometryDef
+            Dim options As New ShapefileWriterOptions(ShapeTypeOf(fc.ShapeType, def.HasZ, def.HasM), dbfFields.ToArray())
             Dim sr = TryCast(fc.SpatialReference, SpatialReference)
             If sr IsNot Nothing Then options.Projection = sr.Wkt
             Using writer = Shapefile.OpenWrite(shp, options)
@@ -143,16 +147,18 @@ Namespace ESRI.ArcGIS.DataSourcesFile
             End Select
         End Function
 
+        ' A dbf column of a field; a dbf keeps names of up to 10 characters, so a longer name is cut.
         Private Shared Function DbfFieldOf(ByVal f As IField) As DbfField
+            Dim name = Left(f.Name, 10)
             Select Case f.Type
                 Case esriFieldType.esriFieldTypeSmallInteger, esriFieldType.esriFieldTypeInteger
-                    Return New DbfNumericInt32Field(f.Name, If(f.Precision > 0, f.Precision, 9))
+                    Return New DbfNumericInt32Field(name, If(f.Precision > 0, f.Precision, 9))
                 Case esriFieldType.esriFieldTypeSingle, esriFieldType.esriFieldTypeDouble
-                    Return If(f.Precision > 0, New DbfNumericDoubleField(f.Name, f.Precision, f.Scale), New DbfNumericDoubleField(f.Name))
+                    Return If(f.Precision > 0, New DbfNumericDoubleField(name, f.Precision, f.Scale), New DbfNumericDoubleField(name))
                 Case esriFieldType.esriFieldTypeDate
-                    Return DbfField.Create(f.Name, GetType(DateTime))
+                    Return DbfField.Create(name, GetType(DateTime))
                 Case Else
-                    Return New DbfCharacterField(f.Name, If(f.Length > 0, Math.Min(f.Length, 254), 50))
+                    Return New DbfCharacterField(name, If(f.Length > 0, Math.Min(f.Length, 254), 50))
             End Select
         End Function
 
@@ -170,16 +176,17 @@ Namespace ESRI.ArcGIS.DataSourcesFile
             Return esriGeometryType.esriGeometryNull
         End Function
 
-        Private Shared Function ShapeTypeOf(ByVal geometryType As esriGeometryType) As ShapeType
+        ' The shape type of a geometry type: with Z (and M) the Z type, with M only the M type.
+        Private Shared Function ShapeTypeOf(ByVal geometryType As esriGeometryType, ByVal hasZ As Boolean, ByVal hasM As Boolean) As ShapeType
             Select Case geometryType
                 Case esriGeometryType.esriGeometryPoint
-                    Return ShapeType.Point
+                    Return If(hasZ, ShapeType.PointZM, If(hasM, ShapeType.PointM, ShapeType.Point))
                 Case esriGeometryType.esriGeometryMultipoint
-                    Return ShapeType.MultiPoint
+                    Return If(hasZ, ShapeType.MultiPointZM, If(hasM, ShapeType.MultiPointM, ShapeType.MultiPoint))
                 Case esriGeometryType.esriGeometryPolyline
-                    Return ShapeType.PolyLine
+                    Return If(hasZ, ShapeType.PolyLineZM, If(hasM, ShapeType.PolyLineM, ShapeType.PolyLine))
                 Case esriGeometryType.esriGeometryPolygon
-                    Return ShapeType.Polygon
+                    Return If(hasZ, ShapeType.PolygonZM, If(hasM, ShapeType.PolygonM, ShapeType.Polygon))
             End Select
             Throw New NotSupportedException("A shapefile holds no " & geometryType.ToString())
         End Function

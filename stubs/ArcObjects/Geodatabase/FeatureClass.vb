@@ -1,6 +1,7 @@
 ' Stand-in for the host's ESRI.ArcGIS.Geodatabase feature classes: IFeatureClass with IGeoDataset,
 ' IFeature, IFeatureCursor and IQueryFilter. A feature class keeps its fields and its features in
-' memory; one that belongs to a workspace has the workspace write it out when a feature is stored.
+' memory; one that belongs to a workspace has the workspace write it out when a feature is stored
+' or its fields change (IClassSchemaEdit).
 Imports ESRI.ArcGIS.Geometry
 
 Namespace ESRI.ArcGIS.Geodatabase
@@ -10,6 +11,8 @@ Namespace ESRI.ArcGIS.Geodatabase
         ReadOnly Property Fields() As IFields
         Function Search(ByVal filter As IQueryFilter, ByVal recycling As Boolean) As IFeatureCursor
         Function CreateFeature() As IFeature
+        Function FindField(ByVal name As String) As Integer
+        Sub AddField(ByVal field As IField)
     End Interface
 
     Public Interface IGeoDataset
@@ -18,6 +21,7 @@ Namespace ESRI.ArcGIS.Geodatabase
 
     Public Interface IFeature
         Property Shape() As IGeometry
+        Property Value(ByVal index As Integer) As Object
         Sub Store()
     End Interface
 
@@ -30,7 +34,7 @@ Namespace ESRI.ArcGIS.Geodatabase
     End Interface
 
     Public Class FeatureClass
-        Implements IFeatureClass, IGeoDataset
+        Implements IFeatureClass, IGeoDataset, IClassSchemaEdit
 
         Private ReadOnly m_fields As IFields
         Private ReadOnly m_store As Action(Of FeatureClass)
@@ -84,6 +88,39 @@ Namespace ESRI.ArcGIS.Geodatabase
             Return New Feature(Me)
         End Function
 
+        Public Function FindField(ByVal name As String) As Integer Implements IFeatureClass.FindField
+            Return m_fields.FindField(name)
+        End Function
+
+        ''' <summary>Adds a field, empty (DBNull) in every feature, and has the workspace write the class out.</summary>
+        Public Sub AddField(ByVal field As IField) Implements IFeatureClass.AddField
+            If m_fields.FindField(field.Name) >= 0 Then Throw New ArgumentException("A field " & field.Name & " exists already")
+            DirectCast(m_fields, IFieldsEdit).AddField(field)
+            For Each feature In Features
+                Dim values = feature.Values
+                ReDim Preserve values(m_fields.FieldCount - 1)
+                values(m_fields.FieldCount - 1) = DBNull.Value
+                feature.Values = values
+            Next
+            If m_store IsNot Nothing Then m_store(Me)
+        End Sub
+
+        ''' <summary>Renames a field (other than the object id and shape) and has the workspace write the class out.</summary>
+        Public Sub AlterFieldName(ByVal oldFieldName As String, ByVal newFieldName As String) Implements IClassSchemaEdit.AlterFieldName
+            Dim index = m_fields.FindField(oldFieldName)
+            If index < 0 Then Throw New ArgumentException("No field " & oldFieldName)
+            If Not m_fields.Field(index).Editable Then Throw New ArgumentException("The field " & oldFieldName & " cannot be renamed")
+            If String.IsNullOrEmpty(newFieldName) OrElse m_fields.FindField(newFieldName) >= 0 Then Throw New ArgumentException("A field " & newFieldName & " exists already or the name is empty")
+            Dim field = DirectCast(m_fields.Field(index), IFieldEdit)
+            field.Name = newFieldName
+            Try
+                If m_store IsNot Nothing Then m_store(Me)
+            Catch
+                field.Name = oldFieldName
+                Throw
+            End Try
+        End Sub
+
         ''' <summary>Keeps a stored feature and has the workspace write the class out.</summary>
         Friend Sub StoreFeature(ByVal feature As Feature)
             If Not Features.Contains(feature) Then Features.Add(feature)
@@ -102,9 +139,19 @@ Namespace ESRI.ArcGIS.Geodatabase
         End Sub
 
         ''' <summary>The value of each field of the class, by field index (DBNull where empty).</summary>
-        Friend ReadOnly Property Values() As Object()
+        Friend Property Values() As Object()
 
         Public Property Shape() As IGeometry Implements IFeature.Shape
+
+        ''' <summary>The value of the field at an index of the class's fields.</summary>
+        Public Property Value(ByVal index As Integer) As Object Implements IFeature.Value
+            Get
+                Return Values(index)
+            End Get
+            Set(ByVal v As Object)
+                Values(index) = v
+            End Set
+        End Property
 
         Public Sub Store() Implements IFeature.Store
             m_class.StoreFeature(Me)

@@ -1,5 +1,6 @@
 ' Stand-in for the host's ESRI.ArcGIS.Geodatabase.IField, IFieldEdit and the class Field (FieldClass):
-' a field's name, type, size and, for a shape field, its geometry definition.
+' a field's name, type, size and, for a shape field, its geometry definition. A Field is also the
+' value of a tool's field parameter (IGPValue), its text the field's name.
 Namespace ESRI.ArcGIS.Geodatabase
     Public Interface IField
         ReadOnly Property Name() As String
@@ -8,10 +9,13 @@ Namespace ESRI.ArcGIS.Geodatabase
         ReadOnly Property Precision() As Integer
         ReadOnly Property Scale() As Integer
         ReadOnly Property GeometryDef() As IGeometryDef
+        ReadOnly Property Editable() As Boolean
     End Interface
 
     Public Interface IFieldEdit
         Inherits IField
+        Shadows Property Name() As String
+        Shadows Property Type() As esriFieldType
         WriteOnly Property Name_2() As String
         WriteOnly Property Type_2() As esriFieldType
         WriteOnly Property Length_2() As Integer
@@ -21,21 +25,33 @@ Namespace ESRI.ArcGIS.Geodatabase
     End Interface
 
     Public Class Field
-        Implements IFieldEdit, ESRI.ArcGIS.esriSystem.IClone
+        Implements IFieldEdit, ESRI.ArcGIS.esriSystem.IClone, IGPValue
 
         Private m_name As String = ""
         Private m_type As esriFieldType
         Private m_length, m_precision, m_scale As Integer
         Private m_geometryDef As IGeometryDef
 
-        Public ReadOnly Property Name() As String Implements IField.Name
+        Public Property Name() As String Implements IField.Name, IFieldEdit.Name
             Get
                 Return m_name
             End Get
+            Set(ByVal value As String)
+                m_name = value
+            End Set
         End Property
-        Public ReadOnly Property Type() As esriFieldType Implements IField.Type
+        Public Property Type() As esriFieldType Implements IField.Type, IFieldEdit.Type
             Get
                 Return m_type
+            End Get
+            Set(ByVal value As esriFieldType)
+                m_type = value
+            End Set
+        End Property
+        ''' <summary>Whether the field's values can be edited: all but the object id and shape fields.</summary>
+        Public ReadOnly Property Editable() As Boolean Implements IField.Editable
+            Get
+                Return m_type <> esriFieldType.esriFieldTypeOID AndAlso m_type <> esriFieldType.esriFieldTypeGeometry
             End Get
         End Property
         Public ReadOnly Property Length() As Integer Implements IField.Length
@@ -92,6 +108,20 @@ Namespace ESRI.ArcGIS.Geodatabase
 
         Public Function Clone() As ESRI.ArcGIS.esriSystem.IClone Implements ESRI.ArcGIS.esriSystem.IClone.Clone
             Return DirectCast(MemberwiseClone(), Field)
+        End Function
+
+        ''' <summary>As a tool's field parameter value: the field's name.</summary>
+        Public Function GetAsText() As String Implements IGPValue.GetAsText
+            Return m_name
+        End Function
+
+        Public Function SetAsText(ByVal text As String) As IGPMessage Implements IGPValue.SetAsText
+            m_name = If(text, "")
+            Return New GPMessage
+        End Function
+
+        Public Function IsEmpty() As Boolean Implements IGPValue.IsEmpty
+            Return m_name = ""
         End Function
     End Class
 

@@ -1,5 +1,6 @@
 ' Stand-in for the host's ESRI.ArcGIS.Geometry coordinate system interfaces: a projected coordinate
-' system has a linear unit, a geographic one an angular unit, each with its name.
+' system has a linear unit (with its length in meters), a geographic one an angular unit, each with
+' its name.
 Namespace ESRI.ArcGIS.Geometry
     Public Interface IUnit
         ReadOnly Property Name() As String
@@ -7,6 +8,8 @@ Namespace ESRI.ArcGIS.Geometry
 
     Public Interface ILinearUnit
         Inherits IUnit
+        ''' <summary>The length of the unit in meters.</summary>
+        ReadOnly Property MetersPerUnit() As Double
     End Interface
 
     Public Interface IAngularUnit

@@ -56,6 +56,12 @@ Namespace ESRI.ArcGIS.Geometry
 
     Public Class Polyline
         Inherits GeometryBase
+        Implements ICurve
+        Public ReadOnly Property Length() As Double Implements ICurve.Length
+            Get
+                Return Nts.Length
+            End Get
+        End Property
         Public Overrides ReadOnly Property GeometryType() As esriGeometryType
             Get
                 Return esriGeometryType.esriGeometryPolyline
@@ -65,6 +71,17 @@ Namespace ESRI.ArcGIS.Geometry
 
     Public Class Polygon
         Inherits GeometryBase
+        Implements IArea, ICurve
+        Public ReadOnly Property Area() As Double Implements IArea.Area
+            Get
+                Return Nts.Area
+            End Get
+        End Property
+        Public ReadOnly Property Length() As Double Implements ICurve.Length
+            Get
+                Return Nts.Length
+            End Get
+        End Property
         Public Overrides ReadOnly Property GeometryType() As esriGeometryType
             Get
                 Return esriGeometryType.esriGeometryPolygon

@@ -5,6 +5,7 @@ Imports System.Text.RegularExpressions
 
 Namespace ESRI.ArcGIS.Geometry
     Public Interface ISpatialReference
+        ReadOnly Property Name() As String
     End Interface
 
     Public Interface ISpatialReference2
@@ -27,6 +28,14 @@ Namespace ESRI.ArcGIS.Geometry
         ''' <summary>The coordinate system as well-known text, as a .prj file holds it.</summary>
         Public ReadOnly Property Wkt() As String
 
+        ''' <summary>The coordinate system's name: the first quoted text of the well-known text.</summary>
+        Public ReadOnly Property Name() As String Implements ISpatialReference.Name
+            Get
+                Dim m = Regex.Match(Wkt, "^\s*\w+\[""([^""]*)""")
+                Return If(m.Success, m.Groups(1).Value, "")
+            End Get
+        End Property
+
         ''' <summary>The name of the last top-level UNIT of the text: the coordinate system's own unit.</summary>
         Protected ReadOnly Property UnitName() As String
             Get
@@ -35,9 +44,19 @@ Namespace ESRI.ArcGIS.Geometry
             End Get
         End Property
 
+        ''' <summary>The factor of the last top-level UNIT of the text (1 where it gives none).</summary>
+        Protected ReadOnly Property UnitFactor() As Double
+            Get
+                Dim units = Regex.Matches(Wkt, "UNIT\[""[^""]*""\s*,\s*([-+0-9.eE]+)")
+                If units.Count = 0 Then Return 1
+                Return Double.Parse(units(units.Count - 1).Groups(1).Value, Globalization.CultureInfo.InvariantCulture)
+            End Get
+        End Property
+
         Private Class Unit
             Implements ILinearUnit, IAngularUnit
             Public Property Name() As String Implements IUnit.Name
+            Public Property MetersPerUnit() As Double Implements ILinearUnit.MetersPerUnit
         End Class
 
         Private Class ProjectedCoordinateSystem
@@ -48,7 +67,7 @@ Namespace ESRI.ArcGIS.Geometry
             End Sub
             Public ReadOnly Property CoordinateUnit() As ILinearUnit Implements IProjectedCoordinateSystem.CoordinateUnit
                 Get
-                    Return New Unit With {.Name = UnitName}
+                    Return New Unit With {.Name = UnitName, .MetersPerUnit = UnitFactor}
                 End Get
             End Property
         End Class

@@ -6,7 +6,7 @@ Imports ESRI.ArcGIS.Geodatabase
 
 Namespace ESRI.ArcGIS.Geoprocessing
     Public Class GPFeatureLayer
-        Implements IGPValue
+        Implements IGPValue, ESRI.ArcGIS.esriSystem.IClone
 
         Private m_text As String = ""
 
@@ -31,6 +31,10 @@ Namespace ESRI.ArcGIS.Geoprocessing
 
         Public Function IsEmpty() As Boolean Implements IGPValue.IsEmpty
             Return m_text = ""
+        End Function
+
+        Public Function Clone() As ESRI.ArcGIS.esriSystem.IClone Implements ESRI.ArcGIS.esriSystem.IClone.Clone
+            Return DirectCast(MemberwiseClone(), GPFeatureLayer)
         End Function
     End Class
 

@@ -23,6 +23,7 @@ Namespace ESRI.ArcGIS.Geoprocessing
         ReadOnly Property Direction() As esriGPParameterDirection
         ReadOnly Property ParameterType() As esriGPParameterType
         ReadOnly Property Enabled() As Boolean
+        ReadOnly Property Domain() As IGPDomain
     End Interface
 
     Public Interface IGPParameterEdit
@@ -33,10 +34,13 @@ Namespace ESRI.ArcGIS.Geoprocessing
         Property Direction() As esriGPParameterDirection
         Property ParameterType() As esriGPParameterType
         Property Enabled() As Boolean
+        Property Domain() As IGPDomain
+        Property ControlCLSID() As ESRI.ArcGIS.esriSystem.UID
+        Sub AddDependency(ByVal name As String)
     End Interface
 
     Public Class GPParameter
-        Implements IGPParameter, IGPParameterEdit
+        Implements IGPParameter, IGPParameterEdit, IGPParameterEdit3
 
         Public Property Name() As String = "" Implements IGPParameter.Name, IGPParameterEdit.Name
         Public Property DisplayName() As String = "" Implements IGPParameter.DisplayName, IGPParameterEdit.DisplayName
@@ -45,6 +49,15 @@ Namespace ESRI.ArcGIS.Geoprocessing
         Public Property Direction() As esriGPParameterDirection Implements IGPParameter.Direction, IGPParameterEdit.Direction
         Public Property ParameterType() As esriGPParameterType Implements IGPParameter.ParameterType, IGPParameterEdit.ParameterType
         Public Property Enabled() As Boolean = True Implements IGPParameter.Enabled, IGPParameterEdit.Enabled
+        Public Property Domain() As IGPDomain Implements IGPParameter.Domain, IGPParameterEdit.Domain
+        Public Property ControlCLSID() As ESRI.ArcGIS.esriSystem.UID Implements IGPParameterEdit.ControlCLSID
+
+        ''' <summary>The names of the parameters whose values this one's depends on.</summary>
+        Public ReadOnly Property Dependencies() As New List(Of String)
+
+        Public Sub AddDependency(ByVal name As String) Implements IGPParameterEdit.AddDependency
+            Dependencies.Add(name)
+        End Sub
     End Class
 
     Public Class GPParameterClass

@@ -1,7 +1,7 @@
 ' Stand-in for the host's ESRI.ArcGIS.Geoprocessing.IGPUtilities and GPUtilities (GPUtilitiesClass):
 ' the helpers a tool calls on its parameter values. A feature layer or feature class value is decoded
 ' from its text, a layer name of the running application's focus map or a dataset path (a shapefile); the host's checks on parameter values run in
-' InternalValidate.
+' InternalValidate, among them that a value lies in its parameter's domain.
 Imports ESRI.ArcGIS.DataSourcesFile
 Imports ESRI.ArcGIS.esriSystem
 Imports ESRI.ArcGIS.Geodatabase
@@ -22,8 +22,9 @@ Namespace ESRI.ArcGIS.Geoprocessing
 
         ''' <summary>
         ''' The host's checks, one message for each parameter in order: a required value that is
-        ''' empty, an input dataset that does not exist, or an output dataset that exists while the
-        ''' environment does not allow overwriting it, gives an error; any other value an empty message.
+        ''' empty, a value outside its parameter's domain, an input dataset that does not exist, or an
+        ''' output dataset (not a derived one) that exists while the environment does not allow
+        ''' overwriting it, gives an error; any other value an empty message.
         ''' </summary>
         Public Function InternalValidate(ByVal paramInfo As IArray, ByVal paramValues As IArray, ByVal updateValues As Boolean, ByVal validateValues As Boolean, ByVal envMgr As IGPEnvironmentManager) As IGPMessages Implements IGPUtilities.InternalValidate
             Dim messages As New GPMessages
@@ -35,15 +36,32 @@ Namespace ESRI.ArcGIS.Geoprocessing
                 If Not validateValues Then Continue For
                 If value Is Nothing OrElse value.IsEmpty() Then
                     If info.ParameterType = esriGPParameterType.esriGPParameterTypeRequired Then messages.ReplaceError(i, 735, info.DisplayName & ": Value is required")
+                ElseIf Not InDomain(TryCast(info, IGPParameterEdit), value) Then
+                    messages.ReplaceError(i, 800, info.DisplayName & ": The value is not a member of " & value.GetAsText())
                 ElseIf Not IsDataset(value) Then
                     Continue For
                 ElseIf info.Direction = esriGPParameterDirection.esriGPParameterDirectionInput AndAlso Not Exists(value) Then
                     messages.ReplaceError(i, 732, info.DisplayName & ": Dataset " & value.GetAsText() & " does not exist or is not supported")
-                ElseIf info.Direction = esriGPParameterDirection.esriGPParameterDirectionOutput AndAlso Exists(value) AndAlso Not (settings IsNot Nothing AndAlso settings.OverwriteOutput) Then
+                ElseIf info.Direction = esriGPParameterDirection.esriGPParameterDirectionOutput AndAlso info.ParameterType <> esriGPParameterType.esriGPParameterTypeDerived AndAlso Exists(value) AndAlso Not (settings IsNot Nothing AndAlso settings.OverwriteOutput) Then
                     messages.ReplaceError(i, 725, info.DisplayName & ": Dataset " & value.GetAsText() & " already exists.")
                 End If
             Next
             Return messages
+        End Function
+
+        ''' <summary>
+        ''' Whether a value lies in its parameter's domain: one of the codes, a number within the
+        ''' limits, a feature class (that exists) of one of the shape types. Other domains take any value.
+        ''' </summary>
+        Private Function InDomain(ByVal info As IGPParameterEdit, ByVal value As IGPValue) As Boolean
+            Dim domain = If(info Is Nothing, Nothing, info.Domain)
+            If TypeOf domain Is GPCodedValueDomain Then Return DirectCast(domain, GPCodedValueDomain).Contains(value)
+            If TypeOf domain Is GPNumericDomain Then Return DirectCast(domain, GPNumericDomain).Contains(value)
+            If TypeOf domain Is GPFeatureClassDomain Then
+                Dim fc = Open(value)
+                Return fc Is Nothing OrElse DirectCast(domain, GPFeatureClassDomain).Types.Contains(fc.ShapeType)
+            End If
+            Return True
         End Function
 
         ''' <summary>The value of a parameter or of a model variable, or the value itself.</summary>
@@ -63,11 +81,11 @@ Namespace ESRI.ArcGIS.Geoprocessing
             queryFilter = Nothing
         End Sub
 
-        ''' <summary>A data element describing the dataset a value names: its path, fields and shape type.</summary>
+        ''' <summary>A data element describing the dataset a value names: its path, a copy of its fields and its shape type.</summary>
         Public Function DecodeDETable(ByVal value As IGPValue) As IDETable Implements IGPUtilities.DecodeDETable
             Dim fc = Open(value)
             If fc Is Nothing Then Return Nothing
-            Dim element As New DEFeatureClass With {.Fields = fc.Fields, .ShapeType = fc.ShapeType}
+            Dim element As New DEFeatureClass With {.Fields = DirectCast(DirectCast(fc.Fields, IClone).Clone(), IFields), .ShapeType = fc.ShapeType}
             element.SetAsText(value.GetAsText())
             Return element
         End Function

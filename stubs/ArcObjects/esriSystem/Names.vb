@@ -9,6 +9,8 @@ Namespace ESRI.ArcGIS.esriSystem
     End Interface
 
     Public Class UID
+        ''' <summary>The key: a class id or ProgId.</summary>
+        Public Property Value() As Object
     End Class
 
     Public Class UIDClass

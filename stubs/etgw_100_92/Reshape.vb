@@ -1,0 +1,106 @@
+' Working replacement for the core component etgw_100_92: what the feature-by-feature operations of
+' ETGW_Core (Generalize.vb, ZM.vb, Smooth.vb, ...) share: writing a new shapefile that holds one feature
+' for each input feature, with the input's attribute fields and values and the shape the operation
+' makes of the input's shape.
+Imports System.IO
+Imports ESRI.ArcGIS.DataSourcesFile
+Imports ESRI.ArcGIS.Geodatabase
+Imports ESRI.ArcGIS.Geometry
+Imports Nts = NetTopologySuite.Geometries
+
+Namespace etgw_100_92
+    Partial Public Class ETGW_Core
+        ''' <summary>The shape field's geometry definition of a feature class.</summary>
+        Private Shared Function ShapeDef(ByVal fc As IFeatureClass) As IGeometryDef
+            Return fc.Fields.Field(fc.Fields.FindField(fc.ShapeFieldName)).GeometryDef
+        End Function
+
+        ''' <summary>
+        ''' Writes a new shapefile at outPath with the input's fields, its shapes of shapeType with Z
+        ''' and M values as hasZ and hasM say, and, when idField is a name, an integer field of that
+        ''' name holding each output feature's source object id. For each input feature in order,
+        ''' reshape gives the shapes to write (each one an output feature with the input feature's
+        ''' attributes; none: the feature is left out). Features without a shape are left out.
+        ''' Returns the new feature class.
+        ''' </summary>
+        Private Shared Function WriteReshaped(ByVal input As IFeatureClass, ByVal outPath As String, ByVal shapeType As esriGeometryType, ByVal hasZ As Boolean, ByVal hasM As Boolean, ByVal idField As String, ByVal reshape As Func(Of IFeature, IEnumerable(Of Nts.Geometry))) As IFeatureClass
+            Dim fields As New Fields
+            For i = 0 To input.Fields.FieldCount - 1
+                Dim field = input.Fields.Field(i)
+                If field.Type = esriFieldType.esriFieldTypeGeometry Then
+                    Dim def As New GeometryDef
+                    def.GeometryType_2 = shapeType
+                    def.SpatialReference_2 = CType(input, IGeoDataset).SpatialReference
+                    def.HasZ_2 = hasZ
+                    def.HasM_2 = hasM
+                    Dim shapeField As New Field
+                    shapeField.Name_2 = field.Name
+                    shapeField.Type_2 = esriFieldType.esriFieldTypeGeometry
+                    shapeField.GeometryDef_2 = def
+                    field = shapeField
+                End If
+                fields.AddField(field)
+            Next
+            If Not String.IsNullOrEmpty(idField) AndAlso fields.FindField(idField) < 0 Then
+                Dim id As New Field
+                id.Name_2 = idField
+                id.Type_2 = esriFieldType.esriFieldTypeInteger
+                fields.AddField(id)
+            End If
+
+            Dim workspace As IFeatureWorkspace = New ShapefileWorkspaceFactory().OpenFromFile(Path.GetDirectoryName(Path.GetFullPath(outPath)), 0)
+            Dim output = workspace.CreateFeatureClass(Path.GetFileName(outPath), fields, Nothing, Nothing, esriFeatureType.esriFTSimple, "Shape", "")
+            Dim oidIndex = -1
+            For i = 0 To input.Fields.FieldCount - 1
+                If input.Fields.Field(i).Type = esriFieldType.esriFieldTypeOID Then oidIndex = i
+            Next
+            Dim cursor = input.Search(Nothing, False)
+            Dim feature = cursor.NextFeature()
+            While feature IsNot Nothing
+                If feature.Shape IsNot Nothing Then
+                    For Each shape In reshape(feature)
+                        Dim made = output.CreateFeature()
+                        made.Shape = GeometryBase.FromNts(shape)
+                        For i = 0 To input.Fields.FieldCount - 1
+                            If Not input.Fields.Field(i).Editable Then Continue For
+                            made.Value(output.Fields.FindField(input.Fields.Field(i).Name)) = feature.Value(i)
+                        Next
+                        If Not String.IsNullOrEmpty(idField) AndAlso oidIndex >= 0 Then made.Value(output.Fields.FindField(idField)) = feature.Value(oidIndex)
+                        made.Store()
+                    Next
+                End If
+                feature = cursor.NextFeature()
+            End While
+            Return output
+        End Function
+
+        ''' <summary>The NetTopologySuite geometry of a feature's shape.</summary>
+        Private Shared Function ShapeOf(ByVal feature As IFeature) As Nts.Geometry
+            Return DirectCast(feature.Shape, GeometryBase).Nts
+        End Function
+
+        ''' <summary>The features of a class that have a shape, in order.</summary>
+        Private Shared Function FeaturesOf(ByVal fc As IFeatureClass) As List(Of IFeature)
+            Dim result As New List(Of IFeature)
+            Dim cursor = fc.Search(Nothing, False)
+            Dim feature = cursor.NextFeature()
+            While feature IsNot Nothing
+                If feature.Shape IsNot Nothing Then result.Add(feature)
+                feature = cursor.NextFeature()
+            End While
+            Return result
+        End Function
+
+        ''' <summary>The lines of a linear geometry: the line itself or each line of a multi-line.</summary>
+        Private Shared Function LinesOf(ByVal geometry As Nts.Geometry) As IEnumerable(Of Nts.LineString)
+            Return Enumerable.Range(0, geometry.NumGeometries).Select(Function(i) DirectCast(geometry.GetGeometryN(i), Nts.LineString))
+        End Function
+
+        ''' <summary>A line or multi-line, as the input was, of these lines.</summary>
+        Private Shared Function LinearOf(ByVal input As Nts.Geometry, ByVal lines As IEnumerable(Of Nts.LineString)) As Nts.Geometry
+            Dim all = lines.ToArray()
+            If all.Length = 1 AndAlso TypeOf input Is Nts.LineString Then Return all(0)
+            Return input.Factory.CreateMultiLineString(all)
+        End Function
+    End Class
+End Namespace

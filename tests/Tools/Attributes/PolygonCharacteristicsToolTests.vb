@@ -1,0 +1,27 @@
+Imports ESRI.ArcGIS.Geoprocessing
+Imports NetTopologySuite.IO.Esri
+
+Namespace AttributeToolTests
+Public Class PolygonCharacteristicsToolTests
+    Inherits AttributeToolRun
+
+    ' The tool stays unlicensed here; its work is tried behind that check, as the host would run it
+    ' with a licence.
+    <Fact>
+    Public Sub Execute_AddsAreaLengthPerimeterAndVertexCountInHectaresAndKilometersToTheInput()
+        Dim input = MakeShapefile("fields", Square(0, 0, 100), Square(1000, 0, 300))
+        Dim tool As IGPFunction = New RaldeLia.LORBEVANPolygonCharacteristics
+
+        Dim result = Run(tool, {input, "3"})
+
+        Assert.False(tool.IsLicensed())
+        Assert.Empty(Errors(result.Validate))
+        Assert.Empty(Errors(result.Execute))
+        Dim written = Shapefile.ReadAllFeatures(input) ' a shapefile keeps 10 letters of a field name
+        Assert.Equal({1.0, 9.0}, written.Select(Function(f) CDbl(f.Attributes("Area_Hecta"))))
+        Assert.Equal({0.141, 0.424}, written.Select(Function(f) CDbl(f.Attributes("Length_Kil"))))
+        Assert.Equal({0.4, 1.2}, written.Select(Function(f) CDbl(f.Attributes("Perimeter_"))))
+        Assert.Equal({5.0, 5.0}, written.Select(Function(f) CDbl(f.Attributes("Coordinate"))))
+    End Sub
+End Class
+End Namespace
