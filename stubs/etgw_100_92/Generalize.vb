@@ -2,7 +2,6 @@
 ' DensifyPolylines (vertices added), GeneralizePolylines and GeneralizePolygons (vertices removed,
 ' Douglas-Peucker with NetTopologySuite), each written as a new shapefile, feature by feature, with the
 ' input's attributes and its Z and M values.
-Imports System.IO
 Imports ESRI.ArcGIS.Geodatabase
 Imports ESRI.ArcGIS.Geometry
 Imports NetTopologySuite.Simplify
@@ -38,7 +37,7 @@ Namespace etgw_100_92
         Public Function GeneralizePolylines(ByVal inputFeatureClass As IFeatureClass, ByVal outPath As String, ByVal distance As Double, ByRef errorText As String) As IFeatureClass
             Try
                 Dim def = ShapeDef(inputFeatureClass)
-                Return WriteReshaped(inputFeatureClass, outPath, esriGeometryType.esriGeometryPolyline, def.HasZ, def.HasM, "FMEditor_ID",
+                Return WriteReshaped(inputFeatureClass, outPath, esriGeometryType.esriGeometryPolyline, def.HasZ, def.HasM, {SourceId(inputFeatureClass, "FMEditor_ID")},
                     Function(f) {DouglasPeuckerSimplifier.Simplify(ShapeOf(f), distance)})
             Catch ex As Exception
                 errorText = ex.Message

@@ -15,15 +15,28 @@ Namespace etgw_100_92
             Return fc.Fields.Field(fc.Fields.FindField(fc.ShapeFieldName)).GeometryDef
         End Function
 
+        ''' <summary>A field that an output adds to the input's: its name, type and value for a source feature.</summary>
+        Private Class AddedField
+            Public Name As String
+            Public Type As esriFieldType
+            Public ValueOf As Func(Of IFeature, Object)
+        End Class
+
+        ''' <summary>An integer field of this name holding the source feature's object id.</summary>
+        Private Shared Function SourceId(ByVal input As IFeatureClass, ByVal name As String) As AddedField
+            Dim oid = Enumerable.Range(0, input.Fields.FieldCount).First(Function(i) input.Fields.Field(i).Type = esriFieldType.esriFieldTypeOID)
+            Return New AddedField With {.Name = name, .Type = esriFieldType.esriFieldTypeInteger, .ValueOf = Function(f) f.Value(oid)}
+        End Function
+
         ''' <summary>
-        ''' Writes a new shapefile at outPath with the input's fields, its shapes of shapeType with Z
-        ''' and M values as hasZ and hasM say, and, when idField is a name, an integer field of that
-        ''' name holding each output feature's source object id. For each input feature in order,
-        ''' reshape gives the shapes to write (each one an output feature with the input feature's
-        ''' attributes; none: the feature is left out). Features without a shape are left out.
-        ''' Returns the new feature class.
+        ''' Writes a new shapefile at outPath with the input's fields and the added ones (if any), its
+        ''' shapes of shapeType with Z and M values as hasZ and hasM say. For each input feature in
+        ''' order, reshape gives the shapes to write (each one an output feature with the input
+        ''' feature's attributes and the added fields' values; none: the feature is left out).
+        ''' Features without a shape are left out. Returns the new feature class.
         ''' </summary>
-        Private Shared Function WriteReshaped(ByVal input As IFeatureClass, ByVal outPath As String, ByVal shapeType As esriGeometryType, ByVal hasZ As Boolean, ByVal hasM As Boolean, ByVal idField As String, ByVal reshape As Func(Of IFeature, IEnumerable(Of Nts.Geometry))) As IFeatureClass
+        Private Shared Function WriteReshaped(ByVal input As IFeatureClass, ByVal outPath As String, ByVal shapeType As esriGeometryType, ByVal hasZ As Boolean, ByVal hasM As Boolean, ByVal added As IEnumerable(Of AddedField), ByVal reshape As Func(Of IFeature, IEnumerable(Of Nts.Geometry))) As IFeatureClass
+            added = If(added, {})
             Dim fields As New Fields
             For i = 0 To input.Fields.FieldCount - 1
                 Dim field = input.Fields.Field(i)
@@ -41,36 +54,31 @@ Namespace etgw_100_92
                 End If
                 fields.AddField(field)
             Next
-            If Not String.IsNullOrEmpty(idField) AndAlso fields.FindField(idField) < 0 Then
-                Dim id As New Field
-                id.Name_2 = idField
-                id.Type_2 = esriFieldType.esriFieldTypeInteger
-                fields.AddField(id)
-            End If
+            For Each extra In added.Where(Function(a) fields.FindField(a.Name) < 0)
+                Dim field As New Field
+                field.Name_2 = extra.Name
+                field.Type_2 = extra.Type
+                fields.AddField(field)
+            Next
 
             Dim workspace As IFeatureWorkspace = New ShapefileWorkspaceFactory().OpenFromFile(Path.GetDirectoryName(Path.GetFullPath(outPath)), 0)
             Dim output = workspace.CreateFeatureClass(Path.GetFileName(outPath), fields, Nothing, Nothing, esriFeatureType.esriFTSimple, "Shape", "")
-            Dim oidIndex = -1
-            For i = 0 To input.Fields.FieldCount - 1
-                If input.Fields.Field(i).Type = esriFieldType.esriFieldTypeOID Then oidIndex = i
-            Next
-            Dim cursor = input.Search(Nothing, False)
-            Dim feature = cursor.NextFeature()
-            While feature IsNot Nothing
-                If feature.Shape IsNot Nothing Then
-                    For Each shape In reshape(feature)
-                        Dim made = output.CreateFeature()
-                        made.Shape = GeometryBase.FromNts(shape)
-                        For i = 0 To input.Fields.FieldCount - 1
-                            If Not input.Fields.Field(i).Editable Then Continue For
-                            made.Value(output.Fields.FindField(input.Fields.Field(i).Name)) = feature.Value(i)
-                        Next
-                        If Not String.IsNullOrEmpty(idField) AndAlso oidIndex >= 0 Then made.Value(output.Fields.FindField(idField)) = feature.Value(oidIndex)
-                        made.Store()
+            Dim inserter = output.Insert(True)
+            For Each feature In FeaturesOf(input)
+                For Each shape In reshape(feature)
+                    Dim made = output.CreateFeatureBuffer()
+                    made.Shape = GeometryBase.FromNts(shape)
+                    For i = 0 To input.Fields.FieldCount - 1
+                        If Not input.Fields.Field(i).Editable Then Continue For
+                        made.Value(output.Fields.FindField(input.Fields.Field(i).Name)) = feature.Value(i)
                     Next
-                End If
-                feature = cursor.NextFeature()
-            End While
+                    For Each extra In added
+                        made.Value(output.Fields.FindField(extra.Name)) = extra.ValueOf(feature)
+                    Next
+                    inserter.InsertFeature(made)
+                Next
+            Next
+            inserter.Flush()
             Return output
         End Function
 

@@ -28,31 +28,19 @@ Namespace etgw_100_92
         ''' </summary>
         Public Function PointZMToPoint(ByVal inputFeatureClass As IFeatureClass, ByVal outPath As String, ByRef errorText As String) As IFeatureClass
             Try
-                Dim output = WriteReshaped(inputFeatureClass, outPath, esriGeometryType.esriGeometryPoint, False, False, Nothing, Function(f) {ShapeOf(f)})
-                For Each name In {"Z", "M"}
-                    If output.FindField(name) >= 0 Then Continue For
-                    Dim field As IFieldEdit = New Field
-                    field.Name = name
-                    field.Type = esriFieldType.esriFieldTypeDouble
-                    output.AddField(field)
-                Next
-                Dim zIndex = output.FindField("Z"), mIndex = output.FindField("M")
-                Dim cursor = output.Search(Nothing, False)
-                Dim feature = cursor.NextFeature()
-                While feature IsNot Nothing
-                    Dim point = DirectCast(DirectCast(feature.Shape, GeometryBase).Nts, Nts.Point)
-                    Dim z = point.Coordinate.Z, m = point.Coordinate.M
-                    feature.Value(zIndex) = If(Double.IsNaN(z), CObj(DBNull.Value), z)
-                    feature.Value(mIndex) = If(Double.IsNaN(m), CObj(DBNull.Value), m)
-                    feature.Shape = GeometryBase.FromNts(Flat(point))
-                    feature.Store()
-                    feature = cursor.NextFeature()
-                End While
-                Return output
+                Return WriteReshaped(inputFeatureClass, outPath, esriGeometryType.esriGeometryPoint, False, False,
+                    {New AddedField With {.Name = "Z", .Type = esriFieldType.esriFieldTypeDouble, .ValueOf = Function(f) Measure(ShapeOf(f).Coordinate.Z)},
+                     New AddedField With {.Name = "M", .Type = esriFieldType.esriFieldTypeDouble, .ValueOf = Function(f) Measure(ShapeOf(f).Coordinate.M)}},
+                    Function(f) {Flat(ShapeOf(f))})
             Catch ex As Exception
                 errorText = ex.Message
                 Return Nothing
             End Try
+        End Function
+
+        ''' <summary>A Z or M value as a field holds it: empty where there is none.</summary>
+        Private Shared Function Measure(ByVal value As Double) As Object
+            Return If(Double.IsNaN(value), CObj(DBNull.Value), value)
         End Function
 
         ''' <summary>The geometry with x,y coordinates only.</summary>

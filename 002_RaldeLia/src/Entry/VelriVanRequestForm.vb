@@ -1,5 +1,5 @@
 Namespace RaldeLia
-    ''' <summary>The key request dialog of ETGWRequest.</summary>
+    ''' <summary>The key request dialog of ETGWRequest: a.rem_vertices_wizard_incubator_dialog.</summary>
     Friend Class VelriVanRequestForm
         Inherits Global.a.rem_vertices_wizard_incubator_dialog
     End Class

@@ -1,6 +1,7 @@
-' The attribute calculations that the area and length tools call (et_CalculateArea,
-' et_CalculateLength): each writes a measure of every feature's shape into a numeric field of the
-' feature class itself; and the application object that those tools reach as g_ET_Path.
+' The attribute calculations that the area, length and polyline coordinates tools call
+' (et_CalculateArea, et_CalculateLength, ETGWFunctions.PolylineCoordinates): each writes a measure or
+' the coordinates of a point of every feature's shape into fields of the feature class itself; the
+' application object that those tools reach as g_ET_Path, and their path helper XString.
 Imports ESRI.ArcGIS.Geodatabase
 Imports ESRI.ArcGIS.Geometry
 
@@ -70,4 +71,76 @@ Namespace RaldeLia
             End Try
         End Function
     End Module
+
+    ''' <summary>The polyline coordinates calculation that the polyline coordinates tool calls.</summary>
+    Friend NotInheritable Class ETGWFunctions
+        ''' <summary>
+        ''' Writes, for each polyline of the class, the coordinates of one point into two new fields
+        ''' (added where missing) of the class itself, named as the tool's Validate names them:
+        ''' "Vertex" and the fraction as a whole percentage, then "_Left", "_Right" or "_Front", then
+        ''' "_X" and "_Y". The point lies at the fraction (0 to 1) of the line's length from its start:
+        ''' LEFT and RIGHT move it offset units perpendicular to that side of the line; FRONT moves it
+        ''' offset units further on along the line (past its end on the last segment's line) and writes
+        ''' its coordinates as text. With mapCoordinates the coordinates are the layer's own; without,
+        ''' they are taken from the line's first point. False, with the reason in errorMessage, for an
+        ''' unknown location or a class that cannot be written.
+        ''' </summary>
+        Public Shared Function PolylineCoordinates(ByVal fc As IFeatureClass, ByVal fraction As Double, ByVal location As String, ByVal mapCoordinates As Boolean, ByVal offset As Double, ByRef errorMessage As String) As Boolean
+            Try
+                Dim suffix As String
+                Select Case location
+                    Case "LEFT" : suffix = "_Left"
+                    Case "RIGHT" : suffix = "_Right"
+                    Case "FRONT" : suffix = "_Front"
+                    Case Else
+                        errorMessage = "No location " & location
+                        Return False
+                End Select
+                Dim prefix = "Vertex" & CStr(Math.Round(fraction * 100)) & suffix
+                Dim indexes(1) As Integer
+                For i = 0 To 1
+                    Dim name = prefix & If(i = 0, "_X", "_Y")
+                    If fc.FindField(name) < 0 Then
+                        Dim field As IFieldEdit = New Field
+                        field.Name = name
+                        field.Type = If(location = "FRONT", esriFieldType.esriFieldTypeString, esriFieldType.esriFieldTypeDouble)
+                        fc.AddField(field)
+                    End If
+                    indexes(i) = fc.FindField(name)
+                Next
+                Dim cursor = fc.Search(Nothing, False)
+                Dim feature = cursor.NextFeature()
+                While feature IsNot Nothing
+                    If feature.Shape IsNot Nothing Then
+                        Dim line = CType(feature.Shape, ICurve)
+                        Dim point As IConstructPoint = New Point
+                        Select Case location
+                            Case "LEFT" : point.ConstructOffset(line, esriSegmentExtension.esriNoExtension, fraction, True, -offset)
+                            Case "RIGHT" : point.ConstructOffset(line, esriSegmentExtension.esriNoExtension, fraction, True, offset)
+                            Case Else : point.ConstructAlong(line, esriSegmentExtension.esriExtendTangentAtTo, fraction * line.Length + offset, False)
+                        End Select
+                        Dim xy = {CType(point, IPoint).X, CType(point, IPoint).Y}
+                        If Not mapCoordinates Then xy = {xy(0) - line.FromPoint.X, xy(1) - line.FromPoint.Y}
+                        For i = 0 To 1
+                            feature.Value(indexes(i)) = If(location = "FRONT", CObj(xy(i).ToString(Globalization.CultureInfo.InvariantCulture)), CObj(xy(i)))
+                        Next
+                        feature.Store()
+                    End If
+                    feature = cursor.NextFeature()
+                End While
+                Return True
+            Catch ex As Exception
+                errorMessage = ex.Message
+                Return False
+            End Try
+        End Function
+    End Class
+
+    ''' <summary>The path helper that the polyline coordinates tool's Validate calls.</summary>
+    Friend NotInheritable Class XString
+        ''' <summary>A dataset's name from its path: the text after the last folder separator.</summary>
+        Public Shared Function strchopat(ByVal path As String) As String
+            Return path.Substring(path.LastIndexOfAny({"\"c, "/"c}) + 1)
+        End Function
+    End Class
 End Namespace

@@ -27,6 +27,13 @@ Namespace RaldeLia
         End Function
     End Class
 
+    ' The factory's own class (RaldeLia/LORBEVANFactory.vb), where the tools also reach the names.
+    Partial Public Class LORBEVANFactory
+        Friend Shared Function GetFunctionName(ByVal index As Integer) As IGPName
+            Return GPFunctionNames.CreateFunctionName(index)
+        End Function
+    End Class
+
     Friend Module GPToolsModule
         Public Function GPTools(ByVal index As Integer) As IGPName
             Return GPFunctionNames.CreateFunctionName(index)
@@ -51,6 +58,10 @@ Namespace RaldeLia
         End Function
 
         Public Shared Function TaskName(ByVal index As Integer) As IGPName
+            Return GPFunctionNames.CreateFunctionName(index)
+        End Function
+
+        Public Shared Function GetGPFunctionName(ByVal index As Integer) As IGPName
             Return GPFunctionNames.CreateFunctionName(index)
         End Function
     End Class

@@ -1,6 +1,7 @@
 ' Whether a feature class's shapes carry Z values or M values (ShapeValues), written once, and the
-' names under which the generalize, densify and Z/M tools reach it and DatasetPaths (a dataset's
-' name, the geodatabase a path lies in, the fields an output of a kind holds): one-line delegates.
+' names under which the generalize, densify, smooth, duplicates and Z/M tools reach it, the tools'
+' name objects, the application's info and DatasetPaths (a dataset's name, the geodatabase a path
+' lies in, the fields an output of a kind holds): one-line delegates.
 Imports ESRI.ArcGIS.Geodatabase
 
 Namespace RaldeLia
@@ -34,6 +35,31 @@ Namespace RaldeLia
                 Return ShapeValues.HasM(fc)
             End Function
         End Class
+
+        Public Shared Function mgetTiger(ByVal path As String) As String
+            Return DatasetPaths.DatasetName(path)
+        End Function
+        Public Shared Function GetLayerNameFromString(ByVal path As String) As String
+            Return DatasetPaths.DatasetName(path)
+        End Function
+        Public Shared Function BurnFileGDB(ByVal path As String) As String
+            Return DatasetPaths.GeodatabaseOf(path)
+        End Function
+        Public Shared Function GetWorkspacePathFromString(ByVal path As String) As String
+            Return DatasetPaths.GeodatabaseOf(path)
+        End Function
+        Public Shared Function ET_ObjID(ByVal fields As IFields) As IFields
+            Return DatasetPaths.ShapefileFields(fields)
+        End Function
+        Public Shared Function ReadOnlyFields(ByVal fields As IFields) As IFields
+            Return DatasetPaths.ShapefileFields(fields)
+        End Function
+        Public Shared Function ET_ObjIDShort(ByVal fields As IFields) As IFields
+            Return DatasetPaths.GeodatabaseFields(fields)
+        End Function
+        Public Shared Function ModifyFields(ByVal fields As IFields) As IFields
+            Return DatasetPaths.GeodatabaseFields(fields)
+        End Function
 
         Partial Public NotInheritable Class Pub
             Public Shared Function FunUrlToPath(ByVal path As String) As String

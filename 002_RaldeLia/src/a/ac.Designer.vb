@@ -68,7 +68,9 @@ Partial Class ac
         Me.fraSRef.Controls.Add(Me.cmdSRef)
         Me.fraSRef.SetBounds(8, 150, 265, 61)
         Me.WizardPage1.Controls.Add(Me.fraSRef)
-        Me.WizardPage1.NextEnabled = True
+        Me.WizardPage1.NextEnabled = False
+        Me.lstOptions.Visible = False
+        Me.lstFields.Visible = False
         Me.WizardPage1.FinishEnabled = False
         Me.Wizard1.Pages.Add(Me.WizardPage1)
         Me.labFields.SetBounds(8, 16, 260, 16)

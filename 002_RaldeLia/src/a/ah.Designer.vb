@@ -78,7 +78,9 @@ Partial Class ah
         Me.fraWidth.Controls.Add(Me.opPolyline)
         Me.fraWidth.SetBounds(8, 106, 265, 40)
         Me.WizardPage1.Controls.Add(Me.fraWidth)
-        Me.WizardPage1.NextEnabled = True
+        Me.WizardPage1.NextEnabled = False
+        Me.opPolygon.Checked = True
+        Me.opInput.Checked = True
         Me.WizardPage1.FinishEnabled = False
         Me.Wizard1.Pages.Add(Me.WizardPage1)
         Me.labS3.SetBounds(8, 16, 260, 16)
@@ -87,18 +89,22 @@ Partial Class ah
         Me.WizardPage2.Controls.Add(Me.chkChange)
         Me.lblXmin.SetBounds(137, 36, 40, 16)
         Me.WizardPage2.Controls.Add(Me.lblXmin)
+        Me.txtXmin.Enabled = False
         Me.txtXmin.SetBounds(181, 36, 80, 20)
         Me.WizardPage2.Controls.Add(Me.txtXmin)
         Me.lblXmax.SetBounds(8, 60, 40, 16)
         Me.WizardPage2.Controls.Add(Me.lblXmax)
+        Me.txtXmax.Enabled = False
         Me.txtXmax.SetBounds(52, 60, 80, 20)
         Me.WizardPage2.Controls.Add(Me.txtXmax)
         Me.lblYmin.SetBounds(136, 60, 40, 16)
         Me.WizardPage2.Controls.Add(Me.lblYmin)
+        Me.txtYmin.Enabled = False
         Me.txtYmin.SetBounds(180, 60, 80, 20)
         Me.WizardPage2.Controls.Add(Me.txtYmin)
         Me.lblYmax.SetBounds(8, 84, 40, 16)
         Me.WizardPage2.Controls.Add(Me.lblYmax)
+        Me.txtYmax.Enabled = False
         Me.txtYmax.SetBounds(52, 84, 80, 20)
         Me.WizardPage2.Controls.Add(Me.txtYmax)
         Me.lblUnits.SetBounds(136, 84, 100, 16)
@@ -146,7 +152,7 @@ Partial Class ah
         Me.WizardPage3.Controls.Add(Me.lblOutUnits)
         Me.WizardPage3.BackEnabled = True
         Me.WizardPage3.NextEnabled = False
-        Me.WizardPage3.FinishEnabled = True
+        Me.WizardPage3.FinishEnabled = False
         Me.Wizard1.Pages.Add(Me.WizardPage3)
         Me.ClientSize = New System.Drawing.Size(500, 320)
         Me.Controls.Add(Me.Wizard1)

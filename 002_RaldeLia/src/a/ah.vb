@@ -89,6 +89,100 @@ Friend Class ah
         AddHandler btnOutCS.Click, AddressOf ace
 
     End Sub
+
+    Private Sub abw(ByVal sender As Object, ByVal e As KeyEventArgs)
+        If e.KeyCode = Keys.F1 Then abx()
+    End Sub
+
+    Private Sub abx()
+        ShowHelpTopic(Me.Handle.ToInt32, "")
+    End Sub
+
+    Private Sub aby()
+        Me.Close()
+    End Sub
+
+    ''' <summary>The choices are made: the dialog ends with OK, its controls holding them for the caller.</summary>
+    Private Sub aca()
+        Me.DialogResult = DialogResult.OK
+        Me.Close()
+    End Sub
+
+    ''' <summary>The extent page starts as the user left it; the cell size page in the input's units.</summary>
+    Private Sub abz(ByVal page As NorlaTro.WizardPage)
+        If page Is WizardPage2 Then ack(Nothing, EventArgs.Empty)
+        If page Is WizardPage3 Then acf(Nothing, EventArgs.Empty) : acm(Nothing, EventArgs.Empty)
+    End Sub
+
+    ''' <summary>A layer (not the placeholder) gives the input spatial reference and its units.</summary>
+    Private Sub acb(ByVal sender As Object, ByVal e As EventArgs)
+        Dim layer = RaldeLia.MapLayers.Find(cmbLay.Text)
+        abr = If(layer Is Nothing, Nothing, CType(layer.FeatureClass, IGeoDataset).SpatialReference)
+        lblUnits.Text = If(abr Is Nothing, "", RaldeLia.MapLayers.UnitName(abr))
+        acd()
+    End Sub
+
+    Private Sub acc(ByVal sender As Object, ByVal e As EventArgs)
+        If i.cn("", abq, Me) Then txtResult.Text = abq.fullName
+        acd()
+    End Sub
+
+    ''' <summary>Next needs a layer, an output and a kind of output.</summary>
+    Private Sub acd()
+        WizardPage1.NextEnabled = cmbLay.SelectedIndex > 0 AndAlso txtResult.Text <> "" AndAlso (opPolygon.Checked OrElse opPolyline.Checked)
+    End Sub
+
+    Private Sub acg(ByVal sender As Object, ByVal e As EventArgs)
+        acd()
+    End Sub
+
+    ''' <summary>The extent is typed only when it is to be changed.</summary>
+    Private Sub aci(ByVal sender As Object, ByVal e As EventArgs)
+        For Each box In {txtXmin, txtXmax, txtYmin, txtYmax}
+            box.Enabled = chkChange.Checked
+        Next
+        ack(sender, e)
+    End Sub
+
+    ''' <summary>A changed extent must be numbers with its minimums below its maximums.</summary>
+    Private Sub ack(ByVal sender As Object, ByVal e As EventArgs)
+        Dim ok = Not chkChange.Checked OrElse (IsNumeric(txtXmin.Text) AndAlso IsNumeric(txtXmax.Text) AndAlso IsNumeric(txtYmin.Text) AndAlso IsNumeric(txtYmax.Text))
+        If ok AndAlso chkChange.Checked Then ok = CDbl(txtXmin.Text) < CDbl(txtXmax.Text) AndAlso CDbl(txtYmin.Text) < CDbl(txtYmax.Text)
+        WizardPage2.NextEnabled = ok
+    End Sub
+
+    Private Sub acj(ByVal sender As Object, ByVal e As KeyPressEventArgs)
+        e.Handled = RaldeLia.KeyFilter.Reject(sender, e.KeyChar, True)
+    End Sub
+
+    ''' <summary>Finish needs both cell sizes, above zero.</summary>
+    Private Sub acm(ByVal sender As Object, ByVal e As EventArgs)
+        WizardPage3.FinishEnabled = IsNumeric(txtX.Text) AndAlso IsNumeric(txtY.Text) AndAlso CDbl(txtX.Text) > 0 AndAlso CDbl(txtY.Text) > 0
+    End Sub
+
+    Private Sub acl(ByVal sender As Object, ByVal e As KeyPressEventArgs)
+        e.Handled = RaldeLia.KeyFilter.Reject(sender, e.KeyChar)
+    End Sub
+
+    ''' <summary>Each button gives its cell size the other one's value.</summary>
+    Private Sub acn(ByVal sender As Object, ByVal e As EventArgs)
+        If sender Is btnX Then txtX.Text = txtY.Text Else txtY.Text = txtX.Text
+    End Sub
+
+    ''' <summary>The cell size is in the input's or the output's units, as chosen.</summary>
+    Private Sub acf(ByVal sender As Object, ByVal e As EventArgs)
+        lblCellUnits.Text = If(opOutput.Checked, lblOutUnits.Text, lblUnits.Text)
+    End Sub
+
+    ''' <summary>The output coordinate system, read from a .prj file.</summary>
+    Private Sub ace(ByVal sender As Object, ByVal e As EventArgs)
+        Using dlg As New OpenFileDialog With {.Filter = "Projection (*.prj)|*.prj"}
+            If dlg.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+            abs = SpatialReference.FromWkt(IO.File.ReadAllText(dlg.FileName))
+        End Using
+        lblOutUnits.Text = RaldeLia.MapLayers.UnitName(abs)
+        acf(sender, e)
+    End Sub
 #End Region
 
 End Class

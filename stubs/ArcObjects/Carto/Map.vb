@@ -6,6 +6,7 @@ Namespace ESRI.ArcGIS.Carto
         ReadOnly Property LayerCount() As Integer
         ReadOnly Property Layer(ByVal index As Integer) As ILayer
         Sub AddLayer(ByVal layer As ILayer)
+        ReadOnly Property SpatialReference() As ESRI.ArcGIS.Geometry.ISpatialReference
     End Interface
 
     Public Class MapClass
@@ -30,5 +31,13 @@ Namespace ESRI.ArcGIS.Carto
         Public Sub AddLayer(ByVal layer As ILayer) Implements IMap.AddLayer
             m_layers.Insert(0, layer)
         End Sub
+
+        ''' <summary>The map's spatial reference: that of the first feature layer added to it, as the host takes it.</summary>
+        Public ReadOnly Property SpatialReference() As ESRI.ArcGIS.Geometry.ISpatialReference Implements IMap.SpatialReference
+            Get
+                Dim first = m_layers.OfType(Of IFeatureLayer)().LastOrDefault(Function(l) l.FeatureClass IsNot Nothing)
+                Return If(first Is Nothing, Nothing, CType(first.FeatureClass, ESRI.ArcGIS.Geodatabase.IGeoDataset).SpatialReference)
+            End Get
+        End Property
     End Class
 End Namespace

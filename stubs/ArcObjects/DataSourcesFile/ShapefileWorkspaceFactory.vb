@@ -104,7 +104,7 @@ Namespace ESRI.ArcGIS.DataSourcesFile
                 Dim f = fc.Fields.Field(i)
                 If f.Type = esriFieldType.esriFieldTypeOID OrElse f.Type = esriFieldType.esriFieldTypeGeometry Then Continue For
                 columns.Add(i)
-                dbfFields.Add(DbfFieldOf(f))
+                dbfFields.Add(DbfFieldOf(f, DbfName(f.Name, dbfFields)))
             Next
             Dim def = fc.Fields.Field(fc.Fields.FindField(fc.ShapeFieldName)).GeometryDef
             Dim options As New ShapefileWriterOptions(ShapeTypeOf(fc.ShapeType, def.HasZ, def.HasM), dbfFields.ToArray())
@@ -147,9 +147,20 @@ Namespace ESRI.ArcGIS.DataSourcesFile
             End Select
         End Function
 
-        ' A dbf column of a field; a dbf keeps names of up to 10 characters, so a longer name is cut.
-        Private Shared Function DbfFieldOf(ByVal f As IField) As DbfField
-            Dim name = Left(f.Name, 10)
+        ' A field's name as a .dbf holds it: its first 10 letters, the end made a number (_1, _2, ...)
+        ' where those letters name a column before it.
+        Private Shared Function DbfName(ByVal fieldName As String, ByVal before As List(Of DbfField)) As String
+            Dim name = Left(fieldName, 10)
+            Dim n = 0
+            While before.Any(Function(c) String.Equals(c.Name, name, StringComparison.OrdinalIgnoreCase))
+                n += 1
+                name = Left(fieldName, 10 - ("_" & n).Length) & "_" & n
+            End While
+            Return name
+        End Function
+
+        ' A dbf column of a field, under the name it has in the .dbf.
+        Private Shared Function DbfFieldOf(ByVal f As IField, ByVal name As String) As DbfField
             Select Case f.Type
                 Case esriFieldType.esriFieldTypeSmallInteger, esriFieldType.esriFieldTypeInteger
                     Return New DbfNumericInt32Field(name, If(f.Precision > 0, f.Precision, 9))

@@ -1,7 +1,8 @@
 ' Stand-in for the host's ESRI.ArcGIS.Geodatabase feature classes: IFeatureClass with IGeoDataset,
 ' IFeature, IFeatureCursor and IQueryFilter. A feature class keeps its fields and its features in
 ' memory; one that belongs to a workspace has the workspace write it out when a feature is stored
-' or its fields change (IClassSchemaEdit).
+' or its fields change (IClassSchemaEdit), or, for features inserted through an insert cursor
+' (Insert, InsertFeature), once when the cursor is flushed.
 Imports ESRI.ArcGIS.Geometry
 
 Namespace ESRI.ArcGIS.Geodatabase
@@ -13,10 +14,13 @@ Namespace ESRI.ArcGIS.Geodatabase
         Function CreateFeature() As IFeature
         Function FindField(ByVal name As String) As Integer
         Sub AddField(ByVal field As IField)
+        Function CreateFeatureBuffer() As IFeatureBuffer
+        Function Insert(ByVal useBuffering As Boolean) As IFeatureCursor
     End Interface
 
     Public Interface IGeoDataset
         ReadOnly Property SpatialReference() As ISpatialReference
+        ReadOnly Property Extent() As IEnvelope
     End Interface
 
     Public Interface IFeature
@@ -27,6 +31,8 @@ Namespace ESRI.ArcGIS.Geodatabase
 
     Public Interface IFeatureCursor
         Function NextFeature() As IFeature
+        Function InsertFeature(ByVal buffer As IFeatureBuffer) As Object
+        Sub Flush()
     End Interface
 
     ''' <summary>A filter on the features of a class; an empty one passes every feature.</summary>
@@ -80,6 +86,17 @@ Namespace ESRI.ArcGIS.Geodatabase
             End Get
         End Property
 
+        ''' <summary>The rectangle that holds the shapes of all the features (empty when none has a shape).</summary>
+        Public ReadOnly Property Extent() As IEnvelope Implements IGeoDataset.Extent
+            Get
+                Dim box As New NetTopologySuite.Geometries.Envelope()
+                For Each f In Features.Where(Function(x) x.Shape IsNot Nothing)
+                    box.ExpandToInclude(DirectCast(f.Shape, GeometryBase).Nts.EnvelopeInternal)
+                Next
+                Return New Envelope(box)
+            End Get
+        End Property
+
         Public Function Search(ByVal filter As IQueryFilter, ByVal recycling As Boolean) As IFeatureCursor Implements IFeatureClass.Search
             Return New FeatureCursor(Features.ToList())
         End Function
@@ -87,6 +104,26 @@ Namespace ESRI.ArcGIS.Geodatabase
         Public Function CreateFeature() As IFeature Implements IFeatureClass.CreateFeature
             Return New Feature(Me)
         End Function
+
+        Public Function CreateFeatureBuffer() As IFeatureBuffer Implements IFeatureClass.CreateFeatureBuffer
+            Return New Feature(Me)
+        End Function
+
+        ''' <summary>A cursor that adds features to the class, written out when it is flushed.</summary>
+        Public Function Insert(ByVal useBuffering As Boolean) As IFeatureCursor Implements IFeatureClass.Insert
+            Return New FeatureCursor(Me)
+        End Function
+
+        ''' <summary>Keeps a copy of a buffer as a new feature; the workspace writes it out on Flush.</summary>
+        Friend Function InsertFeature(ByVal buffer As Feature) As Integer
+            Dim copy As New Feature(Me) With {.Shape = buffer.Shape, .Values = DirectCast(buffer.Values.Clone(), Object())}
+            Features.Add(copy)
+            Return Features.Count - 1
+        End Function
+
+        Friend Sub Flush()
+            If m_store IsNot Nothing Then m_store(Me)
+        End Sub
 
         Public Function FindField(ByVal name As String) As Integer Implements IFeatureClass.FindField
             Return m_fields.FindField(name)
@@ -129,7 +166,7 @@ Namespace ESRI.ArcGIS.Geodatabase
     End Class
 
     Public Class Feature
-        Implements IFeature
+        Implements IFeature, IFeatureBuffer
 
         Private ReadOnly m_class As FeatureClass
 
@@ -141,10 +178,10 @@ Namespace ESRI.ArcGIS.Geodatabase
         ''' <summary>The value of each field of the class, by field index (DBNull where empty).</summary>
         Friend Property Values() As Object()
 
-        Public Property Shape() As IGeometry Implements IFeature.Shape
+        Public Property Shape() As IGeometry Implements IFeature.Shape, IFeatureBuffer.Shape
 
         ''' <summary>The value of the field at an index of the class's fields.</summary>
-        Public Property Value(ByVal index As Integer) As Object Implements IFeature.Value
+        Public Property Value(ByVal index As Integer) As Object Implements IFeature.Value, IFeatureBuffer.Value
             Get
                 Return Values(index)
             End Get
@@ -162,10 +199,28 @@ Namespace ESRI.ArcGIS.Geodatabase
         Implements IFeatureCursor
 
         Private ReadOnly m_features As List(Of Feature)
+        Private ReadOnly m_insertInto As FeatureClass
         Private m_next As Integer
 
+        ''' <summary>A search cursor over these features.</summary>
         Public Sub New(ByVal features As List(Of Feature))
             m_features = features
+        End Sub
+
+        ''' <summary>An insert cursor of the class.</summary>
+        Public Sub New(ByVal owner As FeatureClass)
+            m_features = New List(Of Feature)
+            m_insertInto = owner
+        End Sub
+
+        ''' <summary>Inserts a copy of the buffer as a new feature; returns its object id.</summary>
+        Public Function InsertFeature(ByVal buffer As IFeatureBuffer) As Object Implements IFeatureCursor.InsertFeature
+            If m_insertInto Is Nothing Then Throw New InvalidOperationException("A search cursor inserts no features")
+            Return m_insertInto.InsertFeature(DirectCast(buffer, Feature))
+        End Function
+
+        Public Sub Flush() Implements IFeatureCursor.Flush
+            If m_insertInto IsNot Nothing Then m_insertInto.Flush()
         End Sub
 
         Public Function NextFeature() As IFeature Implements IFeatureCursor.NextFeature

@@ -38,6 +38,44 @@ Namespace ESRI.ArcGIS.Geometry
 
     Public Class Point
         Inherits GeometryBase
+        Implements IPoint, IConstructPoint
+        Public Property X() As Double Implements IPoint.X
+            Get
+                Return If(Nts Is Nothing, 0, Nts.Coordinate.X)
+            End Get
+            Set(ByVal value As Double)
+                Nts = New NetTopologySuite.Geometries.GeometryFactory().CreatePoint(New NetTopologySuite.Geometries.Coordinate(value, Y))
+            End Set
+        End Property
+        Public Property Y() As Double Implements IPoint.Y
+            Get
+                Return If(Nts Is Nothing, 0, Nts.Coordinate.Y)
+            End Get
+            Set(ByVal value As Double)
+                Nts = New NetTopologySuite.Geometries.GeometryFactory().CreatePoint(New NetTopologySuite.Geometries.Coordinate(X, value))
+            End Set
+        End Property
+        Public Sub ConstructAlong(ByVal curve As ICurve, ByVal extension As esriSegmentExtension, ByVal distance As Double, ByVal asRatio As Boolean) Implements IConstructPoint.ConstructAlong
+            ConstructOffset(curve, extension, distance, asRatio, 0)
+        End Sub
+        Public Sub ConstructOffset(ByVal curve As ICurve, ByVal extension As esriSegmentExtension, ByVal distance As Double, ByVal asRatio As Boolean, ByVal offset As Double) Implements IConstructPoint.ConstructOffset
+            Dim line = DirectCast(curve, GeometryBase).Nts
+            If TypeOf line Is NetTopologySuite.Geometries.IPolygonal Then line = line.Boundary
+            Dim along = If(asRatio, distance * line.Length, distance)
+            Dim c As NetTopologySuite.Geometries.Coordinate
+            If along > line.Length AndAlso extension = esriSegmentExtension.esriExtendTangentAtTo Then
+                ' On the last segment's line, past its end; then to the right of that line.
+                Dim coords = line.Coordinates
+                Dim a = coords(coords.Length - 2), b = coords(coords.Length - 1)
+                Dim dx = (b.X - a.X) / a.Distance(b), dy = (b.Y - a.Y) / a.Distance(b)
+                Dim past = along - line.Length
+                c = New NetTopologySuite.Geometries.Coordinate(b.X + dx * past + dy * offset, b.Y + dy * past - dx * offset)
+            Else
+                ' NetTopologySuite puts a positive offset to the left.
+                c = New NetTopologySuite.LinearReferencing.LengthIndexedLine(line).ExtractPoint(Math.Min(along, line.Length), -offset)
+            End If
+            Nts = line.Factory.CreatePoint(c)
+        End Sub
         Public Overrides ReadOnly Property GeometryType() As esriGeometryType
             Get
                 Return esriGeometryType.esriGeometryPoint
@@ -62,6 +100,11 @@ Namespace ESRI.ArcGIS.Geometry
                 Return Nts.Length
             End Get
         End Property
+        Public ReadOnly Property FromPoint() As IPoint Implements ICurve.FromPoint
+            Get
+                Return DirectCast(FromNts(Nts.Factory.CreatePoint(Nts.Coordinates(0))), IPoint)
+            End Get
+        End Property
         Public Overrides ReadOnly Property GeometryType() As esriGeometryType
             Get
                 Return esriGeometryType.esriGeometryPolyline
@@ -80,6 +123,11 @@ Namespace ESRI.ArcGIS.Geometry
         Public ReadOnly Property Length() As Double Implements ICurve.Length
             Get
                 Return Nts.Length
+            End Get
+        End Property
+        Public ReadOnly Property FromPoint() As IPoint Implements ICurve.FromPoint
+            Get
+                Return DirectCast(FromNts(Nts.Factory.CreatePoint(Nts.Coordinates(0))), IPoint)
             End Get
         End Property
         Public Overrides ReadOnly Property GeometryType() As esriGeometryType

@@ -7,7 +7,6 @@ Namespace ESRI.ArcGIS.Geodatabase
     Public Interface IGPCodedValueDomain
         Inherits IGPDomain
         Sub AddStringCode(ByVal value As String, ByVal name As String)
-        ReadOnly Property CodeCount() As Integer
     End Interface
 End Namespace
 
@@ -20,12 +19,6 @@ Namespace ESRI.ArcGIS.Geoprocessing
         Public Sub AddStringCode(ByVal value As String, ByVal name As String) Implements IGPCodedValueDomain.AddStringCode
             m_values.Add(If(value, ""))
         End Sub
-
-        Public ReadOnly Property CodeCount() As Integer Implements IGPCodedValueDomain.CodeCount
-            Get
-                Return m_values.Count
-            End Get
-        End Property
 
         ''' <summary>Whether a value's text is one of the codes' values.</summary>
         Public Function Contains(ByVal value As IGPValue) As Boolean

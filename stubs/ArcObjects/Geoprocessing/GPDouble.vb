@@ -10,16 +10,6 @@ Namespace ESRI.ArcGIS.Geoprocessing
 
         Private m_text As String = ""
 
-        ''' <summary>The number (0 while empty).</summary>
-        Public Property Value() As Double
-            Get
-                Return If(m_text = "", 0, Double.Parse(m_text, CultureInfo.InvariantCulture))
-            End Get
-            Set(ByVal v As Double)
-                m_text = v.ToString("R", CultureInfo.InvariantCulture)
-            End Set
-        End Property
-
         Public Function GetAsText() As String Implements IGPValue.GetAsText
             Return m_text
         End Function

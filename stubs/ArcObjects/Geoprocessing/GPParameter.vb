@@ -1,6 +1,6 @@
 ' Stand-in for the host's tool parameters: ESRI.ArcGIS.Geoprocessing.IGPParameter, IGPParameterEdit,
 ' esriGPParameterDirection, esriGPParameterType and the class GPParameter (GPParameterClass), which
-' keeps what a tool sets on it.
+' keeps what a tool sets on it; as a variable (IGPVariable) it holds its value.
 Imports ESRI.ArcGIS.Geodatabase
 
 Namespace ESRI.ArcGIS.Geoprocessing
@@ -40,12 +40,12 @@ Namespace ESRI.ArcGIS.Geoprocessing
     End Interface
 
     Public Class GPParameter
-        Implements IGPParameter, IGPParameterEdit, IGPParameterEdit3
+        Implements IGPParameter, IGPParameterEdit, IGPParameterEdit3, IGPVariable
 
         Public Property Name() As String = "" Implements IGPParameter.Name, IGPParameterEdit.Name
         Public Property DisplayName() As String = "" Implements IGPParameter.DisplayName, IGPParameterEdit.DisplayName
         Public Property DataType() As IGPDataType Implements IGPParameter.DataType, IGPParameterEdit.DataType
-        Public Property Value() As IGPValue Implements IGPParameter.Value, IGPParameterEdit.Value
+        Public Property Value() As IGPValue Implements IGPParameter.Value, IGPParameterEdit.Value, IGPVariable.Value
         Public Property Direction() As esriGPParameterDirection Implements IGPParameter.Direction, IGPParameterEdit.Direction
         Public Property ParameterType() As esriGPParameterType Implements IGPParameter.ParameterType, IGPParameterEdit.ParameterType
         Public Property Enabled() As Boolean = True Implements IGPParameter.Enabled, IGPParameterEdit.Enabled

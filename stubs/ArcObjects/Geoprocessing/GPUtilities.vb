@@ -36,7 +36,7 @@ Namespace ESRI.ArcGIS.Geoprocessing
                 If Not validateValues Then Continue For
                 If value Is Nothing OrElse value.IsEmpty() Then
                     If info.ParameterType = esriGPParameterType.esriGPParameterTypeRequired Then messages.ReplaceError(i, 735, info.DisplayName & ": Value is required")
-                ElseIf Not InDomain(TryCast(info, IGPParameterEdit), value) Then
+                ElseIf Not InDomain(TryCast(info, IGPParameterEdit), value, paramInfo, paramValues) Then
                     messages.ReplaceError(i, 800, info.DisplayName & ": The value is not a member of " & value.GetAsText())
                 ElseIf Not IsDataset(value) Then
                     Continue For
@@ -51,15 +51,24 @@ Namespace ESRI.ArcGIS.Geoprocessing
 
         ''' <summary>
         ''' Whether a value lies in its parameter's domain: one of the codes, a number within the
-        ''' limits, a feature class (that exists) of one of the shape types. Other domains take any value.
+        ''' limits, a feature class (that exists) of one of the shape types, a field of one of the types
+        ''' (where the class of the parameter it depends on has that field). Other domains take any value.
         ''' </summary>
-        Private Function InDomain(ByVal info As IGPParameterEdit, ByVal value As IGPValue) As Boolean
+        Private Function InDomain(ByVal info As IGPParameterEdit, ByVal value As IGPValue, ByVal paramInfo As IArray, ByVal paramValues As IArray) As Boolean
             Dim domain = If(info Is Nothing, Nothing, info.Domain)
             If TypeOf domain Is GPCodedValueDomain Then Return DirectCast(domain, GPCodedValueDomain).Contains(value)
             If TypeOf domain Is GPNumericDomain Then Return DirectCast(domain, GPNumericDomain).Contains(value)
             If TypeOf domain Is GPFeatureClassDomain Then
                 Dim fc = Open(value)
                 Return fc Is Nothing OrElse DirectCast(domain, GPFeatureClassDomain).Types.Contains(fc.ShapeType)
+            End If
+            If TypeOf domain Is GPFieldDomain Then
+                For i = 0 To paramInfo.Count - 1
+                    If Not DirectCast(info, GPParameter).Dependencies.Contains(DirectCast(paramInfo.Element(i), IGPParameter).Name) Then Continue For
+                    Dim fc = Open(UnpackGPValue(paramValues.Element(i)))
+                    Dim index = If(fc Is Nothing, -1, fc.FindField(value.GetAsText()))
+                    Return index < 0 OrElse DirectCast(domain, GPFieldDomain).Types.Contains(fc.Fields.Field(index).Type)
+                Next
             End If
             Return True
         End Function

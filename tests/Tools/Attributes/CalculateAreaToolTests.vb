@@ -17,5 +17,17 @@ Public Class CalculateAreaToolTests
         Assert.Equal({9.0, 15.0}, written.Select(Function(f) CDbl(f.Attributes("AREA"))))
         Assert.Equal({"f0", "f1"}, written.Select(Function(f) CStr(f.Attributes("NAME"))))
     End Sub
+
+    <Fact>
+    Public Sub ValidateAndExecute_ReportATextFieldAndLeaveTheShapefile()
+        Dim input = MakeShapefile("parcels", Square(0, 0, 3))
+        Dim before = File.ReadAllBytes(Path.ChangeExtension(input, ".dbf"))
+
+        Dim result = Run(New RaldeLia.LORBEVANCalculateArea, {input, Nothing, Nothing, "NAME"})
+
+        Assert.True(result.Validate.GetMessage(3).IsError)
+        Assert.Single(Errors(result.Execute))
+        Assert.Equal(before, File.ReadAllBytes(Path.ChangeExtension(input, ".dbf")))
+    End Sub
 End Class
 End Namespace

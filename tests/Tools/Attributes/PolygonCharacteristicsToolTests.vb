@@ -23,5 +23,17 @@ Public Class PolygonCharacteristicsToolTests
         Assert.Equal({0.4, 1.2}, written.Select(Function(f) CDbl(f.Attributes("Perimeter_"))))
         Assert.Equal({5.0, 5.0}, written.Select(Function(f) CDbl(f.Attributes("Coordinate"))))
     End Sub
+
+    <Fact>
+    Public Sub Execute_ReportsAnErrorForCoordinatesInDegreesAndLeavesTheShapefile()
+        Dim input = MakeShapefile("fields", Square(0, 0, 1))
+        File.WriteAllText(Path.ChangeExtension(input, ".prj"), "GEOGCS[""GCS_WGS_1984"",DATUM[""D_WGS_1984"",SPHEROID[""WGS_1984"",6378137.0,298.257223563]],PRIMEM[""Greenwich"",0.0],UNIT[""Degree"",0.0174532925199433]]")
+        Dim before = File.ReadAllBytes(Path.ChangeExtension(input, ".dbf"))
+
+        Dim result = Run(New RaldeLia.LORBEVANPolygonCharacteristics, {input, "3"})
+
+        Assert.Single(Errors(result.Execute))
+        Assert.Equal(before, File.ReadAllBytes(Path.ChangeExtension(input, ".dbf")))
+    End Sub
 End Class
 End Namespace

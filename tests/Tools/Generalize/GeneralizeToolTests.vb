@@ -67,8 +67,10 @@ Public Class GeneralizeToolTests
     End Function
 
     <Fact>
-    Public Sub Densify_CutsEachSegmentLongerThanTheMaximumDistanceIntoEqualParts()
-        Dim input = MakeShapefile("roads", ShapeType.PolyLine, Line(0, 0, 10, 0), Line(0, 0, 0, 2))
+    Public Sub Densify_CutsEachSegmentLongerThanTheMaximumDistanceIntoEqualPartsAlongItsZ()
+        Dim input = MakeShapefile("roads", ShapeType.PolyLineZM,
+            Factory.CreateLineString({New CoordinateZ(0, 0, 0), New CoordinateZ(10, 0, 10)}),
+            Factory.CreateLineString({New CoordinateZ(0, 0, 1), New CoordinateZ(0, 2, 1)}))
         Dim output = Path.Combine(m_folder, "dense.shp")
 
         Dim messages = RunTool(New RaldeLia.LORBEVANDensify, True, input, output, "3", "0")
@@ -76,6 +78,7 @@ Public Class GeneralizeToolTests
         Assert.Equal(0, Errors(messages))
         Dim written = Shapefile.ReadAllFeatures(output)
         Assert.Equal("0,0 2.5,0 5,0 7.5,0 10,0", XY(written(0).Geometry))
+        Assert.Equal(2.5, written(0).Geometry.Coordinates(1).Z)
         Assert.Equal("0,0 0,2", XY(written(1).Geometry))
         Assert.Equal("f1", written(1).Attributes("NAME"))
     End Sub
@@ -103,6 +106,36 @@ Public Class GeneralizeToolTests
         Assert.Equal("0,0 10,0 15,4 20,0", XY(written(0).Geometry))
         Assert.Equal("0,10 6,10", XY(written(1).Geometry))
         Assert.Equal(1, Convert.ToInt32(written(1).Attributes("FMEditor_I")))
+    End Sub
+
+    <Fact>
+    Public Sub SmoothBezier_WritesTheBezierCurveWhoseControlPointsAreTheVertices()
+        Dim input = MakeShapefile("roads", ShapeType.PolyLine, Line(0, 0, 1, 2, 2, 0))
+        Dim output = Path.Combine(m_folder, "smooth.shp")
+
+        Dim messages = RunTool(New RaldeLia.LORBEVANSmoothBezier, True, input, output, "2", "No")
+
+        Assert.Equal(0, Errors(messages))
+        Dim written = Shapefile.ReadAllFeatures(output).Single()
+        Assert.Equal("0,0 1,1 2,0", XY(written.Geometry))
+        Assert.Equal("f0", written.Attributes("NAME"))
+    End Sub
+
+    <Fact>
+    Public Sub SmoothBSpline_WritesTheUniformBSplineOfTheDegreeWithTheVerticesAsControlPoints()
+        Dim input = MakeShapefile("roads", ShapeType.PolyLine, Line(0, 0, 1, 2, 3, 2, 4, 0))
+        Dim output = Path.Combine(m_folder, "smooth.shp")
+
+        Dim messages = RunTool(New RaldeLia.LORBEVANSmoothBSpline, True, input, output, "2", "3", "NO")
+
+        Assert.Equal(0, Errors(messages))
+        ' Degree 2 over 4 control points: two knot spans of 3 vertices each, and the end. At the
+        ' inner knot the curve is midway between the middle control points.
+        Dim points = Shapefile.ReadAllFeatures(output).Single().Geometry.Coordinates
+        Assert.Equal(7, points.Length)
+        Assert.Equal(New Coordinate(0, 0), points(0))
+        Assert.Equal(New Coordinate(2, 2), points(3))
+        Assert.Equal(New Coordinate(4, 0), points(6))
     End Sub
 
     <Fact>
@@ -152,6 +185,18 @@ Public Class GeneralizeToolTests
 
         Assert.Equal(0, Errors(messages))
         Assert.Equal({"f1", "f2"}, Shapefile.ReadAllFeatures(output).Select(Function(f) CStr(f.Attributes("NAME"))))
+    End Sub
+
+    <Fact>
+    Public Sub RemoveDuplicates_ValidateRejectsAReferenceLayerInAnotherCoordinateSystem()
+        Dim input = MakeShapefile("roads", ShapeType.PolyLine, Line(0, 0, 1, 1))
+        Dim reference = MakeShapefile("known", ShapeType.PolyLine, Line(0, 0, 1, 1))
+        File.WriteAllText(Path.ChangeExtension(reference, ".prj"), "GEOGCS[""GCS_WGS_1984"",DATUM[""D_WGS_1984"",SPHEROID[""WGS_1984"",6378137.0,298.257223563]],PRIMEM[""Greenwich"",0.0],UNIT[""Degree"",0.0174532925199433]]")
+
+        Dim messages = RunTool(New RaldeLia.LORBEVANRemoveDuplicates, False, input, reference, Path.Combine(m_folder, "unique.shp"))
+
+        Assert.True(IsErrorAt(messages, 1))
+        Assert.False(IsErrorAt(messages, 2))
     End Sub
 
     <Fact>

@@ -1,0 +1,8 @@
+' Stand-in for the host's ESRI.ArcGIS.Geometry.IEnvelope, a rectangle of a map (kept by the extent
+' field of the a.ah dialog): its width and height.
+Namespace ESRI.ArcGIS.Geometry
+    Public Interface IEnvelope
+        ReadOnly Property Width() As Double
+        ReadOnly Property Height() As Double
+    End Interface
+End Namespace
