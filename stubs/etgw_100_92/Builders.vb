@@ -1,9 +1,10 @@
 ' Working replacement for the core component etgw_100_92: the family of ETGW_Core that builds features
 ' from points and lines, each computed with NetTopologySuite from the features of the input class and
 ' written as a new shapefile at the path the caller gives (through ConversionOutput, Conversions.vb):
-' PointToPolyline, PointToPolygon, PointToMultipoint, ConnectPoints, PolylineToPolygon, BuildPolygons,
-' FeaturesToBoundingRectangles2, SplitPolylineLayer, SplitPolylineBasic. Each returns the new feature
-' class, or Nothing with the reason in its last (ByRef) argument.
+' PointToPolyline, PointToPolygon, PointToMultipoint, PointsToRectangles, ConnectPoints,
+' PolylineToPolygon, BuildPolygons, FeaturesToBoundingRectangles2, SplitPolylineLayer and
+' SplitPolylineBasic. Each returns the new feature class, or Nothing with the reason in its last
+' (ByRef) argument.
 Imports ESRI.ArcGIS.Geodatabase
 Imports ESRI.ArcGIS.Geometry
 Imports NetTopologySuite.Geometries.Utilities
@@ -106,17 +107,22 @@ Namespace etgw_100_92
 
         ''' <summary>
         ''' The polygons that the polylines enclose: the lines are split where they cross and every
-        ''' closed face they form is a polygon (numbered in POLYID, 1, 2, ...). With clean set, line
-        ''' vertices and ends closer than tolerance to another line are first snapped onto it, so lines
-        ''' that stop short of each other still close their faces.
+        ''' closed face they form is a polygon (numbered in POLYID, 1, 2, ...). With clean set, each
+        ''' line end that lies within tolerance of another line (without touching it) is first moved
+        ''' onto the nearest place of that line, so lines that stop a little short still close their
+        ''' faces.
         ''' </summary>
         Public Function BuildPolygons(ByVal inputFeatureClass As IFeatureClass, ByVal outPath As String, ByVal clean As Boolean, ByVal tolerance As Double, ByRef message As String) As IFeatureClass
-            Dim lines As New List(Of Nts.Geometry)
+            Dim lines As New List(Of List(Of Nts.Coordinate))
             Return ConversionOutput.Run(inputFeatureClass, outPath, esriGeometryType.esriGeometryPolygon, {esriGeometryType.esriGeometryPolyline}, message,
-                Sub(output, feature, shape) lines.Add(shape),
+                Sub(output, feature, shape)
+                    For i = 0 To shape.NumGeometries - 1
+                        lines.Add(shape.GetGeometryN(i).Coordinates.ToList())
+                    Next
+                End Sub,
                 Sub(output)
-                    Dim all As Nts.Geometry = ConvFactory.BuildGeometry(lines)
-                    If clean AndAlso tolerance > 0 Then all = NetTopologySuite.Operation.Overlay.Snap.GeometrySnapper.SnapToSelf(all, tolerance, False)
+                    If clean AndAlso tolerance > 0 Then SnapEnds(lines, tolerance)
+                    Dim all = ConvFactory.CreateMultiLineString(lines.Select(Function(l) ConvFactory.CreateLineString(l.ToArray())).ToArray())
                     Dim polygonizer As New NetTopologySuite.Operation.Polygonize.Polygonizer()
                     polygonizer.Add(all.Union())
                     For Each face In polygonizer.GetPolygons()
@@ -133,6 +139,37 @@ Namespace etgw_100_92
         Public Function FeaturesToBoundingRectangles2(ByVal inputFeatureClass As IFeatureClass, ByVal outPath As String, ByVal kind As String, ByRef message As String) As IFeatureClass
             Return ConversionOutput.Run(inputFeatureClass, outPath, esriGeometryType.esriGeometryPolygon, Nothing, message,
                 Sub(output, feature, shape) output.AddArea(feature, NetTopologySuite.Algorithm.MinimumAreaRectangle.GetMinimumRectangle(shape)))
+        End Function
+
+        ''' <summary>
+        ''' Each point as a rectangle of the width and height given by widthField and heightField (by
+        ''' width and height where no field is named), standing on the point (the point at the middle
+        ''' of its base) and pointing in the direction given: "N" (also for ""), "NE", "E", "SE" or "S".
+        ''' The rectangles keep the points' attributes and are written in the order of idField's values
+        ''' (by idStart onwards, in stored order, where no field is named). Points without a width or
+        ''' height greater than 0 give none.
+        ''' </summary>
+        Public Function PointsToRectangles(ByVal inputFeatureClass As IFeatureClass, ByVal outPath As String, ByVal idField As String, ByVal idStart As Double,
+                                           ByVal heightField As String, ByVal height As Double, ByVal widthField As String, ByVal width As Double,
+                                           ByVal direction As String, ByRef message As String) As IFeatureClass
+            Dim indexes = {idField, heightField, widthField}.Select(Function(f) If(String.IsNullOrEmpty(f) OrElse inputFeatureClass Is Nothing, -1, inputFeatureClass.FindField(f))).ToArray()
+            Dim angle = Array.IndexOf({"N", "NE", "E", "SE", "S"}, If(direction = "", "N", direction)) * Math.PI / 4
+            Dim points As New List(Of KeyValuePair(Of Double, IFeature))
+            Return ConversionOutput.Run(inputFeatureClass, outPath, esriGeometryType.esriGeometryPolygon, {esriGeometryType.esriGeometryPoint}, message,
+                Sub(output, feature, shape) points.Add(New KeyValuePair(Of Double, IFeature)(If(indexes(0) < 0, idStart + points.Count, Convert.ToDouble(feature.Value(indexes(0)))), feature)),
+                Sub(output)
+                    If angle < 0 Then Throw New ArgumentException("no direction " & direction)
+                    For Each p In points.OrderBy(Function(x) x.Key)
+                        Dim h = If(indexes(1) < 0, height, Convert.ToDouble(p.Value.Value(indexes(1))))
+                        Dim w = If(indexes(2) < 0, width, Convert.ToDouble(p.Value.Value(indexes(2))))
+                        If h <= 0 OrElse w <= 0 Then Continue For
+                        Dim c = DirectCast(p.Value.Shape, GeometryBase).Nts.Coordinate
+                        ' Corners of the rectangle standing on the origin and pointing north, turned clockwise by the angle.
+                        Dim corners = {New Nts.Coordinate(-w / 2, 0), New Nts.Coordinate(w / 2, 0), New Nts.Coordinate(w / 2, h), New Nts.Coordinate(-w / 2, h), New Nts.Coordinate(-w / 2, 0)}
+                        output.Add(p.Value, ConvFactory.CreatePolygon(corners.Select(Function(k) New Nts.Coordinate(
+                            c.X + k.X * Math.Cos(angle) + k.Y * Math.Sin(angle), c.Y - k.X * Math.Sin(angle) + k.Y * Math.Cos(angle))).ToArray()))
+                    Next
+                End Sub)
         End Function
 
         ''' <summary>
@@ -194,6 +231,29 @@ Namespace etgw_100_92
                     Next
                 End Sub)
         End Function
+
+        ''' <summary>
+        ''' Moves each line end lying within tolerance of another line (but not on it) to the nearest
+        ''' place of that line, which gets that place as a vertex, so that the two meet exactly.
+        ''' </summary>
+        Private Shared Sub SnapEnds(ByVal lines As List(Of List(Of Nts.Coordinate)), ByVal tolerance As Double)
+            For i = 0 To lines.Count - 1
+                For Each e In {0, lines(i).Count - 1}
+                    Dim place = ConvFactory.CreatePoint(lines(i)(e))
+                    Dim nearest = -1, nearestDistance = Double.MaxValue
+                    For j = 0 To lines.Count - 1
+                        Dim d = If(j = i, Double.MaxValue, ConvFactory.CreateLineString(lines(j).ToArray()).Distance(place))
+                        If d < nearestDistance Then nearest = j : nearestDistance = d
+                    Next
+                    If nearest < 0 OrElse nearestDistance = 0 OrElse nearestDistance > tolerance Then Continue For
+                    Dim other = ConvFactory.CreateLineString(lines(nearest).ToArray())
+                    Dim at = New LocationIndexedLine(other).Project(place.Coordinate)
+                    Dim onOther = at.GetCoordinate(other)
+                    lines(i)(e) = onOther.Copy()
+                    If Not at.IsVertex Then lines(nearest).Insert(at.SegmentIndex + 1, onOther.Copy())
+                Next
+            Next
+        End Sub
 
         ''' <summary>The index of a class's object id field (0 when there is no class).</summary>
         Private Shared Function OidIndex(ByVal fc As IFeatureClass) As Integer

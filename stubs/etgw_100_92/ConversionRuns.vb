@@ -1,8 +1,9 @@
 ' Working replacement for the core component etgw_100_92: the conversion runs of WGTEGeneralFR that the
 ' wizards call (ET_PolygonToPolylineRun, ET_PolylineToPointRun, ET_PolygonToPointRun, ET_ExportNodesRun,
-' ET_FillHolesRun): each finds the input layer by name in the map it is given and hands on to the
+' ET_FillHolesRun, ET_FeaturesToEHPolygonRun, ET_FixGeometryRun): each finds the input layer by name in the map it is given and hands on to the
 ' matching conversion of ETGW_Core (Conversions.vb), which writes the output shapefile. Each returns
-' True when the output was written, else False with the reason in its last (ByRef) argument.
+' True when the output was written, else False with the reason in its last (ByRef) argument; only
+' ET_FeaturesToEHPolygonRun answers the other way round, True when it failed, as its wizard reads it.
 Imports System.IO
 Imports ESRI.ArcGIS.Carto
 Imports ESRI.ArcGIS.Geodatabase
@@ -97,6 +98,43 @@ Namespace etgw_100_92
             result = Path.ChangeExtension(Path.GetFullPath(outPath), Nothing) & "_log.txt"
             File.WriteAllText(result, layerName & ": " & filled & " holes filled in " & polygons & " polygons, written to " & outPath & Environment.NewLine)
             Return True
+        End Function
+
+        ''' <summary>
+        ''' Writes a polygon around each feature of the layer, of the kind the wizard's operation key
+        ''' names: "banding" the rectangle of its extent (ETGW_Core.FeaturesToEnvelopes), "heatming" its
+        ''' convex hull (FeaturesToConvexPolygons), "bufflines" its smallest enclosing circle
+        ''' (FeaturesToBoundingCircles); any other key fails. The output replaces a dataset of its
+        ''' name. True when the run failed (the reason in result), False when the output was written;
+        ''' progressText and errorText are labels the run needs not.
+        ''' </summary>
+        Public Function ET_FeaturesToEHPolygonRun(ByVal layerName As String, ByVal outPath As String, ByVal progressText As String, ByVal kind As String, ByVal errorText As String, ByVal map As IMap, ByRef result As String) As Boolean
+            Dim input = LayerClass(map, layerName, result)
+            If input Is Nothing Then Return True
+            Dim core As New ETGW_CoreClass
+            If Not {"banding", "heatming", "bufflines"}.Contains(kind) Then
+                result = kind & ": no such operation"
+                Return True
+            End If
+            ConversionOutput.DeleteShapefile(outPath)
+            Dim output As IFeatureClass
+            Select Case kind
+                Case "banding" : output = core.FeaturesToEnvelopes(input, outPath, result)
+                Case "heatming" : output = core.FeaturesToConvexPolygons(input, outPath, result)
+                Case Else : output = core.FeaturesToBoundingCircles(input, outPath, result)
+            End Select
+            Return output Is Nothing
+        End Function
+
+        ''' <summary>
+        ''' Writes each part of each feature of the layer as a feature of its own (ETGW_Core.Explode),
+        ''' replacing a dataset of its name. errorText is a label the run needs not.
+        ''' </summary>
+        Public Function ET_FixGeometryRun(ByVal layerName As String, ByVal outPath As String, ByVal errorText As String, ByVal map As IMap, ByRef result As String) As Boolean
+            Dim input = LayerClass(map, layerName, result)
+            If input Is Nothing Then Return False
+            ConversionOutput.DeleteShapefile(outPath)
+            Return New ETGW_CoreClass().Explode(input, outPath, result) IsNot Nothing
         End Function
     End Class
 End Namespace

@@ -148,8 +148,8 @@ Public Class DensifyWizard
 
         Me.Close()
 
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(theDocument)
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(theMap)
+        ComObjects.Release(theDocument)
+        ComObjects.Release(theMap)
 
     End Sub
 

@@ -179,7 +179,7 @@ Public Class LORBEVANSpatialJoin
     End Property
 
 
-    Private Function IGPFunction_Validate(ByVal paramvalues As ESRI.ArcGIS.esriSystem.IArray, ByVal updateValues As Boolean, ByVal envMgr As ESRI.ArcGIS.Geoprocessing.IGPEnvironmentManager) As ESRI.ArcGIS.Geodatabase.IGPMessages Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.Validate
+    Private Function Validate(ByVal paramvalues As ESRI.ArcGIS.esriSystem.IArray, ByVal updateValues As Boolean, ByVal envMgr As ESRI.ArcGIS.Geoprocessing.IGPEnvironmentManager) As ESRI.ArcGIS.Geodatabase.IGPMessages Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.Validate
         Dim pFC As ESRI.ArcGIS.Geodatabase.IFeatureClass = Nothing
         Dim pIn As ESRI.ArcGIS.Geoprocessing.IGPParameter
         Dim pOut As ESRI.ArcGIS.Geoprocessing.IGPParameter

@@ -181,8 +181,8 @@ Public Class PolygonsToPointsWizard
         ' ShowDialog blocks, so the wizard closes only after the result is dismissed.
         Dim asul As DialogResult = showresultform.ShowDialog
         Me.Close()
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(CType(pMxDoc, Object))
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(CType(pMap, Object))
+        ComObjects.Release(CType(pMxDoc, Object))
+        ComObjects.Release(CType(pMap, Object))
     End Sub
 
     Private Sub cmbLay_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbLay.SelectedIndexChanged

@@ -105,7 +105,7 @@ Public Class SmoothPolylinesWizard
         ' Parameters
         '=================================================
         Dim pApp As IApplication
-        pApp = CType(RaldeLia.Application, IApplication)
+        pApp = CType(RaldeLia.m_application, IApplication)
 
         Dim pMxDoc As IMxDocument
         pMxDoc = CType(pApp.Document, IMxDocument)

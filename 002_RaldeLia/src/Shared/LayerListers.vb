@@ -97,7 +97,8 @@ Partial Public Module LayerListers
     Public ReadOnly ReturnLayer As Func(Of Object, ESRI.ArcGIS.Carto.IFeatureLayer) = AddressOf Global.RaldeLia.MapLayers.Find
     Public ReadOnly returnLayerFromCurrentMap As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(filter)
     Public ReadOnly returnSpRefUnit As Func(Of Object, String) = AddressOf Global.RaldeLia.MapLayers.UnitName
-    Public ReadOnly ShapeFilesFromTOC As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names("")
+    Public ReadOnly ShapeFilesFromTOC As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(filter)
+    Public ReadOnly FeatureClassType As Func(Of ESRI.ArcGIS.Geodatabase.IFeatureClass, String) = Function(fc) CStr(CInt(fc.ShapeType))
     Public Function ShapePolygonLayers() As Collection
         Return Global.RaldeLia.MapLayers.Names(ESRI.ArcGIS.Geometry.esriGeometryType.esriGeometryPolygon)
     End Function

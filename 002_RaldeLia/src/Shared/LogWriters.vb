@@ -34,6 +34,7 @@ Partial Public Module LogWriters
     Public ReadOnly LogFileAddContent As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
     Public ReadOnly LORBEVANRunDialog As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
     Public ReadOnly ModifyString As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
+    Public ReadOnly MsgError As Func(Of Object, Boolean) = Function(text) Global.RaldeLia.ETGWLog.WriteToLog(text, "", True)
     Public ReadOnly MsgValue As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
     Public ReadOnly NomErrLoO As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
     Public ReadOnly pWriteLog As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)

@@ -70,6 +70,16 @@ Namespace RaldeLia
             Return FeatureLayers().FirstOrDefault(Function(l) l.Name = CStr(name))
         End Function
 
+        ''' <summary>True when a feature layer of the focus map shows the dataset baseName in the folder locationPath.</summary>
+        Public Function IsOpen(ByVal locationPath As Object, ByVal baseName As Object) As Boolean
+            Return FeatureLayers().Any(Function(l)
+                                           Dim data = TryCast(l.FeatureClass, ESRI.ArcGIS.Geodatabase.IDataset)
+                                           Return data IsNot Nothing AndAlso data.Workspace IsNot Nothing AndAlso
+                                               String.Equals(data.Name, CStr(baseName), StringComparison.OrdinalIgnoreCase) AndAlso
+                                               IO.Path.GetFullPath(data.Workspace.PathName).TrimEnd("/"c) = IO.Path.GetFullPath(CStr(locationPath)).TrimEnd("/"c)
+                                       End Function)
+        End Function
+
         ''' <summary>The name of the unit of a spatial reference: linear when projected, angular when geographic.</summary>
         Public Function UnitName(ByVal spatialReference As Object) As String
             Dim projected As IProjectedCoordinateSystem = TryCast(spatialReference, IProjectedCoordinateSystem)

@@ -16,7 +16,9 @@ Partial Public Module OutputDatasets
     Public ReadOnly CheckClassName As Func(Of Object, Object, Object, Boolean) = Function(path, name, category) Global.RaldeLia.OutputDataset.Delete(path, name, category)
     Public ReadOnly CheckDestinationFeatureClass As Func(Of Object, Object, Object, Boolean) = Function(path, name, category) Global.RaldeLia.OutputDataset.Delete(path, name, category)
     Public ReadOnly CheckExistingFeatureClass As Func(Of Object, Object, Object, Boolean) = Function(path, name, category) Global.RaldeLia.OutputDataset.Delete(path, name, category)
-    Public ReadOnly CheckInTOCAndOpen As Func(Of Object, Object, Object, Boolean) = Function(path, name, category) Global.RaldeLia.OutputDataset.Exists(path, name, category)
+    Public ReadOnly isLayerAlreadyLoaded As Func(Of Object, Object, Boolean) = AddressOf Global.RaldeLia.MapLayers.IsOpen
+    Public ReadOnly isItemAlreadyLoaded As Func(Of Object, Object, Object, Boolean) = Function(path, name, category) Global.RaldeLia.MapLayers.IsOpen(path, name)
+    Public ReadOnly CheckInTOCAndOpen As Func(Of Object, Object, Object, Boolean) = Function(path, name, category) Global.RaldeLia.MapLayers.IsOpen(path, name)
     Public ReadOnly checkLayerName As Func(Of Object, Object, Object, Boolean) = Function(path, name, category) Global.RaldeLia.OutputDataset.Delete(path, name, category)
     Public ReadOnly checkOutput As Func(Of Object, Object, Object, Boolean) = Function(path, name, category) Global.RaldeLia.OutputDataset.Delete(path, name, category)
     Public Function ChooseDataAddDialogToSaveFileGDBWS(Of T As {Global.RaldeLia.OutputDataset, New})(ByVal title As Object, ByRef record As T, ByVal owner As Object) As Boolean
@@ -477,6 +479,7 @@ Namespace RaldeLia
                 Return Global.RaldeLia.OutputDataset.Choose(CStr(title), record, owner)
             End Function
             Public Class OutputName : Inherits Global.RaldeLia.OutputDataset : End Class
+            Public Shared ReadOnly checkOutShapeISempty As Func(Of Object, Object, Object, Boolean) = Function(path, name, category) Global.RaldeLia.OutputDataset.Delete(path, name, category)
         End Class
     End Class
     Partial Public NotInheritable Class Tools

@@ -548,7 +548,7 @@ Partial Public NotInheritable Class eLanguage
 End Class
 Partial Public NotInheritable Class EngineGeoWizards10
     Public Shared ReadOnly GWTexts As Func(Of Object, String) = AddressOf Global.RaldeLia.ResourceText.GetText
-    Public Shared ReadOnly pGPFunctionName As Func(Of Object, String) = AddressOf Global.RaldeLia.ResourceText.GetText
+    Public Shared ReadOnly pGPFunctionName As Func(Of Integer, ESRI.ArcGIS.Geoprocessing.IGPName) = AddressOf Global.RaldeLia.GPFunctionNames.CreateFunctionName
 End Class
 Partial Public NotInheritable Class esriTools
     Public Shared ReadOnly esriTranslatorStrFR As Func(Of Object, String) = AddressOf Global.RaldeLia.ResourceText.GetText

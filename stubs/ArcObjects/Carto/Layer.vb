@@ -13,9 +13,10 @@ Namespace ESRI.ArcGIS.Carto
     End Interface
 
     Public Class FeatureLayerClass
-        Implements IFeatureLayer
+        Implements IFeatureLayer, IFeatureSelection
 
         Public Property Name() As String = "" Implements ILayer.Name
         Public Property FeatureClass() As IFeatureClass Implements IFeatureLayer.FeatureClass
+        Public ReadOnly Property SelectionSet() As ISelectionSet = New SelectionSet Implements IFeatureSelection.SelectionSet
     End Class
 End Namespace

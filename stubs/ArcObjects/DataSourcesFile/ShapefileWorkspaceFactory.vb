@@ -32,6 +32,12 @@ Namespace ESRI.ArcGIS.DataSourcesFile
             m_folder = folder
         End Sub
 
+        Public ReadOnly Property PathName() As String Implements IWorkspace.PathName
+            Get
+                Return m_folder
+            End Get
+        End Property
+
         ''' <summary>The path of a shapefile: the text with ".shp" added when it has no extension.</summary>
         Public Shared Function ShapefilePath(ByVal text As String) As String
             Return If(Path.HasExtension(text), text, text & ".shp")
@@ -72,7 +78,7 @@ Namespace ESRI.ArcGIS.DataSourcesFile
                 For i = 0 To reader.Fields.Count - 1
                     fields.AddField(FieldOf(reader.Fields(i)))
                 Next
-                Dim result As New FeatureClass(fields, Sub(fc) Write(fc, shp))
+                Dim result As New FeatureClass(fields, Sub(fc) Write(fc, shp)) With {.DatasetName = Path.GetFileNameWithoutExtension(shp), .DatasetWorkspace = Me}
                 Dim oid = 0
                 While reader.Read()
                     Dim feature As New Feature(result)
@@ -91,7 +97,7 @@ Namespace ESRI.ArcGIS.DataSourcesFile
         Public Function CreateFeatureClass(ByVal name As String, ByVal fields As IFields, ByVal CLSID As UID, ByVal EXTCLSID As UID, ByVal featureType As esriFeatureType, ByVal shapeFieldName As String, ByVal configKeyword As String) As IFeatureClass Implements IFeatureWorkspace.CreateFeatureClass
             Dim shp = ShapefilePath(Path.Combine(m_folder, name))
             If File.Exists(shp) Then Throw New IOException(shp & " already exists")
-            Dim result As New FeatureClass(fields, Sub(fc) Write(fc, shp))
+            Dim result As New FeatureClass(fields, Sub(fc) Write(fc, shp)) With {.DatasetName = Path.GetFileNameWithoutExtension(shp), .DatasetWorkspace = Me}
             Write(result, shp)
             Return result
         End Function

@@ -1,7 +1,7 @@
 ' Stand-in for the host's data element of a feature class: ESRI.ArcGIS.Geodatabase.IDETable,
 ' IDEFeatureClass, the value class DEFeatureClass (DEFeatureClassClass) and its data type
 ' DEFeatureClassType (DEFeatureClassTypeClass). The value's text is the dataset's path; it keeps the
-' fields and shape type that a tool gives its output.
+' fields, shape type and whether shapes carry Z and M values, as a tool gives them to its output.
 Imports ESRI.ArcGIS.esriSystem
 Imports ESRI.ArcGIS.Geometry
 
@@ -12,6 +12,8 @@ Namespace ESRI.ArcGIS.Geodatabase
 
     Public Interface IDEFeatureClass
         Property ShapeType() As esriGeometryType
+        Property HasZ() As Boolean
+        Property HasM() As Boolean
     End Interface
 
     Public Class DEFeatureClass
@@ -21,6 +23,8 @@ Namespace ESRI.ArcGIS.Geodatabase
 
         Public Property Fields() As IFields Implements IDETable.Fields
         Public Property ShapeType() As esriGeometryType Implements IDEFeatureClass.ShapeType
+        Public Property HasZ() As Boolean Implements IDEFeatureClass.HasZ
+        Public Property HasM() As Boolean Implements IDEFeatureClass.HasM
 
         Public Function GetAsText() As String Implements IGPValue.GetAsText
             Return m_path

@@ -1,5 +1,5 @@
 ' Stand-in for the host's ESRI.ArcGIS.Geodatabase feature classes: IFeatureClass with IGeoDataset,
-' IFeature, IFeatureCursor and IQueryFilter. A feature class keeps its fields and its features in
+' IFeature, IFeatureCursor and IQueryFilter (a search applies a QueryFilter's where clause). A feature class keeps its fields and its features in
 ' memory; one that belongs to a workspace has the workspace write it out when a feature is stored
 ' or its fields change (IClassSchemaEdit), or, for features inserted through an insert cursor
 ' (Insert, InsertFeature), once when the cursor is flushed.
@@ -40,7 +40,7 @@ Namespace ESRI.ArcGIS.Geodatabase
     End Interface
 
     Public Class FeatureClass
-        Implements IFeatureClass, IGeoDataset, IClassSchemaEdit
+        Implements IFeatureClass, IGeoDataset, IClassSchemaEdit, IDataset
 
         Private ReadOnly m_fields As IFields
         Private ReadOnly m_store As Action(Of FeatureClass)
@@ -52,6 +52,20 @@ Namespace ESRI.ArcGIS.Geodatabase
         End Sub
 
         Friend ReadOnly Property Features() As New List(Of Feature)
+        Friend Property DatasetName() As String = ""
+        Friend Property DatasetWorkspace() As IWorkspace
+
+        Public ReadOnly Property Name() As String Implements IDataset.Name
+            Get
+                Return DatasetName
+            End Get
+        End Property
+
+        Public ReadOnly Property Workspace() As IWorkspace Implements IDataset.Workspace
+            Get
+                Return DatasetWorkspace
+            End Get
+        End Property
 
         Public ReadOnly Property Fields() As IFields Implements IFeatureClass.Fields
             Get
@@ -98,6 +112,7 @@ Namespace ESRI.ArcGIS.Geodatabase
         End Property
 
         Public Function Search(ByVal filter As IQueryFilter, ByVal recycling As Boolean) As IFeatureCursor Implements IFeatureClass.Search
+            If TypeOf filter Is QueryFilter Then Return New FeatureCursor(DirectCast(filter, QueryFilter).Filter(m_fields, Features))
             Return New FeatureCursor(Features.ToList())
         End Function
 

@@ -28,6 +28,7 @@ Namespace ESRI.ArcGIS.Geodatabase
         Sub AddError(ByVal errorCode As Integer, ByVal description As String)
         Sub AddWarning(ByVal description As String)
         Sub ReplaceError(ByVal index As Integer, ByVal errorCode As Integer, ByVal description As String)
+        Sub ReplaceWarning(ByVal index As Integer, ByVal description As String)
     End Interface
 
     Public Class GPMessage
@@ -74,6 +75,11 @@ Namespace ESRI.ArcGIS.Geodatabase
         ''' <summary>Makes the message at the index an error with this code and text.</summary>
         Public Sub ReplaceError(ByVal index As Integer, ByVal errorCode As Integer, ByVal description As String) Implements IGPMessages.ReplaceError
             m_messages(index) = New GPMessage With {.Type = esriGPMessageType.esriGPMessageTypeError, .ErrorCode = errorCode, .Description = description}
+        End Sub
+
+        ''' <summary>Makes the message at the index a warning with this text.</summary>
+        Public Sub ReplaceWarning(ByVal index As Integer, ByVal description As String) Implements IGPMessages.ReplaceWarning
+            m_messages(index) = New GPMessage With {.Type = esriGPMessageType.esriGPMessageTypeWarning, .Description = description}
         End Sub
     End Class
 

@@ -1,11 +1,12 @@
-' Stand-in for the host's spatial reference value ESRI.ArcGIS.Geodatabase.IGPSpatialReference,
+' Stand-in for the host's spatial reference value ESRI.ArcGIS.Geoprocessing.IGPSpatialReference,
 ' GPSpatialReference (GPSpatialReferenceClass) and its data type GPSpatialReferenceType
 ' (GPSpatialReferenceTypeClass). Its text is a coordinate system's well-known text (as a .prj file
 ' holds it) or the path of a .prj file or of a shapefile whose .prj gives it.
 Imports System.IO
+Imports ESRI.ArcGIS.Geodatabase
 Imports ESRI.ArcGIS.Geometry
 
-Namespace ESRI.ArcGIS.Geodatabase
+Namespace ESRI.ArcGIS.Geoprocessing
     Public Interface IGPSpatialReference
         Inherits IGPValue
         ReadOnly Property SpatialReference() As ISpatialReference

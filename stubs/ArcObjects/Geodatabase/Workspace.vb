@@ -8,6 +8,7 @@ Namespace ESRI.ArcGIS.Geodatabase
     End Interface
 
     Public Interface IWorkspace
+        ReadOnly Property PathName() As String
     End Interface
 
     Public Interface IFeatureWorkspace

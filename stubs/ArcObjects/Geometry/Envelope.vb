@@ -21,5 +21,35 @@ Namespace ESRI.ArcGIS.Geometry
                 Return If(m_box.IsNull, 0, m_box.Height)
             End Get
         End Property
+
+        Public ReadOnly Property IsEmpty() As Boolean Implements IEnvelope.IsEmpty
+            Get
+                Return m_box.IsNull
+            End Get
+        End Property
+
+        Public ReadOnly Property XMin() As Double Implements IEnvelope.XMin
+            Get
+                Return m_box.MinX
+            End Get
+        End Property
+
+        Public ReadOnly Property YMin() As Double Implements IEnvelope.YMin
+            Get
+                Return m_box.MinY
+            End Get
+        End Property
+
+        Public ReadOnly Property XMax() As Double Implements IEnvelope.XMax
+            Get
+                Return m_box.MaxX
+            End Get
+        End Property
+
+        Public ReadOnly Property YMax() As Double Implements IEnvelope.YMax
+            Get
+                Return m_box.MaxY
+            End Get
+        End Property
     End Class
 End Namespace

@@ -4,5 +4,10 @@ Namespace ESRI.ArcGIS.Geometry
     Public Interface IEnvelope
         ReadOnly Property Width() As Double
         ReadOnly Property Height() As Double
+        ReadOnly Property IsEmpty() As Boolean
+        ReadOnly Property XMin() As Double
+        ReadOnly Property YMin() As Double
+        ReadOnly Property XMax() As Double
+        ReadOnly Property YMax() As Double
     End Interface
 End Namespace

@@ -8,7 +8,7 @@ Namespace ESRI.ArcGIS.Geoprocessing
     End Interface
 
     Public Class GPFunctionName
-        Implements IGPName, IName
+        Implements IGPName, IName, IGPFunctionName
 
         Public Property Name() As String = "" Implements IGPName.Name
     End Class

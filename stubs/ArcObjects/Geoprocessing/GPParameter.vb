@@ -24,6 +24,7 @@ Namespace ESRI.ArcGIS.Geoprocessing
         ReadOnly Property ParameterType() As esriGPParameterType
         ReadOnly Property Enabled() As Boolean
         ReadOnly Property Domain() As IGPDomain
+        ReadOnly Property Altered() As Boolean
     End Interface
 
     Public Interface IGPParameterEdit
@@ -51,6 +52,13 @@ Namespace ESRI.ArcGIS.Geoprocessing
         Public Property Enabled() As Boolean = True Implements IGPParameter.Enabled, IGPParameterEdit.Enabled
         Public Property Domain() As IGPDomain Implements IGPParameter.Domain, IGPParameterEdit.Domain
         Public Property ControlCLSID() As ESRI.ArcGIS.esriSystem.UID Implements IGPParameterEdit.ControlCLSID
+
+        ''' <summary>Whether the parameter holds a value given to it (its value is not empty).</summary>
+        Public ReadOnly Property Altered() As Boolean Implements IGPParameter.Altered
+            Get
+                Return Value IsNot Nothing AndAlso Not Value.IsEmpty()
+            End Get
+        End Property
 
         ''' <summary>The names of the parameters whose values this one's depends on.</summary>
         Public ReadOnly Property Dependencies() As New List(Of String)

@@ -1,0 +1,44 @@
+' More names under which the wizards reach the host's application, each reading the one global that
+' ETGWCommand.OnCreate sets (RaldeLia.m_application).
+Namespace RaldeLia
+    Public Module ApplicationNames
+        Public ReadOnly Property AplicacionGeodatabaseEntrada As Object
+            Get
+                Return m_application
+            End Get
+        End Property
+        Public ReadOnly Property gApplication As Object
+            Get
+                Return m_application
+            End Get
+        End Property
+        Public ReadOnly Property rapp As Object
+            Get
+                Return m_application
+            End Get
+        End Property
+        Public ReadOnly Property g_App As Object
+            Get
+                Return m_application
+            End Get
+        End Property
+    End Module
+
+    Partial Public NotInheritable Class ET
+        Public NotInheritable Class ArcMap
+            Public Shared ReadOnly Property Application As Object
+                Get
+                    Return m_application
+                End Get
+            End Property
+        End Class
+    End Class
+End Namespace
+
+Partial Public NotInheritable Class clsGlobal
+    Public Shared ReadOnly Property appAO As Object
+        Get
+            Return Global.RaldeLia.m_application
+        End Get
+    End Property
+End Class

@@ -1,0 +1,255 @@
+Imports System.Reflection
+Imports NetTopologySuite.Geometries
+Imports NetTopologySuite.IO.Esri
+Imports Nts = NetTopologySuite.Features
+Imports ArcMap
+Imports GeoWizards
+Imports RaldeLia
+
+Namespace WizardTests
+' The generalize, smooth and duplicates wizards, each opened from the launcher in the host started on
+' polyline (one with Z and M values), polygon and point shapefiles, run to Finish as a user would.
+Public Class GeneralizeWizardsTests
+    Implements IDisposable
+
+    Private ReadOnly m_folder As String = Path.Combine(Path.GetTempPath(), "genwizard_" & Guid.NewGuid().ToString("N"))
+    Private Shared ReadOnly Factory As New GeometryFactory
+    Private ReadOnly m_launcher As UI_Wizard
+
+    ' A road with a bend of 0.1 at (5,0.1); a square parcel with a vertex 0.1 off its bottom side;
+    ' wells, the first two at one place, the third 1 from them; towns at (0,0) and (50,50).
+    Public Sub New()
+        Directory.CreateDirectory(m_folder)
+        Write("roads", {Factory.CreateLineString({New Coordinate(0, 0), New Coordinate(5, 0.1), New Coordinate(10, 0), New Coordinate(10, 10)})})
+        Write("parcels", {Factory.CreatePolygon({New Coordinate(0, 0), New Coordinate(5, 0.1), New Coordinate(10, 0), New Coordinate(10, 10), New Coordinate(0, 10), New Coordinate(0, 0)})})
+        Write("wells", {P(0, 0), P(0, 0), P(1, 0), P(50, 0), P(0, 50), P(50, 50)})
+        Write("towns", {P(0, 0), P(50, 50)})
+        Write("pipes", {Factory.CreateLineString({New CoordinateZM(0, 0, 5, 1), New CoordinateZM(10, 0, 6, 2), New CoordinateZM(10, 10, 7, 3)})})
+        Dim h As New Host
+        For Each name In {"roads", "parcels", "wells", "towns", "pipes"}
+            h.AddShapefile(Path.Combine(m_folder, name & ".shp"))
+        Next
+        h.Register(GetType(ETGWCommand).Assembly)
+        h.Load()
+        m_launcher = New UI_Wizard
+        m_launcher.Show()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        m_launcher.Dispose()
+        Directory.Delete(m_folder, True)
+    End Sub
+
+    Private Shared Function P(ByVal x As Double, ByVal y As Double) As Geometry
+        Return Factory.CreatePoint(New Coordinate(x, y))
+    End Function
+
+    Private Sub Write(ByVal name As String, ByVal shapes As Geometry())
+        Shapefile.WriteAllFeatures(shapes.Select(Function(g, i) New Nts.Feature(g, New Nts.AttributesTable From {{"ID", i + 1}})), Path.Combine(m_folder, name & ".shp"))
+    End Sub
+
+    ' The wizard as the launcher opens it: its band pressed, its row chosen, Go.
+    Private Function Open(Of T As Form)(ByVal band As Button) As T
+        band.PerformClick()
+        Dim row = m_launcher.dgvWizards.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(0).Value) = GetType(T).Name)
+        m_launcher.dgvWizards.CurrentCell = row.Cells(0)
+        m_launcher.btnGo.PerformClick()
+        Return Application.OpenForms.OfType(Of T)().Single()
+    End Function
+
+    ' Chooses the layer and, through the save dialog, the output.
+    Private Sub Choose(ByVal layers As ComboBox, ByVal layer As String, ByVal browse As Button, ByVal output As String)
+        layers.SelectedItem = layer
+        Answering(Sub() browse.PerformClick(), output)
+    End Sub
+
+    ' Answers each modal window that opens while the press runs: a question with Yes, the save
+    ' dialog with the file name, any other (the report) with its close.
+    Private Sub Answering(ByVal press As Action, Optional ByVal saveAs As String = "")
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                   If Not f.Modal Then Continue For
+                                   Dim save = AllControls(f).OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Save")
+                                   Dim yes = AllControls(f).OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes")
+                                   If yes IsNot Nothing Then
+                                       yes.PerformClick()
+                                   ElseIf save IsNot Nothing Then
+                                       AllControls(f).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = saveAs
+                                       save.PerformClick()
+                                   Else
+                                       f.Close()
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
+        Try
+            press()
+        Finally
+            t.Stop()
+            t.Dispose()
+        End Try
+    End Sub
+
+    Private Shared Function AllControls(ByVal c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(AllControls(x)))
+    End Function
+
+    ' The x,y of the vertices of a file's one shape.
+    Private Shared Function Xs(ByVal file As String) As String
+        Return String.Join(" ", Shapefile.ReadAllGeometries(file).Single().Coordinates.Select(Function(c) c.X & "," & c.Y))
+    End Function
+
+    <Fact>
+    Public Sub Densify_CutsEachSegmentIntoPartsNoLongerThanTheInterval()
+        Dim output = Path.Combine(m_folder, "dense.shp")
+        Using wiz = Open(Of DensifyWizard)(m_launcher.bndPolylines)
+            Choose(wiz.cmbLay, "roads", wiz.cmdResultShape, output)
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.opDistance.Checked = True
+            wiz.txtDeviation.Text = "0"
+            wiz.txtTolerance.Text = "4"
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Dim line = Shapefile.ReadAllGeometries(output).Single().Coordinates
+        Dim road = Shapefile.ReadAllGeometries(Path.Combine(m_folder, "roads.shp")).Single().Coordinates
+        Assert.Equal(8, line.Length)
+        Assert.All(road, Sub(c) Assert.Contains(c, line))
+        Assert.All(Enumerable.Range(1, 7), Sub(i) Assert.InRange(line(i).Distance(line(i - 1)), 2.5, 4.0))
+    End Sub
+
+    <Fact>
+    Public Sub Generalize_DropsTheVerticesWithinTheTolerance()
+        Dim output = Path.Combine(m_folder, "general.shp")
+        Using wiz = Open(Of GeneralizeWizard)(m_launcher.bndPolylines)
+            Choose(wiz.cmbLay, "roads", wiz.cmdResultShape, output)
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.txtTolerance.Text = "1"
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Assert.Equal("0,0 10,0 10,10", Xs(output))
+    End Sub
+
+    ' The one Generalize wizard takes polygon layers too: they are written as polygons.
+    <Fact>
+    Public Sub Generalize_OfAPolygonLayer_WritesPolygons()
+        Dim output = Path.Combine(m_folder, "generalparcels.shp")
+        Using wiz = Open(Of GeneralizeWizard)(m_launcher.bndPolylines)
+            Choose(wiz.cmbLay, "parcels", wiz.cmdResultShape, output)
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.txtTolerance.Text = "1"
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Dim parcel = Shapefile.ReadAllGeometries(output).Single()
+        Assert.Equal(Dimension.Surface, parcel.Dimension)
+        Assert.Equal(100.0, parcel.Area, 6)
+    End Sub
+
+    <Fact>
+    Public Sub GeneralizePolygons_DropsTheVerticesWithinTheTolerance()
+        Dim output = Path.Combine(m_folder, "genparcels.shp")
+        Using wiz = Open(Of GeneralizePolygonsWizard)(m_launcher.bndPolygons)
+            Choose(wiz.cmbLay, "parcels", wiz.cmdResultShape, output)
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.txtTolerance.Text = "1"
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Dim parcel = Shapefile.ReadAllGeometries(output).Single()
+        Assert.Equal(5, parcel.NumPoints)
+        Assert.True(parcel.EqualsTopologically(Factory.ToGeometry(New Envelope(0, 10, 0, 10))))
+    End Sub
+
+    <Fact>
+    Public Sub RemoveExactDuplicates_LeavesOutTheSecondPointAtOnePlace()
+        Dim output = Path.Combine(m_folder, "unique.shp")
+        Using wiz = Open(Of RemoveExactDuplicatesWizard)(m_launcher.bndBasic)
+            Choose(wiz.cmbLay, "wells", wiz.cmdResultShape, output)
+            Assert.DoesNotContain("roads", wiz.cmbLay1.Items.Cast(Of String)())
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Assert.Equal(5, Shapefile.ReadAllGeometries(output).Length)
+    End Sub
+
+    ' With a second layer chosen, the points that lie on one of its points are left out too.
+    <Fact>
+    Public Sub RemoveExactDuplicates_OfAReferenceLayer_LeavesOutItsPointsToo()
+        Dim output = Path.Combine(m_folder, "unique2.shp")
+        Using wiz = Open(Of RemoveExactDuplicatesWizard)(m_launcher.bndBasic)
+            Choose(wiz.cmbLay, "wells", wiz.cmdResultShape, output)
+            wiz.cmbLay1.SelectedItem = "towns"
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Dim places = Shapefile.ReadAllGeometries(output).Select(Function(g) g.Coordinate.X & "," & g.Coordinate.Y)
+        Assert.Equal({"1,0", "50,0", "0,50"}, places)
+    End Sub
+
+    <Fact>
+    Public Sub ThinPoints_LeavesOutThePointsWithinTheDistanceOfAKeptOne()
+        Dim output = Path.Combine(m_folder, "thin.shp")
+        Using wiz = Open(Of ThinPointsWizard)(m_launcher.bndPoints)
+            Choose(wiz.cmbLay, "wells", wiz.cmdResultShape, output)
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.txtTolerance.Text = "2"
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Assert.Equal(4, Shapefile.ReadAllGeometries(output).Length)
+    End Sub
+
+    ' The distance may be at most a fifth of the shorter side of the layer's extent (50 here).
+    <Fact>
+    Public Sub ThinPoints_ADistanceAboveAFifthOfTheExtent_KeepsFinishOff()
+        Using wiz = Open(Of ThinPointsWizard)(m_launcher.bndPoints)
+            Choose(wiz.cmbLay, "wells", wiz.cmdResultShape, Path.Combine(m_folder, "thin.shp"))
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.txtTolerance.Text = "10"
+            Assert.True(wiz.Wizard1.CurrentPage.FinishEnabled)
+            wiz.txtTolerance.Text = "10.5"
+            Assert.False(wiz.Wizard1.CurrentPage.FinishEnabled)
+            Assert.Equal(System.Drawing.Color.Red, wiz.Wizard1.labDescription.ForeColor)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SmoothPolylines_WritesACurveFromTheLineStartToItsEnd()
+        Dim output = Path.Combine(m_folder, "smooth.shp")
+        Using wiz = Open(Of SmoothPolylinesWizard)(m_launcher.bndPolylines)
+            Choose(wiz.cmbLay, "roads", wiz.cmdResultShape, output)
+            wiz.Wizard1.btnNext.PerformClick()
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Dim curve = Shapefile.ReadAllGeometries(output).Single()
+        Dim road = Shapefile.ReadAllGeometries(Path.Combine(m_folder, "roads.shp")).Single()
+        Assert.True(curve.NumPoints > road.NumPoints)
+        Assert.Equal(road.Coordinates.First(), curve.Coordinates.First())
+        Assert.Equal(road.Coordinates.Last(), curve.Coordinates.Last())
+        Assert.False(curve.Coordinates.Contains(road.Coordinates(2)))
+    End Sub
+
+    <Fact>
+    Public Sub MultipointToPoint_WritesEachVertexAsAPointWithItsZAndM()
+        Dim output = Path.Combine(m_folder, "vertices.shp")
+        Using wiz = Open(Of MultipointToPointWizard)(m_launcher.bndConvert)
+            Choose(wiz.cmbLay, "pipes", wiz.cmdResultShape, output)
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Dim points = Shapefile.ReadAllFeatures(output)
+        Assert.Equal({"0,0", "10,0", "10,10"}, points.Select(Function(f) f.Geometry.Coordinate.X & "," & f.Geometry.Coordinate.Y))
+        Assert.Equal({5.0, 6.0, 7.0}, points.Select(Function(f) CDbl(f.Attributes("Z"))))
+        Assert.Equal({1.0, 2.0, 3.0}, points.Select(Function(f) CDbl(f.Attributes("M"))))
+    End Sub
+
+    ' An output that is open as a layer of the map is not replaced: the wizard says so in red and stays open.
+    <Fact>
+    Public Sub MultipointToPoint_OntoALayerOfTheMap_RunsNot()
+        Dim output = Path.Combine(m_folder, "wells.shp")
+        Using wiz = Open(Of MultipointToPointWizard)(m_launcher.bndConvert)
+            Choose(wiz.cmbLay, "pipes", wiz.cmdResultShape, output)
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+            Assert.Equal(System.Drawing.Color.Red, wiz.Wizard1.labDescription.ForeColor)
+            Assert.Equal("", wiz.txtResult.Text)
+            Assert.False(wiz.IsDisposed)
+        End Using
+        Assert.Equal(6, Shapefile.ReadAllGeometries(output).Length)
+    End Sub
+End Class
+End Namespace
