@@ -6,7 +6,6 @@
 ' shapefile, replacing one that exists (the wizard has had the user confirm it). Each returns True when
 ' the output was written. onlySelected (the layer's selected features only) takes the whole class: the
 ' layers hold no selection (IFeatureSelection), so the wizards never offer it.
-Imports System.IO
 Imports ESRI.ArcGIS.Carto
 Imports ESRI.ArcGIS.Geodatabase
 Imports ESRI.ArcGIS.Geometry
@@ -21,16 +20,16 @@ Namespace etgw_100_92
         End Function
 
         ''' <summary>
-        ''' Densifies the layer's polylines (ETGW_Core.DensifyPolylines). method "DISTANCE": segments
-        ''' longer than maxSegment are cut; "ANGLE": vertices are added where curves stray more than
-        ''' maxDeviation from their chords, straight segments kept. units names the distances' unit.
+        ''' Densifies the layer's polylines (ETGW_Core.DensifyPolylines): segments longer than
+        ''' maxSegment are cut (the wizard asks for it in either method); method "ANGLE" also adds
+        ''' vertices where curves stray more than maxDeviation from their chords, "DISTANCE" not.
+        ''' units names the distances' unit.
         ''' </summary>
         Public Function ET_Densify(ByVal layerName As String, ByVal outPath As String, ByVal method As String, ByVal maxDeviation As Double, ByVal maxSegment As Double, ByVal units As String, ByVal onlySelected As Boolean, ByVal map As IMap) As Boolean
             Dim message As String = ""
             Dim input = InputFor(map, layerName, outPath, message)
             If input Is Nothing Then Return False
-            Dim byAngle = method = "ANGLE"
-            Return New ETGW_CoreClass().DensifyPolylines(input, outPath, If(byAngle, 0, maxSegment), If(byAngle, maxDeviation, 0), message) IsNot Nothing
+            Return New ETGW_CoreClass().DensifyPolylines(input, outPath, maxSegment, If(method = "ANGLE", maxDeviation, 0), message) IsNot Nothing
         End Function
 
         ''' <summary>
@@ -111,6 +110,28 @@ Namespace etgw_100_92
         Public Function ET_MultiPointZMToPointRun(ByVal layerName As String, ByVal outPath As String, ByVal statusText As String, ByRef returnMessage As String, ByVal map As IMap, ByRef message As String) As Boolean
             Dim input = InputFor(map, layerName, outPath, message)
             Return input IsNot Nothing AndAlso New ETGW_CoreClass().VerticesZMToPoint(input, outPath, message) IsNot Nothing
+        End Function
+
+        ''' <summary>Writes the layer's shapes without their Z and M values (ETGW_Core.DropZM); a failure's reason goes to message.</summary>
+        Public Function ET_ZMshapeToShapeRun(ByVal layerName As String, ByVal outPath As String, ByVal statusText As String, ByRef errorMessage As String, ByVal map As IMap, ByRef message As String) As Boolean
+            Dim input = InputFor(map, layerName, outPath, message)
+            Return input IsNot Nothing AndAlso New ETGW_CoreClass().DropZM(input, outPath, message) IsNot Nothing
+        End Function
+
+        ''' <summary>Writes each vertex of the layer's polygons as a plain point with its Z and M values in fields (ETGW_Core.VerticesZMToPoint).</summary>
+        Public Function ET_PolygonZMToPointRun(ByVal layerName As String, ByVal outPath As String, ByVal statusText As String, ByRef errorMessage As String, ByVal map As IMap, ByRef message As String) As Boolean
+            Return ET_MultiPointZMToPointRun(layerName, outPath, statusText, errorMessage, map, message)
+        End Function
+
+        ''' <summary>Writes each vertex of the layer's polylines as a plain point with its Z and M values in fields (ETGW_Core.VerticesZMToPoint).</summary>
+        Public Function ET_PolylineZMToPointRun(ByVal layerName As String, ByVal outPath As String, ByVal statusText As String, ByRef errorMessage As String, ByVal map As IMap, ByRef message As String) As Boolean
+            Return ET_MultiPointZMToPointRun(layerName, outPath, statusText, errorMessage, map, message)
+        End Function
+
+        ''' <summary>Writes the layer's points as plain points with their Z and M values in fields (ETGW_Core.PointZMToPoint).</summary>
+        Public Function ET_PointZMToPointRun(ByVal layerName As String, ByVal outPath As String, ByVal statusText As String, ByRef errorMessage As String, ByVal map As IMap, ByRef message As String) As Boolean
+            Dim input = InputFor(map, layerName, outPath, message)
+            Return input IsNot Nothing AndAlso New ETGW_CoreClass().PointZMToPoint(input, outPath, message) IsNot Nothing
         End Function
     End Class
 End Namespace

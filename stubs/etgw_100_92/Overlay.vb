@@ -1,9 +1,10 @@
 ' Working replacement for the core component etgw_100_92: the overlay, split and merge family of
-' ETGW_Core: EraseIt, SymmetricalDifference, SplitByAttributes, SplitByLocation, Merge and
-' SelectAndExport (the features that meet a where clause), PointIntersection (where lines meet) and
-' Spatial_Join (each target feature with the attributes of the join feature nearest it). Shapes are
-' snapped to each other within the tolerance the caller gives before NetTopologySuite overlays them;
-' each output is a new shapefile written with WriteReshaped (Reshape.vb).
+' ETGW_Core: EraseIt, SymmetricalDifference, SplitByAttributes, SplitByLocation, Merge,
+' SelectAndExport (the features that meet a where clause), PointIntersection (where lines meet),
+' Spatial_Join (each target feature with the attributes of the join feature nearest it) and
+' SortShapes. Shapes are snapped to each other within the tolerance the caller gives before
+' NetTopologySuite overlays them; each output is a new shapefile written with WriteReshaped
+' (Reshape.vb).
 Imports System.IO
 Imports ESRI.ArcGIS.Geodatabase
 Imports ESRI.ArcGIS.Geometry
@@ -241,6 +242,44 @@ Namespace etgw_100_92
             End Try
         End Function
 
+        ''' <summary>
+        ''' Writes to outPath the features of the class with their attributes, sorted by the fields
+        ''' that are the keys of sortFields (a dictionary of field name to sort order), the first key
+        ''' first: empty values first, then numbers by value and text in ordinal order. The sort
+        ''' orders' codes are hidden texts that come back "", so every order is the plainest,
+        ''' ascending. Returns the new class, or Nothing with the reason in message (a key that names
+        ''' no field, an output that cannot be written).
+        ''' </summary>
+        Public Function SortShapes(ByVal input As IFeatureClass, ByVal outPath As String, ByVal sortFields As Object, ByRef message As String) As IFeatureClass
+            Try
+                Dim sorted As IOrderedEnumerable(Of IFeature) = Nothing
+                For Each key In sortFields.Keys
+                    Dim index = input.FindField(CStr(key))
+                    If index < 0 Then Throw New ArgumentException("No field " & CStr(key))
+                    Dim valueOf = Function(f As IFeature) If(IsDBNull(f.Value(index)) OrElse f.Value(index) Is Nothing, Nothing, f.Value(index))
+                    Dim order As New ValueOrder
+                    sorted = If(sorted Is Nothing, FeaturesOf(input).OrderBy(valueOf, order), sorted.ThenBy(valueOf, order))
+                Next
+                Dim def = ShapeDef(input)
+                Dim output = WriteReshaped(input, outPath, input.ShapeType, def.HasZ, def.HasM, Nothing, Function(f) New Nts.Geometry() {})
+                AppendByName(output, input, Function(f) {ShapeOf(f)}, Nothing, Nothing, If(sorted, FeaturesOf(input)))
+                Return output
+            Catch ex As Exception
+                message = ex.Message
+                Return Nothing
+            End Try
+        End Function
+
+        ''' <summary>The order of field values: empty first, then numbers by value, then text in ordinal order.</summary>
+        Private Class ValueOrder
+            Implements IComparer(Of Object)
+            Public Function Compare(ByVal a As Object, ByVal b As Object) As Integer Implements IComparer(Of Object).Compare
+                If a Is Nothing OrElse b Is Nothing Then Return If(a Is Nothing, 0, 1) - If(b Is Nothing, 0, 1)
+                If IsNumeric(a) AndAlso IsNumeric(b) AndAlso Not TypeOf a Is String AndAlso Not TypeOf b Is String Then Return CDbl(a).CompareTo(CDbl(b))
+                Return String.CompareOrdinal(CStr(a), CStr(b))
+            End Function
+        End Class
+
         ''' <summary>The union of the shapes of a class's features (an empty geometry when none).</summary>
         Private Shared Function UnionOf(ByVal fc As IFeatureClass) As Nts.Geometry
             Dim shapes = FeaturesOf(fc).Select(AddressOf ShapeOf).ToList()
@@ -267,13 +306,13 @@ Namespace etgw_100_92
         End Function
 
         ''' <summary>
-        ''' Inserts into output, for each feature of source in order, a feature for each shape that
+        ''' Inserts into output, for each feature of source in order (or of those given), a feature for each shape that
         ''' reshape gives, with the values of source's fields that output has under the same name, and
         ''' (when extraField is given) extraValue in the field extraField.
         ''' </summary>
-        Private Shared Sub AppendByName(ByVal output As IFeatureClass, ByVal source As IFeatureClass, ByVal reshape As Func(Of IFeature, IEnumerable(Of Nts.Geometry)), ByVal extraField As String, ByVal extraValue As Object)
+        Private Shared Sub AppendByName(ByVal output As IFeatureClass, ByVal source As IFeatureClass, ByVal reshape As Func(Of IFeature, IEnumerable(Of Nts.Geometry)), ByVal extraField As String, ByVal extraValue As Object, Optional ByVal features As IEnumerable(Of IFeature) = Nothing)
             Dim inserter = output.Insert(True)
-            For Each feature In FeaturesOf(source)
+            For Each feature In If(features, FeaturesOf(source))
                 For Each shape In reshape(feature)
                     Dim made = output.CreateFeatureBuffer()
                     made.Shape = GeometryBase.FromNts(shape)

@@ -63,24 +63,26 @@ Public Class GeneralizeWizardsTests
         Answering(Sub() browse.PerformClick(), output)
     End Sub
 
-    ' Answers each modal window that opens while the press runs: a question with Yes, the save
-    ' dialog with the file name, any other (the report) with its close.
+    ' Answers each modal window that opens while the press runs: a question with Yes (OK: Mono's
+    ' question whether to replace a file), the save dialog with the file name, any other (the report)
+    ' with its close.
     Private Sub Answering(ByVal press As Action, Optional ByVal saveAs As String = "")
         Dim t As New Timer With {.Interval = 200}
         AddHandler t.Tick, Sub()
-                               For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                   If Not f.Modal Then Continue For
-                                   Dim save = AllControls(f).OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Save")
-                                   Dim yes = AllControls(f).OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes")
-                                   If yes IsNot Nothing Then
-                                       yes.PerformClick()
-                                   ElseIf save IsNot Nothing Then
-                                       AllControls(f).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = saveAs
-                                       save.PerformClick()
-                                   Else
-                                       f.Close()
-                                   End If
-                               Next
+                               ' The newest modal window only; the save is clicked after the tick, so that the
+                               ' question it may ask (replace the file?) is answered by a later tick.
+                               Dim f = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Modal)
+                               If f Is Nothing Then Return
+                               Dim save = AllControls(f).OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Save")
+                               Dim yes = AllControls(f).OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes" OrElse (f.GetType().Name = "MessageBoxForm" AndAlso b.Text = "OK"))
+                               If yes IsNot Nothing Then
+                                   yes.PerformClick()
+                               ElseIf save IsNot Nothing Then
+                                   AllControls(f).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = saveAs
+                                   f.BeginInvoke(New Action(AddressOf save.PerformClick))
+                               Else
+                                   f.Close()
+                               End If
                            End Sub
         t.Start()
         Try
@@ -250,6 +252,21 @@ Public Class GeneralizeWizardsTests
             Assert.False(wiz.IsDisposed)
         End Using
         Assert.Equal(6, Shapefile.ReadAllGeometries(output).Length)
+    End Sub
+
+    <Fact>
+    Public Sub ZMToPlain_WritesTheShapesWithoutZAndM()
+        Dim output = Path.Combine(m_folder, "plain.shp")
+        Using wiz = Open(Of ZMToPlainWizard)(m_launcher.bndSurface)
+            Choose(wiz.cmbLay, "pipes", wiz.cmdResultShape, output)
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Dim line = Shapefile.ReadAllGeometries(output).Single()
+        Assert.Equal("0,0 10,0 10,10", Xs(output))
+        Assert.All(line.Coordinates, Sub(c)
+                                         Assert.True(Double.IsNaN(c.Z))
+                                         Assert.True(Double.IsNaN(c.M))
+                                     End Sub)
     End Sub
 End Class
 End Namespace

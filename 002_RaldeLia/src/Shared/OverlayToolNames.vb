@@ -1,5 +1,6 @@
 ' The names under which the overlay, split and merge tools (erase, symmetrical difference, split by
-' attributes, split by location, merge, select and export, point intersection, spatial join) reach the shared layer: the tools' name objects
+' attributes, split by location, merge, select and export, point intersection, spatial join, sort
+' shapes) reach the shared layer: the tools' name objects
 ' (GPFunctionNames), the application's info, DatasetPaths, LayerMeasures and SameSpatialReference:
 ' one-line delegates; and the text put in double quotes (ET_String.QuoteString) and the text without
 ' its single quotes (VelriVan.ET.getTextStringParts), written once.
@@ -139,6 +140,22 @@ Namespace RaldeLia
 
     Friend Module SpatialJoinNames
         Public Const SpatialJoinCheck As Integer = 552988
+    End Module
+
+    ' LORBEVANSortShapes
+    Friend Module SortShapesNames
+        Public Function StripDoubleQuotes(ByVal text As String) As String
+            Return RemoveQuotes(text)
+        End Function
+        Public Function GeodatabasePath(ByVal path As String) As String
+            Return DatasetPaths.GeodatabaseOf(path)
+        End Function
+        Public Function AppendGeoFieldsPTGDB(ByVal fields As IFields) As IFields
+            Return DatasetPaths.GeodatabaseFields(fields)
+        End Function
+        Public Function AppendGeoFieldsFGDB(ByVal fields As IFields) As IFields
+            Return DatasetPaths.GeodatabaseFields(fields)
+        End Function
     End Module
 End Namespace
 

@@ -1,5 +1,5 @@
 ' Stand-in for the host's layers, ESRI.ArcGIS.Carto.ILayer, IFeatureLayer and FeatureLayerClass: a
-' named layer over a feature class.
+' named layer over a feature class, with its selection (IFeatureSelection, FeatureSelection.vb).
 Imports ESRI.ArcGIS.Geodatabase
 
 Namespace ESRI.ArcGIS.Carto

@@ -29,6 +29,7 @@ Namespace ESRI.ArcGIS.Geodatabase
         Sub AddWarning(ByVal description As String)
         Sub ReplaceError(ByVal index As Integer, ByVal errorCode As Integer, ByVal description As String)
         Sub ReplaceWarning(ByVal index As Integer, ByVal description As String)
+        Sub ReplaceMessage(ByVal index As Integer, ByVal description As String)
     End Interface
 
     Public Class GPMessage
@@ -75,6 +76,11 @@ Namespace ESRI.ArcGIS.Geodatabase
         ''' <summary>Makes the message at the index an error with this code and text.</summary>
         Public Sub ReplaceError(ByVal index As Integer, ByVal errorCode As Integer, ByVal description As String) Implements IGPMessages.ReplaceError
             m_messages(index) = New GPMessage With {.Type = esriGPMessageType.esriGPMessageTypeError, .ErrorCode = errorCode, .Description = description}
+        End Sub
+
+        ''' <summary>Makes the message at the index an informative one (neither error nor warning) with this text.</summary>
+        Public Sub ReplaceMessage(ByVal index As Integer, ByVal description As String) Implements IGPMessages.ReplaceMessage
+            m_messages(index) = New GPMessage With {.Type = esriGPMessageType.esriGPMessageTypeInformative, .Description = description}
         End Sub
 
         ''' <summary>Makes the message at the index a warning with this text.</summary>

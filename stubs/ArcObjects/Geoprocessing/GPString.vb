@@ -1,12 +1,22 @@
 ' Stand-in for the host's string value ESRI.ArcGIS.Geoprocessing.GPString (GPStringClass) and its data
-' type GPStringType (GPStringTypeClass): the value is its text.
+' type GPStringType (GPStringTypeClass): the value is its text (also its Value, IGPString).
 Imports ESRI.ArcGIS.Geodatabase
 
 Namespace ESRI.ArcGIS.Geoprocessing
     Public Class GPString
-        Implements IGPValue, ESRI.ArcGIS.esriSystem.IClone
+        Implements IGPValue, ESRI.ArcGIS.esriSystem.IClone, IGPString
 
         Private m_text As String = ""
+
+        ''' <summary>The text (IGPString).</summary>
+        Public Property Value() As String Implements IGPString.Value
+            Get
+                Return m_text
+            End Get
+            Set(ByVal text As String)
+                m_text = If(text, "")
+            End Set
+        End Property
 
         Public Function GetAsText() As String Implements IGPValue.GetAsText
             Return m_text

@@ -180,6 +180,22 @@ Public Class OverlayToolTests
     End Sub
 
     <Fact>
+    Public Sub SortShapes_ValidateDropsTheSortRowsThatNameNoFieldOfTheInput()
+        Dim input = MakeShapefile("wells", "NAME", {"b", "a"}, Factory.CreatePoint(New Coordinate(1, 1)), Factory.CreatePoint(New Coordinate(2, 2)))
+        Dim tool As IGPFunction = New RaldeLia.LORBEVANSortShapes
+        Dim params = tool.ParameterInfo
+        Dim values = {input, Shp("sorted"), "NAME x;DEPTH y"}
+        For i = 0 To 2
+            DirectCast(params.Element(i), IGPParameter).Value.SetAsText(values(i))
+        Next
+
+        Dim messages = tool.Validate(params, True, New GPEnvironmentManager)
+
+        Assert.Equal(0, Errors(messages))
+        Assert.Equal("NAME x", DirectCast(params.Element(2), IGPParameter).Value.GetAsText())
+    End Sub
+
+    <Fact>
     Public Sub Merge_ValidateRejectsInputsOfDifferentShapeTypes()
         Dim polygons = MakeShapefile("north", "NAME", {"a"}, Box(0, 0, 1, 1))
         Dim lines = MakeShapefile("roads", "NAME", {"r"}, Line(0, 0, 1, 1))

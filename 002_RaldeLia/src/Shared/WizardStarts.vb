@@ -1,0 +1,10 @@
+' The launcher makes each wizard from its class with no arguments. ZMToPlainWizard is made for one of
+' its functions: from the launcher it opens on ZM shapes to plain shapes, the function whose hidden
+' name (OTHE_FUN_15) its Finish matches for ET_ZMshapeToShapeRun.
+Namespace RaldeLia
+    Partial Class ZMToPlainWizard
+        Public Sub New()
+            Me.New(ReadResString(OTHE_FUN_15))
+        End Sub
+    End Class
+End Namespace
