@@ -61,9 +61,10 @@ Namespace etgw_100_92
         ''' class's attributes, named the field's name, the delimiter and the value (a character that
         ''' a file name cannot hold, or a dot, made "_"). The tool passes no map to add the outputs
         ''' to (addToMap False). False, with the reason in message, when the field is missing or an
-        ''' output cannot be written (one that exists already among them).
+        ''' output cannot be written (one that exists already among them). A prefix given names them
+        ''' the prefix and the value instead.
         ''' </summary>
-        Public Function SplitByAttributes(ByVal input As IFeatureClass, ByVal workspace As String, ByVal delimiter As String, ByVal fieldName As String, ByVal addToMap As Boolean, ByVal map As Object, ByRef message As String) As Boolean
+        Public Function SplitByAttributes(ByVal input As IFeatureClass, ByVal workspace As String, ByVal delimiter As String, ByVal fieldName As String, ByVal addToMap As Boolean, ByVal map As Object, ByRef message As String, Optional ByVal prefix As String = Nothing) As Boolean
             Try
                 Dim index = input.FindField(fieldName)
                 If index < 0 Then
@@ -73,7 +74,7 @@ Namespace etgw_100_92
                 Dim def = ShapeDef(input)
                 For Each value In FeaturesOf(input).Select(Function(f) ValueText(f.Value(index))).Distinct().ToList()
                     Dim v = value
-                    WriteReshaped(input, OutputIn(workspace, fieldName & delimiter & v), input.ShapeType, def.HasZ, def.HasM, Nothing,
+                    WriteReshaped(input, OutputIn(workspace, If(prefix, fieldName & delimiter) & v), input.ShapeType, def.HasZ, def.HasM, Nothing,
                         Function(f) If(ValueText(f.Value(index)) = v, {ShapeOf(f)}, New Nts.Geometry() {}))
                 Next
                 Return True

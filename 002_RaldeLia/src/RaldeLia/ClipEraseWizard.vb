@@ -206,8 +206,8 @@ Public Class ClipEraseWizard
         Me.Close()
 
         'release memory
-        Marshal.ReleaseComObject(pMxDoc)
-        Marshal.ReleaseComObject(map)
+        ComObjects.Release(pMxDoc)
+        ComObjects.Release(map)
     End Sub
 
     ''' <summary>

@@ -35,7 +35,7 @@ Namespace RaldeLia
 
     Private ReadOnly Property IGPFunction_DisplayName() As String Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.DisplayName
       Get
-        Return Resources.ResourceManager.GetString("LORBEVANCreateCenterlines_DisplayName")
+        Return ResourceManager.GetString("LORBEVANCreateCenterlines_DisplayName")
       End Get
     End Property
 
@@ -47,7 +47,7 @@ Namespace RaldeLia
 
     Private ReadOnly Property IGPFunction_FullName() As ESRI.ArcGIS.esriSystem.IName Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.FullName
       Get
-        Return GPToolNames.GetFunctionName(81)
+        Return GPToolNames.GetToolName(81)
       End Get
     End Property
 

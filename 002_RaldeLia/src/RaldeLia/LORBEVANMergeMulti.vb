@@ -231,7 +231,7 @@ Public Class LORBEVANMergeMulti
                         ' derive a schema from, so the output is left as entered.
                         If PathName = String.Empty Then Continue For
 
-                        Dim DEWS As ESRI.ArcGIS.Geoprocessing.IGPValue
+                        Dim DEWS As ESRI.ArcGIS.Geodatabase.IGPValue
                         Dim pGPParameter5 As ESRI.ArcGIS.Geoprocessing.IGPParameter
                         pGPParameter5 = paramvalues.Element(0)
                         DEWS = pGPUtilities.UnpackGPValue(pGPParameter5)
@@ -283,7 +283,7 @@ Public Class LORBEVANMergeMulti
                             pFieldEdit.Type = esriFieldType.esriFieldTypeString
                             pFieldsEdit1.AddField(pFieldEdit)
                         End If
-                        Dim newWorkspace As ESRI.ArcGIS.Geoprocessing.IGPValue
+                        Dim newWorkspace As ESRI.ArcGIS.Geodatabase.IGPValue
                         ' The output value is cloned and given the first input's shape type and
                         ' the extended field list. It is then packed back, so the output parameter
                         ' carries the schema the merge will produce.

@@ -5,6 +5,7 @@ Imports ESRI.ArcGIS.Carto
 Imports ESRI.ArcGIS.Geoprocessing
 Imports RaldeLia.ETModule
 Imports ixvitix
+Imports etgw_100_92
 
 Namespace RaldeLia
     ''' <summary>

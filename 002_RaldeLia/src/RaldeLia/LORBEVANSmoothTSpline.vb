@@ -20,7 +20,7 @@ Public Class LORBEVANSmoothTSpline
     ''' <summary>
     ''' One GPUtilities instance is shared by validation and execution.
     ''' </summary>
-    Private nsmall_gputilities As GPUtilities = New GPUtilitiesClass
+    Private nsSmall_gputilities As GPUtilities = New GPUtilitiesClass
     Private nsMain As ETGW_Core
 #End Region
 
@@ -197,7 +197,7 @@ Public Class LORBEVANSmoothTSpline
             ' InternalValidate checks types and domains against the defined parameters. The loop
             ' below adds tool-specific handling and relies on one message per parameter, read by
             ' the same index.
-            GPMessages = nsmall_gputilities.InternalValidate(m_paramvalues, paramvalues, updateValues, True, envMgr)
+            GPMessages = nsSmall_gputilities.InternalValidate(m_paramvalues, paramvalues, updateValues, True, envMgr)
             Dim intCount As Integer = (m_paramvalues.Count - 1)
             For intLoopCounter As Integer = 0 To intCount
                 Dim parameter As IGPParameter = CType(m_paramvalues.Element(intLoopCounter), IGPParameter)

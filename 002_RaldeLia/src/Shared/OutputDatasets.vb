@@ -213,6 +213,7 @@ Public Class ETshapeDatapath : Inherits Global.RaldeLia.OutputDataset : End Clas
 Public Class etShapefileStruct : Inherits Global.RaldeLia.OutputDataset : End Class
 Public Class FeatureClassInfo : Inherits Global.RaldeLia.OutputDataset : End Class
 Public Class FeatureLayerInfo : Inherits Global.RaldeLia.OutputDataset : End Class
+Public Class GdbLocation : Inherits Global.RaldeLia.OutputDataset : End Class
 Public Class fileFolder : Inherits Global.RaldeLia.OutputDataset : End Class
 Public Class FileNamer : Inherits Global.RaldeLia.OutputDataset : End Class
 Public Class FormProp : Inherits Global.RaldeLia.OutputDataset : End Class
@@ -515,6 +516,12 @@ Namespace a
 End Namespace
 
 Namespace RaldeLia
+    ' PointsToPointsZMWizard names its save dialog GetFileName, a name the clean tools read as a path's file name.
+    Partial Class PointsToPointsZMWizard
+        Private Shared Function GetFileName(Of T As {Global.RaldeLia.OutputDataset, New})(ByVal title As Object, ByRef record As T, ByVal owner As Object) As Boolean
+            Return Global.RaldeLia.OutputDataset.Choose(CStr(title), record, owner)
+        End Function
+    End Class
     ' BuildTINWizard reaches its output record, save dialog and existence check as App.xxx, a name
     ' another wizard reads as the application: they live in the wizard's own scope.
     Partial Class BuildTINWizard

@@ -55,7 +55,7 @@ Namespace RaldeLia
     End Class
 
     ' LORBEVANSplitByLocation
-    Friend NotInheritable Class ET_String
+    Partial Friend NotInheritable Class ET_String
         ''' <summary>The text in double quotes (a double quote in it doubled).</summary>
         Public Shared Function QuoteString(ByVal text As String) As String
             Return ChrW(34) & text.Replace(ChrW(34), ChrW(34) & ChrW(34)) & ChrW(34)

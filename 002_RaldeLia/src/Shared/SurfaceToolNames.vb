@@ -210,7 +210,7 @@ Namespace RaldeLia
         Public Const etSTR_QUOTE As String = ChrW(34)
     End Class
 
-    Friend NotInheritable Class GPHelpers
+    Partial Friend NotInheritable Class GPHelpers
         Public Shared Function GetIntegerFieldOptions(ByVal fields As IFields) As IFields
             Return DatasetPaths.ShapefileFields(fields)
         End Function

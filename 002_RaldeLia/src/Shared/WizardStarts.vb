@@ -7,4 +7,11 @@ Namespace RaldeLia
             Me.New(ReadResString(OTHE_FUN_15))
         End Sub
     End Class
+    ' FeaturesToEHPolygonsWizard is made for one operation key: from the launcher it opens on the
+    ' operation its design shows ("Run the banding process").
+    Partial Class FeaturesToEHPolygonsWizard
+        Public Sub New()
+            Me.New("banding")
+        End Sub
+    End Class
 End Namespace

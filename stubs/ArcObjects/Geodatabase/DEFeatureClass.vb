@@ -17,7 +17,7 @@ Namespace ESRI.ArcGIS.Geodatabase
     End Interface
 
     Public Class DEFeatureClass
-        Implements IGPValue, IDETable, IDEFeatureClass, IClone
+        Implements IGPValue, IDETable, IDEFeatureClass, IClone, IGPDETable, IDEDataset
 
         Private m_path As String = ""
 
@@ -49,7 +49,7 @@ Namespace ESRI.ArcGIS.Geodatabase
     End Class
 
     Public Class DEFeatureClassType
-        Implements IGPDataType
+        Implements IGPDataType, Global.ESRI.ArcGIS.Geoprocessing.IGPFeatureClassType
     End Class
 
     Public Class DEFeatureClassTypeClass

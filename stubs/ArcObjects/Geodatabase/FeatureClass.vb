@@ -16,6 +16,8 @@ Namespace ESRI.ArcGIS.Geodatabase
         Sub AddField(ByVal field As IField)
         Function CreateFeatureBuffer() As IFeatureBuffer
         Function Insert(ByVal useBuffering As Boolean) As IFeatureCursor
+        Function FeatureCount(ByVal filter As IQueryFilter) As Integer
+        ReadOnly Property AliasName() As String
     End Interface
 
     Public Interface IGeoDataset
@@ -139,6 +141,19 @@ Namespace ESRI.ArcGIS.Geodatabase
         Friend Sub Flush()
             If m_store IsNot Nothing Then m_store(Me)
         End Sub
+
+        ''' <summary>The number of features that the filter passes (all of them where it is empty).</summary>
+        Public Function FeatureCount(ByVal filter As IQueryFilter) As Integer Implements IFeatureClass.FeatureCount
+            If TypeOf filter Is QueryFilter Then Return DirectCast(filter, QueryFilter).Filter(m_fields, Features).Count
+            Return Features.Count
+        End Function
+
+        ''' <summary>The class's alias: its dataset name.</summary>
+        Public ReadOnly Property AliasName() As String Implements IFeatureClass.AliasName
+            Get
+                Return DatasetName
+            End Get
+        End Property
 
         Public Function FindField(ByVal name As String) As Integer Implements IFeatureClass.FindField
             Return m_fields.FindField(name)

@@ -10,6 +10,8 @@ Namespace ESRI.ArcGIS.Geometry
 
     Public Interface ISpatialReference2
         Inherits ISpatialReference
+        ReadOnly Property FactoryCode() As Integer
+        Sub SetFalseOriginAndUnits(ByVal falseX As Double, ByVal falseY As Double, ByVal xyUnits As Double)
     End Interface
 
     Public Class SpatialReference
@@ -27,6 +29,25 @@ Namespace ESRI.ArcGIS.Geometry
 
         ''' <summary>The coordinate system as well-known text, as a .prj file holds it.</summary>
         Public ReadOnly Property Wkt() As String
+
+        ''' <summary>
+        ''' The EPSG code: the last AUTHORITY["EPSG",n] of the text; else 4326 for the WGS 1984
+        ''' geographic system by its name; else 0.
+        ''' </summary>
+        Public ReadOnly Property FactoryCode() As Integer Implements ISpatialReference2.FactoryCode
+            Get
+                Dim codes = Regex.Matches(Wkt, "AUTHORITY\[""EPSG""\s*,\s*""?(\d+)")
+                If codes.Count > 0 Then Return CInt(codes(codes.Count - 1).Groups(1).Value)
+                Return If(Name = "GCS_WGS_1984" OrElse Name = "WGS 84", 4326, 0)
+            End Get
+        End Property
+
+        ''' <summary>The false origin and the units a coordinate unit holds (the XY resolution's inverse).</summary>
+        Public Property FalseOriginAndUnits() As Double()
+
+        Public Sub SetFalseOriginAndUnits(ByVal falseX As Double, ByVal falseY As Double, ByVal xyUnits As Double) Implements ISpatialReference2.SetFalseOriginAndUnits
+            FalseOriginAndUnits = {falseX, falseY, xyUnits}
+        End Sub
 
         ''' <summary>The coordinate system's name: the first quoted text of the well-known text.</summary>
         Public ReadOnly Property Name() As String Implements ISpatialReference.Name

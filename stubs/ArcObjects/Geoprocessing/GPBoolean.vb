@@ -37,7 +37,7 @@ Namespace ESRI.ArcGIS.Geoprocessing
     End Class
 
     Public Class GPBooleanType
-        Implements IGPDataType
+        Implements IGPDataType, IGPBooleanType
     End Class
 
     Public Class GPBooleanTypeClass

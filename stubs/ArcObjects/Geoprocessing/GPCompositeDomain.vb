@@ -1,5 +1,5 @@
 ' Stand-in for the host's composite domain of a tool parameter: ESRI.ArcGIS.Geoprocessing.
-' IGPCompositeDomain and GPCompositeDomainClass, which keeps the domains it is made of.
+' IGPCompositeDomain and GPCompositeDomainClass (also created as GPCompositeDomain), which keeps the domains it is made of.
 Imports ESRI.ArcGIS.Geodatabase
 
 Namespace ESRI.ArcGIS.Geoprocessing
@@ -17,5 +17,9 @@ Namespace ESRI.ArcGIS.Geoprocessing
         Public Sub AddDomain(ByVal domain As IGPDomain) Implements IGPCompositeDomain.AddDomain
             Domains.Add(domain)
         End Sub
+    End Class
+
+    Public Class GPCompositeDomain
+        Inherits GPCompositeDomainClass
     End Class
 End Namespace

@@ -39,7 +39,7 @@ Namespace ESRI.ArcGIS.Geoprocessing
     End Class
 
     Public Class GPDoubleType
-        Implements IGPDataType
+        Implements IGPDataType, IGPDoubleType
     End Class
 
     Public Class GPDoubleTypeClass

@@ -43,7 +43,7 @@ Namespace ESRI.ArcGIS.Geoprocessing
     End Class
 
     Public Class GPFeatureLayerType
-        Implements IGPDataType
+        Implements IGPDataType, IGPFeatureLayerType
     End Class
 
     Public Class GPFeatureLayerTypeClass

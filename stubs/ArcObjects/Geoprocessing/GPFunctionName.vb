@@ -8,7 +8,7 @@ Namespace ESRI.ArcGIS.Geoprocessing
     End Interface
 
     Public Class GPFunctionName
-        Implements IGPName, IName, IGPFunctionName
+        Implements IGPName, IName, IGPFunctionName, IFunctionName
 
         Public Property Name() As String = "" Implements IGPName.Name
     End Class

@@ -1,7 +1,8 @@
 ' Stand-in for the host's value table of a tool parameter: ESRI.ArcGIS.Geoprocessing.IGPValueTableType
 ' (GPValueTableTypeClass: its columns' data types) and IGPValueTable (GPValueTableClass: rows of values,
 ' one a column). As text the table is its rows separated by ";", each row its values separated by
-' spaces; a value of a field column is a Field, any other a GPString.
+' spaces; a value of a field column is a Field, of a feature layer column a GPFeatureLayer, any other a
+' GPString. GPValueTableType and GPValueTable: the same, under the names tools also create them by.
 Imports ESRI.ArcGIS.Geodatabase
 
 Namespace ESRI.ArcGIS.Geoprocessing
@@ -47,7 +48,7 @@ Namespace ESRI.ArcGIS.Geoprocessing
         ''' <summary>A new value of the column's type holding the text at that place ("" where the row has none).</summary>
         Public Function GetValue(ByVal record As Integer, ByVal column As Integer) As IGPValue Implements IGPValueTable.GetValue
             Dim row = m_rows(record)
-            Dim value As IGPValue = If(TypeOf m_columns(column) Is FieldType, CType(New Field, IGPValue), New GPString)
+            Dim value As IGPValue = If(TypeOf m_columns(column) Is FieldType, CType(New Field, IGPValue), If(TypeOf m_columns(column) Is GPFeatureLayerType, New GPFeatureLayer, New GPString))
             value.SetAsText(If(column < row.Length, row(column), ""))
             Return value
         End Function
@@ -75,5 +76,13 @@ Namespace ESRI.ArcGIS.Geoprocessing
         Public Function IsEmpty() As Boolean Implements IGPValue.IsEmpty
             Return m_rows.Count = 0
         End Function
+    End Class
+
+    Public Class GPValueTableType
+        Inherits GPValueTableTypeClass
+    End Class
+
+    Public Class GPValueTable
+        Inherits GPValueTableClass
     End Class
 End Namespace

@@ -6,6 +6,8 @@ Namespace ESRI.ArcGIS.esriSystem
     End Interface
 
     Public Interface ITrackCancel
+        Property CheckTime() As Integer
+        Function [Continue]() As Boolean
     End Interface
 
     Public Interface IUID

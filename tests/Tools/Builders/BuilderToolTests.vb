@@ -224,8 +224,12 @@ Public Class BuilderToolTests
     <Fact>
     Public Sub SplitPolylinesBasic_SplitsEachLineAtItsVertices()
         Dim input = MakeShapefile("tracks", {Line(Pt(0, 0), Pt(3, 4), Pt(3, 10)), Line(Pt(20, 0), Pt(21, 0))})
-        ' Split option: its codes are hidden strings (""), the option that takes no length.
-        Dim written = Output(New RaldeLia.LORBEVANSplitPolylinesBasic, input, OutPath("segments"), "", "")
+        ' Split option as the host offers it: its codes are hidden strings (""), so the host's own
+        ' check flags that required parameter alone; "" is the option that takes no length.
+        Dim result = RunTool(New RaldeLia.LORBEVANSplitPolylinesBasic, input, OutPath("segments"), "", "")
+        Assert.Equal({2}, Enumerable.Range(0, result.Validated.Count).Where(Function(i) result.Validated.GetMessage(i).IsError))
+        Assert.Equal(0, Errors(result.Executed))
+        Dim written = Shapefile.ReadAllFeatures(OutPath("segments"))
 
         Assert.Equal({"f0", "f0", "f1"}, Names(written))
         Assert.Equal({5.0, 6.0, 1.0}, written.Select(Function(f) f.Geometry.Length).ToArray())

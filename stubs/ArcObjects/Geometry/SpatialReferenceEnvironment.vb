@@ -1,0 +1,17 @@
+' Stand-in for the host's ESRI.ArcGIS.Geometry.SpatialReferenceEnvironment
+' (SpatialReferenceEnvironmentClass): makes a coordinate system from its EPSG code. It knows the one
+' the callers ask for, 4326 (WGS 1984, geographic).
+Namespace ESRI.ArcGIS.Geometry
+    Public Class SpatialReferenceEnvironment
+        Private Const Wgs84 As String = "GEOGCS[""GCS_WGS_1984"",DATUM[""D_WGS_1984"",SPHEROID[""WGS_1984"",6378137.0,298.257223563]],PRIMEM[""Greenwich"",0.0],UNIT[""Degree"",0.0174532925199433]]"
+
+        Public Function CreateGeographicCoordinateSystem(ByVal code As Integer) As IGeographicCoordinateSystem
+            If code <> 4326 Then Throw New ArgumentException("Unknown geographic coordinate system " & code)
+            Return CType(SpatialReference.FromWkt(Wgs84), IGeographicCoordinateSystem)
+        End Function
+    End Class
+
+    Public Class SpatialReferenceEnvironmentClass
+        Inherits SpatialReferenceEnvironment
+    End Class
+End Namespace

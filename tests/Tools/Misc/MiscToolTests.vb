@@ -1,0 +1,158 @@
+Imports NetTopologySuite.Geometries
+Imports NetTopologySuite.IO.Esri
+
+Namespace MiscToolTests
+' The miscellaneous tools run as the host runs them (AttributeToolRun), from shapefile to output.
+Public Class MiscToolTests
+    Inherits AttributeToolTests.AttributeToolRun
+
+    Private Shared Function Pt(ByVal x As Double, ByVal y As Double) As Point
+        Return Factory.CreatePoint(New Coordinate(x, y))
+    End Function
+
+    <Fact>
+    Public Sub AttributeIndex_WritesTheFieldsValuesSortedWithTheirIds()
+        Dim input = MakeShapefile("parcels", Square(0, 0, 1), Square(5, 0, 1), Square(9, 0, 1))
+
+        Dim result = Run(New RaldeLia.LORBEVANAttributeIndex, {input, "NAME", "true", "false"})
+
+        Assert.Empty(Errors(result.Execute))
+        Dim lines = File.ReadAllLines(Path.ChangeExtension(input, ".NAME.atx"))
+        Assert.Equal({"f2", "f1", "f0"}, lines.Select(Function(l) l.Split(ControlChars.Tab)(0)))
+    End Sub
+
+    <Fact>
+    Public Sub AttributeIndex_ReportsAUniqueIndexOnRepeatedValues()
+        Dim input = MakeShapefile("parcels", Square(0, 0, 1), Square(5, 0, 1))
+
+        Run(New RaldeLia.LORBEVANCalculate, {input, Nothing})
+
+        Dim repeated = Run(New RaldeLia.LORBEVANAttributeIndex, {input, "ETGWarein", "true", "true"})
+
+        Assert.Single(Errors(repeated.Execute))
+        Assert.False(File.Exists(Path.ChangeExtension(input, ".ETGWarein.atx")))
+    End Sub
+
+    <Fact>
+    Public Sub SpatialIndex_WritesEachFeaturesEnvelope()
+        Dim input = MakeShapefile("parcels", Square(0, 0, 1), Square(5, 2, 2))
+
+        Dim result = Run(New RaldeLia.LORBEVANSpatialIndex, {input})
+
+        Assert.Empty(Errors(result.Execute))
+        Dim boxes = File.ReadAllLines(Path.ChangeExtension(input, ".sbn")).Select(Function(l) l.Split(ControlChars.Tab)(1)).OrderBy(Function(b) b)
+        Assert.Equal({"0 0 1 1", "5 2 7 4"}, boxes)
+    End Sub
+
+    ' The operation codes are hidden strings: the empty one is the plainest, the area.
+    <Fact>
+    Public Sub Calculate_WritesEachPolygonsAreaIntoTheInput()
+        Dim input = MakeShapefile("parcels", Square(0, 0, 3), Square(5, 0, 2))
+
+        Dim result = Run(New RaldeLia.LORBEVANCalculate, {input, Nothing})
+
+        Assert.Empty(Errors(result.Execute))
+        Assert.Equal({9.0, 4.0}, Shapefile.ReadAllFeatures(input).Select(Function(f) CDbl(f.Attributes("ETGWarein"))))
+    End Sub
+
+    ' The field order list is made by CreateObject of a hidden ProgID: it cannot run here.
+    <Fact>
+    Public Sub OrderFields_ReportsThatItsFieldListCannotBeMade()
+        Dim input = MakeShapefile("parcels", Square(0, 0, 3))
+        Dim output = Path.Combine(Folder, "ordered.shp")
+
+        Dim result = Run(New RaldeLia.LORBEVANOrderFields, {input, output, "NAME"})
+
+        Assert.NotEmpty(Errors(result.Execute))
+        Assert.False(File.Exists(output))
+    End Sub
+
+    ' The coordinate field names are hidden strings: the tool reports that it cannot add them.
+    <Fact>
+    Public Sub PointCoordinates_ReportsItsUnnamedFields()
+        Dim input = MakeShapefile("wells", Pt(1, 2))
+
+        Dim result = Run(New RaldeLia.LORBEVANPointCoordinates, {input, Nothing, "2", "false"})
+
+        Assert.Single(Errors(result.Execute))
+    End Sub
+
+    <Fact>
+    Public Sub PolygonCoordinates_WritesEachPolygonsCentroid()
+        Dim input = MakeShapefile("parcels", Square(0, 0, 3), Square(10, 0, 2))
+
+        Dim result = Run(New RaldeLia.LORBEVANPolygonCoordinates, {input, Nothing, Nothing, "1", "false"})
+
+        Assert.Empty(Errors(result.Execute))
+        Dim written = Shapefile.ReadAllFeatures(input)
+        Assert.Equal({1.5, 11.0}, written.Select(Function(f) CDbl(f.Attributes("X_Centroid"))))
+        Assert.Equal({1.5, 1.0}, written.Select(Function(f) CDbl(f.Attributes("Y_Centroid"))))
+    End Sub
+
+    ' Unlicensed here; the work is tried behind that check.
+    <Fact>
+    Public Sub Ungenerate_WritesTheLinesInGenerateFormat()
+        Dim input = MakeShapefile("roads", Factory.CreateLineString({New Coordinate(0, 0), New Coordinate(3, 4)}))
+        Dim output = Path.Combine(Folder, "roads.txt")
+
+        Dim tool = New RaldeLia.LORBEVANUngenerate
+        Assert.False(CType(tool, ESRI.ArcGIS.Geoprocessing.IGPFunction).IsLicensed)
+        Dim result = Run(tool, {input, output, Nothing, "false"})
+
+        Assert.Empty(Errors(result.Execute))
+        Assert.Equal({"0", "0, 0", "3, 4", "END", "END"}, File.ReadAllLines(output))
+    End Sub
+
+    <Fact>
+    Public Sub SpiderDiagram_LinksEachPointToItsNearestCentre()
+        Dim points = MakeShapefile("shops", Pt(1, 0), Pt(9, 0), Pt(10, 3))
+        Dim centres = MakeShapefile("depots", Pt(0, 0), Pt(10, 0))
+        Dim output = Path.Combine(Folder, "spider.shp")
+
+        Dim result = Run(New RaldeLia.LORBEVANSpiderDiagram, {points, centres, output, Nothing})
+
+        Assert.Empty(Errors(result.Execute))
+        Dim lines = Shapefile.ReadAllFeatures(output)
+        Assert.Equal({1.0, 1.0, 3.0}, lines.Select(Function(f) CDbl(f.Attributes("LENGTH"))))
+        Assert.Equal({"f0", "f1", "f2"}, lines.Select(Function(f) CStr(f.Attributes("NAME"))))
+    End Sub
+
+    <Fact>
+    Public Sub SpiderLink_LinksEachFeatureToTheGuidePointOfItsId()
+        Dim guides = MakeShapefile("guides", Pt(0, 0), Pt(11, 100))
+        Dim survey = MakeShapefile("survey", Square(10, 0, 2), Square(10, 10, 2))
+        Dim output = Path.Combine(Folder, "links.shp")
+
+        Dim result = Run(New RaldeLia.LORBEVANSpiderLink, {guides, "NAME", survey, "NAME", output, "true", "true", Nothing})
+
+        Assert.Empty(Errors(result.Execute))
+        Dim lines = Shapefile.ReadAllFeatures(output)
+        Assert.Equal({10.0, 88.0}, lines.Select(Function(f) Math.Round(CDbl(f.Attributes("LENGTH")), 6)))
+    End Sub
+
+    <Fact>
+    Public Sub ExportToGoogleEarth_WritesAPlacemarkForEachPoint()
+        Dim input = MakeShapefile("wells", Pt(10.5, 45.25), Pt(-3, 51))
+        File.WriteAllText(Path.ChangeExtension(input, ".prj"), "GEOGCS[""GCS_WGS_1984"",DATUM[""D_WGS_1984"",SPHEROID[""WGS_1984"",6378137.0,298.257223563]],PRIMEM[""Greenwich"",0.0],UNIT[""Degree"",0.0174532925199433]]")
+        Dim output = Path.Combine(Folder, "wells.kml")
+
+        Dim result = Run(New RaldeLia.LORBEVANExportToGoogleEarth, {input, output, Nothing, "NAME"})
+
+        Assert.Empty(Errors(result.Execute))
+        Dim kml As New Xml.XmlDocument
+        kml.Load(output)
+        Dim ns As New Xml.XmlNamespaceManager(kml.NameTable)
+        ns.AddNamespace("k", "http://www.opengis.net/kml/2.2")
+        Dim placemarks = kml.SelectNodes("//k:Placemark", ns).Cast(Of Xml.XmlNode)()
+        Assert.Equal({"f0", "f1"}, placemarks.Select(Function(p) p.SelectSingleNode("k:name", ns).InnerText))
+        Assert.Equal({"10.5,45.25,0", "-3,51,0"}, placemarks.Select(Function(p) p.SelectSingleNode("k:Point/k:coordinates", ns).InnerText))
+    End Sub
+
+    <Fact>
+    Public Sub ReleaseLicense_FailsAsThereIsNoLicence()
+        Dim result = Run(New RaldeLia.LORBEVANReleaseLicense, {})
+
+        Assert.Single(Errors(result.Execute))
+    End Sub
+End Class
+End Namespace
