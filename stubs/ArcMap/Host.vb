@@ -7,12 +7,14 @@ Imports ESRI.ArcGIS.ADF.CATIDs
 Imports ESRI.ArcGIS.Carto
 Imports ESRI.ArcGIS.DataSourcesFile
 Imports ESRI.ArcGIS.Geodatabase
+Imports ESRI.ArcGIS.Geoprocessing
 Imports ESRI.ArcGIS.SystemUI
 
 Public Class Host
     Public ReadOnly Property Application() As New MxApplication
     Public ReadOnly Property Commands() As New List(Of ICommand)
     Public ReadOnly Property Bars() As New List(Of IMenuDef)
+    Public ReadOnly Property Factories() As New List(Of IGPFunctionFactory)
     ' The registered classes by class id, as the registry's CLSID keys hold them.
     Private ReadOnly m_classes As New Dictionary(Of Guid, Type)
 
@@ -68,7 +70,9 @@ Public Class Host
         For Each key In MxCommandBars.Registered
             Bars.Add(Create(key))
         Next
-        ' GPFunctionFactories.Registered: the geoprocessing factory's tools are listed here (later).
+        For Each key In GPFunctionFactories.Registered
+            Factories.Add(Create(key))
+        Next
     End Sub
 
     Private Function Create(ByVal key As String) As Object
@@ -103,5 +107,38 @@ Public Class Host
         If caption <> "" Then Return caption
         Dim progId = item.GetType().GetCustomAttributes(GetType(ProgIdAttribute), False)
         Return If(progId.Length > 0, DirectCast(progId(0), ProgIdAttribute).Value, item.GetType().FullName)
+    End Function
+    ''' <summary>The names of a factory's tools, in the order it lists them.</summary>
+    Public Shared Function ToolNames(ByVal factory As IGPFunctionFactory) As List(Of String)
+        Dim names As New List(Of String)
+        Dim list = factory.GetFunctionNames()
+        list.Reset()
+        Dim name = list.Next()
+        While name IsNot Nothing
+            names.Add(name.Name)
+            name = list.Next()
+        End While
+        Return names
+    End Function
+
+    '''
+    ''' Runs a factory's tool as the host does: only when the tool's IsLicensed says so, with its
+    ''' parameters given as text, validated, then executed. The messages say what happened.
+    ''' </summary>
+    Public Shared Function RunTool(ByVal factory As IGPFunctionFactory, ByVal name As String, ByVal values As IList(Of String)) As IGPMessages
+        Dim messages As New GPMessages
+        Dim tool = factory.GetFunction(name)
+        If Not tool.IsLicensed() Then
+            messages.AddError(1, name & " is not licensed.")
+            Return messages
+        End If
+        Dim parameters = tool.ParameterInfo
+        For i = 0 To Math.Min(values.Count, parameters.Count) - 1
+            CType(parameters.Element(i), IGPParameter).Value.SetAsText(values(i))
+        Next
+        Dim env As New GPEnvironmentManager
+        tool.Validate(parameters, True, env)
+        tool.Execute(parameters, Nothing, env, messages)
+        Return messages
     End Function
 End Class

@@ -3,6 +3,7 @@
 ' registered menus and toolbars with their items.
 Imports System.Reflection
 Imports ESRI.ArcGIS.ADF.BaseClasses
+Imports ESRI.ArcGIS.Geoprocessing
 Imports ESRI.ArcGIS.SystemUI
 
 Public Module Program
@@ -34,6 +35,15 @@ Public Class HostWindow
             layers.Items.Add(map.Layer(i).Name)
         Next
         Controls.Add(layers)
+
+        Dim toolbox As New ListBox With {.Dock = DockStyle.Right, .Width = 260}
+        For Each factory In loaded.Factories
+            For Each toolName In Host.ToolNames(factory)
+                toolbox.Items.Add(toolName)
+            Next
+            AddHandler toolbox.DoubleClick, Sub() RunTool(factory, CStr(toolbox.SelectedItem))
+        Next
+        Controls.Add(toolbox)
 
         Dim area As New FlowLayoutPanel With {.Dock = DockStyle.Top, .AutoSize = True}
         For Each cmd In loaded.Commands
@@ -75,6 +85,24 @@ Public Class HostWindow
         Controls.Add(menus)
         MainMenuStrip = menus
         ShowEnabled()
+    End Sub
+
+    ' Asks for each parameter's value, runs the tool as the host does and shows its messages.
+    Private Sub RunTool(ByVal factory As IGPFunctionFactory, ByVal name As String)
+        If name Is Nothing Then Return
+        Dim values As New List(Of String)
+        If factory.GetFunction(name).IsLicensed() Then
+            Dim parameters = factory.GetFunction(name).ParameterInfo
+            For i = 0 To parameters.Count - 1
+                values.Add(InputBox(CType(parameters.Element(i), IGPParameter).DisplayName, name))
+            Next
+        End If
+        Dim messages = Host.RunTool(factory, name, values)
+        Dim text As New Text.StringBuilder
+        For i = 0 To messages.Count - 1
+            text.AppendLine(messages.GetMessage(i).Description)
+        Next
+        MessageBox.Show(text.ToString(), name)
     End Sub
 
     Private Sub Press(ByVal cmd As ICommand)

@@ -1,9 +1,10 @@
 ' Working replacement for the core component etgw_100_92: the conversion runs of WGTEGeneralFR that the
 ' wizards call (ET_PolygonToPolylineRun, ET_PolylineToPointRun, ET_PolygonToPointRun, ET_ExportNodesRun,
-' ET_FillHolesRun, ET_FeaturesToEHPolygonRun, ET_FixGeometryRun): each finds the input layer by name in the map it is given and hands on to the
-' matching conversion of ETGW_Core (Conversions.vb), which writes the output shapefile. Each returns
-' True when the output was written, else False with the reason in its last (ByRef) argument; only
-' ET_FeaturesToEHPolygonRun answers the other way round, True when it failed, as its wizard reads it.
+' ET_FillHolesRun, ET_FeaturesToEHPolygonRun, ET_FixGeometryRun): each finds the input layer by name in
+' the map it is given and hands on to the matching conversion of ETGW_Core (Conversions.vb), which
+' writes the output shapefile. Each returns True when the output was written, else False with the
+' reason in its last (ByRef) argument; only ET_FeaturesToEHPolygonRun answers the other way round,
+' True when it failed, as its wizard reads it.
 Imports System.IO
 Imports ESRI.ArcGIS.Carto
 Imports ESRI.ArcGIS.Geodatabase

@@ -5,8 +5,9 @@
 ' map it is given (InputFor, GeneralizeRuns.vb, which deletes the output the wizard has had the user
 ' confirm to replace) and hands on to the matching operation of ETGW_Core (Overlay.vb); ClipIt, the
 ' clip of ETGW_Core, is the erase's overlay with the intersection in place of the difference; MergeAll
-' is Merge followed by Merge's append for further inputs. Each run
-' returns True when the output was written, else False with the reason in its message.
+' is Merge followed by Merge's append for further inputs; PointToPointZandM gives points Z and M values
+' from two fields. Each run returns True when the output was written, else False with the reason in its
+' message; ET_AppendLayersRun the other way round, as an HRESULT (its wizard shows success on False).
 Imports ESRI.ArcGIS.Carto
 Imports ESRI.ArcGIS.DataSourcesFile
 Imports ESRI.ArcGIS.Geodatabase

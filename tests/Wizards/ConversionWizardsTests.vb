@@ -55,7 +55,7 @@ Public Class ConversionWizardsTests
         Return Application.OpenForms.OfType(Of T)().Single()
     End Function
 
-    ' Chooses the layer and, through the save dialog, the output; then Next where the wizard has a second page.
+    ' Chooses the layer and, through the save dialog, the output.
     Private Sub Choose(ByVal layers As ComboBox, ByVal layer As String, ByVal browse As Button, ByVal output As String)
         layers.SelectedItem = layer
         Answering(Sub() browse.PerformClick(), output)

@@ -9,7 +9,7 @@ Namespace ESRI.ArcGIS.Carto
         ReadOnly Property SpatialReference() As ESRI.ArcGIS.Geometry.ISpatialReference
     End Interface
 
-    Public Class MapClass
+    Partial Public Class MapClass
         Implements IMap
 
         Private ReadOnly m_layers As New List(Of ILayer)

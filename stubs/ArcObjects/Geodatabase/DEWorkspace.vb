@@ -3,7 +3,13 @@
 ' folder of shapefiles).
 Namespace ESRI.ArcGIS.Geodatabase
     Public Class DEWorkspace
-        Implements IGPValue
+        Implements IGPValue, IDataElement
+
+        Public ReadOnly Property CatalogPath() As String Implements IDataElement.CatalogPath
+            Get
+                Return m_path
+            End Get
+        End Property
 
         Private m_path As String = ""
 

@@ -22,6 +22,9 @@ Namespace ESRI.ArcGIS.Geodatabase
         WriteOnly Property Precision_2() As Integer
         WriteOnly Property Scale_2() As Integer
         WriteOnly Property GeometryDef_2() As IGeometryDef
+        WriteOnly Property Editable_2() As Boolean
+        WriteOnly Property IsNullable_2() As Boolean
+        WriteOnly Property DefaultValue_2() As Object
     End Interface
 
     Public Class Field
@@ -31,6 +34,9 @@ Namespace ESRI.ArcGIS.Geodatabase
         Private m_type As esriFieldType
         Private m_length, m_precision, m_scale As Integer
         Private m_geometryDef As IGeometryDef
+        Private m_editable As Boolean = True
+        ''' <summary>Whether the field takes null values, and the value a new row starts with.</summary>
+        Public IsNullable As Boolean, DefaultValue As Object
 
         Public Property Name() As String Implements IField.Name, IFieldEdit.Name
             Get
@@ -51,7 +57,7 @@ Namespace ESRI.ArcGIS.Geodatabase
         ''' <summary>Whether the field's values can be edited: all but the object id and shape fields.</summary>
         Public ReadOnly Property Editable() As Boolean Implements IField.Editable
             Get
-                Return m_type <> esriFieldType.esriFieldTypeOID AndAlso m_type <> esriFieldType.esriFieldTypeGeometry
+                Return m_editable AndAlso m_type <> esriFieldType.esriFieldTypeOID AndAlso m_type <> esriFieldType.esriFieldTypeGeometry
             End Get
         End Property
         Public ReadOnly Property Length() As Integer Implements IField.Length
@@ -103,6 +109,21 @@ Namespace ESRI.ArcGIS.Geodatabase
         Public WriteOnly Property GeometryDef_2() As IGeometryDef Implements IFieldEdit.GeometryDef_2
             Set(ByVal value As IGeometryDef)
                 m_geometryDef = value
+            End Set
+        End Property
+        Public WriteOnly Property Editable_2() As Boolean Implements IFieldEdit.Editable_2
+            Set(ByVal value As Boolean)
+                m_editable = value
+            End Set
+        End Property
+        Public WriteOnly Property IsNullable_2() As Boolean Implements IFieldEdit.IsNullable_2
+            Set(ByVal value As Boolean)
+                IsNullable = value
+            End Set
+        End Property
+        Public WriteOnly Property DefaultValue_2() As Object Implements IFieldEdit.DefaultValue_2
+            Set(ByVal value As Object)
+                DefaultValue = value
             End Set
         End Property
 

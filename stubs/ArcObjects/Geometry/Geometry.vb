@@ -55,6 +55,22 @@ Namespace ESRI.ArcGIS.Geometry
                 Nts = New NetTopologySuite.Geometries.GeometryFactory().CreatePoint(New NetTopologySuite.Geometries.Coordinate(X, value))
             End Set
         End Property
+        Public Property Z() As Double Implements IPoint.Z
+            Get
+                Return If(Nts Is Nothing, Double.NaN, Nts.Coordinate.Z)
+            End Get
+            Set(ByVal value As Double)
+                Nts = New NetTopologySuite.Geometries.GeometryFactory().CreatePoint(New NetTopologySuite.Geometries.CoordinateZ(X, Y, value))
+            End Set
+        End Property
+        Public Sub PutCoords(ByVal x As Double, ByVal y As Double) Implements IPoint.PutCoords
+            Nts = New NetTopologySuite.Geometries.GeometryFactory().CreatePoint(New NetTopologySuite.Geometries.CoordinateZ(x, y, Z))
+        End Sub
+        Public ReadOnly Property IsEmpty() As Boolean Implements IPoint.IsEmpty
+            Get
+                Return Nts Is Nothing OrElse Nts.IsEmpty
+            End Get
+        End Property
         Public Sub ConstructAlong(ByVal curve As ICurve, ByVal extension As esriSegmentExtension, ByVal distance As Double, ByVal asRatio As Boolean) Implements IConstructPoint.ConstructAlong
             ConstructOffset(curve, extension, distance, asRatio, 0)
         End Sub

@@ -12,6 +12,7 @@ Namespace ESRI.ArcGIS.Geometry
         Inherits ISpatialReference
         ReadOnly Property FactoryCode() As Integer
         Sub SetFalseOriginAndUnits(ByVal falseX As Double, ByVal falseY As Double, ByVal xyUnits As Double)
+        Sub SetZDomain(ByVal minZ As Double, ByVal maxZ As Double)
     End Interface
 
     Public Class SpatialReference
@@ -47,6 +48,13 @@ Namespace ESRI.ArcGIS.Geometry
 
         Public Sub SetFalseOriginAndUnits(ByVal falseX As Double, ByVal falseY As Double, ByVal xyUnits As Double) Implements ISpatialReference2.SetFalseOriginAndUnits
             FalseOriginAndUnits = {falseX, falseY, xyUnits}
+        End Sub
+
+        ''' <summary>The lowest and highest Z value the spatial reference holds.</summary>
+        Public Property ZDomain() As Double()
+
+        Public Sub SetZDomain(ByVal minZ As Double, ByVal maxZ As Double) Implements ISpatialReference2.SetZDomain
+            ZDomain = {minZ, maxZ}
         End Sub
 
         ''' <summary>The coordinate system's name: the first quoted text of the well-known text.</summary>

@@ -11,14 +11,16 @@ Public Class MiscToolTests
     End Function
 
     <Fact>
-    Public Sub AttributeIndex_WritesTheFieldsValuesSortedWithTheirIds()
-        Dim input = MakeShapefile("parcels", Square(0, 0, 1), Square(5, 0, 1), Square(9, 0, 1))
+    Public Sub AttributeIndex_WritesTheFieldsValuesSortedDescendingWithTheirIds()
+        Dim input = MakeShapefile("parcels", Square(0, 0, 3), Square(5, 0, 1), Square(9, 0, 2))
+        Run(New RaldeLia.LORBEVANCalculate, {input, Nothing})
 
-        Dim result = Run(New RaldeLia.LORBEVANAttributeIndex, {input, "NAME", "true", "false"})
+        Dim result = Run(New RaldeLia.LORBEVANAttributeIndex, {input, "ETGWarein", "true", "false"})
 
+        Assert.Empty(Errors(result.Validate))
         Assert.Empty(Errors(result.Execute))
-        Dim lines = File.ReadAllLines(Path.ChangeExtension(input, ".NAME.atx"))
-        Assert.Equal({"f2", "f1", "f0"}, lines.Select(Function(l) l.Split(ControlChars.Tab)(0)))
+        Dim lines = File.ReadAllLines(Path.ChangeExtension(input, ".ETGWarein.atx"))
+        Assert.Equal({"9" & ControlChars.Tab & "0", "4" & ControlChars.Tab & "2", "1" & ControlChars.Tab & "1"}, lines)
     End Sub
 
     <Fact>
@@ -39,6 +41,7 @@ Public Class MiscToolTests
 
         Dim result = Run(New RaldeLia.LORBEVANSpatialIndex, {input})
 
+        Assert.Empty(Errors(result.Validate))
         Assert.Empty(Errors(result.Execute))
         Dim boxes = File.ReadAllLines(Path.ChangeExtension(input, ".sbn")).Select(Function(l) l.Split(ControlChars.Tab)(1)).OrderBy(Function(b) b)
         Assert.Equal({"0 0 1 1", "5 2 7 4"}, boxes)
@@ -97,8 +100,9 @@ Public Class MiscToolTests
 
         Dim tool = New RaldeLia.LORBEVANUngenerate
         Assert.False(CType(tool, ESRI.ArcGIS.Geoprocessing.IGPFunction).IsLicensed)
-        Dim result = Run(tool, {input, output, Nothing, "false"})
+        Dim result = Run(tool, {input, output, "C&COS", "false"})
 
+        Assert.Empty(Errors(result.Validate))
         Assert.Empty(Errors(result.Execute))
         Assert.Equal({"0", "0, 0", "3, 4", "END", "END"}, File.ReadAllLines(output))
     End Sub
@@ -111,6 +115,7 @@ Public Class MiscToolTests
 
         Dim result = Run(New RaldeLia.LORBEVANSpiderDiagram, {points, centres, output, Nothing})
 
+        Assert.Empty(Errors(result.Validate))
         Assert.Empty(Errors(result.Execute))
         Dim lines = Shapefile.ReadAllFeatures(output)
         Assert.Equal({1.0, 1.0, 3.0}, lines.Select(Function(f) CDbl(f.Attributes("LENGTH"))))
@@ -125,6 +130,7 @@ Public Class MiscToolTests
 
         Dim result = Run(New RaldeLia.LORBEVANSpiderLink, {guides, "NAME", survey, "NAME", output, "true", "true", Nothing})
 
+        Assert.Empty(Errors(result.Validate))
         Assert.Empty(Errors(result.Execute))
         Dim lines = Shapefile.ReadAllFeatures(output)
         Assert.Equal({10.0, 88.0}, lines.Select(Function(f) Math.Round(CDbl(f.Attributes("LENGTH")), 6)))
@@ -138,6 +144,7 @@ Public Class MiscToolTests
 
         Dim result = Run(New RaldeLia.LORBEVANExportToGoogleEarth, {input, output, Nothing, "NAME"})
 
+        Assert.Empty(Errors(result.Validate))
         Assert.Empty(Errors(result.Execute))
         Dim kml As New Xml.XmlDocument
         kml.Load(output)

@@ -1,0 +1,43 @@
+Imports ESRI.ArcGIS.ADF.CATIDs
+Imports ESRI.ArcGIS.Geoprocessing
+Imports ArcMap
+
+Namespace HostTests
+Public Class FactoryTests
+
+    ' The factory as the host finds it: registered with the extension, created by Load.
+    Private Shared Function StartedFactory() As IGPFunctionFactory
+        Dim h As New Host
+        h.Register(GetType(RaldeLia.LORBEVANFactory).Assembly)
+        h.Load()
+        Assert.Contains("HKEY_CLASSES_ROOT\CLSID\{88CFD6D9-325D-4FC9-8FBD-4887B006EB92}", GPFunctionFactories.Registered)
+        Return h.Factories.Single()
+    End Function
+
+    <Fact>
+    Public Sub Factory_ListsEveryToolAndCreatesEachByItsName()
+        Dim factory = StartedFactory()
+        Dim names = Host.ToolNames(factory)
+        Assert.Equal(108, names.Count)
+        Assert.Equal(names.Count, names.Distinct().Count())
+        Assert.Equal("ETCleanPolygon", names.First())
+        Assert.Equal("ReleaseLicense", names.Last())
+        For Each name In names
+            Assert.NotNull(factory.GetFunction(name))
+            Assert.Equal(name, factory.GetFunctionName(name).Name)
+        Next
+        Assert.IsType(Of RaldeLia.LORBEVANSplitPolylines)(factory.GetFunction("ETSplitPolyline"))
+        Assert.Null(factory.GetFunction("ETNoSuchTool"))
+    End Sub
+
+    <Fact>
+    Public Sub Host_RunsNoToolThatIsNotLicensed()
+        Dim factory = StartedFactory()
+        Dim output = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".shp")
+        Dim messages = Host.RunTool(factory, "ETConvexHull", {"towns", output})
+        Assert.Equal(1, messages.Count)
+        Assert.True(messages.GetMessage(0).IsError)
+        Assert.False(File.Exists(output))
+    End Sub
+End Class
+End Namespace

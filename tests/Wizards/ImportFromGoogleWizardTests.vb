@@ -1,0 +1,87 @@
+Imports NetTopologySuite.IO.Esri
+Imports ArcMap
+Imports GeoWizards
+Imports RaldeLia
+
+Namespace WizardTests
+' The import from Google wizard, opened from the launcher in the host, its file and output folder
+' chosen in their dialogs, run to Finish as a user would.
+Public Class ImportFromGoogleWizardTests
+    Implements IDisposable
+
+    Private ReadOnly m_folder As String = Path.Combine(Path.GetTempPath(), "kmlwizard_" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly m_directory As String = Environment.CurrentDirectory
+    Private ReadOnly m_launcher As UI_Wizard
+    Private ReadOnly m_host As New Host
+
+    Public Sub New()
+        Directory.CreateDirectory(m_folder)
+        m_host.Register(GetType(ETGWCommand).Assembly)
+        m_host.Load()
+        m_launcher = New UI_Wizard
+        m_launcher.Show()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        m_launcher.Dispose()
+        Environment.CurrentDirectory = m_directory
+        Directory.Delete(m_folder, True)
+    End Sub
+
+    ' Answers each modal window that opens while the press runs: the file dialog with the file's
+    ' path and Open, the folder dialog (opening at the current folder) with OK, any other with its close.
+    Private Shared Sub Answering(ByVal press As Action, Optional ByVal file As String = "")
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               Dim f = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Modal)
+                               If f Is Nothing Then Return
+                               Dim buttons = AllControls(f).OfType(Of Button)().ToList()
+                               Dim open = buttons.FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Open")
+                               Dim ok = buttons.FirstOrDefault(Function(b) b.Text.Replace("&", "") = "OK")
+                               If open IsNot Nothing Then
+                                   AllControls(f).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = file
+                                   f.BeginInvoke(New Action(AddressOf open.PerformClick))
+                               ElseIf ok IsNot Nothing AndAlso AllControls(f).OfType(Of TreeView)().Any() Then
+                                   f.BeginInvoke(New Action(AddressOf ok.PerformClick))
+                               Else
+                                   f.Close()
+                               End If
+                           End Sub
+        t.Start()
+        Try
+            press()
+        Finally
+            t.Stop()
+            t.Dispose()
+        End Try
+    End Sub
+
+    Private Shared Function AllControls(ByVal c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(AllControls(x)))
+    End Function
+
+    <Fact>
+    Public Sub Finish_ImportsThePlacemarksAndLoadsTheirLayersIntoTheMap()
+        Dim kml = Path.Combine(m_folder, "places.kml")
+        File.WriteAllText(kml, "<kml xmlns=""http://www.opengis.net/kml/2.2""><Document><name>Places</name>" &
+            "<Placemark><name>Hut</name><Point><coordinates>7,46,2000</coordinates></Point></Placemark></Document></kml>")
+        m_launcher.bndInout.PerformClick()
+        Dim row = m_launcher.dgvWizards.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(0).Value) = "ImportFromGoogleWizard")
+        m_launcher.dgvWizards.CurrentCell = row.Cells(0)
+        m_launcher.btnGo.PerformClick()
+        Using wiz = Application.OpenForms.OfType(Of ImportFromGoogleWizard)().Single()
+            Assert.False(wiz.Wizard1.btnFinish.Enabled)
+            Answering(Sub() wiz.cmdInput.PerformClick(), kml)
+            Environment.CurrentDirectory = m_folder
+            Answering(Sub() wiz.cmdResultShape.PerformClick())
+            Assert.True(wiz.Wizard1.btnFinish.Enabled)
+            wiz.chkLoad.Checked = True
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Dim hut = Shapefile.ReadAllFeatures(Path.Combine(m_folder, "Places.shp")).Single()
+        Assert.Equal("Hut", hut.Attributes("NAME"))
+        Assert.Equal(2000.0, hut.Geometry.Coordinate.Z)
+        Assert.Equal("Places", m_host.Application.MxDocument.FocusMap.Layer(0).Name)
+    End Sub
+End Class
+End Namespace
