@@ -154,10 +154,12 @@ Namespace etgw_100_92
         ''' both), turned by angle degrees counterclockwise from the perpendicular. units: the first
         ''' letter of the distance's unit, "K" kilometres (1000 map units); any other ("M": map units, or
         ''' miles, which the first letter cannot tell apart) map units. Each line has the route's
-        ''' attributes and STATION (its distance along the route).
+        ''' attributes and STATION (its distance along the route). A length above 0 (in the same unit)
+        ''' sets the lines' length on each side in place of offsetDistance.
         ''' </summary>
-        Public Function StationLines(ByVal routeClass As IFeatureClass, ByVal outPath As String, ByVal offsetDistance As Double, ByVal side As String, ByVal units As String, ByVal angle As Double, ByRef message As String) As IFeatureClass
+        Public Function StationLines(ByVal routeClass As IFeatureClass, ByVal outPath As String, ByVal offsetDistance As Double, ByVal side As String, ByVal units As String, ByVal angle As Double, ByRef message As String, Optional ByVal length As Double = 0) As IFeatureClass
             Dim size = offsetDistance * If(units = "K", 1000, 1)
+            Dim reach = If(length > 0, length * If(units = "K", 1000, 1), size)
             Return ConversionOutput.Run(routeClass, outPath, esriGeometryType.esriGeometryPolyline, {esriGeometryType.esriGeometryPolyline}, message,
                 Sub(output, feature, shape)
                     Dim indexed As New LocationIndexedLine(shape)
@@ -166,8 +168,8 @@ Namespace etgw_100_92
                         Dim place = lengths.ExtractPoint(station)
                         Dim segment = indexed.IndexOf(place).GetSegment(shape)
                         Dim across = segment.Angle + Math.PI / 2 + angle * Math.PI / 180
-                        Dim dx = Math.Cos(across) * size
-                        Dim dy = Math.Sin(across) * size
+                        Dim dx = Math.Cos(across) * reach
+                        Dim dy = Math.Sin(across) * reach
                         Dim left As New Nts.Coordinate(place.X + If(side = "RIGHT", 0, dx), place.Y + If(side = "RIGHT", 0, dy))
                         Dim right As New Nts.Coordinate(place.X - If(side = "LEFT", 0, dx), place.Y - If(side = "LEFT", 0, dy))
                         output.Add(feature, ConvFactory.CreateLineString({right, left}), station)
@@ -221,12 +223,12 @@ Namespace etgw_100_92
         ''' <summary>
         ''' Random points inside each polygon, with its attributes, no two of a polygon closer than
         ''' minDistance: as many as its field countField says (when named; fewer where no more fit),
-        ''' else as many as fit (a place is tried until 1000 tries in a row find no room).
+        ''' else count (none given: as many as fit; a place is tried until 1000 tries in a row find no room).
         ''' </summary>
-        Public Function RandomPointsInPolygon(ByVal polygonClass As IFeatureClass, ByVal outPath As String, ByVal countField As String, ByVal minDistance As Integer, ByRef message As String) As IFeatureClass
+        Public Function RandomPointsInPolygon(ByVal polygonClass As IFeatureClass, ByVal outPath As String, ByVal countField As String, ByVal minDistance As Integer, ByRef message As String, Optional ByVal count As Integer = Integer.MaxValue) As IFeatureClass
             Return ConversionOutput.Run(polygonClass, outPath, esriGeometryType.esriGeometryPoint, {esriGeometryType.esriGeometryPolygon}, message,
                 Sub(output, feature, shape)
-                    Dim wanted = If(String.IsNullOrEmpty(countField), Integer.MaxValue, CountFor(polygonClass, feature, countField, 0))
+                    Dim wanted = If(String.IsNullOrEmpty(countField), count, CountFor(polygonClass, feature, countField, 0))
                     Dim box = shape.EnvelopeInternal
                     Dim placed As New List(Of Nts.Point)
                     Dim misses = 0

@@ -208,8 +208,8 @@ Partial Public Class CogoInverseWizard
         Me.Close()
 
         ' pMxDoc and pMap are not used after this point, so releasing them after Close is fine.
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(pMxDoc)
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(pMap)
+        ComObjects.Release(pMxDoc)
+        ComObjects.Release(pMap)
 
     End Sub
 

@@ -86,9 +86,9 @@ Public Class LORBEVANImportFromGoogle
         ' The IsLicensed method indicates whether there is a valid license to use the function. 
 
         ETGW_Core = New etgw_100_92.ETGW_CoreClass
-        ' Any result other than 101 counts as licensed, and only 101 disables the tool. A new core
-        ' object is created on each call.
-        If ETGW_Core.ET_Torbi(552988) <> 101 Then
+        ' Only 101, the licensed code, enables the tool, as in the other tools. A new core object is
+        ' created on each call.
+        If ETGW_Core.ET_Torbi(552988) = 101 Then
             IGPFunction_IsLicensed = True
         Else
             IGPFunction_IsLicensed = False

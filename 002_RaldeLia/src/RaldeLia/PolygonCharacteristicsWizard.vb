@@ -1,6 +1,6 @@
 Namespace RaldeLia
 Public Class PolygonCharacteristicsWizard
-    Private locCat As CatalogHelper.CatalogItem
+    Private locCat As New CatalogHelper.CatalogItem
     Private wgteGen As etgw_100_92.WGTEGeneralFR
     Sub New()
         System.Windows.Forms.Application.DoEvents()

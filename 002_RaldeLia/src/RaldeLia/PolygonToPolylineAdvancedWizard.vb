@@ -12,7 +12,7 @@ Public Class PolygonToPolylineAdvancedWizard
     Private strApplication As String ' Application name
     Private dblFuzzyDefault As Double
     Private newShape As ETshapeDatapath
-    Private resultShape As ETshapeDatapath
+    Private resultShape As New ETshapeDatapath
     Private myUtilities As etgw_100_92.WGTEGeneralFR
 #End Region
 

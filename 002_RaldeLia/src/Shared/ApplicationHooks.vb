@@ -7,7 +7,35 @@ Partial Public NotInheritable Class clsGeneral
         End Get
     End Property
 End Class
+Partial Public NotInheritable Class AppGlobals
+    Public Shared ReadOnly Property ArcApplication As Object
+        Get
+            Return Global.RaldeLia.m_application
+        End Get
+    End Property
+End Class
+Partial Public NotInheritable Class modGlobalWizard
+    Public Shared ReadOnly Property g_application As Object
+        Get
+            Return Global.RaldeLia.m_application
+        End Get
+    End Property
+End Class
+Partial Public NotInheritable Class ETGlobals
+    Public Shared ReadOnly Property ArcMapApp As Object
+        Get
+            Return Global.RaldeLia.m_application
+        End Get
+    End Property
+End Class
 Namespace RaldeLia
+    Partial Public NotInheritable Class modToolsArc
+        Public Shared ReadOnly Property arcApp As Object
+            Get
+                Return Global.RaldeLia.m_application
+            End Get
+        End Property
+    End Class
     Partial Public NotInheritable Class [Module]
         Partial Public NotInheritable Class [Module]
             Public Shared ReadOnly Property thisApplication As Object

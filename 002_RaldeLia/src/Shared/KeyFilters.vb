@@ -46,6 +46,8 @@ Partial Public Module KeyFilters
     Public ReadOnly ValidateNumericKey As Func(Of Object, Object, Object, Boolean) = Function(box, key, negative) Global.RaldeLia.KeyFilter.Reject(box, key, CBool(negative))
     Public ReadOnly ValidTxtBox As Func(Of Object, Object, Object, Boolean) = Function(box, key, negative) Global.RaldeLia.KeyFilter.Reject(box, key, CBool(negative))
     Public ReadOnly ValValue As Func(Of Object, Object, Object, Boolean) = Function(box, key, negative) Global.RaldeLia.KeyFilter.Reject(box, key, CBool(negative))
+    ''' <summary>The key code of F1 under its Visual Basic 6 name.</summary>
+    Public Const vbKeyF1 As Keys = Keys.F1
 End Module
 Partial Public NotInheritable Class analystools
     Public Shared ReadOnly TolKeyPress As Func(Of Object, Object, Object, Boolean) = Function(box, key, negative) Global.RaldeLia.KeyFilter.Reject(box, key, CBool(negative))

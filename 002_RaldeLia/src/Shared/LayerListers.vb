@@ -2,6 +2,7 @@
 ' spatial reference, each a delegate to RaldeLia.MapLayers. A lister whose wizard fixes the geometry
 ' (its argument being a text or a variable the wizard does not ship) passes that geometry.
 Partial Public Module LayerListers
+    Public ReadOnly pColNames As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(ESRI.ArcGIS.Geometry.esriGeometryType.esriGeometryPoint)
     Public ReadOnly cArcGisLayers As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(filter)
     Public ReadOnly cf_GetLayerNames As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(filter)
     Public ReadOnly cf_GetSpatialReferenceUnits As Func(Of Object, String) = AddressOf Global.RaldeLia.MapLayers.UnitName
@@ -128,6 +129,7 @@ Partial Public NotInheritable Class clsGP
     Public Shared ReadOnly ET_GetLayers As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(filter)
 End Class
 Partial Public NotInheritable Class ClsMainMapFunctions
+    Public Shared ReadOnly FillCollListRaster As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names("point,polyline,polygon")
     Public Shared ReadOnly pGetPointerToFeatureLayer As Func(Of Object, ESRI.ArcGIS.Carto.IFeatureLayer) = AddressOf Global.RaldeLia.MapLayers.Find
 End Class
 Partial Public NotInheritable Class ClsMap
@@ -177,8 +179,12 @@ Partial Public NotInheritable Class GisUtility
     Public Shared ReadOnly LoadLayerDefinitions As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(ESRI.ArcGIS.Geometry.esriGeometryType.esriGeometryPolyline)
 End Class
 Partial Public NotInheritable Class LayerFunctions
+    Public Shared ReadOnly SplitToCollection As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(filter)
     Public Shared ReadOnly GetFeatureLayer As Func(Of Object, ESRI.ArcGIS.Carto.IFeatureLayer) = AddressOf Global.RaldeLia.MapLayers.Find
-    Public Shared ReadOnly GetLayerNames As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(ESRI.ArcGIS.Geometry.esriGeometryType.esriGeometryPoint)
+    Public Shared ReadOnly GetLayerNames As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(filter)
+End Class
+Partial Public NotInheritable Class ETGClassFunctions
+    Public Shared ReadOnly InitETGClasses As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(ESRI.ArcGIS.Geometry.esriGeometryType.esriGeometryPoint)
 End Class
 Partial Public NotInheritable Class LayerHelper
     Public Shared ReadOnly GetLayersByType As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(filter)
@@ -188,7 +194,7 @@ Partial Public NotInheritable Class LayerModule
 End Class
 Partial Public NotInheritable Class LayerUtil
     Public Shared ReadOnly getLayerByName As Func(Of Object, ESRI.ArcGIS.Carto.IFeatureLayer) = AddressOf Global.RaldeLia.MapLayers.Find
-    Public Shared ReadOnly getPointLayerAll As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(ESRI.ArcGIS.Geometry.esriGeometryType.esriGeometryPoint)
+    Public Shared ReadOnly getPointLayerAll As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(filter)
 End Class
 Partial Public NotInheritable Class LayerUtils
     Public Shared ReadOnly GetFeatureLayer As Func(Of Object, ESRI.ArcGIS.Carto.IFeatureLayer) = AddressOf Global.RaldeLia.MapLayers.Find
@@ -210,10 +216,12 @@ Partial Public NotInheritable Class ModGeneral
 End Class
 Partial Public NotInheritable Class modGeodatabase
     Public Shared ReadOnly UnitName As Func(Of Object, String) = AddressOf Global.RaldeLia.MapLayers.UnitName
+    Public Shared ReadOnly IsGeographic As Func(Of Object, Boolean) = Function(fc) TypeOf CType(fc, ESRI.ArcGIS.Geodatabase.IGeoDataset).SpatialReference Is ESRI.ArcGIS.Geometry.IGeographicCoordinateSystem
+    Public Shared ReadOnly IsProjected As Func(Of Object, Boolean) = Function(fc) TypeOf CType(fc, ESRI.ArcGIS.Geodatabase.IGeoDataset).SpatialReference Is ESRI.ArcGIS.Geometry.IProjectedCoordinateSystem
 End Class
 Partial Public NotInheritable Class modGISFrameWork
     Public Shared ReadOnly fcCollectionFromMapPolyLine As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(ESRI.ArcGIS.Geometry.esriGeometryType.esriGeometryPolyline)
-    Public Shared ReadOnly fcCollectionFromMapPolyOnly As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(ESRI.ArcGIS.Geometry.esriGeometryType.esriGeometryPolygon)
+    Public Shared ReadOnly fcCollectionFromMapPolyOnly As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(ESRI.ArcGIS.Geometry.esriGeometryType.esriGeometryPoint)
     Public Shared ReadOnly fclGetFeatureLayerByName As Func(Of Object, ESRI.ArcGIS.Carto.IFeatureLayer) = AddressOf Global.RaldeLia.MapLayers.Find
 End Class
 Partial Public NotInheritable Class modLayers
@@ -265,7 +273,7 @@ Partial Public NotInheritable Class Utilities
         Public Shared ReadOnly GetMapUnitsAbbreviation As Func(Of Object, String) = AddressOf Global.RaldeLia.MapLayers.UnitName
     End Class
     Partial Public NotInheritable Class LayerFunctions
-        Public Shared ReadOnly GetFeatureLayersOfTOC As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(ESRI.ArcGIS.Geometry.esriGeometryType.esriGeometryPolyline)
+        Public Shared ReadOnly GetFeatureLayersOfTOC As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(filter)
         Public Shared ReadOnly GetLayerFromCombo As Func(Of Object, ESRI.ArcGIS.Carto.IFeatureLayer) = AddressOf Global.RaldeLia.MapLayers.Find
     End Class
 End Class

@@ -65,6 +65,7 @@ Partial Public Module OutputDatasets
     Public ReadOnly fDeleteExisting As Func(Of Object, Object, Object, Boolean) = Function(path, name, category) Global.RaldeLia.OutputDataset.Delete(path, name, category)
     Public ReadOnly FeatureClassExists As Func(Of Object, Object, Object, Boolean) = Function(path, name, category) Global.RaldeLia.OutputDataset.Exists(path, name, category)
     Public ReadOnly FileExists As Func(Of Object, Object, Object, Boolean) = Function(path, name, category) Global.RaldeLia.OutputDataset.Exists(path, name, category)
+    Public ReadOnly pFunk_IsWriteable As Func(Of Object, Object, Object, Boolean) = Function(path, name, category) Global.RaldeLia.OutputDataset.Exists(path, name, category)
     Public ReadOnly FileExistsCat As Func(Of Object, Object, Object, Boolean) = Function(path, name, category) Global.RaldeLia.OutputDataset.Exists(path, name, category)
     Public ReadOnly FileOrPGDBExists As Func(Of Object, Object, Object, Boolean) = Function(path, name, category) Global.RaldeLia.OutputDataset.Exists(path, name, category)
     Public Function FindFeatureClassByString(Of T As {Global.RaldeLia.OutputDataset, New})(ByVal title As Object, ByRef record As T, ByVal owner As Object) As Boolean
@@ -121,7 +122,9 @@ Partial Public Module OutputDatasets
     End Function
     Public ReadOnly isFCExist As Func(Of Object, Object, Object, Boolean) = Function(path, name, category) Global.RaldeLia.OutputDataset.Exists(path, name, category)
     Public ReadOnly IsFileGDBFeatureClassExisting As Func(Of Object, Object, Object, Boolean) = Function(path, name, category) Global.RaldeLia.OutputDataset.Exists(path, name, category)
+    Public ReadOnly ExistLayer_showerror As Func(Of Object, Object, Object, Boolean) = Function(path, name, category) Global.RaldeLia.OutputDataset.Delete(path, name, category)
     Public ReadOnly lDeleteTable As Func(Of Object, Object, Object, Boolean) = Function(path, name, category) Global.RaldeLia.OutputDataset.Delete(path, name, category)
+    Public ReadOnly CheckMandatoryFields As Func(Of Object, Object, Object, Boolean) = Function(path, name, category) Global.RaldeLia.OutputDataset.Delete(path, name, category)
     Public Function ListOutObjects(Of T As {Global.RaldeLia.OutputDataset, New})(ByVal title As Object, ByRef record As T, ByVal owner As Object) As Boolean
         Return Global.RaldeLia.OutputDataset.Choose(CStr(title), record, owner)
     End Function
@@ -392,12 +395,20 @@ End Class
 Partial Public NotInheritable Class modShapefile
     Public Shared ReadOnly Exists As Func(Of Object, Object, Object, Boolean) = Function(path, name, category) Global.RaldeLia.OutputDataset.Exists(path, name, category)
 End Class
-Partial Public NotInheritable Class Module1
-    Public Shared ReadOnly DeleteFeatureClass As Func(Of Object, Object, Object, Boolean) = Function(path, name, category) Global.RaldeLia.OutputDataset.Delete(path, name, category)
-    Public Shared Function ETSaveFeatureClassDlg(Of T As {Global.RaldeLia.OutputDataset, New})(ByVal title As Object, ByRef record As T, ByVal owner As Object) As Boolean
-        Return Global.RaldeLia.OutputDataset.Choose(CStr(title), record, owner)
-    End Function
-End Class
+Namespace RaldeLia
+    ' StationPointsWizard reaches this as RaldeLia.Module1 (with the application as pApp).
+    Partial Public NotInheritable Class Module1
+        Public Shared ReadOnly DeleteFeatureClass As Func(Of Object, Object, Object, Boolean) = Function(path, name, category) Global.RaldeLia.OutputDataset.Delete(path, name, category)
+        Public Shared Function ETSaveFeatureClassDlg(Of T As {Global.RaldeLia.OutputDataset, New})(ByVal title As Object, ByRef record As T, ByVal owner As Object) As Boolean
+            Return Global.RaldeLia.OutputDataset.Choose(CStr(title), record, owner)
+        End Function
+        Public Shared ReadOnly Property pApp As Object
+            Get
+                Return Global.RaldeLia.m_application
+            End Get
+        End Property
+    End Class
+End Namespace
 Partial Public NotInheritable Class ModuleMain
     Public Class OutputInfo : Inherits Global.RaldeLia.OutputDataset : End Class
 End Class
@@ -422,6 +433,11 @@ Partial Public NotInheritable Class Utilities
         Return Global.RaldeLia.OutputDataset.Choose(CStr(title), record, owner)
     End Function
     Partial Public NotInheritable Class WizardFunctions
+        Public Shared ReadOnly Property ThisApplication As Object
+            Get
+                Return Global.RaldeLia.m_application
+            End Get
+        End Property
         Public Shared ReadOnly DeleteDataset As Func(Of Object, Object, Object, Boolean) = Function(path, name, category) Global.RaldeLia.OutputDataset.Delete(path, name, category)
         Public Shared Function FileFormat(Of T As {Global.RaldeLia.OutputDataset, New})(ByVal title As Object, ByRef record As T, ByVal owner As Object) As Boolean
             Return Global.RaldeLia.OutputDataset.Choose(CStr(title), record, owner)

@@ -25,11 +25,33 @@ Namespace RaldeLia
             Dim value As Double
             Return Double.TryParse(text, value) AndAlso value >= 0
         End Function
+
+        Public ReadOnly getFeatureClassMeasure As Func(Of IFeatureClass, Double) = AddressOf FuzzyTolerance
+        Public ReadOnly ValidWorkspace As FuzzyCheck = AddressOf FuzzyToleranceOK
+        Public ReadOnly checkinputparam As FuzzyCheck = AddressOf FuzzyToleranceOK
+        Public ReadOnly fTolerance As Func(Of IFeatureClass, Double) = AddressOf FuzzyTolerance
+        Public ReadOnly cf_CalculateDefaultFuzzyFactor As Func(Of IFeatureClass, Double) = AddressOf FuzzyTolerance
+        Public ReadOnly fCheckTolerance As FuzzyCheck = AddressOf FuzzyToleranceOK
+        Public Delegate Function FuzzyCheck(ByVal layerName As String, ByVal text As String, ByRef message As String) As Boolean
+
+        ''' <summary>The default fuzzy tolerance of a class, or of the class of the map's layer of that name.</summary>
+        Public Function fuzzytol_mu(ByVal layer As Object) As Double
+            If TypeOf layer Is String Then layer = MapLayers.Find(layer).FeatureClass
+            Return FuzzyTolerance(CType(layer, IFeatureClass))
+        End Function
     End Module
 End Namespace
 
 Partial Public NotInheritable Class GeoUtils
     Public Shared ReadOnly GetDefaultTolerance As Func(Of ESRI.ArcGIS.Geodatabase.IFeatureClass, Double) = AddressOf Global.RaldeLia.LayerMeasures.DefaultTolerance
+End Class
+Partial Public NotInheritable Class SystemFunctions
+    Public Shared ReadOnly GetXYTol_IFC As Func(Of ESRI.ArcGIS.Geodatabase.IFeatureClass, Double) = AddressOf Global.RaldeLia.LayerMeasures.DefaultTolerance
+End Class
+Partial Public NotInheritable Class ETGlobals
+    Public Shared Function FuzzyToleranceTest(ByVal layerName As String, ByVal text As String, ByRef message As String) As Boolean
+        Return Global.RaldeLia.FuzzyToleranceOK(layerName, text, message)
+    End Function
 End Class
 
 ' SplitByAttributesWizard's layer filter (every vector layer: no geometry named) and the categories of

@@ -90,6 +90,9 @@ End Class
 Public Class frmOuterProgress : Inherits Global.RaldeLia.WizardReport
     Public ReadOnly Property labAction As TextBox = Box
 End Class
+Public Class GP_Result : Inherits Global.RaldeLia.WizardReport
+    Public ReadOnly Property lblResult As TextBox = Box
+End Class
 Public Class frmReport : Inherits Global.RaldeLia.WizardReport
     Public ReadOnly Property Label1 As TextBox = Box
     Public ReadOnly Property txtReport As TextBox = Box

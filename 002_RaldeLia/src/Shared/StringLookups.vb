@@ -1158,8 +1158,13 @@ Namespace RaldeLia
         Public Shared ReadOnly Property R3912 As String = Global.RaldeLia.ResourceText.GetText("R3912")
         Public Shared ReadOnly Property R3913 As String = Global.RaldeLia.ResourceText.GetText("R3913")
         Public Shared ReadOnly Property R3914 As String = Global.RaldeLia.ResourceText.GetText("R3914")
+        Public Shared ReadOnly Property R3915 As String = Global.RaldeLia.ResourceText.GetText("R3915")
         Public Shared ReadOnly Property R3916 As String = Global.RaldeLia.ResourceText.GetText("R3916")
         Public Shared ReadOnly Property R3917 As String = Global.RaldeLia.ResourceText.GetText("R3917")
+        Public Shared ReadOnly Property R3918 As String = Global.RaldeLia.ResourceText.GetText("R3918")
+    End Class
+    Partial Public NotInheritable Class PointOnPolyline
+        Public Shared ReadOnly Property myPLSProjExtension As String = Global.RaldeLia.ResourceText.GetText("myPLSProjExtension")
     End Class
     Partial Public NotInheritable Class etCode
         Public Shared ReadOnly Property LORBEVANPointGridOrg As String = Global.RaldeLia.ResourceText.GetText("LORBEVANPointGridOrg")
@@ -1291,6 +1296,10 @@ End Class
 Namespace RaldeLia
     ' Two files read their texts under names that another file's container takes in the namespace
     ' (LocalizeString.GetString, ET_Lang.Instance): these live in their own class's scope.
+    Partial Class SnapPolylineWizard
+        Private Shared ReadOnly Property LogFile As String = Global.RaldeLia.ResourceText.GetText("LogFile")
+    End Class
+
     Partial Class InterpolateContoursWizard
         Private Shared ReadOnly LocalizeString As Func(Of Object, String) = AddressOf Global.RaldeLia.ResourceText.GetText
     End Class

@@ -1,5 +1,5 @@
 ' Stand-in for the host's ESRI.ArcGIS.Geometry.Envelope: a rectangle over the NetTopologySuite
-' envelope it is made from (a feature class's extent).
+' envelope it is made from (a feature class's extent), widened in place by Union.
 Namespace ESRI.ArcGIS.Geometry
     Public Class Envelope
         Implements IEnvelope
@@ -51,5 +51,12 @@ Namespace ESRI.ArcGIS.Geometry
                 Return m_box.MaxY
             End Get
         End Property
+
+        Public Sub Union(ByVal other As IEnvelope) Implements IEnvelope.Union
+            If Not other.IsEmpty Then m_box.ExpandToInclude(New NetTopologySuite.Geometries.Envelope(other.XMin, other.XMax, other.YMin, other.YMax))
+        End Sub
+
+        Public Sub Project(ByVal spatialReference As ISpatialReference) Implements IEnvelope.Project
+        End Sub
     End Class
 End Namespace

@@ -1,5 +1,6 @@
 ' Stand-in for the host's ESRI.ArcGIS.Geometry.IEnvelope, a rectangle of a map (kept by the extent
-' field of the a.ah dialog): its width and height.
+' field of the a.ah dialog): its width and height; Union widens it to hold another; Project keeps its
+' coordinates, as the stand-in has no projection engine (a map's layers share one coordinate system).
 Namespace ESRI.ArcGIS.Geometry
     Public Interface IEnvelope
         ReadOnly Property Width() As Double
@@ -9,5 +10,7 @@ Namespace ESRI.ArcGIS.Geometry
         ReadOnly Property YMin() As Double
         ReadOnly Property XMax() As Double
         ReadOnly Property YMax() As Double
+        Sub Union(ByVal other As IEnvelope)
+        Sub Project(ByVal spatialReference As ISpatialReference)
     End Interface
 End Namespace

@@ -6,6 +6,9 @@ Imports System.Text.RegularExpressions
 Namespace ESRI.ArcGIS.Geometry
     Public Interface ISpatialReference
         ReadOnly Property Name() As String
+        ReadOnly Property HasXYPrecision() As Boolean
+        ReadOnly Property HasZPrecision() As Boolean
+        ReadOnly Property HasMPrecision() As Boolean
     End Interface
 
     Public Interface ISpatialReference2
@@ -49,6 +52,27 @@ Namespace ESRI.ArcGIS.Geometry
         Public Sub SetFalseOriginAndUnits(ByVal falseX As Double, ByVal falseY As Double, ByVal xyUnits As Double) Implements ISpatialReference2.SetFalseOriginAndUnits
             FalseOriginAndUnits = {falseX, falseY, xyUnits}
         End Sub
+
+        ''' <summary>True once the XY units are set (SetFalseOriginAndUnits).</summary>
+        Public ReadOnly Property HasXYPrecision() As Boolean Implements ISpatialReference.HasXYPrecision
+            Get
+                Return FalseOriginAndUnits IsNot Nothing
+            End Get
+        End Property
+
+        ''' <summary>True once the Z domain is set (SetZDomain).</summary>
+        Public ReadOnly Property HasZPrecision() As Boolean Implements ISpatialReference.HasZPrecision
+            Get
+                Return ZDomain IsNot Nothing
+            End Get
+        End Property
+
+        ''' <summary>False: the stand-in keeps no M domain.</summary>
+        Public ReadOnly Property HasMPrecision() As Boolean Implements ISpatialReference.HasMPrecision
+            Get
+                Return False
+            End Get
+        End Property
 
         ''' <summary>The lowest and highest Z value the spatial reference holds.</summary>
         Public Property ZDomain() As Double()

@@ -15,10 +15,11 @@ Public Class ImportFromGoogleTests
         "<Placemark><name>Lake</name><Polygon><outerBoundaryIs><LinearRing><coordinates>0,0 0,2 2,2 2,0 0,0</coordinates></LinearRing></outerBoundaryIs></Polygon></Placemark>" &
         "</Document></kml>"
 
-    ' Validate, then Execute, as the host calls them once the tool's licence check has passed.
+    ' Validate, then Execute, called here behind the tool's licence check, which is off.
     <Fact>
     Public Sub Execute_ImportsEachPlacemarkIntoAShapefileOfItsShapeWithItsNameAndData()
         Dim tool As IGPFunction = New RaldeLia.LORBEVANImportFromGoogle
+        Assert.False(tool.IsLicensed())
         Dim input = Path.Combine(Folder, "trails.kml")
         File.WriteAllText(input, Kml)
 

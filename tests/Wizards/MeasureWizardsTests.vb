@@ -1,0 +1,309 @@
+Imports NetTopologySuite.Geometries
+Imports NetTopologySuite.IO.Esri
+Imports Nts = NetTopologySuite.Features
+Imports ArcMap
+Imports GeoWizards
+Imports RaldeLia
+
+Namespace WizardTests
+' The measure wizards, each opened from the launcher in the host started on point and polyline
+' shapefiles, run to Finish as a user would.
+Public Class MeasureWizardsTests
+    Implements IDisposable
+
+    Private ReadOnly m_folder As String = Path.Combine(Path.GetTempPath(), "measurewizard_" & Guid.NewGuid().ToString("N"))
+    Private Shared ReadOnly Factory As New GeometryFactory
+    Private ReadOnly m_launcher As UI_Wizard
+
+    ' stops: (0,0), (3,4), (20,0), ID 1 to 3 (object ids 0 to 2); roads: the line from (0,1) to (30,1);
+    ' lots: the square 0..10. Each feature's N is twice its ID. roads has a projected coordinate system.
+    Public Sub New()
+        Directory.CreateDirectory(m_folder)
+        Write("stops", {P(0, 0), P(3, 4), P(20, 0)})
+        Write("roads", {Factory.CreateLineString({New Coordinate(0, 1), New Coordinate(30, 1)})})
+        Write("lots", {Factory.CreatePolygon({New Coordinate(0, 0), New Coordinate(10, 0), New Coordinate(10, 10), New Coordinate(0, 10), New Coordinate(0, 0)})})
+        File.WriteAllText(Path.Combine(m_folder, "roads.prj"), "PROJCS[""WGS_1984_UTM_Zone_33N"",GEOGCS[""GCS_WGS_1984"",DATUM[""D_WGS_1984"",SPHEROID[""WGS_1984"",6378137.0,298.257223563]],PRIMEM[""Greenwich"",0.0],UNIT[""Degree"",0.0174532925199433]],PROJECTION[""Transverse_Mercator""],UNIT[""Meter"",1.0]]")
+        Dim h As New Host
+        For Each name In {"stops", "roads", "lots"}
+            h.AddShapefile(Path.Combine(m_folder, name & ".shp"))
+        Next
+        h.Register(GetType(ETGWCommand).Assembly)
+        h.Load()
+        m_launcher = New UI_Wizard
+        m_launcher.Show()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        m_launcher.Dispose()
+        Directory.Delete(m_folder, True)
+    End Sub
+
+    Private Shared Function P(ByVal x As Double, ByVal y As Double) As Geometry
+        Return Factory.CreatePoint(New Coordinate(x, y))
+    End Function
+
+    Private Sub Write(ByVal name As String, ByVal shapes As Geometry())
+        Shapefile.WriteAllFeatures(shapes.Select(Function(g, i) New Nts.Feature(g, New Nts.AttributesTable From {{"ID", i + 1}, {"N", 2 * (i + 1)}})), Path.Combine(m_folder, name & ".shp"))
+    End Sub
+
+    ' The wizard as the launcher opens it: its band pressed, its row chosen, Go.
+    Private Function Open(Of T As Form)(ByVal band As Button) As T
+        band.PerformClick()
+        Dim row = m_launcher.dgvWizards.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(0).Value) = GetType(T).Name)
+        m_launcher.dgvWizards.CurrentCell = row.Cells(0)
+        m_launcher.btnGo.PerformClick()
+        Return Application.OpenForms.OfType(Of T)().Single()
+    End Function
+
+    ' Answers each modal window that opens while the press runs: a question with Yes (OK: Mono's
+    ' question whether to replace a file), the save dialog with the file name, any other (the report)
+    ' with its close.
+    Private Sub Answering(ByVal press As Action, Optional ByVal saveAs As String = "")
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               Dim f = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Modal)
+                               If f Is Nothing Then Return
+                               Dim save = AllControls(f).OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Save")
+                               Dim yes = AllControls(f).OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes" OrElse (f.GetType().Name = "MessageBoxForm" AndAlso b.Text = "OK"))
+                               If yes IsNot Nothing Then
+                                   yes.PerformClick()
+                               ElseIf save IsNot Nothing Then
+                                   AllControls(f).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = saveAs
+                                   f.BeginInvoke(New Action(AddressOf save.PerformClick))
+                               Else
+                                   f.Close()
+                               End If
+                           End Sub
+        t.Start()
+        Try
+            press()
+        Finally
+            t.Stop()
+            t.Dispose()
+        End Try
+    End Sub
+
+    Private Shared Function AllControls(ByVal c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(AllControls(x)))
+    End Function
+
+    <Fact>
+    Public Sub PointDistance_FromTheLauncher_PairsThePointsWithinTheTolerance()
+        Dim output = Path.Combine(m_folder, "pairs.shp")
+        Using wiz = Open(Of PointDistanceWizard)(m_launcher.bndPoints)
+            wiz.cmbLay.SelectedItem = "stops"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), output)
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.cmbLay1.SelectedItem = "stops"
+            wiz.txtTolerance.Text = "6"
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Dim pairs = Shapefile.ReadAllFeatures(output)
+        Assert.Equal({"0-1", "1-0"}, pairs.Select(Function(f) f.Attributes("FROM_ID").ToString() & "-" & f.Attributes("NEAR_FID").ToString()))
+        Assert.All(pairs, Sub(f) Assert.Equal(5.0, CDbl(f.Attributes("NEAR_DIST")), 6))
+    End Sub
+
+    ' An output chosen to replace a dataset that exists stops the run: the path is cleared, the
+    ' wizard stays open and the dataset is left as it was.
+    <Fact>
+    Public Sub PointDistance_ReplacingAnExistingOutput_StopsWithThePathCleared()
+        Dim output = Path.Combine(m_folder, "roads.shp")
+        Using wiz = Open(Of PointDistanceWizard)(m_launcher.bndPoints)
+            wiz.cmbLay.SelectedItem = "stops"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), output)
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.cmbLay1.SelectedItem = "stops"
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+            Assert.Equal("", wiz.txtResult.Text)
+            Assert.False(wiz.IsDisposed)
+        End Using
+        Assert.Equal(30.0, Shapefile.ReadAllGeometries(output).Single().Length, 6)
+    End Sub
+
+    <Fact>
+    Public Sub PointAngleAndPosition_FromTheLauncher_GivesTheSideOfTheNearestLine()
+        Dim output = Path.Combine(m_folder, "sides.shp")
+        Using wiz = Open(Of PointAngleAndPositionWizard)(m_launcher.bndPoints)
+            wiz.cmbLay.SelectedItem = "stops"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), output)
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.cmbLay1.SelectedItem = "roads"
+            wiz.txtTolerance.Text = "2"
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Dim sides = Shapefile.ReadAllFeatures(output)
+        Assert.Equal({"1 RIGHT", "3 RIGHT"}, sides.Select(Function(f) f.Attributes("ID").ToString() & " " & CStr(f.Attributes("POSITION"))))
+        Assert.All(sides, Sub(f) Assert.Equal(0.0, CDbl(f.Attributes("ANGLE")), 6))
+    End Sub
+
+    <Fact>
+    Public Sub MeasurePoints_FromTheLauncher_MeasuresThePointsNearTheLine()
+        Dim output = Path.Combine(m_folder, "measured.shp")
+        Using wiz = Open(Of MeasurePointsWizard)(m_launcher.bndPoints)
+            wiz.cmbLay.SelectedItem = "stops"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), output)
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.cmbLay1.SelectedItem = "roads"
+            wiz.txtTolerance.Text = "2"
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Dim measured = Shapefile.ReadAllFeatures(output)
+        Assert.Equal({1, 3}, measured.Select(Function(f) CInt(f.Attributes("ID"))))
+        Assert.Equal({0.0, 20.0}, measured.Select(Function(f) CDbl(f.Attributes("MEASURE"))))
+    End Sub
+
+    ' Finish stays off while no tolerance is given.
+    <Fact>
+    Public Sub MeasurePoints_NoTolerance_TurnsFinishOff()
+        Using wiz = Open(Of MeasurePointsWizard)(m_launcher.bndPoints)
+            wiz.cmbLay.SelectedItem = "stops"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), Path.Combine(m_folder, "m.shp"))
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.cmbLay1.SelectedItem = "roads"
+            Assert.True(wiz.Wizard1.CurrentPage.FinishEnabled)
+            wiz.txtTolerance.Text = ""
+            Assert.False(wiz.Wizard1.CurrentPage.FinishEnabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RandomPointsOnPolyline_FromTheLauncher_PlacesTheCountOnTheLine()
+        Dim output = Path.Combine(m_folder, "random.shp")
+        Using wiz = Open(Of RandomPointsOnPolylineWizard)(m_launcher.bndPolylines)
+            wiz.cmbLay.SelectedItem = "roads"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), output)
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.txtNumPoints.Text = "3"
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Dim points = Shapefile.ReadAllGeometries(output)
+        Assert.Equal(3, points.Length)
+        Assert.All(points, Sub(g) Assert.Equal(1.0, g.Coordinate.Y, 6))
+    End Sub
+
+    ' The count read from a field of each polygon, no two points closer than the distance given.
+    <Fact>
+    Public Sub RandomPointsInPolygons_CountFromAField_PlacesThatManyApart()
+        Dim output = Path.Combine(m_folder, "inside.shp")
+        Using wiz = Open(Of RandomPointsInPolygonsWizard)(m_launcher.bndPolygons)
+            wiz.cmbLay.SelectedItem = "lots"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), output)
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.lstFields.SelectedItem = "N"
+            wiz.chkNumField.Checked = True
+            wiz.txtMax.Text = "1"
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Dim points = Shapefile.ReadAllGeometries(output)
+        Assert.Equal(2, points.Length)
+        Assert.True(points(0).Distance(points(1)) >= 1)
+        Assert.All(points, Sub(g) Assert.True(g.Coordinate.X > 0 AndAlso g.Coordinate.X < 10 AndAlso g.Coordinate.Y > 0 AndAlso g.Coordinate.Y < 10))
+    End Sub
+
+    <Fact>
+    Public Sub Perpendiculars_FromTheLauncher_DrawsThePerpendicularsWithinTheTolerance()
+        Dim output = Path.Combine(m_folder, "perp.shp")
+        Using wiz = Open(Of PerpendicularsWizard)(m_launcher.bndPolylines)
+            wiz.cmbLay.SelectedItem = "stops"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), output)
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.cmbLay1.SelectedItem = "roads"
+            wiz.txtTolerance.Text = "2"
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Dim lines = Shapefile.ReadAllFeatures(output)
+        Assert.Equal({1, 3}, lines.Select(Function(f) CInt(f.Attributes("ID"))))
+        Assert.All(lines, Sub(f) Assert.Equal(1.0, f.Geometry.Length, 6))
+    End Sub
+
+    ' Each segment of the line with its length and its azimuth, to the decimals given.
+    <Fact>
+    Public Sub CogoInverse_FromTheLauncher_WritesEachSegmentsDistanceAndDirection()
+        Dim output = Path.Combine(m_folder, "cogo.shp")
+        Using wiz = Open(Of CogoInverseWizard)(m_launcher.bndBasic)
+            wiz.cmbLay.SelectedItem = "roads"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), output)
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.txtAngular.Text = "2"
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Dim segment = Shapefile.ReadAllFeatures(output).Single()
+        Assert.Equal(30.0, CDbl(segment.Attributes("DISTANCE")), 6)
+        Assert.Equal("90.00", CStr(segment.Attributes("DIRECTION")))
+    End Sub
+
+    ' Directed station lines every 10 along the line, 2 long to either side.
+    <Fact>
+    Public Sub StationLines_FromTheLauncher_DrawsALineAcrossEachStation()
+        Dim output = Path.Combine(m_folder, "ticks.shp")
+        Using wiz = Open(Of StationLinesWizard)(m_launcher.bndPolylines)
+            wiz.cmbLay.SelectedItem = "roads"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), output)
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.txtStationDist.Text = "10"
+            wiz.txtLen.Text = "2"
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Dim ticks = Shapefile.ReadAllFeatures(output)
+        Assert.Equal({0.0, 10.0, 20.0, 30.0}, ticks.Select(Function(f) CDbl(f.Attributes("STATION"))))
+        Assert.All(ticks, Sub(f) Assert.Equal(4.0, f.Geometry.Length, 6))
+        Assert.All(ticks, Sub(f) Assert.Equal(f.Geometry.Coordinates(0).X, f.Geometry.Coordinates(1).X, 6))
+    End Sub
+
+    ' A point every 12 along the line from its start, and one at its end.
+    <Fact>
+    Public Sub StationPoints_FromTheLauncher_PlacesAPointEveryIntervalAndAtTheEnd()
+        Dim output = Path.Combine(m_folder, "stations.shp")
+        Using wiz = Open(Of StationPointsWizard)(m_launcher.bndPolylines)
+            wiz.cmbLay.SelectedItem = "roads"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), output)
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.txtDistance.Text = "12"
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Dim stations = Shapefile.ReadAllFeatures(output)
+        Assert.Equal({0.0, 12.0, 24.0, 30.0}, stations.Select(Function(f) CDbl(f.Attributes("STATION"))))
+        Assert.Equal({0.0, 12.0, 24.0, 30.0}, stations.Select(Function(f) f.Geometry.Coordinate.X))
+    End Sub
+
+    <Fact>
+    Public Sub FeatureDistance_FromTheLauncher_PairsTheLayersPointsWithinTheDistance()
+        Dim output = Path.Combine(m_folder, "near.shp")
+        Using wiz = Open(Of FeatureDistanceWizard)(m_launcher.bndBasic)
+            wiz.cmbLay.SelectedItem = "stops"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), output)
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.txtInterval.Text = "6"
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Assert.Equal({"0-1", "1-0"}, Shapefile.ReadAllFeatures(output).Select(Function(f) f.Attributes("FROM_ID").ToString() & "-" & f.Attributes("NEAR_FID").ToString()))
+    End Sub
+
+    ' A distance of 0 keeps Finish off.
+    <Fact>
+    Public Sub FeatureDistance_ZeroDistance_TurnsFinishOff()
+        Using wiz = Open(Of FeatureDistanceWizard)(m_launcher.bndBasic)
+            wiz.cmbLay.SelectedItem = "stops"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), Path.Combine(m_folder, "n.shp"))
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.txtInterval.Text = "0.0"
+            Assert.False(wiz.Wizard1.CurrentPage.FinishEnabled)
+        End Using
+    End Sub
+
+    ' Points every 12 along the line; the piece of 6 left at its end is half the interval, enough for an end point.
+    <Fact>
+    Public Sub PointsOnPolylines_FromTheLauncher_PlacesPointsAlongTheLine()
+        Dim output = Path.Combine(m_folder, "along.shp")
+        Using wiz = Open(Of PointsOnPolylinesWizard)(m_launcher.bndPolylines)
+            wiz.cmbLay.SelectedItem = "roads"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), output)
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.txtTolerance.Text = "12"
+            wiz.txtStationDist.Text = "0.5"
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Assert.Equal({0.0, 12.0, 24.0, 30.0}, Shapefile.ReadAllFeatures(output).Select(Function(f) CDbl(f.Attributes("DISTANCE"))))
+    End Sub
+End Class
+End Namespace

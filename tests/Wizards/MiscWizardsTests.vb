@@ -1,0 +1,182 @@
+Imports NetTopologySuite.Geometries
+Imports NetTopologySuite.IO.Esri
+Imports Nts = NetTopologySuite.Features
+Imports ArcMap
+Imports GeoWizards
+Imports RaldeLia
+
+Namespace WizardTests
+' The misc wizards, each opened from the launcher in the host started on shapefiles, run to Finish as
+' a user would.
+Public Class MiscWizardsTests
+    Implements IDisposable
+
+    Private ReadOnly m_folder As String = Path.Combine(Path.GetTempPath(), "miscwizard_" & Guid.NewGuid().ToString("N"))
+    Private Shared ReadOnly Factory As New GeometryFactory
+    Private ReadOnly m_launcher As UI_Wizard
+
+    ' parcels: the squares of side 1000 at x 0, 1000 (the first two sharing a side) and 3000; wells:
+    ' two points 1 apart and one far off; tin: a triangle rising from 0 to 10; track: two lines of
+    ' points (TRACK 1 and 2) with a height ELEV.
+    Public Sub New()
+        Directory.CreateDirectory(m_folder)
+        Write("parcels", {Square(0, 1000), Square(1000, 1000), Square(3000, 1000)})
+        Write("wells", {P(0, 0), P(1, 0), P(500, 500)})
+        Write("tin", {Factory.CreatePolygon({New CoordinateZ(0, 0, 0), New CoordinateZ(10, 0, 10), New CoordinateZ(0, 10, 10), New CoordinateZ(0, 0, 0)})})
+        Shapefile.WriteAllFeatures({P(0, 0), P(10, 0), P(0, 5), P(20, 0), P(20, 10)}.Select(Function(g, i) New Nts.Feature(g, New Nts.AttributesTable From {{"TRACK", If(i < 3, 1, 2)}, {"ELEV", i * 10.0}})), Path.Combine(m_folder, "track.shp"))
+        Dim h As New Host
+        For Each name In {"parcels", "wells", "tin", "track"}
+            h.AddShapefile(Path.Combine(m_folder, name & ".shp"))
+        Next
+        h.Register(GetType(ETGWCommand).Assembly)
+        h.Load()
+        m_launcher = New UI_Wizard
+        m_launcher.Show()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        m_launcher.Dispose()
+        Directory.Delete(m_folder, True)
+    End Sub
+
+    Private Shared Function Square(ByVal x As Double, ByVal size As Double) As Geometry
+        Return Factory.CreatePolygon({New Coordinate(x, 0), New Coordinate(x + size, 0), New Coordinate(x + size, size), New Coordinate(x, size), New Coordinate(x, 0)})
+    End Function
+
+    Private Shared Function P(ByVal x As Double, ByVal y As Double) As Geometry
+        Return Factory.CreatePoint(New Coordinate(x, y))
+    End Function
+
+    Private Sub Write(ByVal name As String, ByVal shapes As Geometry())
+        Shapefile.WriteAllFeatures(shapes.Select(Function(g, i) New Nts.Feature(g, New Nts.AttributesTable From {{"ID", i + 1}})), Path.Combine(m_folder, name & ".shp"))
+    End Sub
+
+    ' The wizard as the launcher opens it: its band pressed, its row chosen, Go.
+    Private Function Open(Of T As Form)(ByVal band As Button) As T
+        band.PerformClick()
+        Dim row = m_launcher.dgvWizards.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(0).Value) = GetType(T).Name)
+        m_launcher.dgvWizards.CurrentCell = row.Cells(0)
+        m_launcher.btnGo.PerformClick()
+        Return Application.OpenForms.OfType(Of T)().Single()
+    End Function
+
+    ' Answers each modal window that opens while the press runs: a question with Yes (OK: Mono's
+    ' question whether to replace a file), the save dialog with the file name, any other (the report)
+    ' with its close.
+    Private Sub Answering(ByVal press As Action, Optional ByVal saveAs As String = "")
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               Dim f = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Modal)
+                               If f Is Nothing Then Return
+                               Dim save = AllControls(f).OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Save")
+                               Dim yes = AllControls(f).OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes" OrElse (f.GetType().Name = "MessageBoxForm" AndAlso b.Text = "OK"))
+                               If yes IsNot Nothing Then
+                                   yes.PerformClick()
+                               ElseIf save IsNot Nothing Then
+                                   AllControls(f).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = saveAs
+                                   f.BeginInvoke(New Action(AddressOf save.PerformClick))
+                               Else
+                                   f.Close()
+                               End If
+                           End Sub
+        t.Start()
+        Try
+            press()
+        Finally
+            t.Stop()
+            t.Dispose()
+        End Try
+    End Sub
+
+    Private Shared Function AllControls(ByVal c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(AllControls(x)))
+    End Function
+
+    <Fact>
+    Public Sub PolygonCharacteristics_FromTheLauncher_WritesACopyWithAreaPerimeterAndVertices()
+        Dim output = Path.Combine(m_folder, "chars.shp")
+        Using wiz = Open(Of PolygonCharacteristicsWizard)(m_launcher.bndPolygons)
+            wiz.cmbLay.SelectedItem = "parcels"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), output)
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Dim first = Shapefile.ReadAllFeatures(output).First()
+        Assert.Equal(100.0, CDbl(first.Attributes("Area_Hecta")), 6)
+        Assert.Equal(4.0, CDbl(first.Attributes("Perimeter_")), 6)
+        Assert.Equal(5.0, CDbl(first.Attributes("Coordinate")), 6)
+        Assert.False(Shapefile.ReadAllFeatures(Path.Combine(m_folder, "parcels.shp")).First().Attributes.Exists("Area_Hecta"))
+    End Sub
+
+    ' Same mode writes the characteristics into the layer's own shapefile, no output asked for.
+    <Fact>
+    Public Sub PolygonCharacteristics_SameLayer_WritesIntoTheInputItself()
+        Using wiz = Open(Of PolygonCharacteristicsWizard)(m_launcher.bndPolygons)
+            wiz.cmbLay.SelectedItem = "parcels"
+            Assert.False(wiz.Wizard1.CurrentPage.FinishEnabled)
+            wiz.opSame.PerformClick()
+            Assert.True(wiz.Wizard1.CurrentPage.FinishEnabled)
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Assert.Equal(100.0, CDbl(Shapefile.ReadAllFeatures(Path.Combine(m_folder, "parcels.shp")).Last().Attributes("Area_Hecta")), 6)
+    End Sub
+
+    <Fact>
+    Public Sub DispersePoints_FromTheLauncher_SpreadsPointsCloserThanTheDistance()
+        Dim output = Path.Combine(m_folder, "spread.shp")
+        Using wiz = Open(Of DispersePointsWizard)(m_launcher.bndPoints)
+            wiz.cmbLay.SelectedItem = "wells"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), output)
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.txtTolerance.Text = "10"
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Dim points = Shapefile.ReadAllGeometries(output)
+        Assert.Equal(10.0, points(0).Distance(points(1)), 6)
+        Assert.True(points(2).EqualsExact(P(500, 500)))
+    End Sub
+
+    <Fact>
+    Public Sub ShapesToShapesZ_FromTheLauncher_GivesEachVertexTheHeightField()
+        Dim output = Path.Combine(m_folder, "wellsz.shp")
+        Using wiz = Open(Of ShapesToShapesZWizard)(m_launcher.bndSurface)
+            wiz.cmbLay.SelectedItem = "wells"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), output)
+            Assert.False(wiz.Wizard1.CurrentPage.FinishEnabled)
+            wiz.cmbZ.SelectedItem = "ID"
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Assert.Equal({1.0, 2.0, 3.0}, Shapefile.ReadAllGeometries(output).Select(Function(g) g.Coordinate.Z))
+    End Sub
+
+    <Fact>
+    Public Sub PolygonToPolylineAdvanced_FromTheLauncher_WritesEachSharedSideOnce()
+        Dim output = Path.Combine(m_folder, "outlines.shp")
+        Using wiz = Open(Of PolygonToPolylineAdvancedWizard)(m_launcher.bndConvert)
+            wiz.cmbLay.SelectedItem = "parcels"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), output)
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.cmbField.SelectedItem = "ID"
+            wiz.Wizard1.btnNext.PerformClick()
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Assert.Equal(11000.0, Shapefile.ReadAllGeometries(output).Sum(Function(g) g.Length), 6)
+    End Sub
+
+    <Fact>
+    Public Sub PointsToPolylinesZM_FromTheLauncher_JoinsEachTracksPointsWithTheirHeights()
+        Dim output = Path.Combine(m_folder, "tracks.shp")
+        Using wiz = Open(Of PointsToPolylinesZMWizard)(m_launcher.bndSurface)
+            wiz.cmbLay.SelectedItem = "track"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), output)
+            wiz.chkZ.Checked = True
+            wiz.cmbZ.SelectedItem = "ELEV"
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.cmbID.SelectedItem = "TRACK"
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Dim lines = Shapefile.ReadAllGeometries(output)
+        Assert.Equal({0.0, 10.0, 20.0}, lines(0).Coordinates.Select(Function(c) c.Z))
+        Assert.Equal({30.0, 40.0}, lines(1).Coordinates.Select(Function(c) c.Z))
+    End Sub
+End Class
+End Namespace
