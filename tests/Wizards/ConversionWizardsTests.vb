@@ -46,15 +46,6 @@ Public Class ConversionWizardsTests
         Return Factory.CreateLineString({New Coordinate(x1, y1), New Coordinate(x2, y2)})
     End Function
 
-    ' The wizard as the launcher opens it: its band pressed, its row chosen, Go.
-    Private Function Open(Of T As Form)(ByVal band As Button) As T
-        band.PerformClick()
-        Dim row = m_launcher.dgvWizards.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(0).Value) = GetType(T).Name)
-        m_launcher.dgvWizards.CurrentCell = row.Cells(0)
-        m_launcher.btnGo.PerformClick()
-        Return Application.OpenForms.OfType(Of T)().Single()
-    End Function
-
     ' Chooses the layer and, through the save dialog, the output.
     Private Sub Choose(ByVal layers As ComboBox, ByVal layer As String, ByVal browse As Button, ByVal output As String)
         layers.SelectedItem = layer

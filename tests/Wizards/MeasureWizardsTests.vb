@@ -46,47 +46,6 @@ Public Class MeasureWizardsTests
         Shapefile.WriteAllFeatures(shapes.Select(Function(g, i) New Nts.Feature(g, New Nts.AttributesTable From {{"ID", i + 1}, {"N", 2 * (i + 1)}})), Path.Combine(m_folder, name & ".shp"))
     End Sub
 
-    ' The wizard as the launcher opens it: its band pressed, its row chosen, Go.
-    Private Function Open(Of T As Form)(ByVal band As Button) As T
-        band.PerformClick()
-        Dim row = m_launcher.dgvWizards.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(0).Value) = GetType(T).Name)
-        m_launcher.dgvWizards.CurrentCell = row.Cells(0)
-        m_launcher.btnGo.PerformClick()
-        Return Application.OpenForms.OfType(Of T)().Single()
-    End Function
-
-    ' Answers each modal window that opens while the press runs: a question with Yes (OK: Mono's
-    ' question whether to replace a file), the save dialog with the file name, any other (the report)
-    ' with its close.
-    Private Sub Answering(ByVal press As Action, Optional ByVal saveAs As String = "")
-        Dim t As New Timer With {.Interval = 200}
-        AddHandler t.Tick, Sub()
-                               Dim f = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Modal)
-                               If f Is Nothing Then Return
-                               Dim save = AllControls(f).OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Save")
-                               Dim yes = AllControls(f).OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes" OrElse (f.GetType().Name = "MessageBoxForm" AndAlso b.Text = "OK"))
-                               If yes IsNot Nothing Then
-                                   yes.PerformClick()
-                               ElseIf save IsNot Nothing Then
-                                   AllControls(f).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = saveAs
-                                   f.BeginInvoke(New Action(AddressOf save.PerformClick))
-                               Else
-                                   f.Close()
-                               End If
-                           End Sub
-        t.Start()
-        Try
-            press()
-        Finally
-            t.Stop()
-            t.Dispose()
-        End Try
-    End Sub
-
-    Private Shared Function AllControls(ByVal c As Control) As IEnumerable(Of Control)
-        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(AllControls(x)))
-    End Function
-
     <Fact>
     Public Sub PointDistance_FromTheLauncher_PairsThePointsWithinTheTolerance()
         Dim output = Path.Combine(m_folder, "pairs.shp")

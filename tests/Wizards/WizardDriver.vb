@@ -1,0 +1,50 @@
+Imports GeoWizards
+
+Namespace WizardTests
+''' <summary>
+''' Drives the wizards as a user does: opens one from the launcher's band with Go, and answers each
+''' modal window that a press opens (the save dialog with a file name, a question with Yes, any other
+''' window with its close).
+''' </summary>
+Friend Module WizardDriver
+    Function Open(Of T As Form)(ByVal band As Button) As T
+        Dim launcher = CType(band.FindForm(), UI_Wizard)
+        band.PerformClick()
+        Dim row = launcher.dgvWizards.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(0).Value) = GetType(T).Name)
+        launcher.dgvWizards.CurrentCell = row.Cells(0)
+        launcher.btnGo.PerformClick()
+        Return Application.OpenForms.OfType(Of T)().Single()
+    End Function
+
+    Sub Answering(ByVal press As Action, Optional ByVal saveAs As String = "")
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               ' The newest modal window only; the save is clicked after the tick, so that the
+                               ' question it may ask (replace the file?) is answered by a later tick.
+                               Dim f = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Modal)
+                               If f Is Nothing Then Return
+                               Dim save = AllControls(f).OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Save")
+                               Dim yes = AllControls(f).OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes" OrElse (f.GetType().Name = "MessageBoxForm" AndAlso b.Text = "OK"))
+                               If yes IsNot Nothing Then
+                                   yes.PerformClick()
+                               ElseIf save IsNot Nothing Then
+                                   AllControls(f).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = saveAs
+                                   f.BeginInvoke(New Action(AddressOf save.PerformClick))
+                               Else
+                                   f.Close()
+                               End If
+                           End Sub
+        t.Start()
+        Try
+            press()
+        Finally
+            t.Stop()
+            t.Dispose()
+        End Try
+    End Sub
+
+    Function AllControls(ByVal c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(AllControls(x)))
+    End Function
+End Module
+End Namespace
