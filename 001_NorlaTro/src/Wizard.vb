@@ -143,6 +143,11 @@ Public Class Wizard
 
     ' called by the pages collection
     Friend Sub PageAdded(ByVal page As WizardPage)
+        ' a page that its form did not place goes into the page area
+        If page.Parent IsNot Me Then
+            Me.Controls.Add(page)
+            page.SetBounds(0, PageTop, pnlHelp.Left, Me.ClientSize.Height - pnlNav.Height - PageTop)
+        End If
         AddHandler page.ItemChanged, AddressOf ShowPageState
         AddHandler page.NextButtonStateChange, AddressOf ShowPageState
         AddHandler page.BackButtonStateChange, AddressOf ShowPageState
@@ -177,10 +182,29 @@ Public Class Wizard
         labDescription.Text = If(p Is Nothing, "", p.HelpText)
     End Sub
 
-    ' the help panel keeps to the right edge, whatever width the wizard or the panel is given
+    ' the help panel keeps to the right edge, and the navigation buttons but Help line up from the
+    ' right edge of the navigation panel, whatever width the wizard or the panel is given
     Protected Overrides Sub OnLayout(ByVal e As LayoutEventArgs)
         pnlHelp.Left = Me.ClientSize.Width - pnlHelp.Width
+        Dim x As Integer = Me.ClientSize.Width
+        For Each btn As Button In New Button() {btnCancel, btnFinish, btnNext, btnBack}
+            x -= btn.Width + btnHelp.Left
+            btn.Left = x
+        Next
         MyBase.OnLayout(e)
+    End Sub
+
+    ' the size limits scale with the wizard's size, so that a form scaled to its font scales the
+    ' wizard with the rest
+    Protected Overrides Sub ScaleControl(ByVal factor As SizeF, ByVal specified As BoundsSpecified)
+        Dim fx As Single = If((specified And BoundsSpecified.Width) <> 0, factor.Width, 1.0F)
+        Dim fy As Single = If((specified And BoundsSpecified.Height) <> 0, factor.Height, 1.0F)
+        Dim min As Size = Me.MinimumSize, max As Size = Me.MaximumSize
+        Me.MinimumSize = Size.Empty
+        Me.MaximumSize = Size.Empty
+        MyBase.ScaleControl(factor, specified)
+        Me.MaximumSize = New Size(CInt(max.Width * fx), CInt(max.Height * fy))
+        Me.MinimumSize = New Size(CInt(min.Width * fx), CInt(min.Height * fy))
     End Sub
 
     Private Sub btnNext_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnNext.Click

@@ -123,6 +123,29 @@ Public Class WizardTests
         End Using
     End Sub
 
+    ' A form scaled to its font (as on Mono) scales the wizard, whose size limits its form fixes, and
+    ' the five buttons and the help panel stay inside it, clear of the page; a page that its form
+    ' adds only to Pages goes into the page area.
+    <Fact>
+    Public Sub ScaledWizardKeepsItsButtonsAndHelpPanelInside()
+        Dim wiz As New Wizard With {.MinimumSize = New Size(460, 290), .MaximumSize = New Size(460, 290)}
+        Dim page As New WizardPage
+        Using frm As Form = ShowWizard(wiz, page)
+            frm.Scale(New SizeF(1.25F, 1.1F))
+            Assert.Equal(New Size(575, 319), wiz.Size)
+            For Each b As Button In {wiz.btnHelp, wiz.btnBack, wiz.btnNext, wiz.btnFinish, wiz.btnCancel}
+                Assert.True(wiz.pnlNav.ClientRectangle.Contains(b.Bounds), b.Text & " " & b.Bounds.ToString())
+            Next
+            Assert.True(wiz.btnHelp.Right < wiz.btnBack.Left)
+            Assert.True(wiz.pnlHelp.Left >= page.Right AndAlso wiz.pnlHelp.Right = wiz.ClientSize.Width)
+        End Using
+        Dim unplaced As New Wizard With {.Size = New Size(460, 290)}
+        Dim p As New WizardPage
+        unplaced.Pages.Add(p)
+        Assert.Same(unplaced, p.Parent)
+        Assert.Equal(New Rectangle(0, 50, 285, 200), p.Bounds)
+    End Sub
+
     ' WizardDesigner on the framework's own designer host: its verbs and its hit test
     <Fact>
     Public Sub Designer_AddsAndRemovesPagesAndLetsOnlyButtonsTakeClicks()

@@ -61,12 +61,12 @@ Partial Class ac
         Me.WizardPage1.Controls.Add(Me.chkM)
         Me.labS2.SetBounds(8, 130, 260, 16)
         Me.WizardPage1.Controls.Add(Me.labS2)
-        Me.labSRef.SetBounds(8, 16, 260, 16)
+        Me.labSRef.SetBounds(8, 19, 220, 16)
         Me.fraSRef.Controls.Add(Me.labSRef)
-        Me.cmdSRef.SetBounds(8, 36, 28, 21)
+        Me.cmdSRef.SetBounds(230, 16, 28, 21)
         Me.cmdSRef.Text = "..."
         Me.fraSRef.Controls.Add(Me.cmdSRef)
-        Me.fraSRef.SetBounds(8, 150, 265, 61)
+        Me.fraSRef.SetBounds(8, 150, 265, 45)
         Me.WizardPage1.Controls.Add(Me.fraSRef)
         Me.WizardPage1.NextEnabled = False
         Me.lstOptions.Visible = False
