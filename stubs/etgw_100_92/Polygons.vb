@@ -203,11 +203,12 @@ Namespace etgw_100_92
         End Function
 
         ''' <summary>
-        ''' Each target polygon with its attributes and the given fields (the keys of fieldList, where
-        ''' it is a dictionary; else every attribute field) of the source polygon that overlaps it
-        ''' most (none: the fields stay empty). A field the target already has is not added again.
+        ''' Each target polygon (the first class, whose fields the tool's output keeps) with its
+        ''' attributes and the given fields (the keys of fieldList, where it is a dictionary; else every
+        ''' attribute field) of the source polygon (the second class, whose fields the tool lists) that
+        ''' overlaps it most (none: the fields stay empty). A field the target already has is not added again.
         ''' </summary>
-        Public Function TransferPolygonAttributes(ByVal sourceFeatureClass As IFeatureClass, ByVal targetFeatureClass As IFeatureClass, ByVal outPath As String, ByVal fieldList As Object, ByRef message As String) As IFeatureClass
+        Public Function TransferPolygonAttributes(ByVal targetFeatureClass As IFeatureClass, ByVal sourceFeatureClass As IFeatureClass, ByVal outPath As String, ByVal fieldList As Object, ByRef message As String) As IFeatureClass
             If sourceFeatureClass Is Nothing Then
                 message = "no source feature class"
                 Return Nothing

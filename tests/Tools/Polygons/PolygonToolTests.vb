@@ -201,5 +201,18 @@ Public Class PolygonToolTests
         Assert.Equal(Math.PI, written(2).Geometry.Area, 2)
         Assert.True(written(0).Geometry.Contains(Factory.CreatePoint(New Coordinate(3, 3))))
     End Sub
+
+    <Fact>
+    Public Sub TransferAttributes_GivesEachPolygonTheChosenFieldOfThePolygonItOverlapsMost()
+        Dim lots = MakeShapefile("lots", ShapeType.Polygon, {Box(1, 1, 4, 4), Box(8, 1, 19, 5)})
+        Dim zones = MakeShapefile("zones", ShapeType.Polygon, {Box(0, 0, 10, 10), Box(10, 0, 20, 10)}, {New Double() {7, 0, 0}, New Double() {9, 0, 0}})
+
+        Dim messages = RunTool(New RaldeLia.LORBEVANTransferAttributes, True, lots, zones, Output(), "ID First")
+
+        Assert.Equal(0, Errors(messages))
+        Dim written = Shapefile.ReadAllFeatures(Output())
+        Assert.Equal({"f0 7", "f1 9"}, written.Select(Function(f) CStr(f.Attributes("NAME")) & " " & Convert.ToString(f.Attributes("ID"))))
+        Assert.DoesNotContain("BEARING", written(0).Attributes.GetNames())
+    End Sub
 End Class
 End Namespace

@@ -1,0 +1,8 @@
+' Stand-in for the COM class "Scripting.Dictionary" that CreateObject names (no COM here): keys in the
+' order added, each with its value. The callers use Add(key, value); the core reads it as a dictionary.
+Namespace Scripting
+    <ProgId("Scripting.Dictionary")>
+    Public Class Dictionary
+        Inherits System.Collections.Specialized.OrderedDictionary
+    End Class
+End Namespace
