@@ -7,6 +7,11 @@ Namespace RaldeLia
                 Return m_application
             End Get
         End Property
+        Public ReadOnly Property gApp As Object
+            Get
+                Return m_application
+            End Get
+        End Property
         Public ReadOnly Property gApplication As Object
             Get
                 Return m_application
