@@ -102,6 +102,11 @@ Public Class HostTests
     Public Sub Help_OpensTheHelpFileInTheHelpViewer()
         Dim help = Find(Of ETGWHelp)(Started())
         Assert.True(help.Enabled)
+        Assert.EndsWith(Path.Combine("help", "VelriVan.chm"), HelpViewerOpened(AddressOf help.OnClick))
+    End Sub
+
+    ' Does the press and gives what it opened in the help viewer ("" for nothing within 10 s).
+    Friend Shared Function HelpViewerOpened(ByVal press As Action) As String
         ' Mono's help opener starts the program that MONO_HELP_VIEWER names: here one that notes its arguments.
         Dim dir = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
         Directory.CreateDirectory(dir)
@@ -112,17 +117,17 @@ Public Class HostTests
         Dim before = Environment.GetEnvironmentVariable("MONO_HELP_VIEWER")
         Environment.SetEnvironmentVariable("MONO_HELP_VIEWER", viewer)
         Try
-            help.OnClick()
+            press()
             Dim waited = Stopwatch.StartNew()
             While Not File.Exists(opened) AndAlso waited.Elapsed.TotalSeconds < 10
                 Threading.Thread.Sleep(100)
             End While
-            Assert.EndsWith(Path.Combine("help", "VelriVan.chm"), File.ReadAllText(opened).Trim())
+            Return If(File.Exists(opened), File.ReadAllText(opened).Trim(), "")
         Finally
             Environment.SetEnvironmentVariable("MONO_HELP_VIEWER", before)
             Directory.Delete(dir, True)
         End Try
-    End Sub
+    End Function
 
     <Fact>
     Public Sub Purchase_StartsTheShellOnThePurchaseAddress()

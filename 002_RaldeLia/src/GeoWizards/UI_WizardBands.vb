@@ -9,18 +9,20 @@ Partial Friend Class UI_Wizard
     Private ReadOnly m_Categories As String() = {"Point", "Polyline", "Polygon", "Convert", "Basic", "Inout", "Linref", "Misc", "Geoproc", "Surface"}
 
     ' The wizards of each category, by the name of their class RaldeLia.<name>: a band holds the
-    ' wizards that work on its geometry, convert between geometries, or do its kind of work.
+    ' wizards that work on its geometry, convert between geometries, or do its kind of work. A
+    ' dialog of another namespace goes by its full class name, with the function name that it is
+    ' made with in brackets after it.
     Private ReadOnly m_CategoryWizards As String() = {
         "CleanPoint ConnectPoints DispersePoints LocatePoints MeasurePoints PointAngleAndPosition PointDistance SnapPoints SpiderAttributes SpiderDiagram ThinPoints BuildThiessen",
-        "CleanDangle CleanPolyline CleanPseudo Densify ExportNodes FlipPolylines Generalize Perpendiculars PointIntersection PointsOnPolylines RandomPointsOnPolyline Renode SmoothPolylines SnapPolyline SplitPolyline SplitPolylineBasic StationLines StationPoints",
-        "AggregatePolygons CleanGaps CleanPolygon CreateCenterlines DissolvePolygons EliminatePolygons FillPolygonHoles GeneralizePolygons GetAdjacentPolygons LocatePolygons PartitionPolygonsWithPolylines PolygonCharacteristics RandomPointsInPolygons SmoothPolygons SnapPolygons TransferPolygonAttributes TriangulatePolygons",
-        "BuildPolygons FeaturesToEHPolygons MultipointToPoint Points2LinesDirDist Points2Pies PointsToMultipoints PointsToPolygons PointsToPolylines PointsToRectangles PolygonToPolyline PolygonToPolylineAdvanced PolygonsToPoints PolylinesToPoints PolylinesToPolygons",
-        "BuildConvexHull CogoInverse FeatureDistance RemoveExactDuplicates",
+        "CleanDangle CleanPolyline CleanPseudo Densify ExportNodes FlipPolylines Generalize Perpendiculars PointIntersection PointsOnPolylines RandomPointsOnPolyline Renode SmoothPolylines SnapPolyline SplitPolyline SplitPolylineBasic StationLines StationPoints a.rem_crosses",
+        "AggregatePolygons CleanGaps CleanPolygon CreateCenterlines DissolvePolygons EliminatePolygons FillPolygonHoles GeneralizePolygons GetAdjacentPolygons LocatePolygons PartitionPolygonsWithPolylines PolygonCharacteristics RandomPointsInPolygons SmoothPolygons SnapPolygons TransferPolygonAttributes TriangulatePolygons a.af(" & a.mc6.sGEliminationName & ")",
+        "BuildPolygons FeaturesToEHPolygons MultipointToPoint Points2LinesDirDist Points2Pies PointsToMultipoints PointsToPolygons PointsToPolylines PointsToRectangles PolygonToPolyline PolygonToPolylineAdvanced PolygonsToPoints PolylinesToPoints PolylinesToPolygons a.rem_oph_oph_TRIPLE_polygon_POINTS_wizard",
+        "BuildConvexHull CogoInverse FeatureDistance RemoveExactDuplicates a.ET_Snap_Shape a.ET_Snap_Tol a.Form8 VelriVan.frmWizard GeoWizard.Create_Coding_Frequency_Table",
         "ExportToGoogle Generate ImportFromGoogle Ungenerate",
         "CalibrateRoutes CreateRoutes DissolveEvents OverlayEvents",
-        "PointGrid ReverseGeocode",
-        "AdvancedMerge ClipErase MergeLayers SplitByAttributes SplitByLocation",
-        "AnalizeTIN BuildTIN CalculateSurfaceArea CleanContours ESRITINToPolygonZ FeaturesTo3D InterpolateContours InterpolateZforPoints PointsToPointsZM PointsToPolygonsZM PointsToPolylinesZM ShapesToShapesZ ZChars ZMToPlain"}
+        "PointGrid ReverseGeocode a.ac a.ah",
+        "AdvancedMerge ClipErase MergeLayers SplitByAttributes SplitByLocation a.af(" & a.mc6.sGBufferName & ") VelriVan.FieldMapper",
+        "AnalizeTIN BuildTIN CalculateSurfaceArea CleanContours ESRITINToPolygonZ FeaturesTo3D InterpolateContours InterpolateZforPoints PointsToPointsZM PointsToPolygonsZM PointsToPolylinesZM ShapesToShapesZ ZChars ZMToPlain a.REM_CONTOUR_POLYGON_ISLANDS_WIZARD_info"}
 
     ''' <summary>
     ''' Fills m_Wizards (wizard class name to category) and lays out the window: the logo on top,
@@ -34,7 +36,7 @@ Partial Friend Class UI_Wizard
             m_Bands(i).Height = 24
             pnlWizards.Controls.Add(m_Bands(i))
             For Each name As String In m_CategoryWizards(i).Split(" "c)
-                m_Wizards(name & "Wizard") = m_Categories(i)
+                m_Wizards(If(name.Contains("."), name, name & "Wizard")) = m_Categories(i)
             Next
         Next
         pnlHelp.Controls.Add(helpBrowser)
@@ -93,7 +95,7 @@ Partial Friend Class UI_Wizard
     End Sub
 
     Private Function WizardType(ByVal name As String) As Type
-        Return GetType(UI_Wizard).Assembly.GetType("RaldeLia." & name)
+        Return GetType(UI_Wizard).Assembly.GetType(If(name.Contains("."), name.Split("("c)(0), "RaldeLia." & name))
     End Function
 
     Private Sub Band_Click(ByVal sender As Object, ByVal e As EventArgs) Handles bndPoints.Click, bndPolylines.Click, bndPolygons.Click, bndConvert.Click, bndBasic.Click, bndInout.Click, bndLinref.Click, bndMisc.Click, bndGeoproc.Click, bndSurface.Click
@@ -113,14 +115,25 @@ Partial Friend Class UI_Wizard
         If e.ColumnIndex = wizRun.Index AndAlso e.RowIndex >= 0 Then Go(sender, e)
     End Sub
 
-    ''' <summary>Opens the current row's wizard, made from its class; one the build lacks does not open.</summary>
+    ''' <summary>
+    ''' Opens the current row's wizard, made from its class (with its function name, if it has one);
+    ''' one the build lacks does not open.
+    ''' </summary>
     Private Sub Go(ByVal sender As Object, ByVal e As EventArgs) Handles btnGo.Click
         If m_CurrentRow < 0 Then Exit Sub
-        Dim wizard As Type = WizardType(dgvWizards.Rows(m_CurrentRow).Cells(0).Value)
+        Dim name As String = dgvWizards.Rows(m_CurrentRow).Cells(0).Value
+        Dim wizard As Type = WizardType(name)
         If wizard Is Nothing Then Exit Sub
-        Dim form As Form = Activator.CreateInstance(wizard)
+        Dim form As Form = Activator.CreateInstance(wizard, If(name.EndsWith(")"), {name.Split("("c)(1).TrimEnd(")"c)}, Nothing))
         ' A wizard that finds nothing to work on closes itself in its constructor.
-        If Not form.IsDisposed Then form.Show()
+        If form.IsDisposed Then Exit Sub
+        ' A dialog that its accept button ends (by its DialogResult) ends so only when shown as one.
+        If form.AcceptButton Is Nothing Then
+            form.Show()
+        Else
+            form.ShowDialog(Me)
+            form.Dispose()
+        End If
     End Sub
 
     ''' <summary>Shows or hides the help beside the wizards, as the constructor does for the saved choice.</summary>

@@ -98,6 +98,11 @@ Friend Class af
         Me.WizardPage2.HelpText = Me.WizardPage1.HelpText
         Me.WizardPage3.HelpText = Me.WizardPage1.HelpText
 
+        AddHandler Me.KeyDown, AddressOf af_KeyDown
+    End Sub
+
+    Private Sub af_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
+        If e.KeyCode = Keys.F1 Then ShowHelpTopic(Me.Handle.ToInt32, "")
     End Sub
 #End Region
 

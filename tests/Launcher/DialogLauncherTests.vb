@@ -1,0 +1,202 @@
+Imports NetTopologySuite.Geometries
+Imports NetTopologySuite.IO.Esri
+Imports Nts = NetTopologySuite.Features
+Imports ArcMap
+Imports GeoWizards
+Imports RaldeLia
+Imports Tests.WizardTests.WizardDriver
+
+Namespace LauncherTests
+' The smaller dialogs that the launcher lists beside the wizards (by their full class names), each
+' opened with Go in the host started on a shapefile: their lists of the map's layers and fields, the
+' checks that keep Next/Finish off, and their Finish/OK ending them for the caller.
+Public Class DialogLauncherTests
+    Implements IDisposable
+
+    Private ReadOnly m_folder As String = Path.Combine(Path.GetTempPath(), "dialoglauncher_" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly m_launcher As UI_Wizard
+    Private Shared ReadOnly Parcels As Object() = {"parcels"}
+
+    ' parcels: one square of side 4 with a field NAME.
+    Public Sub New()
+        Directory.CreateDirectory(m_folder)
+        Dim file = Path.Combine(m_folder, "parcels.shp")
+        Dim square = New GeometryFactory().CreatePolygon({New Coordinate(0, 0), New Coordinate(4, 0), New Coordinate(4, 4), New Coordinate(0, 4), New Coordinate(0, 0)})
+        Shapefile.WriteAllFeatures({New Nts.Feature(square, New Nts.AttributesTable From {{"NAME", "p"}})}, file)
+        DialogTests.DialogTests.Started(file)
+        m_launcher = New UI_Wizard
+        m_launcher.Show()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        m_launcher.Dispose()
+        Directory.Delete(m_folder, True)
+    End Sub
+
+    ' Presses the band, selects the row and presses Go, as a user does.
+    Private Sub Go(ByVal band As Button, ByVal row As String)
+        band.PerformClick()
+        m_launcher.dgvWizards.CurrentCell = m_launcher.dgvWizards.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(0).Value) = row).Cells(0)
+        m_launcher.btnGo.PerformClick()
+    End Sub
+
+    Private Function Opened(Of T As Form)(ByVal band As Button, ByVal row As String) As T
+        Go(band, row)
+        Return Application.OpenForms.OfType(Of T)().Single()
+    End Function
+
+    <Fact>
+    Public Sub BufferAndElimination_OpenUnderTheirFunctionNames_OnlyTheEliminationAsksForTheTargetLayer()
+        Using buffer = Opened(Of a.af)(m_launcher.bndGeoproc, "a.af(" & a.mc6.sGBufferName & ")")
+            Assert.Equal(Parcels, buffer.cmbLay.Items.Cast(Of Object)().ToArray())
+            buffer.Wizard1.btnNext.PerformClick()
+            Assert.False(buffer.txtPar4.Visible)
+            Assert.Equal(a.mc6.sGBufferName, buffer.Wizard1.HelpTitle)
+        End Using
+        Using elimination = Opened(Of a.af)(m_launcher.bndPolygons, "a.af(" & a.mc6.sGEliminationName & ")")
+            elimination.Wizard1.btnNext.PerformClick()
+            Assert.True(elimination.txtPar4.Visible)
+            Assert.Equal(a.mc6.sGEliminationName, elimination.Wizard1.HelpTitle)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub BufferDialog_F1_OpensTheHelpFileInTheHelpViewer()
+        Using buffer = Opened(Of a.af)(m_launcher.bndGeoproc, "a.af(" & a.mc6.sGBufferName & ")")
+            Assert.EndsWith(Path.Combine("help", "VelriVan.chm"), HostTests.HostTests.HelpViewerOpened(Sub() Raise(buffer, "OnKeyDown", New KeyEventArgs(Keys.F1))))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LayerDialogs_OpenFromTheirBands_OnTheLayersOfTheMap()
+        Using snapShape = Opened(Of a.ET_Snap_Shape)(m_launcher.bndBasic, "a.ET_Snap_Shape")
+            Assert.Equal(Parcels, snapShape.cmbLay.Items.Cast(Of Object)().ToArray())
+        End Using
+        Using snapTol = Opened(Of a.ET_Snap_Tol)(m_launcher.bndBasic, "a.ET_Snap_Tol")
+            Assert.Equal(Parcels, snapTol.cmbLay.Items.Cast(Of Object)().ToArray())
+        End Using
+        Using coding = Opened(Of GeoWizard.Create_Coding_Frequency_Table)(m_launcher.bndBasic, "GeoWizard.Create_Coding_Frequency_Table")
+            Assert.Equal(Parcels, coding.cmbLay.Items.Cast(Of Object)().ToArray())
+        End Using
+        Using mapper = Opened(Of VelriVan.FieldMapper)(m_launcher.bndGeoproc, "VelriVan.FieldMapper")
+            Assert.Equal(Parcels, mapper.cmbLay.Items.Cast(Of Object)().ToArray())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub InfoDialogs_OpenFromTheirBands_AndEndWithOK()
+        For Each place In {(m_launcher.bndPolylines, GetType(a.rem_crosses)), (m_launcher.bndConvert, GetType(a.rem_oph_oph_TRIPLE_polygon_POINTS_wizard)), (m_launcher.bndSurface, GetType(a.REM_CONTOUR_POLYGON_ISLANDS_WIZARD_info))}
+            Dim seen = DialogTests.DialogTests.Answering(Sub() Go(place.Item1, place.Item2.FullName), Sub(f) f.AcceptButton.PerformClick())
+            Assert.IsType(place.Item2, seen.Single())
+            Assert.Equal(DialogResult.OK, seen.Single().DialogResult)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub ADialogOnAnEmptyMap_SaysSoAndOpensNothing()
+        DialogTests.DialogTests.Started()
+        Dim seen = DialogTests.DialogTests.Answering(Sub() Go(m_launcher.bndBasic, "a.ET_Snap_Tol"), Sub(f) Return)
+        Assert.Single(seen)
+        Assert.Empty(Application.OpenForms.OfType(Of a.ET_Snap_Tol)())
+    End Sub
+
+    <Fact>
+    Public Sub FieldsWizard_NeedsAnOutputUnlessTheLayerIsKept_AndEndsWithTheChosenField()
+        Using wiz = Opened(Of VelriVan.frmWizard)(m_launcher.bndBasic, "VelriVan.frmWizard")
+            wiz.cmbLay.SelectedIndex = 0
+            Assert.False(wiz.WizardPage1.NextEnabled)
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), Path.Combine(m_folder, "out.shp"))
+            Assert.True(wiz.WizardPage1.NextEnabled)
+            wiz.txtResult.Text = ""
+            wiz.opSame.PerformClick()
+            Assert.True(wiz.WizardPage1.NextEnabled)
+            wiz.Wizard1.btnNext.PerformClick()
+            Assert.Contains("NAME", wiz.lstFields.Items.Cast(Of String)())
+            Assert.False(wiz.WizardPage2.FinishEnabled)
+            wiz.lstFields.SelectedItem = "NAME"
+            wiz.Wizard1.btnFinish.PerformClick()
+            Assert.Equal(DialogResult.OK, wiz.DialogResult)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ListWizard_MovesFieldsBetweenItsLists_AndGivesEachChosenOneARow()
+        Using wiz = Opened(Of a.Form8)(m_launcher.bndBasic, "a.Form8")
+            wiz.cmbLay.SelectedIndex = 0
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), Path.Combine(m_folder, "out.shp"))
+            wiz.Wizard1.btnNext.PerformClick()
+            Assert.Contains("NAME", wiz.lst1.Items.Cast(Of String)())
+            Assert.False(wiz.WizardPage2.NextEnabled)
+            wiz.lst1.SelectedItem = "NAME"
+            wiz.cmd0.PerformClick()
+            Assert.Equal(New Object() {"NAME"}, wiz.lst2.Items.Cast(Of Object)().ToArray())
+            wiz.cmd3.PerformClick()
+            wiz.cmd4.PerformClick()
+            Assert.Empty(wiz.lst2.Items)
+            Assert.False(wiz.WizardPage2.NextEnabled)
+            wiz.lst1.SelectedItem = "NAME"
+            wiz.cmd0.PerformClick()
+            wiz.Wizard1.btnNext.PerformClick()
+            Assert.Equal("NAME", wiz.pFlexGrid.Rows(0).Cells(0).Value)
+            wiz.Wizard1.btnFinish.PerformClick()
+            Assert.Equal(DialogResult.OK, wiz.DialogResult)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub GridWizard_TakesAChangedExtentOnlyInOrder_AndCellSizesAboveZero()
+        Using wiz = Opened(Of a.ah)(m_launcher.bndMisc, "a.ah")
+            wiz.cmbLay.SelectedIndex = 1
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), Path.Combine(m_folder, "grid.shp"))
+            Assert.True(wiz.WizardPage1.NextEnabled)
+            wiz.Wizard1.btnNext.PerformClick()
+            Assert.True(wiz.WizardPage2.NextEnabled)
+            wiz.chkChange.Checked = True
+            Assert.False(wiz.WizardPage2.NextEnabled)
+            wiz.txtXmin.Text = "5" : wiz.txtXmax.Text = "1" : wiz.txtYmin.Text = "0" : wiz.txtYmax.Text = "4"
+            Assert.False(wiz.WizardPage2.NextEnabled)
+            wiz.txtXmax.Text = "9"
+            Assert.True(wiz.WizardPage2.NextEnabled)
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.txtX.Text = "0"
+            wiz.btnY.PerformClick()
+            Assert.Equal("0", wiz.txtY.Text)
+            Assert.False(wiz.WizardPage3.FinishEnabled)
+            wiz.txtX.Text = "2"
+            wiz.btnY.PerformClick()
+            Assert.True(wiz.WizardPage3.FinishEnabled)
+            wiz.Wizard1.btnFinish.PerformClick()
+            Assert.Equal(DialogResult.OK, wiz.DialogResult)
+        End Using
+    End Sub
+
+    ' Raises a control's event as a click of the user does (OnCellClick, OnClick).
+    Private Shared Sub Raise(ByVal c As Control, ByVal method As String, ByVal e As EventArgs)
+        c.GetType().GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {e})
+    End Sub
+
+    <Fact>
+    Public Sub NewDatasetWizard_TakesTheMapsSpatialReference_AndPicksFieldTypesInItsGrid()
+        File.WriteAllText(Path.Combine(m_folder, "parcels.prj"), "PROJCS[""Grid 32"",GEOGCS[""GCS"",DATUM[""D"",SPHEROID[""S"",6378137,298.257]],PRIMEM[""Greenwich"",0],UNIT[""Degree"",0.0174532925199433]],PROJECTION[""Transverse_Mercator""],UNIT[""Meter"",1]]")
+        DialogTests.DialogTests.Started(Path.Combine(m_folder, "parcels.shp"))
+        Using wiz = Opened(Of a.ac)(m_launcher.bndMisc, "a.ac")
+            Assert.Equal("Grid 32", wiz.labSRef.Text)
+            Assert.Equal(3, wiz.cmbType.Items.Count)
+            wiz.cmbType.SelectedIndex = 1
+            Assert.False(wiz.chkZ.Enabled)
+            Assert.False(wiz.WizardPage1.NextEnabled)
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), Path.Combine(m_folder, "new.shp"))
+            Assert.True(wiz.WizardPage1.NextEnabled)
+            wiz.Wizard1.btnNext.PerformClick()
+            Raise(wiz.pFlexGrid, "OnCellClick", New DataGridViewCellEventArgs(wiz.Column2.Index, 0))
+            Assert.True(wiz.lstOptions.Visible)
+            wiz.lstOptions.SelectedItem = "Double"
+            Raise(wiz.lstOptions, "OnClick", EventArgs.Empty)
+            Assert.Equal("Double", wiz.pFlexGrid.Rows(0).Cells(wiz.Column2.Index).Value)
+            Assert.False(wiz.lstOptions.Visible)
+            wiz.Wizard1.btnFinish.PerformClick()
+            Assert.Equal(DialogResult.OK, wiz.DialogResult)
+        End Using
+    End Sub
+End Class
+End Namespace
