@@ -15,6 +15,11 @@ Namespace ESRI.ArcGIS.Geodatabase
         esriFieldTypeGUID = 10
         esriFieldTypeGlobalID = 11
         esriFieldTypeXML = 12
+        ' The shorter names some callers use for the same types.
+        esriFieldDate = 5
+        esriFieldOID = 6
+        esriFieldGeometry = 7
+        esriFieldBlob = 8
     End Enum
 
     Public Enum esriFeatureType

@@ -1,5 +1,5 @@
 ' Stand-in for the host's ESRI.ArcGIS.Geometry.Envelope: a rectangle over the NetTopologySuite
-' envelope it is made from (a feature class's extent), widened in place by Union.
+' envelope it is made from (a feature class's extent), widened in place by Union; its bounds can be set.
 Namespace ESRI.ArcGIS.Geometry
     Public Class Envelope
         Implements IEnvelope
@@ -28,32 +28,53 @@ Namespace ESRI.ArcGIS.Geometry
             End Get
         End Property
 
-        Public ReadOnly Property XMin() As Double Implements IEnvelope.XMin
+        Public Property XMin() As Double Implements IEnvelope.XMin
             Get
                 Return m_box.MinX
             End Get
+            Set(ByVal value As Double)
+                SetBound(0, value)
+            End Set
         End Property
 
-        Public ReadOnly Property YMin() As Double Implements IEnvelope.YMin
+        Public Property YMin() As Double Implements IEnvelope.YMin
             Get
                 Return m_box.MinY
             End Get
+            Set(ByVal value As Double)
+                SetBound(2, value)
+            End Set
         End Property
 
-        Public ReadOnly Property XMax() As Double Implements IEnvelope.XMax
+        Public Property XMax() As Double Implements IEnvelope.XMax
             Get
                 Return m_box.MaxX
             End Get
+            Set(ByVal value As Double)
+                SetBound(1, value)
+            End Set
         End Property
 
-        Public ReadOnly Property YMax() As Double Implements IEnvelope.YMax
+        Public Property YMax() As Double Implements IEnvelope.YMax
             Get
                 Return m_box.MaxY
             End Get
+            Set(ByVal value As Double)
+                SetBound(3, value)
+            End Set
         End Property
 
         Public Sub Union(ByVal other As IEnvelope) Implements IEnvelope.Union
             If Not other.IsEmpty Then m_box.ExpandToInclude(New NetTopologySuite.Geometries.Envelope(other.XMin, other.XMax, other.YMin, other.YMax))
+        End Sub
+
+        ' The bounds as set one by one (XMin, XMax, YMin, YMax): an empty envelope takes them once all four are set.
+        Private m_bounds As Double() = {Double.NaN, Double.NaN, Double.NaN, Double.NaN}
+
+        Private Sub SetBound(ByVal index As Integer, ByVal value As Double)
+            If Not m_box.IsNull Then m_bounds = {m_box.MinX, m_box.MaxX, m_box.MinY, m_box.MaxY}
+            m_bounds(index) = value
+            If Not m_bounds.Any(AddressOf Double.IsNaN) Then m_box.Init(m_bounds(0), m_bounds(1), m_bounds(2), m_bounds(3))
         End Sub
 
         Public Sub Project(ByVal spatialReference As ISpatialReference) Implements IEnvelope.Project
