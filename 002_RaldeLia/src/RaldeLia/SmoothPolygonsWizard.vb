@@ -242,8 +242,8 @@ Public Class SmoothPolygonsWizard
 
         Me.Close()
         ' These are released only after the end dialog has been dismissed and the wizard closed.
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(aMxDocument)
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(aMap)
+        ReleaseComObject(aMxDocument)
+        ReleaseComObject(aMap)
 
     End Sub
 

@@ -448,13 +448,6 @@ End Class
 Partial Public NotInheritable Class WizardStCtrlClasses
     Public Class stClassSelect : Inherits Global.RaldeLia.OutputDataset : End Class
 End Class
-Partial Public NotInheritable Class WVars
-    Public Shared ReadOnly DeleteDataset As Func(Of Object, Object, Object, Boolean) = Function(path, name, category) Global.RaldeLia.OutputDataset.Delete(path, name, category)
-    Public Shared Function GetSaveLocation(Of T As {Global.RaldeLia.OutputDataset, New})(ByVal title As Object, ByRef record As T, ByVal owner As Object) As Boolean
-        Return Global.RaldeLia.OutputDataset.Choose(CStr(title), record, owner)
-    End Function
-    Public Class SaveData : Inherits Global.RaldeLia.OutputDataset : End Class
-End Class
 Namespace RaldeLia
     Public Class AcSelec : Inherits Global.RaldeLia.OutputDataset : End Class
     Partial Public NotInheritable Class ET

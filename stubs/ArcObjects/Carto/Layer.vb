@@ -20,6 +20,10 @@ Namespace ESRI.ArcGIS.Carto
         Public Property FeatureClass() As IFeatureClass Implements IFeatureLayer.FeatureClass
         Public ReadOnly Property SelectionSet() As ISelectionSet = New SelectionSet Implements IFeatureSelection.SelectionSet
 
+        Public Sub Clear() Implements IFeatureSelection.Clear
+            DirectCast(SelectionSet, SelectionSet).Ids.Clear()
+        End Sub
+
         Public ReadOnly Property SpatialReference() As ESRI.ArcGIS.Geometry.ISpatialReference Implements IGeoDataset.SpatialReference
             Get
                 Return DirectCast(FeatureClass, IGeoDataset).SpatialReference

@@ -1,11 +1,13 @@
 ' Stand-in for the host's map, ESRI.ArcGIS.Carto.IMap and its class MapClass: a named map that keeps
-' its layers in drawing order (the newest layer on top, at index 0, as the host adds them).
+' its layers in drawing order (the newest layer on top, at index 0, as the host adds them); ClearSelection
+' empties the selection of each of its feature layers.
 Namespace ESRI.ArcGIS.Carto
     Public Interface IMap
         Property Name() As String
         ReadOnly Property LayerCount() As Integer
         ReadOnly Property Layer(ByVal index As Integer) As ILayer
         Sub AddLayer(ByVal layer As ILayer)
+        Sub ClearSelection()
         ReadOnly Property SpatialReference() As ESRI.ArcGIS.Geometry.ISpatialReference
     End Interface
 
@@ -30,6 +32,12 @@ Namespace ESRI.ArcGIS.Carto
 
         Public Sub AddLayer(ByVal layer As ILayer) Implements IMap.AddLayer
             m_layers.Insert(0, layer)
+        End Sub
+
+        Public Sub ClearSelection() Implements IMap.ClearSelection
+            For Each selection In m_layers.OfType(Of IFeatureSelection)()
+                selection.Clear()
+            Next
         End Sub
 
         ''' <summary>The map's spatial reference: that of the first feature layer added to it, as the host takes it.</summary>

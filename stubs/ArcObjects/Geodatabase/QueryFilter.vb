@@ -7,7 +7,7 @@ Imports System.Text.RegularExpressions
 
 Namespace ESRI.ArcGIS.Geodatabase
     Public Class QueryFilter
-        Implements IQueryFilter
+        Implements IQueryFilter2
 
         ''' <summary>The where clause; an empty one passes every feature.</summary>
         Public Property WhereClause() As String = ""
