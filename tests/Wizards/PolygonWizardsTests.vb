@@ -254,6 +254,102 @@ Public Class PolygonWizardsTests
         Assert.Equal({"2", "1", ""}, Shapefile.ReadAllFeatures(Output("adjacent")).Select(Function(f) If(CStr(f.Attributes("PolygonID")), "")))
     End Sub
 
+    ' The checks the wizards' own code makes: no Next or Finish while a layer, an output, a field or
+    ' a usable number is missing.
+    <Fact>
+    Public Sub Checks_NextAndFinishStayOffUntilTheirInputsAreGiven()
+        Using wiz = Open(Of AggregatePolygonsWizard)(m_launcher.bndPolygons)
+            wiz.cmbLay.SelectedItem = "parcels"
+            Assert.False(wiz.Wizard1.CurrentPage.NextEnabled)
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), Output("aggr"))
+            wiz.Wizard1.btnNext.PerformClick()
+            Assert.False(wiz.Wizard1.CurrentPage.FinishEnabled)
+            wiz.txtTolerance.Text = "5"
+            Assert.True(wiz.Wizard1.CurrentPage.FinishEnabled)
+        End Using
+        Using wiz = Open(Of CreateCenterlinesWizard)(m_launcher.bndPolygons)
+            wiz.cmbLay.SelectedItem = "strip"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), Output("centre"))
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.txtMin.Text = "0"
+            Assert.False(wiz.Wizard1.CurrentPage.FinishEnabled)
+        End Using
+        Using wiz = Open(Of TransferPolygonAttributesWizard)(m_launcher.bndPolygons)
+            wiz.cmbLay.SelectedItem = "parcels"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), Output("moved"))
+            Assert.False(wiz.Wizard1.CurrentPage.NextEnabled)
+            wiz.cmbLay1.SelectedItem = "extra"
+            wiz.Wizard1.btnNext.PerformClick()
+            Assert.False(wiz.Wizard1.CurrentPage.NextEnabled)
+            wiz.lst1.SelectedItem = "ZONE"
+            wiz.cmd0.PerformClick()
+            Assert.True(wiz.Wizard1.CurrentPage.NextEnabled)
+        End Using
+        Using wiz = Open(Of AdvancedMergeWizard)(m_launcher.bndGeoproc)
+            wiz.cmbLay.SelectedItem = "parcels"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), Output("merge"))
+            wiz.txtFuzzy.Text = "-1"
+            Assert.False(wiz.Wizard1.CurrentPage.NextEnabled)
+        End Using
+        Using wiz = Open(Of EliminatePolygonsWizard)(m_launcher.bndPolygons)
+            wiz.cmbLay.SelectedItem = "plots"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), Output("merged"))
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.opThickness.PerformClick()
+            Assert.False(wiz.Wizard1.CurrentPage.NextEnabled)
+            wiz.cmdRatio.PerformClick()
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.opField.PerformClick()
+            wiz.Wizard1.btnBack.PerformClick()
+            wiz.Wizard1.btnNext.PerformClick()
+            Assert.False(wiz.Wizard1.CurrentPage.FinishEnabled)
+        End Using
+        Using wiz = Open(Of GetAdjacentPolygonsWizard)(m_launcher.bndPolygons)
+            wiz.cmbLay.SelectedItem = "parcels"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), Output("adjacent"))
+            Assert.False(wiz.Wizard1.CurrentPage.FinishEnabled)
+        End Using
+    End Sub
+
+    ' An output that a layer of the map shows is not replaced: the wizard says so and stays open.
+    <Fact>
+    Public Sub Checks_AnOutputOpenInTheMapIsNotReplaced()
+        Using wiz = Open(Of TriangulatePolygonsWizard)(m_launcher.bndPolygons)
+            wiz.cmbLay.SelectedItem = "parcels"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), Output("extra"))
+            wiz.Wizard1.btnNext.PerformClick()
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+            Assert.True(wiz.Visible)
+            Assert.Equal("", wiz.txtResult.Text)
+        End Using
+        Assert.Equal({1000000.0}, Areas(Output("extra")))
+    End Sub
+
+    ' Selection mode takes the polygons selected in the map's layer: a selection in another layer
+    ' is refused (the count stays 0); the sliver selected in plots is the one polygon left out (Delete).
+    <Fact>
+    Public Sub EliminatePolygons_SelectionMode_TakesTheLayersOwnSelection()
+        Dim map = m_host.Application.MxDocument.FocusMap
+        Dim layerOf = Function(name As String) CType(Enumerable.Range(0, map.LayerCount).Select(Function(i) map.Layer(i)).Single(Function(l) l.Name = name), ESRI.ArcGIS.Carto.IFeatureLayer)
+        CType(layerOf("parcels"), ESRI.ArcGIS.Carto.IFeatureSelection).SelectionSet.Add(0)
+        Using wiz = Open(Of EliminatePolygonsWizard)(m_launcher.bndPolygons)
+            wiz.cmbLay.SelectedItem = "plots"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), Output("kept"))
+            wiz.Wizard1.btnNext.PerformClick()
+            Answering(Sub() wiz.opAttribute.PerformClick())
+            Assert.Equal("0", wiz.labSelected.Text)
+            map.ClearSelection()
+            Dim sliver = Shapefile.ReadAllFeatures(Output("plots")).ToList().FindIndex(Function(f) CInt(f.Attributes("ID")) = 3)
+            CType(layerOf("plots"), ESRI.ArcGIS.Carto.IFeatureSelection).SelectionSet.Add(sliver)
+            wiz.opAttribute.PerformClick()
+            Assert.Equal("1", wiz.labSelected.Text)
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.opDelete.PerformClick()
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Assert.Equal({1000000.0, 1000000.0}, Areas(Output("kept")))
+    End Sub
+
     Private Class RoundedComparer
         Implements IEqualityComparer(Of Double)
         Public Overloads Function Equals(ByVal a As Double, ByVal b As Double) As Boolean Implements IEqualityComparer(Of Double).Equals

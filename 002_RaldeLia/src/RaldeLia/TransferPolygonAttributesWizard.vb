@@ -496,6 +496,7 @@ Public Class TransferPolygonAttributesWizard
         ' The chosen fields belong to the previous source layer, so the selection starts over.
         Me.LoadFields(cmbLay1.Text)
         Me.lst2.Items.Clear()
+        Me.SelectedHasValue()
     End Sub
 
 
