@@ -72,17 +72,11 @@ Namespace RaldeLia
     ''' </summary>
     Public Module FieldTypes
         Public Function GetFieldType(ByVal layerName As Object, ByVal fieldName As Object) As String
+            Dim kind = FieldKind(layerName, fieldName, "Text", "Numeric")
+            If kind <> "" Then Return kind
             Dim layer = MapLayers.Find(layerName)
             Dim index = If(layer Is Nothing, -1, layer.FeatureClass.Fields.FindField(CStr(fieldName)))
-            If index < 0 Then Return ""
-            Dim type = layer.FeatureClass.Fields.Field(index).Type
-            Select Case type
-                Case esriFieldType.esriFieldTypeSmallInteger, esriFieldType.esriFieldTypeInteger, esriFieldType.esriFieldTypeSingle, esriFieldType.esriFieldTypeDouble
-                    Return "Numeric"
-                Case esriFieldType.esriFieldTypeString
-                    Return "Text"
-            End Select
-            Return type.ToString().Replace("esriFieldType", "")
+            Return If(index < 0, "", layer.FeatureClass.Fields.Field(index).Type.ToString().Replace("esriFieldType", ""))
         End Function
     End Module
 
