@@ -88,27 +88,41 @@ Namespace etgw_100_92
 
         ''' <summary>
         ''' Writes a measure of each feature into Double fields of the class itself (added where
-        ''' missing), by operation: "XY" the centroid into ETGWx and ETGWy; "Length" the length (a
-        ''' polygon's perimeter) into ETGWlength and ETGWlenout; "Perimeter" into ETGWperin and
-        ''' ETGWperout; "Centroid" into ETGWcx and ETGWcy; any other (the empty text among them) the
-        ''' area into ETGWarein and ETGWareout. Both fields of a pair get the value in the coordinates'
-        ''' unit. False, with the reason in message, when the class cannot be written.
+        ''' missing), by operation: "XY" the centroid into ETGWx and ETGWy; "Centroid" into ETGWcx and
+        ''' ETGWcy; "Vertex" a point's x and y into ETGWxout and ETGWYout; "Angle" into ETGWangle the
+        ''' direction (degrees counterclockwise from east, 0 to 180) of the long side of the feature's
+        ''' smallest enclosing rectangle. The pairs hold in their "in" field the measure of the whole
+        ''' shape (holes taken out of the area, their rings counted in the perimeter) and in their "out"
+        ''' field that of the outer boundary alone: "Length" (a polygon's perimeter) into ETGWlength and
+        ''' ETGWlenout, "Perimeter" into ETGWperin and ETGWperout, and any other (the empty text among
+        ''' them) the area into ETGWarein and ETGWareout; in the coordinates' unit. "LinePoint", "AssA"
+        ''' and "NameToCode" are refused: the tool gives none of what they need. False, with the reason
+        ''' in message, when refused or the class cannot be written.
         ''' </summary>
         Public Function Calculate(ByVal fc As IFeatureClass, ByVal operation As String, ByRef message As String) As Boolean
             Dim names As String(), values As Func(Of Nts.Geometry, Double())
+            Dim outer = Function(g As Nts.Geometry) If(TypeOf g Is Nts.IPolygonal, g.Factory.BuildGeometry(PartsOf(g).Select(Function(p) p.Factory.CreatePolygon(p.Shell))), g)
             Select Case operation
-                Case "XY", "Centroid"
-                    names = If(operation = "XY", {"ETGWx", "ETGWy"}, {"ETGWcx", "ETGWcy"})
+                Case "XY", "Centroid", "Vertex"
+                    names = If(operation = "XY", {"ETGWx", "ETGWy"}, If(operation = "Vertex", {"ETGWxout", "ETGWYout"}, {"ETGWcx", "ETGWcy"}))
                     values = Function(g) {g.Centroid.X, g.Centroid.Y}
-                Case "Length"
-                    names = {"ETGWlength", "ETGWlenout"}
-                    values = Function(g) {g.Length, g.Length}
-                Case "Perimeter"
-                    names = {"ETGWperin", "ETGWperout"}
-                    values = Function(g) {g.Length, g.Length}
+                Case "Angle"
+                    names = {"ETGWangle"}
+                    values = Function(g)
+                                 Dim r = New NetTopologySuite.Algorithm.MinimumDiameter(g).GetMinimumRectangle().Coordinates
+                                 If r.Length < 2 Then Return {0.0}
+                                 Dim s = If(r.Length < 3 OrElse r(0).Distance(r(1)) >= r(1).Distance(r(2)), 0, 1)
+                                 Return {(Math.Atan2(r(s + 1).Y - r(s).Y, r(s + 1).X - r(s).X) * 180 / Math.PI + 360) Mod 180}
+                             End Function
+                Case "Length", "Perimeter"
+                    names = If(operation = "Length", {"ETGWlength", "ETGWlenout"}, {"ETGWperin", "ETGWperout"})
+                    values = Function(g) {g.Length, outer(g).Length}
+                Case "LinePoint", "AssA", "NameToCode"
+                    message = operation & ": not available, the tool gives none of what it needs"
+                    Return False
                 Case Else
                     names = {"ETGWarein", "ETGWareout"}
-                    values = Function(g) {g.Area, g.Area}
+                    values = Function(g) {g.Area, outer(g).Area}
             End Select
             Try
                 For Each name In names.Where(Function(n) fc.FindField(n) < 0)

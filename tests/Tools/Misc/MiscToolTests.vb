@@ -58,6 +58,20 @@ Public Class MiscToolTests
         Assert.Equal({9.0, 4.0}, Shapefile.ReadAllFeatures(input).Select(Function(f) CDbl(f.Attributes("ETGWarein"))))
     End Sub
 
+    ' Area and perimeter of a square of side 4 with a hole of side 1: in the "in" field the whole
+    ' shape's (15, 16 + 4), in the "out" field the outer boundary's (16, 16).
+    <Fact>
+    Public Sub Calculate_AreaAndPerimeter_WriteTheWholeShapeAndItsOuterBoundary()
+        Dim holed = Factory.CreatePolygon(Factory.CreateLinearRing(Square(0, 0, 4).Coordinates), {Factory.CreateLinearRing(Square(1, 1, 1).Coordinates)})
+        Dim input = MakeShapefile("parcels", holed)
+
+        Assert.Empty(Errors(Run(New RaldeLia.LORBEVANCalculate, {input, "Area"}).Execute))
+        Assert.Empty(Errors(Run(New RaldeLia.LORBEVANCalculate, {input, "Perimeter"}).Execute))
+
+        Dim written = Shapefile.ReadAllFeatures(input).Single().Attributes
+        Assert.Equal({15.0, 16.0, 20.0, 16.0}, {"ETGWarein", "ETGWareout", "ETGWperin", "ETGWperout"}.Select(Function(n) CDbl(written(n))))
+    End Sub
+
     ' The field order list is made by CreateObject of a hidden ProgID: it cannot run here.
     <Fact>
     Public Sub OrderFields_ReportsThatItsFieldListCannotBeMade()
