@@ -74,9 +74,11 @@ Namespace etgw_100_92
         ''' <summary>
         ''' The centerline of each polygon, its medial axis: the edges of the Voronoi diagram of its
         ''' outline's vertices (the outline first densified to distance, where above 0) that lie wholly
-        ''' inside it, joined into lines; branches shorter than minDistance are dropped. Written as one
-        ''' polyline a polygon with its attributes. cornerOption and preserveOrientation leave the
-        ''' lines as they are.
+        ''' inside it, joined into lines; branches shorter than minDistance are dropped. cornerOption
+        ''' "CLOSE" carries each loose end of the lines on, straight ahead, to the outline; "OPEN" (or
+        ''' any other) leaves the ends inside. With preserveOrientation each line runs from its end
+        ''' nearer the outline's first vertex (the polygon's digitized start), else from its lower-left
+        ''' end. Written as one polyline a polygon with its attributes.
         ''' </summary>
         Public Function CreateCenterlines(ByVal inputFeatureClass As IFeatureClass, ByVal outPath As String, ByVal distance As Double, ByVal minDistance As Double, ByVal cornerOption As String, ByVal preserveOrientation As Boolean, ByRef message As String) As IFeatureClass
             Return ConversionOutput.Run(inputFeatureClass, outPath, esriGeometryType.esriGeometryPolyline, PolyTypes, message,
@@ -89,10 +91,20 @@ Namespace etgw_100_92
                     Dim inside = Enumerable.Range(0, edges.NumGeometries).Select(Function(i) edges.GetGeometryN(i)).Where(Function(e) shape.Contains(e) AndAlso Not e.Intersects(shape.Boundary)).ToList()
                     Dim branches = JoinedLines(inside).Where(Function(l) l.Length >= minDistance).ToList()
                     branches = JoinedLines(branches)
+                    If cornerOption = "CLOSE" Then
+                        Dim loose = branches.SelectMany(Function(l) {l.Coordinates, l.Coordinates.Reverse().ToArray()}).GroupBy(Function(c) c(0)).Where(Function(g) g.Count() = 1).Select(Function(g) g.First())
+                        Dim reach = shape.EnvelopeInternal.Diameter
+                        branches = JoinedLines(branches.Cast(Of Nts.Geometry)().Concat(loose.Select(Function(c)
+                            Dim d = c(0).Distance(c(1))
+                            Dim ray = shape.Factory.CreateLineString({c(0), New Nts.Coordinate(c(0).X + (c(0).X - c(1).X) / d * reach, c(0).Y + (c(0).Y - c(1).Y) / d * reach)})
+                            Return CType(shape.Factory.CreateLineString({c(0), ray.Intersection(shape.Boundary).Coordinates.OrderBy(Function(h) h.Distance(c(0))).First()}), Nts.Geometry)
+                        End Function)))
+                    End If
+                    Dim first = shape.Coordinates(0)
+                    branches = branches.Select(Function(l) If(If(preserveOrientation, l.EndPoint.Coordinate.Distance(first) < l.StartPoint.Coordinate.Distance(first), l.EndPoint.Coordinate.CompareTo(l.StartPoint.Coordinate) < 0), CType(l.Reverse(), Nts.LineString), l)).ToList()
                     If branches.Count > 0 Then output.Add(feature, shape.Factory.CreateMultiLineString(branches.ToArray()))
                 End Sub)
         End Function
-
         ''' <summary>The lines joined end to end where no third line meets them.</summary>
         Private Shared Function JoinedLines(ByVal lines As IEnumerable(Of Nts.Geometry)) As List(Of Nts.LineString)
             Dim merger As New LineMerger()
@@ -166,8 +178,8 @@ Namespace etgw_100_92
         ''' Each ring of each polygon replaced by the closed uniform B-spline of the degree (at most
         ''' the ring's vertex count less one) whose control points are its vertices, pointsPerSpan
         ''' vertices along each knot span (the ring first generalized within xyTolerance where above
-        ''' 0). minAngle leaves the rings as they are. When idField is a name, an integer field of that
-        ''' name holds the source object id.
+        ''' 0, and its vertices where it turns by less than minAngle degrees dropped). When idField is a
+        ''' name, an integer field of that name holds the source object id.
         ''' </summary>
         Public Function SmoothPolygons(ByVal inputFeatureClass As IFeatureClass, ByVal outPath As String, ByVal idField As String, ByVal degree As Short, ByVal pointsPerSpan As Short, ByVal xyTolerance As Double, ByVal minAngle As Double, ByRef message As String) As IFeatureClass
             Dim oid = OidIndex(inputFeatureClass)
@@ -175,10 +187,15 @@ Namespace etgw_100_92
             Return ConversionOutput.Run(inputFeatureClass, outPath, esriGeometryType.esriGeometryPolygon, PolyTypes, message,
                 Sub(output, feature, shape)
                     If xyTolerance > 0 Then shape = DouglasPeuckerSimplifier.Simplify(shape, xyTolerance)
+                    Dim turning = Function(r As Nts.Coordinate()) As Nts.Coordinate()
+                                      Dim n = r.Length - 1
+                                      Dim kept = Enumerable.Range(0, n).Where(Function(i) 180 - NetTopologySuite.Algorithm.AngleUtility.AngleBetween(r((i + n - 1) Mod n), r(i), r(i + 1)) * 180 / Math.PI >= minAngle).Select(Function(i) r(i)).ToList()
+                                      Return If(kept.Count < 3, r, kept.Concat({kept(0)}).ToArray())
+                                  End Function
                     For Each part In PartsOf(shape)
                         Dim f = part.Factory
-                        Dim smoothed = f.CreatePolygon(f.CreateLinearRing(ClosedSpline(part.Shell.Coordinates, degree, pointsPerSpan)),
-                                                       part.Holes.Select(Function(h) f.CreateLinearRing(ClosedSpline(h.Coordinates, degree, pointsPerSpan))).ToArray())
+                        Dim smoothed = f.CreatePolygon(f.CreateLinearRing(ClosedSpline(turning(part.Shell.Coordinates), degree, pointsPerSpan)),
+                                                       part.Holes.Select(Function(h) f.CreateLinearRing(ClosedSpline(turning(h.Coordinates), degree, pointsPerSpan))).ToArray())
                         If extra.Length = 0 Then output.AddArea(feature, smoothed) Else output.Add(feature, smoothed, feature.Value(oid))
                     Next
                 End Sub, extra:=extra)

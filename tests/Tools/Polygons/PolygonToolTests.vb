@@ -118,6 +118,23 @@ Public Class PolygonToolTests
         Assert.InRange(line.Length, 14, 17)
     End Sub
 
+    ' A 20 by 4 road digitized from its lower right corner: OPEN without orientation gives the middle
+    ' line inside, from its left end; CLOSE with orientation carries it on to the outline at both
+    ' ends, from the end at the start of the outline.
+    <Fact>
+    Public Sub CreateCenterlines_CornerOptionAndOrientation_EndAndTurnTheLineAsChosen()
+        Dim input = MakeShapefile("road", ShapeType.Polygon, {Box(20, 0, 0, 4)})
+        Dim closed = Path.Combine(m_folder, "closed.shp")
+
+        Assert.Equal(0, Errors(RunTool(New RaldeLia.LORBEVANCreateCenterlines, True, input, Output(), "0.5", "3", "OPEN", "false")))
+        Assert.Equal(0, Errors(RunTool(New RaldeLia.LORBEVANCreateCenterlines, True, input, closed, "0.5", "3", "CLOSE", "true")))
+
+        Dim open = DirectCast(Shapefile.ReadAllFeatures(Output()).Single().Geometry.GetGeometryN(0), LineString)
+        Assert.True(open.StartPoint.X < open.EndPoint.X AndAlso open.StartPoint.X > 0)
+        Dim carried = DirectCast(Shapefile.ReadAllFeatures(closed).Single().Geometry.GetGeometryN(0), LineString)
+        Assert.Equal({20.0, 2.0, 0.0, 2.0}, {carried.StartPoint.X, carried.StartPoint.Y, carried.EndPoint.X, carried.EndPoint.Y}.Select(Function(v) Math.Round(v, 6)))
+    End Sub
+
     <Fact>
     Public Sub PolygonAdjacency_ListsTheIdsOfThePolygonsSharingAnEdge()
         Dim input = MakeShapefile("parcels", ShapeType.Polygon, {Box(0, 0, 1, 1), Box(1, 0, 2, 1), Box(2, 1, 3, 2), Box(1, 1, 2, 2)})
@@ -155,6 +172,20 @@ Public Class PolygonToolTests
         For Each middle In {New Coordinate(0, 5), New Coordinate(5, 10), New Coordinate(10, 5), New Coordinate(5, 0)}
             Assert.Contains(ring, Function(c) c.Distance(middle) < 0.000001)
         Next
+    End Sub
+
+    ' A square with a vertex halfway up its left side, where the ring goes straight on: a minimum
+    ' angle of 0 keeps it (5 control points, 4 vertices a span), one of 10 degrees drops it (4).
+    <Fact>
+    Public Sub SmoothPolygonsBS_MinAngle_DropsTheVerticesWhereTheRingTurnsLess()
+        Dim square = Factory.CreatePolygon({New Coordinate(0, 0), New Coordinate(0, 5), New Coordinate(0, 10), New Coordinate(10, 10), New Coordinate(10, 0), New Coordinate(0, 0)})
+        Dim input = MakeShapefile("parcels", ShapeType.Polygon, {square})
+        Dim turned = Path.Combine(m_folder, "turned.shp")
+
+        Assert.Equal(0, Errors(RunTool(New RaldeLia.LORBEVANSmoothPolygonsBS, True, input, Output(), "2", "4", "0", "0")))
+        Assert.Equal(0, Errors(RunTool(New RaldeLia.LORBEVANSmoothPolygonsBS, True, input, turned, "2", "4", "0", "10")))
+
+        Assert.Equal({21, 17}, {Output(), turned}.Select(Function(f) Shapefile.ReadAllFeatures(f).Single().Geometry.NumPoints))
     End Sub
 
     ' The loop option's codes are hidden strings (""), so Validate finds its required value empty;
