@@ -185,26 +185,41 @@ Namespace etgw_100_92
         End Function
 
         ''' <summary>
-        ''' Writes the features' shapes to a text file at outPath in the ungenerate (generate) format:
-        ''' a point as "id, x, y"; each line or ring as "id", its vertices "x, y" and "END"; a polygon's
-        ''' rings after "id, x, y" of a point inside it. The file ends with "END". mode and
-        ''' selectedOnly are not used (the class comes as the layer gives it). nativePath is set to the
-        ''' file's full path; returns it, or "" when the file cannot be written.
+        ''' Writes the features' shapes to a text file at outPath in the ungenerate (generate) format, as
+        ''' mode says: "Centre_Line" each line or ring as "id", its vertices "x, y" and "END";
+        ''' "Power_Line" each vertex as a point "id, x, y"; "C&COS" (or any other) a point as "id, x, y",
+        ''' a line as in "Centre_Line", a polygon's rings after "id, x, y" of a point inside it. The file
+        ''' ends with "END". With selectedOnly, only the features selected in the layers of the running
+        ''' application's map that show the class (none selected: none). nativePath is set to the file's
+        ''' full path; returns it, or "" when the file cannot be written.
         ''' </summary>
         Public Function Ungenerate(ByVal fc As IFeatureClass, ByVal outPath As String, ByVal selectedOnly As Boolean, ByVal mode As String, ByRef nativePath As String) As String
             Try
                 nativePath = Path.GetFullPath(outPath)
                 Dim xy = Function(c As Nts.Coordinate) String.Format(Globalization.CultureInfo.InvariantCulture, "{0}, {1}", c.X, c.Y)
+                Dim selected As New HashSet(Of Integer)
+                Dim app = ESRI.ArcGIS.Framework.AppRef.Running
+                If selectedOnly AndAlso app IsNot Nothing Then
+                    Dim map = CType(app.Document, ESRI.ArcGIS.ArcMapUI.IMxDocument).FocusMap
+                    For Each layer In Enumerable.Range(0, map.LayerCount).Select(Function(i) TryCast(map.Layer(i), ESRI.ArcGIS.Carto.IFeatureLayer)).Where(Function(l) l IsNot Nothing AndAlso l.FeatureClass Is fc)
+                        Dim ids = CType(layer, ESRI.ArcGIS.Carto.IFeatureSelection).SelectionSet.IDs
+                        Dim id = ids.Next()
+                        While id >= 0
+                            selected.Add(id)
+                            id = ids.Next()
+                        End While
+                    Next
+                End If
                 Dim lines As New List(Of String)
-                For Each feature In FeaturesOf(fc)
+                For Each feature In FeaturesOf(fc).Where(Function(f) Not selectedOnly OrElse selected.Contains(OidOf(fc, f)))
                     Dim id = OidOf(fc, feature)
                     Dim shape = ShapeOf(feature)
-                    If TypeOf shape Is Nts.IPuntal Then
-                        lines.AddRange(shape.Coordinates.Select(Function(c) id & ", " & xy(c)))
+                    If TypeOf shape Is Nts.IPuntal OrElse mode = "Power_Line" Then
+                        lines.AddRange(shape.Coordinates.Distinct().Select(Function(c) id & ", " & xy(c)))
                         Continue For
                     End If
                     Dim rings = If(TypeOf shape Is Nts.IPolygonal, Enumerable.Range(0, shape.NumGeometries).SelectMany(Function(i) RingsOf(DirectCast(shape.GetGeometryN(i), Nts.Polygon))), LinesOf(shape))
-                    lines.Add(If(TypeOf shape Is Nts.IPolygonal, id & ", " & xy(shape.InteriorPoint.Coordinate), CStr(id)))
+                    lines.Add(If(TypeOf shape Is Nts.IPolygonal AndAlso mode <> "Centre_Line", id & ", " & xy(shape.InteriorPoint.Coordinate), CStr(id)))
                     For Each ring In rings
                         lines.AddRange(ring.Coordinates.Select(xy))
                         lines.Add("END")
@@ -251,7 +266,8 @@ Namespace etgw_100_92
         ''' nearest point, left out where that is farther than searchRadius (0: no limit). With
         ''' searchTable False the ids are not looked at: each feature links to the nearest guide point.
         ''' The lines carry the survey feature's attributes and GUIDE_ID (the guide point's id) and
-        ''' LENGTH. createLinks is not used. Nothing, with the reason in message, for a field that does
+        ''' LENGTH. With createLinks a line connects to the feature itself (its nearest point), else to
+        ''' its centre (a point inside it). Nothing, with the reason in message, for a field that does
         ''' not exist or an output that cannot be written.
         ''' </summary>
         Public Function SpiderDiagramLink(ByVal guides As IFeatureClass, ByVal guideField As String, ByVal survey As IFeatureClass, ByVal surveyField As String, ByVal outPath As String, ByVal createLinks As Boolean, ByVal searchTable As Boolean, ByVal searchRadius As Double, ByRef message As String) As IFeatureClass
@@ -268,7 +284,7 @@ Namespace etgw_100_92
                     Dim match = guidePoints.Where(Function(g) Not searchTable OrElse String.Equals(CStr(If(g.Value(gi), "")), CStr(If(f.Value(si), "")))).OrderBy(Function(g) ShapeOf(g).Distance(ShapeOf(f))).FirstOrDefault()
                     If match IsNot Nothing Then links.Add(feature, match)
                 Next
-                Return SpiderLines(survey, outPath, links, searchRadius, Function(g) OidOf(guides, g), "GUIDE_ID")
+                Return SpiderLines(survey, outPath, links, searchRadius, Function(g) OidOf(guides, g), "GUIDE_ID", createLinks)
             Catch ex As Exception
                 message = ex.Message
                 Return Nothing
@@ -277,11 +293,12 @@ Namespace etgw_100_92
 
         ''' <summary>
         ''' Writes, for each feature of source that links has, a line from the linked feature's point
-        ''' to the source feature's nearest point (no longer than maxLength where it is above 0), with
-        ''' the source's attributes, I, the linked id under linkName, and LENGTH.
+        ''' to the source feature's nearest point (to a point inside it when not toFeature; no longer
+        ''' than maxLength where it is above 0), with the source's attributes, I, the linked id under
+        ''' linkName, and LENGTH.
         ''' </summary>
-        Private Shared Function SpiderLines(ByVal source As IFeatureClass, ByVal outPath As String, ByVal links As Dictionary(Of IFeature, IFeature), ByVal maxLength As Double, ByVal linkId As Func(Of IFeature, Integer), ByVal linkName As String) As IFeatureClass
-            Dim lineOf = Function(f As IFeature) ConvFactory.CreateLineString(NetTopologySuite.Operation.Distance.DistanceOp.NearestPoints(ShapeOf(links(f)), ShapeOf(f)))
+        Private Shared Function SpiderLines(ByVal source As IFeatureClass, ByVal outPath As String, ByVal links As Dictionary(Of IFeature, IFeature), ByVal maxLength As Double, ByVal linkId As Func(Of IFeature, Integer), ByVal linkName As String, Optional ByVal toFeature As Boolean = True) As IFeatureClass
+            Dim lineOf = Function(f As IFeature) ConvFactory.CreateLineString(NetTopologySuite.Operation.Distance.DistanceOp.NearestPoints(ShapeOf(links(f)), If(toFeature, ShapeOf(f), ShapeOf(f).InteriorPoint)))
             Dim added = {SourceId(source, "I"),
                          New AddedField With {.Name = linkName, .Type = esriFieldType.esriFieldTypeInteger, .ValueOf = Function(f) linkId(links(f))},
                          New AddedField With {.Name = "LENGTH", .Type = esriFieldType.esriFieldTypeDouble, .ValueOf = Function(f) lineOf(f).Length}}

@@ -121,6 +121,24 @@ Public Class MiscToolTests
         Assert.Equal({"0", "0, 0", "3, 4", "END", "END"}, File.ReadAllLines(output))
     End Sub
 
+    ' Two squares of side 2, the second one selected in the map's layer: C&COS writes the first with
+    ' the point inside it, Power_Line its corners as points, and the selected records only the second.
+    <Fact>
+    Public Sub Ungenerate_ModeAndSelection_WriteTheRecordsChosen()
+        Dim input = MakeShapefile("parcels", Square(0, 0, 2), Square(5, 0, 2))
+        Dim h As New ArcMap.Host
+        h.AddShapefile(input)
+        CType(h.Application.MxDocument.FocusMap.Layer(0), ESRI.ArcGIS.Carto.IFeatureSelection).SelectionSet.Add(1)
+        Dim output = Path.Combine(Folder, "parcels.txt")
+
+        Run(New RaldeLia.LORBEVANUngenerate, {"parcels", output, "C&COS", "false"})
+        Assert.Equal({"0, 1, 1", "0, 0", "0, 2", "2, 2", "2, 0", "0, 0", "END"}, File.ReadAllLines(output).Take(7))
+        Run(New RaldeLia.LORBEVANUngenerate, {"parcels", output, "Power_Line", "false"})
+        Assert.Equal({"0, 0, 0", "0, 0, 2", "0, 2, 2", "0, 2, 0", "1, 5, 0"}, File.ReadAllLines(output).Take(5))
+        Run(New RaldeLia.LORBEVANUngenerate, {"parcels", output, "C&COS", "true"})
+        Assert.Equal("1, 6, 1", File.ReadAllLines(output).First())
+    End Sub
+
     <Fact>
     Public Sub SpiderDiagram_LinksEachPointToItsNearestCentre()
         Dim points = MakeShapefile("shops", Pt(1, 0), Pt(9, 0), Pt(10, 3))
@@ -148,6 +166,10 @@ Public Class MiscToolTests
         Assert.Empty(Errors(result.Execute))
         Dim lines = Shapefile.ReadAllFeatures(output)
         Assert.Equal({10.0, 88.0}, lines.Select(Function(f) Math.Round(CDbl(f.Attributes("LENGTH")), 6)))
+        ' Without feature connections each line ends at the square's centre.
+        Dim centres = Path.Combine(Folder, "centres.shp")
+        Assert.Empty(Errors(Run(New RaldeLia.LORBEVANSpiderLink, {guides, "NAME", survey, "NAME", centres, "false", "true", Nothing}).Execute))
+        Assert.Equal({Math.Round(Math.Sqrt(122), 6), 89.0}, Shapefile.ReadAllFeatures(centres).Select(Function(f) Math.Round(CDbl(f.Attributes("LENGTH")), 6)))
     End Sub
 
     <Fact>
