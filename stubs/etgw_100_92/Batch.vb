@@ -84,22 +84,24 @@ Namespace etgw_100_92
         End Function
 
         ''' <summary>
-        ''' Merges two polygon classes into outPath without overlaps, shapes snapped within
-        ''' clusterDistance first: where a polygon of one overlaps a polygon of the other, the class
-        ''' with priority keeps the overlap and the other's polygon loses it. strictness 2 (high) gives
-        ''' the second class priority; any other (-1 erase, 0 low, 1 same) the first. The output has
+        ''' Merges two polygon classes into outPath, shapes snapped within clusterDistance first; where
+        ''' a polygon of one overlaps a polygon of the other, strictness says who keeps the overlap:
+        ''' -1 (erase) neither, both polygons lose it; 0 (low, and any other value) the first class, the
+        ''' second's polygon loses it; 1 (same) both, the polygons stay whole; 2 (high) the second. The output has
         ''' the first class's fields (the second's values go to the fields of the same names) and
         ''' ET_SOURCE, 1 or 2: the class a polygon comes from.
         ''' </summary>
         Public Function AdvancedMerge(ByVal first As IFeatureClass, ByVal second As IFeatureClass, ByVal outPath As String, ByVal clusterDistance As Double, ByVal strictness As Short, ByRef message As String) As IFeatureClass
             Try
                 Dim union1 = UnionOf(first), union2 = UnionOf(second)
-                Dim secondWins = strictness = 2
+                Dim cut As Func(Of Nts.Geometry, Nts.Geometry, Nts.Geometry) = Function(a, b) a.Difference(b)
+                Dim keep As Func(Of Nts.Geometry, Nts.Geometry, Nts.Geometry) = Function(a, b) a
+                Dim firstLoses = strictness = -1 OrElse strictness = 2, secondLoses = strictness <> 1 AndAlso strictness <> 2
                 Dim source As New AddedField With {.Name = "ET_SOURCE", .Type = esriFieldType.esriFieldTypeInteger, .ValueOf = Function(f) 1}
                 Dim def = ShapeDef(first)
                 Dim output = WriteReshaped(first, outPath, esriGeometryType.esriGeometryPolygon, def.HasZ, def.HasM, {source},
-                    Function(f) If(secondWins, Overlaid(ShapeOf(f), union2, clusterDistance, Function(a, b) a.Difference(b)), Overlaid(ShapeOf(f), union2, clusterDistance, Function(a, b) a)))
-                AppendByName(output, second, Function(f) If(secondWins, Overlaid(ShapeOf(f), union1, clusterDistance, Function(a, b) a), Overlaid(ShapeOf(f), union1, clusterDistance, Function(a, b) a.Difference(b))), "ET_SOURCE", 2)
+                    Function(f) Overlaid(ShapeOf(f), union2, clusterDistance, If(firstLoses, cut, keep)))
+                AppendByName(output, second, Function(f) Overlaid(ShapeOf(f), union1, clusterDistance, If(secondLoses, cut, keep)), "ET_SOURCE", 2)
                 Return output
             Catch ex As Exception
                 message = ex.Message
@@ -196,19 +198,21 @@ Namespace etgw_100_92
         ''' <summary>
         ''' One polyline with Z values for each value of idField of a point class, through the points
         ''' holding that value (in orderField's order when useOrder is set, else in stored order), with
-        ''' the attributes of its first point. A vertex's Z is the value of the field zField names when
-        ''' it names one (zField may also be "Z:M", the Z field then M field), else the point's own Z;
-        ''' zmType is the kind the caller asked for (M values are not written here). Groups of one
-        ''' point give none.
+        ''' the attributes of its first point. zField names the field of the vertices' Z values, or
+        ''' "Z:M" the Z field then the field of their M values; zmType the kind asked for: one ending in
+        ''' "M" but not "ZM" takes zField's one field as the M field (the points' own Z kept), one
+        ''' ending in "Z" leaves M out, any other ("ZM", or "" when the kind is a hidden text) takes
+        ''' both halves. Where no Z field is named a vertex keeps the point's own Z. Groups of one point
+        ''' give none.
         ''' </summary>
         Public Function PointToPolylineZM(ByVal input As IFeatureClass, ByVal outPath As String, ByVal idField As String, ByVal useOrder As Boolean, ByVal orderField As String, ByVal zField As String, ByVal zmType As String, ByRef message As String) As IFeatureClass
-            Return PointsZMOutput(input, outPath, idField, useOrder, orderField, zField, esriGeometryType.esriGeometryPolyline, message,
+            Return PointsZMOutput(input, outPath, idField, useOrder, orderField, zField, zmType, esriGeometryType.esriGeometryPolyline, message,
                 Sub(output, first, points) If points.Length >= 2 Then output.Add(first, ConvFactory.CreateLineString(points)))
         End Function
 
         ''' <summary>As PointToPolylineZM, each group's points making a polygon's ring (closed back to the first); groups that span no area give none.</summary>
         Public Function PointToPolygonZM(ByVal input As IFeatureClass, ByVal outPath As String, ByVal idField As String, ByVal useOrder As Boolean, ByVal orderField As String, ByVal zField As String, ByVal zmType As String, ByRef message As String) As IFeatureClass
-            Return PointsZMOutput(input, outPath, idField, useOrder, orderField, zField, esriGeometryType.esriGeometryPolygon, message,
+            Return PointsZMOutput(input, outPath, idField, useOrder, orderField, zField, zmType, esriGeometryType.esriGeometryPolygon, message,
                 Sub(output, first, points)
                     Dim ring = points.ToList()
                     If ring.Count >= 3 AndAlso Not ring(0).Equals2D(ring(ring.Count - 1)) Then ring.Add(ring(0))
@@ -216,12 +220,16 @@ Namespace etgw_100_92
                 End Sub)
         End Function
 
-        Private Shared Function PointsZMOutput(ByVal input As IFeatureClass, ByVal outPath As String, ByVal idField As String, ByVal useOrder As Boolean, ByVal orderField As String, ByVal zField As String, ByVal shapeType As esriGeometryType, ByRef message As String, ByVal write As Action(Of ConversionOutput, IFeature, Nts.Coordinate())) As IFeatureClass
-            Dim zIndex = If(input Is Nothing, -1, input.FindField(If(zField, "").Split(":"c)(0)))
+        Private Shared Function PointsZMOutput(ByVal input As IFeatureClass, ByVal outPath As String, ByVal idField As String, ByVal useOrder As Boolean, ByVal orderField As String, ByVal zField As String, ByVal zmType As String, ByVal shapeType As esriGeometryType, ByRef message As String, ByVal write As Action(Of ConversionOutput, IFeature, Nts.Coordinate())) As IFeatureClass
+            Dim names = If(zField, "").Split(":"c)
+            Dim kind = If(zmType, "").ToUpperInvariant()
+            Dim mOnly = kind.EndsWith("M") AndAlso Not kind.EndsWith("ZM")
+            Dim zIndex = If(input Is Nothing OrElse mOnly, -1, input.FindField(names(0)))
+            Dim mIndex = If(input Is Nothing OrElse kind.EndsWith("Z"), -1, input.FindField(If(mOnly, names(0), names.ElementAtOrDefault(1))))
             Return PointGroupsOutput(input, outPath, idField, If(useOrder, orderField, ""), shapeType, message,
                 Sub(output, first, points)
-                    write(output, first, points.Select(Function(c) New Nts.CoordinateZ(c.X, c.Y, c.Z)).ToArray())
-                End Sub, Nothing, True, If(zIndex < 0, Nothing, Function(f As IFeature) Convert.ToDouble(f.Value(zIndex))))
+                    write(output, first, points.Select(Function(c) If(mIndex < 0, New Nts.CoordinateZ(c.X, c.Y, c.Z), c)).ToArray())
+                End Sub, Nothing, True, If(zIndex < 0, Nothing, Function(f As IFeature) Convert.ToDouble(f.Value(zIndex))), If(mIndex < 0, Nothing, Function(f As IFeature) Convert.ToDouble(f.Value(mIndex))))
         End Function
 
         ''' <summary>

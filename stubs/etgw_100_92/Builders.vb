@@ -283,7 +283,7 @@ Namespace etgw_100_92
         ''' stored order), and calls write with the group's first point and its coordinates.
         ''' </summary>
         Private Shared Function PointGroupsOutput(ByVal input As IFeatureClass, ByVal outPath As String, ByVal groupField As String, ByVal orderField As String, ByVal shapeType As esriGeometryType, ByRef message As String,
-                                                  ByVal write As Action(Of ConversionOutput, IFeature, Nts.Coordinate()), Optional ByVal extra As IField() = Nothing, Optional ByVal hasZ As Boolean = False, Optional ByVal zOf As Func(Of IFeature, Double) = Nothing) As IFeatureClass
+                                                  ByVal write As Action(Of ConversionOutput, IFeature, Nts.Coordinate()), Optional ByVal extra As IField() = Nothing, Optional ByVal hasZ As Boolean = False, Optional ByVal zOf As Func(Of IFeature, Double) = Nothing, Optional ByVal mOf As Func(Of IFeature, Double) = Nothing) As IFeatureClass
             Dim groupIndex = If(input Is Nothing, -1, input.FindField(If(groupField, "")))
             Dim orderIndex = If(input Is Nothing OrElse String.IsNullOrEmpty(orderField), -1, input.FindField(orderField))
             If input IsNot Nothing AndAlso (groupIndex < 0 OrElse (orderIndex < 0 AndAlso Not String.IsNullOrEmpty(orderField))) Then
@@ -300,14 +300,15 @@ Namespace etgw_100_92
                 Sub(output)
                     For Each group In groups.Values
                         Dim ordered = If(orderIndex < 0, group, group.OrderBy(Function(f) Convert.ToDouble(f.Value(orderIndex))).ToList())
-                        write(output, ordered(0), ordered.Select(Function(f) PointAt(f, zOf)).ToArray())
+                        write(output, ordered(0), ordered.Select(Function(f) PointAt(f, zOf, mOf)).ToArray())
                     Next
-                End Sub, extra, True, hasZ)
+                End Sub, extra, True, hasZ, mOf IsNot Nothing)
         End Function
 
-        ''' <summary>The place of a point feature, its Z the value zOf gives for it (when given).</summary>
-        Private Shared Function PointAt(ByVal feature As IFeature, ByVal zOf As Func(Of IFeature, Double)) As Nts.Coordinate
+        ''' <summary>The place of a point feature, its Z the value zOf gives for it (when given), its M the value mOf gives (when given).</summary>
+        Private Shared Function PointAt(ByVal feature As IFeature, ByVal zOf As Func(Of IFeature, Double), Optional ByVal mOf As Func(Of IFeature, Double) = Nothing) As Nts.Coordinate
             Dim c = DirectCast(feature.Shape, GeometryBase).Nts.Coordinate.Copy()
+            If mOf IsNot Nothing Then Return New Nts.CoordinateZM(c.X, c.Y, If(zOf Is Nothing, c.Z, zOf(feature)), mOf(feature))
             Return If(zOf Is Nothing, c, New Nts.CoordinateZ(c.X, c.Y, zOf(feature)))
         End Function
     End Class

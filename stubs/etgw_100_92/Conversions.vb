@@ -214,11 +214,11 @@ Namespace etgw_100_92
         ''' Creates the output, calls perFeature for every feature that has a shape (with its shape),
         ''' then finish. Returns the output, or Nothing with the reason in message (and no output left
         ''' behind) when there is no input, its shape type is none of inputTypes (if given), the output
-        ''' cannot be written or gets no feature. hasZ: the output's shapes carry Z values.
+        ''' cannot be written or gets no feature. hasZ, hasM: the output's shapes carry Z, M values.
         ''' </summary>
         Public Shared Function Run(ByVal input As IFeatureClass, ByVal outPath As String, ByVal shapeType As esriGeometryType, ByVal inputTypes As esriGeometryType(), ByRef message As String,
                                    ByVal perFeature As Action(Of ConversionOutput, IFeature, Nts.Geometry), Optional ByVal finish As Action(Of ConversionOutput) = Nothing,
-                                   Optional ByVal extra As IField() = Nothing, Optional ByVal withInputFields As Boolean = True, Optional ByVal hasZ As Boolean = False) As IFeatureClass
+                                   Optional ByVal extra As IField() = Nothing, Optional ByVal withInputFields As Boolean = True, Optional ByVal hasZ As Boolean = False, Optional ByVal hasM As Boolean = False) As IFeatureClass
             message = Path.GetFileNameWithoutExtension(If(outPath, ""))
             If input Is Nothing Then
                 message &= ": no input feature class"
@@ -240,6 +240,7 @@ Namespace etgw_100_92
                         def.GeometryType_2 = shapeType
                         def.SpatialReference_2 = CType(input, IGeoDataset).SpatialReference
                         def.HasZ_2 = hasZ
+                        def.HasM_2 = hasM
                         Dim shapeField = NewField(field.Name, esriFieldType.esriFieldTypeGeometry)
                         shapeField.GeometryDef_2 = def
                         field = shapeField

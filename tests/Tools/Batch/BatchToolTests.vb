@@ -110,7 +110,7 @@ Public Class BatchToolTests
     End Sub
 
     <Fact>
-    Public Sub AdvancedMerge_CutsTheSecondLayersPolygonsWhereTheFirstOverlapsThem()
+    Public Sub AdvancedMerge_Strictness_GivesTheOverlapToTheClassChosen()
         Dim a = MakeShapefile("a", Box(0, 0, 10, 10))
         Dim b = MakeShapefile("b", Box(5, 0, 15, 10))
         ' The strictness codes are hidden texts (""), so no value passes Validate's domain check.
@@ -122,6 +122,11 @@ Public Class BatchToolTests
         Assert.Equal({1, 2}, written.Select(Function(f) CInt(f.Attributes("ET_SOURCE"))).ToArray())
         Assert.True(Box(0, 0, 10, 10).EqualsTopologically(written(0).Geometry))
         Assert.True(Box(10, 0, 15, 10).EqualsTopologically(written(1).Geometry))
+        ' The empty code, the first case of the tool's list, is erase: neither keeps the overlap.
+        Assert.Empty(SurfaceToolTests.ErrorIndexes(SurfaceToolTests.RunTool(New RaldeLia.LORBEVANAdvancedMerge, a, b, OutPath("erased"), "", "0").Executed))
+        Dim erased = Shapefile.ReadAllFeatures(OutPath("erased"))
+        Assert.True(Box(0, 0, 5, 10).EqualsTopologically(erased(0).Geometry))
+        Assert.True(Box(10, 0, 15, 10).EqualsTopologically(erased(1).Geometry))
     End Sub
 
     <Fact>
@@ -181,6 +186,18 @@ Public Class BatchToolTests
         Dim written = RunZM(New RaldeLia.LORBEVANPointToPolygonZM, "area")
         Assert.True(Box(0, 0, 5, 5).EqualsTopologically(written.Geometry))
         Assert.Equal({1.0, 2.0, 3.0, 4.0}, written.Geometry.Coordinates.Take(4).Select(Function(c) c.Z).OrderBy(Function(z) z).ToArray())
+    End Sub
+
+    ' The empty kind code is the first case of the tool's list, Z and M: the Z values from LINE (1)
+    ' and the M values from H (the order), where the kind "Z" above keeps the points' own Z.
+    <Fact>
+    Public Sub PointToPolylineZM_ZMKind_TakesZAndMFromTheFieldsChosen()
+        Dim result = SurfaceToolTests.RunTool(New RaldeLia.LORBEVANPointToPolylineZM, MakeStations(), OutPath("zm"), "LINE", "", "LINE", "H", "true", "H")
+        Assert.Empty(SurfaceToolTests.ErrorIndexes(result.Executed))
+
+        Dim line = Shapefile.ReadAllFeatures(OutPath("zm")).Single().Geometry.Coordinates
+        Assert.All(line, Sub(c) Assert.Equal(1.0, c.Z))
+        Assert.Equal({1.0, 2.0, 3.0, 4.0}, line.Select(Function(c) c.M))
     End Sub
 
     <Fact>
