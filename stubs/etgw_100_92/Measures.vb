@@ -326,8 +326,9 @@ Namespace etgw_100_92
         ''' direction from the first to the second vertex as the counting system writes it: "Azimuth" (and
         ''' "Point Number" or any other) degrees clockwise from north, "Angle" degrees counterclockwise from
         ''' east, "Quadrant Bearing" such as "N 45.00 E", "Compass Points" one of 16 winds; with
-        ''' directionDecimals decimals). orthometric asks for a scale factor that no parameter gives: the
-        ''' factor stays 1.
+        ''' directionDecimals decimals). With orthometric each distance is reduced to sea level by the
+        ''' elevation factor R / (R + h): R the earth's mean radius, 6371000 m, h the mean Z (in metres)
+        ''' of the segment's ends (0 where they have none).
         ''' </summary>
         Public Function CogoInverse(ByVal inputClass As IFeatureClass, ByVal outPath As String, ByVal ignoreZ As Boolean, ByVal orthometric As Boolean, ByVal unit As String, ByVal system As String, ByVal distanceDecimals As Integer, ByVal directionDecimals As Integer, ByRef message As String) As IFeatureClass
             Dim factor = If(unit = "Feet", 0.3048, If(unit = "Chains", 20.1168, If(unit = "Miles", 1609.344, 1)))
@@ -344,7 +345,8 @@ Namespace etgw_100_92
                             Dim dx = c(v + 1).X - c(v).X
                             Dim dy = c(v + 1).Y - c(v).Y
                             Dim dz = If(ignoreZ OrElse Double.IsNaN(c(v).Z) OrElse Double.IsNaN(c(v + 1).Z), 0, c(v + 1).Z - c(v).Z)
-                            Dim length = Math.Sqrt(dx * dx + dy * dy + dz * dz) / factor
+                            Dim h = If(Double.IsNaN(c(v).Z) OrElse Double.IsNaN(c(v + 1).Z), 0, (c(v).Z + c(v + 1).Z) / 2)
+                            Dim length = Math.Sqrt(dx * dx + dy * dy + dz * dz) / factor * If(orthometric, 6371000 / (6371000 + h), 1)
                             Dim azimuth = Math.Atan2(dx, dy) * 180 / Math.PI
                             If azimuth < 0 Then azimuth += 360
                             output.Add(feature, ConvFactory.CreateLineString({New Nts.Coordinate(c(v).X, c(v).Y), New Nts.Coordinate(c(v + 1).X, c(v + 1).Y)}),

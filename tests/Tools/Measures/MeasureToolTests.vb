@@ -198,5 +198,16 @@ Public Class MeasureToolTests
         Assert.Equal({"N 0.00 E", "N 90.00 E"}, written.Select(Function(f) CStr(f.Attributes("DIRECTION"))))
         Assert.Equal({1, 2}, written.Select(Function(f) CInt(f.Attributes("FROM_PT"))))
     End Sub
+
+    ' A level course 1000 m long, 6371 m up: the orthometric factor 6371000 / 6377371 reduces it to
+    ' 999.001 m at sea level.
+    <Fact>
+    Public Sub CogoInverse_OrthometricFactor_ReducesTheDistanceToSeaLevel()
+        Dim course = MakeShapefile("high", {1}, Factory.CreateLineString({New CoordinateZ(0, 0, 6371), New CoordinateZ(1000, 0, 6371)}))
+        Dim ground = Output(New RaldeLia.LORBEVANCogoInverse, "ground", course, Shp("ground"), "Meters", "Azimuth", "3", "", "false", "false")
+        Dim sea = Output(New RaldeLia.LORBEVANCogoInverse, "sea", course, Shp("sea"), "Meters", "Azimuth", "3", "", "false", "true")
+
+        Assert.Equal({1000.0, 999.001}, {ground, sea}.Select(Function(w) Num(w.Single(), "DISTANCE")))
+    End Sub
 End Class
 End Namespace
