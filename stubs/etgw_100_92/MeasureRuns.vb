@@ -45,12 +45,12 @@ Namespace etgw_100_92
 
         ''' <summary>
         ''' Random points on each line of the layer (ETGW_Core.RandomPointsOnPolyline): as many as its
-        ''' field countField says when that names a field, else count. maxShift bounds nothing here: each
-        ''' point lies on its line.
+        ''' field countField says when that names a field, else count, no two neighbours along the line
+        ''' more than maxShift apart.
         ''' </summary>
         Public Function ET_RandomPointsOnPolylinesRun(ByVal layerName As String, ByVal outPath As String, ByVal countField As String, ByVal count As Integer, ByVal map As IMap, ByRef message As String, ByVal maxShift As Integer) As Boolean
             Dim input = InputFor(map, layerName, outPath, message)
-            Return input IsNot Nothing AndAlso New ETGW_CoreClass().RandomPointsOnPolyline(input, outPath, FieldOrNone(input, countField), count, message) IsNot Nothing
+            Return input IsNot Nothing AndAlso New ETGW_CoreClass().RandomPointsOnPolyline(input, outPath, FieldOrNone(input, countField), count, message, maxShift) IsNot Nothing
         End Function
 
         ''' <summary>

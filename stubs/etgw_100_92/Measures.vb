@@ -208,14 +208,17 @@ Namespace etgw_100_92
 
         ''' <summary>
         ''' Random points on each line, each at a random distance along it, with the line's attributes:
-        ''' as many as its field countField says (when named), else count.
+        ''' as many as its field countField says (when named), else count; in their order along the
+        ''' line, drawn together towards the first where two neighbours lie more than maxShift apart.
         ''' </summary>
-        Public Function RandomPointsOnPolyline(ByVal lineClass As IFeatureClass, ByVal outPath As String, ByVal countField As String, ByVal count As Integer, ByRef message As String) As IFeatureClass
+        Public Function RandomPointsOnPolyline(ByVal lineClass As IFeatureClass, ByVal outPath As String, ByVal countField As String, ByVal count As Integer, ByRef message As String, Optional ByVal maxShift As Double = Double.PositiveInfinity) As IFeatureClass
             Return ConversionOutput.Run(lineClass, outPath, esriGeometryType.esriGeometryPoint, {esriGeometryType.esriGeometryPolyline}, message,
                 Sub(output, feature, shape)
                     Dim indexed As New LengthIndexedLine(shape)
-                    For i = 1 To CountFor(lineClass, feature, countField, count)
-                        output.Add(feature, ConvFactory.CreatePoint(indexed.ExtractPoint(MeasureRandom.NextDouble() * shape.Length)))
+                    Dim places = Enumerable.Range(0, CountFor(lineClass, feature, countField, count)).Select(Function(i) MeasureRandom.NextDouble() * shape.Length).OrderBy(Function(d) d).ToList()
+                    Dim widest = Enumerable.Range(1, Math.Max(0, places.Count - 1)).Select(Function(i) places(i) - places(i - 1)).DefaultIfEmpty(0).Max()
+                    For Each place In places
+                        output.Add(feature, ConvFactory.CreatePoint(indexed.ExtractPoint(If(widest > maxShift, places(0) + (place - places(0)) * maxShift / widest, place))))
                     Next
                 End Sub)
         End Function

@@ -140,6 +140,26 @@ Public Class MeasureWizardsTests
         Assert.All(points, Sub(g) Assert.Equal(1.0, g.Coordinate.Y, 6))
     End Sub
 
+    ' The largest shift allowed between neighbouring points: 0 puts the three in one place, 1 keeps
+    ' them in order along the line no more than 1 apart.
+    <Fact>
+    Public Sub RandomPointsOnPolyline_MaxShift_KeepsNeighboursThatClose()
+        For Each shift In {0, 1}
+            Dim output = Path.Combine(m_folder, "shift" & shift & ".shp")
+            Using wiz = Open(Of RandomPointsOnPolylineWizard)(m_launcher.bndPolylines)
+                wiz.cmbLay.SelectedItem = "roads"
+                Answering(Sub() wiz.cmdResultShape.PerformClick(), output)
+                wiz.Wizard1.btnNext.PerformClick()
+                wiz.txtNumPoints.Text = "3"
+                wiz.txtMax.Text = CStr(shift)
+                Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+            End Using
+            Dim xs = Shapefile.ReadAllGeometries(output).Select(Function(g) g.Coordinate.X).ToArray()
+            Assert.Equal(If(shift = 0, 1, 3), xs.Distinct().Count())
+            Assert.All({xs(1) - xs(0), xs(2) - xs(1)}, Sub(gap) Assert.InRange(gap, 0, shift + 0.000001))
+        Next
+    End Sub
+
     ' The count read from a field of each polygon, no two points closer than the distance given.
     <Fact>
     Public Sub RandomPointsInPolygons_CountFromAField_PlacesThatManyApart()
