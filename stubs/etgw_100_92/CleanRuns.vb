@@ -70,23 +70,23 @@ Namespace etgw_100_92
         End Function
 
         ''' <summary>
-        ''' Writes the layer's lines cleaned of dangles: first the lines shorter than tolerance with a
-        ''' free end are left out (ETGW_Core.CleanDangles2, one pass; a line with both ends free too);
+        ''' Writes the layer's lines cleaned of dangles: first each end within fuzzyTolerance of another
+        ''' line is moved onto it (ends that near count as meeting), and the lines shorter than tolerance
+        ''' with a free end are left out (ETGW_Core.CleanDangles2, one pass; a line with both ends free too);
         ''' then, with snapNearest, each free end within tolerance of another line is moved onto the
         ''' nearest point of that line (CleanDangles2 leaving none out); with snapNode alone, each end
         ''' within tolerance of another line onto that line's nearest end (ETGW_Core.SnapPolylines).
         ''' The lines left go through a shapefile of the temporary folder when they are snapped after.
-        ''' The core takes ends as meeting where they coincide, so fuzzyTolerance changes nothing;
         ''' toolName is not kept.
         ''' </summary>
         Public Function ET_CleanDangleRun2(ByVal layerName As String, ByVal outPath As String, ByVal tolerance As Double, ByVal toolName As String, ByVal snapNode As Boolean, ByVal snapNearest As Boolean, ByVal fuzzyTolerance As Double, ByVal map As IMap, ByRef message As String) As Boolean
             Dim input = InputFor(map, layerName, outPath, message)
             If input Is Nothing Then Return False
             Dim core As New ETGW_CoreClass
-            If Not snapNode AndAlso Not snapNearest Then Return core.CleanDangles2(input, outPath, tolerance, 0, False, False, message) IsNot Nothing
+            If Not snapNode AndAlso Not snapNearest Then Return core.CleanDangles2(input, outPath, tolerance, fuzzyTolerance, False, False, message) IsNot Nothing
             Dim temp = TempShapefile()
             Try
-                Dim kept = core.CleanDangles2(input, temp, tolerance, 0, False, False, message)
+                Dim kept = core.CleanDangles2(input, temp, tolerance, fuzzyTolerance, False, False, message)
                 If kept Is Nothing Then Return False
                 If snapNearest Then Return core.CleanDangles2(kept, outPath, 0, tolerance, False, False, message) IsNot Nothing
                 Return core.SnapPolylines(kept, kept, outPath, tolerance, True, False, "", message) IsNot Nothing

@@ -173,6 +173,27 @@ Public Class CleanWizardsTests
         Assert.Equal(New Coordinate(10, 0), lines(1).Coordinates(0))
     End Sub
 
+    ' Without snapping, a dangle tolerance of 5: the end 0.3 short of the main track is free with a
+    ' fuzzy tolerance of 0.1 (the line, free at both ends, is left out with the spur), and meets the
+    ' track with one of 0.5 (moved onto it, the line is kept).
+    <Fact>
+    Public Sub CleanDangle_FuzzyTolerance_JoinsTheEndsThatNear()
+        For Each fuzzy In {"0.1", "0.5"}
+            Dim output = Path.Combine(m_folder, "fuzzy" & fuzzy.Replace(".", "") & ".shp")
+            Using wiz = Open(Of CleanDangleWizard)(m_launcher.bndPolylines)
+                Choose(wiz.cmbLay, "tracks", wiz.cmdResultShape, output)
+                wiz.Wizard1.btnNext.PerformClick()
+                wiz.txtDanglingTol.Text = "5"
+                wiz.txtFuzzy.Text = fuzzy
+                wiz.chkNode.Checked = False
+                Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+            End Using
+            Dim lines = Shapefile.ReadAllGeometries(output)
+            Assert.Equal(If(fuzzy = "0.1", 1, 2), lines.Length)
+            If fuzzy = "0.5" Then Assert.Equal(New Coordinate(10, 0), lines(1).Coordinates(0))
+        Next
+    End Sub
+
     ' A dangle tolerance of 0 keeps Finish off.
     <Fact>
     Public Sub CleanDangle_AZeroTolerance_KeepsFinishOff()
