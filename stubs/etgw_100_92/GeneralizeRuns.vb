@@ -46,13 +46,32 @@ Namespace etgw_100_92
         End Function
 
         ''' <summary>
-        ''' Generalizes the layer's polygons within tolerance, each ring kept a ring
-        ''' (ETGW_Core.GeneralizePolygons). standAlone: each polygon on its own, which is how the
-        ''' core works either way. units names the tolerance's unit.
+        ''' Generalizes the layer's polygons within tolerance (Douglas-Peucker). standAlone: each polygon
+        ''' on its own, each ring kept a ring (ETGW_Core.GeneralizePolygons); else the outlines are cut
+        ''' where they meet and each stretch between meeting places generalized once, so that a border
+        ''' two polygons share stays shared, and each polygon is written as the faces of the new
+        ''' outlines that lie in it, with its attributes. units names the tolerance's unit.
         ''' </summary>
         Public Function ET_GeneralizePolygonsRun(ByVal layerName As String, ByVal outPath As String, ByVal tolerance As Double, ByVal standAlone As Boolean, ByVal units As String, ByVal map As IMap, ByRef message As String) As Boolean
             Dim input = InputFor(map, layerName, outPath, message)
-            Return input IsNot Nothing AndAlso New ETGW_CoreClass().GeneralizePolygons(input, outPath, tolerance, message) IsNot Nothing
+            If input Is Nothing OrElse standAlone Then Return input IsNot Nothing AndAlso New ETGW_CoreClass().GeneralizePolygons(input, outPath, tolerance, message) IsNot Nothing
+            Dim outlines As New List(Of NetTopologySuite.Geometries.Geometry)
+            Dim cursor = input.Search(Nothing, False)
+            Dim feature = cursor.NextFeature()
+            While feature IsNot Nothing
+                If feature.Shape IsNot Nothing Then outlines.Add(DirectCast(feature.Shape, GeometryBase).Nts.Boundary)
+                feature = cursor.NextFeature()
+            End While
+            Dim stretches As New NetTopologySuite.Operation.Linemerge.LineMerger
+            stretches.Add(NetTopologySuite.Operation.Union.UnaryUnionOp.Union(outlines))
+            Dim faces As New NetTopologySuite.Operation.Polygonize.Polygonizer
+            faces.Add(stretches.GetMergedLineStrings().Select(Function(l) NetTopologySuite.Simplify.DouglasPeuckerSimplifier.Simplify(l, tolerance)).ToList())
+            Dim all = faces.GetPolygons()
+            Return ConversionOutput.Run(input, outPath, esriGeometryType.esriGeometryPolygon, {esriGeometryType.esriGeometryPolygon}, message,
+                Sub(output, source, shape)
+                    Dim mine = all.Where(Function(f) shape.Contains(f.InteriorPoint)).ToList()
+                    If mine.Count > 0 Then output.Add(source, NetTopologySuite.Operation.Union.UnaryUnionOp.Union(mine))
+                End Sub) IsNot Nothing
         End Function
 
         ''' <summary>

@@ -25,8 +25,9 @@ Public Class GeneralizeWizardsTests
         Write("wells", {P(0, 0), P(0, 0), P(1, 0), P(50, 0), P(0, 50), P(50, 50)})
         Write("towns", {P(0, 0), P(50, 50)})
         Write("pipes", {Factory.CreateLineString({New CoordinateZM(0, 0, 5, 1), New CoordinateZM(10, 0, 6, 2), New CoordinateZM(10, 10, 7, 3)})})
+        Write("lots", {Ring(0, 0, 0, 10, 11, 10, 10, 4, 10.8, 2, 10, 0), Ring(10, 0, 10.8, 2, 10, 4, 14, 4, 14, 0)})
         Dim h As New Host
-        For Each name In {"roads", "parcels", "wells", "towns", "pipes"}
+        For Each name In {"roads", "parcels", "wells", "towns", "pipes", "lots"}
             h.AddShapefile(Path.Combine(m_folder, name & ".shp"))
         Next
         h.Register(GetType(ETGWCommand).Assembly)
@@ -116,6 +117,32 @@ Public Class GeneralizeWizardsTests
         Dim parcel = Shapefile.ReadAllGeometries(output).Single()
         Assert.Equal(5, parcel.NumPoints)
         Assert.True(parcel.EqualsTopologically(Factory.ToGeometry(New Envelope(0, 10, 0, 10))))
+    End Sub
+
+    Private Shared Function Ring(ByVal ParamArray xy As Double()) As Geometry
+        Dim points = Enumerable.Range(0, xy.Length \ 2).Select(Function(i) New Coordinate(xy(2 * i), xy(2 * i + 1))).ToList()
+        Return Factory.CreatePolygon(points.Concat({points(0)}).ToArray())
+    End Function
+
+    ' lots: a square widened to (11, 10) at its top right, and a square of side 4 on its right side,
+    ' their border bent out to (10.8, 2). Standalone, the first drops its corner (10, 4) too and
+    ' takes the straight side to (11, 10), over the second one's corner; not standalone, the shared
+    ' stretch is generalized once, straight from (10, 0) to (10, 4): 103 and 16, no overlap.
+    <Fact>
+    Public Sub GeneralizePolygons_StandAlone_SharedBordersStaySharedOnlyWithoutIt()
+        For Each standAlone In {True, False}
+            Dim output = Path.Combine(m_folder, "genlots" & standAlone & ".shp")
+            Using wiz = Open(Of GeneralizePolygonsWizard)(m_launcher.bndPolygons)
+                Choose(wiz.cmbLay, "lots", wiz.cmdResultShape, output)
+                wiz.Wizard1.btnNext.PerformClick()
+                wiz.txtTolerance.Text = "1"
+                wiz.chkStandAlone.Checked = standAlone
+                Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+            End Using
+            Dim lots = Shapefile.ReadAllGeometries(output)
+            Dim overlap = lots(0).Intersection(lots(1)).Area
+            If standAlone Then Assert.True(overlap > 0.5) Else Assert.Equal({103.0, 16.0, 0.0}, {lots(0).Area, lots(1).Area, overlap}.Select(Function(a) Math.Round(a, 6)))
+        Next
     End Sub
 
     <Fact>
