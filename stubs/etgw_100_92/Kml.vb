@@ -1,8 +1,8 @@
 ' Working replacement for the maker's Google Earth export library, namespace ET_ExportToGE, that the
 ' export to Google Earth tool calls: the layer's export settings (LayerProps) and the writing of a
 ' KML document's style, schema and placemarks with System.Xml (ET_ArcMapGlobalFunctions), and its
-' path helpers (ET_StringManagement). No projection engine is here: coordinates are written as the
-' layer holds them (the tool exports layers in geographic coordinates).
+' path helpers (ET_StringManagement). Coordinates go from the layer's coordinate system to the KML's
+' (WGS 1984) with the projection engine ProjNET, from the systems' well-known text.
 Imports System.Globalization
 Imports System.Xml
 Imports ESRI.ArcGIS.Display
@@ -58,10 +58,17 @@ Namespace ET_ExportToGE
             Return TypeOf source Is IGeographicCoordinateSystem AndAlso TypeOf target Is IGeographicCoordinateSystem
         End Function
 
-        ''' <summary>The datum transformation between the systems: none is known here (Nothing, direction 0).</summary>
+        ''' <summary>
+        ''' The transformation of coordinates from the source system to the target one (a ProjNET
+        ''' ICoordinateTransformation made from their well-known text), used forward: direction 0.
+        ''' Nothing when a system is not given by its text.
+        ''' </summary>
         Public Shared Function GetTranformation(ByVal source As ISpatialReference, ByVal target As ISpatialReference, ByRef direction As Integer) As Object
             direction = 0
-            Return Nothing
+            Dim from = TryCast(source, SpatialReference), [to] = TryCast(target, SpatialReference)
+            If from Is Nothing OrElse [to] Is Nothing Then Return Nothing
+            Dim systems As New ProjNet.CoordinateSystems.CoordinateSystemFactory()
+            Return New ProjNet.CoordinateSystems.Transformations.CoordinateTransformationFactory().CreateFromCoordinateSystems(systems.CreateFromWkt(from.Wkt), systems.CreateFromWkt([to].Wkt))
         End Function
 
         ''' <summary>A colour as KML writes it, "aabbggrr" in hex, opaque less the transparency percent.</summary>
@@ -126,7 +133,9 @@ Namespace ET_ExportToGE
         ''' Writes a feature as a Placemark: its name (the name field's value), the style, its field
         ''' values as SchemaData, and its shape as a Point, LineString or Polygon (a MultiGeometry of
         ''' them for several parts) with the altitude mode, extrude and tessellate given. Coordinates
-        ''' are "x,y,z" rounded to decimals; z is the shape's own with Z values, else altitude.
+        ''' are "x,y,z" rounded to decimals, x and y in the target system (through the layer's
+        ''' transformation, transParam, or one made from its system to target; backward where
+        ''' transDirection is 1); z is the shape's own with Z values, else altitude.
         ''' </summary>
         Public Shared Sub WriteXmlGeometry(ByVal feature As IFeature, ByVal props As LayerProps, ByVal writer As XmlWriter, ByVal decimals As Integer, ByVal altitude As Double, ByVal altitudeMode As String, ByVal extrude As String, ByVal tessellate As String, ByVal layerName As String, ByVal target As ISpatialReference)
             If feature.Shape Is Nothing Then Return
@@ -147,7 +156,11 @@ Namespace ET_ExportToGE
             writer.WriteEndElement()
             writer.WriteEndElement()
             Dim shape = DirectCast(feature.Shape, GeometryBase).Nts
-            Dim coordinates = Function(cs As Nts.Coordinate()) String.Join(" ", cs.Select(Function(c) String.Join(",", {c.X, c.Y, If(props.hasZ AndAlso Not Double.IsNaN(c.Z), c.Z, altitude)}.Select(Function(v) Math.Round(v, decimals).ToString(CultureInfo.InvariantCulture)))))
+            Dim direction As Integer
+            Dim transform = TryCast(If(props.transParam, If(target Is Nothing OrElse props.spatialReference Is Nothing, Nothing, GetTranformation(props.spatialReference, target, direction))), ProjNet.CoordinateSystems.Transformations.ICoordinateTransformation)
+            Dim toTarget = If(transform Is Nothing, Nothing, If(props.transDirection = 1, transform.MathTransform.Inverse(), transform.MathTransform))
+            Dim xy = Function(c As Nts.Coordinate) If(toTarget Is Nothing, {c.X, c.Y}, toTarget.Transform({c.X, c.Y}))
+            Dim coordinates = Function(cs As Nts.Coordinate()) String.Join(" ", cs.Select(Function(c) String.Join(",", xy(c).Concat({If(props.hasZ AndAlso Not Double.IsNaN(c.Z), c.Z, altitude)}).Select(Function(v) Math.Round(v, decimals).ToString(CultureInfo.InvariantCulture)))))
             Dim parts = Enumerable.Range(0, shape.NumGeometries).Select(Function(i) shape.GetGeometryN(i)).ToList()
             If parts.Count > 1 Then writer.WriteStartElement("MultiGeometry")
             For Each part In parts

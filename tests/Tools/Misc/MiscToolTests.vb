@@ -191,6 +191,21 @@ Public Class MiscToolTests
         Assert.Equal({"10.5,45.25,0", "-3,51,0"}, placemarks.Select(Function(p) p.SelectSingleNode("k:Point/k:coordinates", ns).InnerText))
     End Sub
 
+    ' The point (500000, 0) of a UTM zone lies on the zone's central meridian at the equator: in
+    ' degrees 15 E in zone 33, 9 E in zone 32.
+    <Fact>
+    Public Sub ExportToGoogleEarth_ProjectedLayer_WritesTheDegreesOfItsCoordinateSystem()
+        For Each zone In {(Number:=33, Longitude:=15), (Number:=32, Longitude:=9)}
+            Dim input = MakeShapefile("utm" & zone.Number, Pt(500000, 0))
+            File.WriteAllText(Path.ChangeExtension(input, ".prj"), "PROJCS[""WGS_1984_UTM_Zone_" & zone.Number & "N"",GEOGCS[""GCS_WGS_1984"",DATUM[""D_WGS_1984"",SPHEROID[""WGS_1984"",6378137.0,298.257223563]],PRIMEM[""Greenwich"",0.0],UNIT[""Degree"",0.0174532925199433]],PROJECTION[""Transverse_Mercator""],PARAMETER[""False_Easting"",500000.0],PARAMETER[""False_Northing"",0.0],PARAMETER[""Central_Meridian""," & zone.Longitude & ".0],PARAMETER[""Scale_Factor"",0.9996],PARAMETER[""Latitude_Of_Origin"",0.0],UNIT[""Meter"",1.0]]")
+            Dim output = Path.Combine(Folder, "utm" & zone.Number & ".kml")
+
+            Assert.Empty(Errors(Run(New RaldeLia.LORBEVANExportToGoogleEarth, {input, output, Nothing, "NAME"}).Execute))
+
+            Assert.Contains("<coordinates>" & zone.Longitude & ",0,0</coordinates>", File.ReadAllText(output))
+        Next
+    End Sub
+
     <Fact>
     Public Sub ReleaseLicense_FailsAsThereIsNoLicence()
         Dim result = Run(New RaldeLia.LORBEVANReleaseLicense, {})
