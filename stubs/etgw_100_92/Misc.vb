@@ -317,12 +317,19 @@ Namespace cyvovo_100_92
         ''' <summary>
         ''' Writes each polygon's point into Double fields of the class itself (added where missing),
         ''' rounded to decimals: its centroid into X_Centroid and Y_Centroid, or, with inside, a point
-        ''' sure to lie inside it into X_Inside and Y_Inside. The coordinates are the layer's own (kind
-        ''' and mapCoordinates are not used: no other coordinate system is given). False, with the
-        ''' coordinates' unit in units, when the class cannot be written.
+        ''' sure to lie inside it into X_Inside and Y_Inside. The coordinates are the layer's own, or
+        ''' with mapCoordinates those of the running application's map (its coordinate system, through
+        ''' ProjNET). kind is a hidden text ("") and asks for nothing more. units is set to the name of
+        ''' the coordinates' unit; False when the class cannot be written.
         ''' </summary>
         Public Function etPolygonCoordinate(ByVal fc As IFeatureClass, ByVal inside As Boolean, ByVal kind As String, ByVal mapCoordinates As Boolean, ByVal decimals As Integer, ByRef units As String) As Boolean
             Dim names = If(inside, {"X_Inside", "Y_Inside"}, {"X_Centroid", "Y_Centroid"})
+            Dim own = CType(fc, IGeoDataset).SpatialReference
+            Dim app = ESRI.ArcGIS.Framework.AppRef.Running
+            Dim written = If(If(mapCoordinates AndAlso app IsNot Nothing, CType(app.Document, ESRI.ArcGIS.ArcMapUI.IMxDocument).FocusMap.SpatialReference, Nothing), own)
+            Dim direction As Integer
+            Dim transform = If(written Is own, Nothing, TryCast(ET_ExportToGE.ET_ArcMapGlobalFunctions.GetTranformation(own, written, direction), ProjNet.CoordinateSystems.Transformations.ICoordinateTransformation))
+            units = If(TypeOf written Is IProjectedCoordinateSystem, CType(written, IProjectedCoordinateSystem).CoordinateUnit.Name, If(TypeOf written Is IGeographicCoordinateSystem, CType(written, IGeographicCoordinateSystem).CoordinateUnit.Name, ""))
             Try
                 For Each name In names.Where(Function(n) fc.FindField(n) < 0)
                     Dim field As IFieldEdit = New Field
@@ -336,16 +343,15 @@ Namespace cyvovo_100_92
                     If feature.Shape IsNot Nothing Then
                         Dim shape = DirectCast(feature.Shape, GeometryBase).Nts
                         Dim point = If(inside, shape.InteriorPoint, shape.Centroid)
-                        feature.Value(fc.FindField(names(0))) = Math.Round(point.X, decimals)
-                        feature.Value(fc.FindField(names(1))) = Math.Round(point.Y, decimals)
+                        Dim xy = If(transform Is Nothing, {point.X, point.Y}, transform.MathTransform.Transform({point.X, point.Y}))
+                        feature.Value(fc.FindField(names(0))) = Math.Round(xy(0), decimals)
+                        feature.Value(fc.FindField(names(1))) = Math.Round(xy(1), decimals)
                         feature.Store()
                     End If
                     feature = cursor.NextFeature()
                 End While
                 Return True
             Catch
-                Dim sr = CType(fc, IGeoDataset).SpatialReference
-                units = If(sr Is Nothing, "", sr.Name)
                 Return False
             End Try
         End Function

@@ -106,6 +106,25 @@ Public Class MiscToolTests
         Assert.Equal({1.5, 1.0}, written.Select(Function(f) CDbl(f.Attributes("Y_Centroid"))))
     End Sub
 
+    ' A square around (500000, 0) of UTM zone 33 in a map in degrees (its first layer): its centroid
+    ' in the layer's metres, or with map coordinates at 15 E on the equator.
+    <Fact>
+    Public Sub PolygonCoordinates_MapCoordinates_WritesTheCentroidInTheMapsSystem()
+        Dim towns = MakeShapefile("towns", Pt(0, 0))
+        File.WriteAllText(Path.ChangeExtension(towns, ".prj"), "GEOGCS[""GCS_WGS_1984"",DATUM[""D_WGS_1984"",SPHEROID[""WGS_1984"",6378137.0,298.257223563]],PRIMEM[""Greenwich"",0.0],UNIT[""Degree"",0.0174532925199433]]")
+        Dim input = MakeShapefile("parcels", Square(499000, -1000, 2000))
+        File.WriteAllText(Path.ChangeExtension(input, ".prj"), "PROJCS[""WGS_1984_UTM_Zone_33N"",GEOGCS[""GCS_WGS_1984"",DATUM[""D_WGS_1984"",SPHEROID[""WGS_1984"",6378137.0,298.257223563]],PRIMEM[""Greenwich"",0.0],UNIT[""Degree"",0.0174532925199433]],PROJECTION[""Transverse_Mercator""],PARAMETER[""False_Easting"",500000.0],PARAMETER[""False_Northing"",0.0],PARAMETER[""Central_Meridian"",15.0],PARAMETER[""Scale_Factor"",0.9996],PARAMETER[""Latitude_Of_Origin"",0.0],UNIT[""Meter"",1.0]]")
+        Dim h As New ArcMap.Host
+        h.AddShapefile(towns)
+        h.AddShapefile(input)
+
+        Assert.Empty(Errors(Run(New RaldeLia.LORBEVANPolygonCoordinates, {"parcels", Nothing, Nothing, "3", "false"}).Execute))
+        Assert.Equal(500000.0, CDbl(Shapefile.ReadAllFeatures(input).Single().Attributes("X_Centroid")))
+        Assert.Empty(Errors(Run(New RaldeLia.LORBEVANPolygonCoordinates, {"parcels", Nothing, Nothing, "3", "true"}).Execute))
+        Dim written = Shapefile.ReadAllFeatures(input).Single().Attributes
+        Assert.Equal({15.0, 0.0}, {CDbl(written("X_Centroid")), CDbl(written("Y_Centroid"))})
+    End Sub
+
     ' Unlicensed here; the work is tried behind that check.
     <Fact>
     Public Sub Ungenerate_WritesTheLinesInGenerateFormat()
