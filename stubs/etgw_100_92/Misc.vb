@@ -50,23 +50,30 @@ Namespace etgw_100_92
         End Function
 
         ''' <summary>
-        ''' Writes a spatial index next to the shapefile ("name.sbn"): a line "object id TAB xmin ymin
-        ''' xmax ymax" for each feature with a shape, in the order of a packed R-tree's leaves
-        ''' (NetTopologySuite's STR tree). False, with the reason in message, when it cannot be written.
+        ''' Writes the shapefile's spatial index next to it ("name.qix", the quadtree index that the
+        ''' open shapefile readers keep; the .sbn layout is not published): the header "SQT", byte
+        ''' order 1 (least significant byte first), version 1, three bytes 0, the number of shapes and
+        ''' the tree's depth; then each node, the root first: the bytes its sub-nodes take, its box
+        ''' (xmin, ymin, xmax, ymax), the number and record numbers (from 0) of the shapes it holds,
+        ''' the number of its sub-nodes and they. A node holds the shapes that no quarter of its box
+        ''' holds whole. False, with the reason in message, when it cannot be written.
         ''' </summary>
         Public Function AddSpatialIndex(ByVal fc As IFeatureClass, ByRef message As String) As Boolean
             Try
-                Dim tree As New NetTopologySuite.Index.Strtree.STRtree(Of IFeature)
-                Dim all = FeaturesOf(fc)
-                For Each f In all
-                    tree.Insert(ShapeOf(f).EnvelopeInternal, f)
-                Next
-                tree.Build()
-                Dim ordered = If(all.Count = 0, New List(Of IFeature), tree.Query(tree.Root.Bounds).ToList())
-                File.WriteAllLines(Path.ChangeExtension(ShapefileOf(fc), ".sbn"), ordered.Select(Function(f)
-                    Dim e = ShapeOf(f).EnvelopeInternal
-                    Return String.Format(Globalization.CultureInfo.InvariantCulture, "{0}{1}{2} {3} {4} {5}", OidOf(fc, f), vbTab, e.MinX, e.MinY, e.MaxX, e.MaxY)
-                End Function))
+                Dim items = FeaturesOf(fc).Select(Function(f) New KeyValuePair(Of Integer, Nts.Envelope)(OidOf(fc, f), ShapeOf(f).EnvelopeInternal)).ToList()
+                Dim depth = 1
+                While items.Count > 8 * Math.Pow(4, depth - 1) AndAlso depth < 12
+                    depth += 1
+                End While
+                Dim extent As New Nts.Envelope
+                items.ForEach(Sub(i) extent.ExpandToInclude(i.Value))
+                Using writer As New BinaryWriter(File.Create(Path.ChangeExtension(ShapefileOf(fc), ".qix")))
+                    writer.Write(Text.Encoding.ASCII.GetBytes("SQT"))
+                    writer.Write(New Byte() {1, 1, 0, 0, 0})
+                    writer.Write(items.Count)
+                    writer.Write(depth)
+                    writer.Write(QuadNode(extent, items, depth))
+                End Using
                 Return True
             Catch ex As Exception
                 message = ex.Message
@@ -74,6 +81,26 @@ Namespace etgw_100_92
             End Try
         End Function
 
+        ''' <summary>The bytes of a quadtree node of the box and its sub-nodes (AddSpatialIndex), depth levels deep at most.</summary>
+        Private Shared Function QuadNode(ByVal box As Nts.Envelope, ByVal items As List(Of KeyValuePair(Of Integer, Nts.Envelope)), ByVal depth As Integer) As Byte()
+            Dim cx = (box.MinX + box.MaxX) / 2, cy = (box.MinY + box.MaxY) / 2
+            Dim quarters = If(depth > 1, {New Nts.Envelope(box.MinX, cx, box.MinY, cy), New Nts.Envelope(cx, box.MaxX, box.MinY, cy), New Nts.Envelope(box.MinX, cx, cy, box.MaxY), New Nts.Envelope(cx, box.MaxX, cy, box.MaxY)}, {})
+            Dim quarterOf = items.ToDictionary(Function(i) i.Key, Function(i) Array.FindIndex(quarters, Function(q) q.Covers(i.Value)))
+            Dim here = items.Where(Function(i) quarterOf(i.Key) < 0).ToList()
+            Dim below = Enumerable.Range(0, quarters.Length).Select(Function(k) New With {.K = k, .Items = items.Where(Function(i) quarterOf(i.Key) = k).ToList()}).Where(Function(s) s.Items.Count > 0).Select(Function(s) QuadNode(quarters(s.K), s.Items, depth - 1)).ToList()
+            Using bytes As New MemoryStream, writer As New BinaryWriter(bytes)
+                writer.Write(below.Sum(Function(b) b.Length))
+                For Each v In {box.MinX, box.MinY, box.MaxX, box.MaxY}
+                    writer.Write(v)
+                Next
+                writer.Write(here.Count)
+                here.ForEach(Sub(i) writer.Write(i.Key))
+                writer.Write(below.Count)
+                below.ForEach(Sub(b) writer.Write(b))
+                writer.Flush()
+                Return bytes.ToArray()
+            End Using
+        End Function
         ''' <summary>Every feature of a class in order, with or without a shape.</summary>
         Private Shared Function FeaturesOrAll(ByVal fc As IFeatureClass) As List(Of IFeature)
             Dim result As New List(Of IFeature)

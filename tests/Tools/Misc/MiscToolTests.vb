@@ -35,16 +35,22 @@ Public Class MiscToolTests
         Assert.False(File.Exists(Path.ChangeExtension(input, ".ETGWarein.atx")))
     End Sub
 
+    ' The quadtree index: its header, two shapes, one level; the root's box is the extent and it
+    ' holds both record numbers.
     <Fact>
-    Public Sub SpatialIndex_WritesEachFeaturesEnvelope()
+    Public Sub SpatialIndex_WritesTheQuadtreeOfTheShapes()
         Dim input = MakeShapefile("parcels", Square(0, 0, 1), Square(5, 2, 2))
 
         Dim result = Run(New RaldeLia.LORBEVANSpatialIndex, {input})
 
         Assert.Empty(Errors(result.Validate))
         Assert.Empty(Errors(result.Execute))
-        Dim boxes = File.ReadAllLines(Path.ChangeExtension(input, ".sbn")).Select(Function(l) l.Split(ControlChars.Tab)(1)).OrderBy(Function(b) b)
-        Assert.Equal({"0 0 1 1", "5 2 7 4"}, boxes)
+        Using reader As New BinaryReader(File.OpenRead(Path.ChangeExtension(input, ".qix")))
+            Assert.Equal(New Byte() {AscW("S"c), AscW("Q"c), AscW("T"c), 1, 1, 0, 0, 0}, reader.ReadBytes(8))
+            Assert.Equal({2, 1, 0}, {reader.ReadInt32(), reader.ReadInt32(), reader.ReadInt32()})
+            Assert.Equal({0.0, 0.0, 7.0, 4.0}, Enumerable.Range(0, 4).Select(Function(i) reader.ReadDouble()).ToArray())
+            Assert.Equal({2, 0, 1, 0}, Enumerable.Range(0, 4).Select(Function(i) reader.ReadInt32()).ToArray())
+        End Using
     End Sub
 
     ' The operation codes are hidden strings: the empty one is the plainest, the area.
