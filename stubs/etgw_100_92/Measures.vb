@@ -208,14 +208,17 @@ Namespace etgw_100_92
 
         ''' <summary>
         ''' Random points on each line, each at a random distance along it, with the line's attributes:
-        ''' as many as its field countField says (when named), else count.
+        ''' as many as its field countField says (when named), else count; in their order along the
+        ''' line, drawn together towards the first where two neighbours lie more than maxShift apart.
         ''' </summary>
-        Public Function RandomPointsOnPolyline(ByVal lineClass As IFeatureClass, ByVal outPath As String, ByVal countField As String, ByVal count As Integer, ByRef message As String) As IFeatureClass
+        Public Function RandomPointsOnPolyline(ByVal lineClass As IFeatureClass, ByVal outPath As String, ByVal countField As String, ByVal count As Integer, ByRef message As String, Optional ByVal maxShift As Double = Double.PositiveInfinity) As IFeatureClass
             Return ConversionOutput.Run(lineClass, outPath, esriGeometryType.esriGeometryPoint, {esriGeometryType.esriGeometryPolyline}, message,
                 Sub(output, feature, shape)
                     Dim indexed As New LengthIndexedLine(shape)
-                    For i = 1 To CountFor(lineClass, feature, countField, count)
-                        output.Add(feature, ConvFactory.CreatePoint(indexed.ExtractPoint(MeasureRandom.NextDouble() * shape.Length)))
+                    Dim places = Enumerable.Range(0, CountFor(lineClass, feature, countField, count)).Select(Function(i) MeasureRandom.NextDouble() * shape.Length).OrderBy(Function(d) d).ToList()
+                    Dim widest = Enumerable.Range(1, Math.Max(0, places.Count - 1)).Select(Function(i) places(i) - places(i - 1)).DefaultIfEmpty(0).Max()
+                    For Each place In places
+                        output.Add(feature, ConvFactory.CreatePoint(indexed.ExtractPoint(If(widest > maxShift, places(0) + (place - places(0)) * maxShift / widest, place))))
                     Next
                 End Sub)
         End Function
@@ -326,8 +329,9 @@ Namespace etgw_100_92
         ''' direction from the first to the second vertex as the counting system writes it: "Azimuth" (and
         ''' "Point Number" or any other) degrees clockwise from north, "Angle" degrees counterclockwise from
         ''' east, "Quadrant Bearing" such as "N 45.00 E", "Compass Points" one of 16 winds; with
-        ''' directionDecimals decimals). orthometric asks for a scale factor that no parameter gives: the
-        ''' factor stays 1.
+        ''' directionDecimals decimals). With orthometric each distance is reduced to sea level by the
+        ''' elevation factor R / (R + h): R the earth's mean radius, 6371000 m, h the mean Z (in metres)
+        ''' of the segment's ends (0 where they have none).
         ''' </summary>
         Public Function CogoInverse(ByVal inputClass As IFeatureClass, ByVal outPath As String, ByVal ignoreZ As Boolean, ByVal orthometric As Boolean, ByVal unit As String, ByVal system As String, ByVal distanceDecimals As Integer, ByVal directionDecimals As Integer, ByRef message As String) As IFeatureClass
             Dim factor = If(unit = "Feet", 0.3048, If(unit = "Chains", 20.1168, If(unit = "Miles", 1609.344, 1)))
@@ -344,7 +348,8 @@ Namespace etgw_100_92
                             Dim dx = c(v + 1).X - c(v).X
                             Dim dy = c(v + 1).Y - c(v).Y
                             Dim dz = If(ignoreZ OrElse Double.IsNaN(c(v).Z) OrElse Double.IsNaN(c(v + 1).Z), 0, c(v + 1).Z - c(v).Z)
-                            Dim length = Math.Sqrt(dx * dx + dy * dy + dz * dz) / factor
+                            Dim h = If(Double.IsNaN(c(v).Z) OrElse Double.IsNaN(c(v + 1).Z), 0, (c(v).Z + c(v + 1).Z) / 2)
+                            Dim length = Math.Sqrt(dx * dx + dy * dy + dz * dz) / factor * If(orthometric, 6371000 / (6371000 + h), 1)
                             Dim azimuth = Math.Atan2(dx, dy) * 180 / Math.PI
                             If azimuth < 0 Then azimuth += 360
                             output.Add(feature, ConvFactory.CreateLineString({New Nts.Coordinate(c(v).X, c(v).Y), New Nts.Coordinate(c(v + 1).X, c(v + 1).Y)}),
