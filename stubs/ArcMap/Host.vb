@@ -31,6 +31,14 @@ Public Class Host
         Application.MxDocument.FocusMap.AddLayer(layer)
     End Sub
 
+    ''' <summary>Adds a TIN layer, named as the file, whose TIN is made of a shapefile of points with Z values.</summary>
+    Public Sub AddTin(ByVal path As String)
+        Dim layer As New TinLayerClass
+        layer.Name = IO.Path.GetFileNameWithoutExtension(path)
+        layer.Dataset = TinClass.Open(path)
+        Application.MxDocument.FocusMap.AddLayer(layer)
+    End Sub
+
     Public Sub Register(ByVal extension As Assembly)
         For Each t In CallRegistration(extension, GetType(ComRegisterFunctionAttribute))
             m_classes(t.GUID) = t

@@ -11,8 +11,9 @@ Public Module Program
     Public Sub Main(ByVal args As String())
         Application.EnableVisualStyles()
         Dim host As New Host
+        ' "tin:points.shp" names a shapefile of points with Z as a TIN, which the host adds as a TIN layer.
         For Each path In args
-            host.AddShapefile(path)
+            If path.StartsWith("tin:") Then host.AddTin(path.Substring(4)) Else host.AddShapefile(path)
         Next
         host.Register(Assembly.Load("RaldeLia"))
         host.Load()

@@ -5,8 +5,9 @@
 ' MergeMulti and AdvancedMerge (many classes into one), AnalyzeTIN (slope, aspect and hillshade of
 ' triangles with Z values), InterpolateContours (contour lines of such triangles), PointToPolylineZM
 ' and PointToPolygonZM (lines and polygons with Z values through groups of points), ShapeToShapeZ
-' (shapes given Z values) and EsriTIN2TINPolygonZ (the triangles of a TIN dataset: none can be read
-' here). Each returns the new class (or True), or Nothing (False) with the reason in its last argument.
+' (shapes given Z values) and EsriTIN2TINPolygonZ (the triangles of a TIN dataset); AnalyzeTIN and
+' EsriTIN2TINPolygonZ hand on to Tins.vb. Each returns the new class (or True), or Nothing (False) with the
+' reason in its last argument.
 Imports System.IO
 Imports ESRI.ArcGIS.Geodatabase
 Imports ESRI.ArcGIS.Geometry
@@ -111,25 +112,10 @@ Namespace etgw_100_92
         ''' Each polygon with Z values (a TIN triangle) with its attributes and the plane of its outer
         ''' ring's characteristics: ET_SLOPE (degrees from level), ET_ASPECT (the compass bearing, in
         ''' degrees, that it faces downhill; -1 when level) and ET_HILLSH (its brightness 0 to 255 lit
-        ''' from the sun at azimuth and altitude, in degrees).
+        ''' from the sun at azimuth and altitude, in degrees), as TinCharacteristics (Tins.vb) gives them.
         ''' </summary>
         Public Function AnalyzeTIN(ByVal input As IFeatureClass, ByVal outPath As String, ByVal azimuth As Double, ByVal altitude As Double, ByRef message As String) As IFeatureClass
-            Try
-                If input.ShapeType <> esriGeometryType.esriGeometryPolygon OrElse Not ShapeDef(input).HasZ Then Throw New ArgumentException("the input holds no polygons with Z values")
-                Dim rad = Math.PI / 180
-                Dim slope = Function(f As IFeature) Math.Atan2(Math.Sqrt(Normal(f)(0) ^ 2 + Normal(f)(1) ^ 2), Math.Abs(Normal(f)(2))) / rad
-                Dim aspect = Function(f As IFeature) If(Normal(f)(0) = 0 AndAlso Normal(f)(1) = 0, -1.0, ((90 - Math.Atan2(Normal(f)(1), Normal(f)(0)) / rad) Mod 360 + 360) Mod 360)
-                Dim shade = Function(f As IFeature) CObj(Math.Round(255 * Math.Max(0, Math.Cos((90 - altitude) * rad) * Math.Cos(slope(f) * rad) + Math.Sin((90 - altitude) * rad) * Math.Sin(slope(f) * rad) * Math.Cos((azimuth - aspect(f)) * rad))))
-                Dim def = ShapeDef(input)
-                Return WriteReshaped(input, outPath, esriGeometryType.esriGeometryPolygon, True, def.HasM,
-                    {New AddedField With {.Name = "ET_SLOPE", .Type = esriFieldType.esriFieldTypeDouble, .ValueOf = Function(f) slope(f)},
-                     New AddedField With {.Name = "ET_ASPECT", .Type = esriFieldType.esriFieldTypeDouble, .ValueOf = Function(f) aspect(f)},
-                     New AddedField With {.Name = "ET_HILLSH", .Type = esriFieldType.esriFieldTypeInteger, .ValueOf = shade}},
-                    Function(f) {ShapeOf(f)})
-            Catch ex As Exception
-                message = ex.Message
-                Return Nothing
-            End Try
+            Return TinCharacteristics(input, outPath, False, True, True, True, False, azimuth, altitude, message)
         End Function
 
         ''' <summary>The upward normal (x, y, z) of the plane of a polygon's outer ring (Newell's method).</summary>
@@ -246,12 +232,12 @@ Namespace etgw_100_92
         End Function
 
         ''' <summary>
-        ''' The triangles of a TIN dataset as polygons with Z values. The shapefile workspace holds no
-        ''' TIN dataset and none can be read here: Nothing, with the reason.
+        ''' The triangles of a TIN dataset as polygons with Z values (TinToPolygonZ, Tins.vb), each with
+        ''' ID, ET_SLOPE, ET_ASPECT and ET_HILLSH, lit from the compass direction strike and the height
+        ''' angle dip (degrees; the tool's defaults 315 and 45 are the usual light).
         ''' </summary>
         Public Function EsriTIN2TINPolygonZ(ByVal tin As ITin, ByVal outPath As String, ByVal strike As Double, ByVal dip As Double, ByRef message As String) As IFeatureClass
-            message = If(tin Is Nothing, "no TIN dataset given", "TIN datasets cannot be read here")
-            Return Nothing
+            Return TinToPolygonZ(tin, outPath, False, True, True, True, False, strike, dip, message)
         End Function
     End Class
 End Namespace

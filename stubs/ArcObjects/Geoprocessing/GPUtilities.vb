@@ -100,7 +100,7 @@ Namespace ESRI.ArcGIS.Geoprocessing
         End Function
 
         Public Function Exists(ByVal value As IGPValue) As Boolean Implements IGPUtilities.Exists
-            Return IsDataset(value) AndAlso Not value.IsEmpty() AndAlso ShapefileWorkspace.Exists(value.GetAsText())
+            Return IsDataset(value) AndAlso Not value.IsEmpty() AndAlso (ShapefileWorkspace.Exists(value.GetAsText()) OrElse (TypeOf value Is DETin AndAlso ESRI.ArcGIS.Carto.TinLayerClass.Named(value.GetAsText()) IsNot Nothing))
         End Function
 
         Public Sub Delete(ByVal value As IGPValue) Implements IGPUtilities.Delete
@@ -108,7 +108,7 @@ Namespace ESRI.ArcGIS.Geoprocessing
         End Sub
 
         Private Shared Function IsDataset(ByVal value As IGPValue) As Boolean
-            Return TypeOf value Is GPFeatureLayer OrElse TypeOf value Is DEFeatureClass
+            Return TypeOf value Is GPFeatureLayer OrElse TypeOf value Is DEFeatureClass OrElse TypeOf value Is DETin
         End Function
 
         ''' <summary>The feature layer of this name in the running application's focus map, if any.</summary>

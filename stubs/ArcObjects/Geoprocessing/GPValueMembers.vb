@@ -1,7 +1,8 @@
 ' Stand-in for members of the host's geoprocessing interfaces that tools call on them, written as
 ' extension members so that the interfaces' implementers stay as they are:
 ' ESRI.ArcGIS.Geodatabase.IGPValue.DataType (the data type of a value, with its Name as the host gives
-' it), IGPMessages.Messages (the messages as a list), and
+' it; a TIN value that names a TIN layer of the focus map is a "Tin Layer"), IGPMessages.Messages (the
+' messages as a list), and
 ' ESRI.ArcGIS.Geoprocessing.IGPUtilities.OpenDataset (the dataset a value names) and DecodeLayer (the
 ' layer of the focus map a value names).
 Imports System.Runtime.CompilerServices
@@ -16,7 +17,7 @@ Namespace ESRI.ArcGIS.Geoprocessing
             Dim name = ""
             If TypeOf value Is GPFeatureLayer Then name = "Feature Layer"
             If TypeOf value Is DEFeatureClass Then name = "Feature Class"
-            If TypeOf value Is DETin Then name = "Tin"
+            If TypeOf value Is DETin Then name = If(ESRI.ArcGIS.Carto.TinLayerClass.Named(value.GetAsText()) Is Nothing, "Tin", "Tin Layer")
             If TypeOf value Is DEWorkspace Then name = "Workspace"
             If TypeOf value Is GPString Then name = "String"
             If TypeOf value Is GPDouble Then name = "Double"
@@ -31,10 +32,11 @@ Namespace ESRI.ArcGIS.Geoprocessing
             Return Enumerable.Range(0, list.Count).Select(Function(i) list.GetMessage(i)).ToList()
         End Function
 
-        ''' <summary>The dataset that a value's text names (a shapefile here), or Nothing when none exists.</summary>
+        ''' <summary>The dataset that a value's text names (a shapefile here; for a TIN value the TIN of a shapefile of points with Z), or Nothing when none exists.</summary>
         <Extension>
         Public Function OpenDataset(ByVal utilities As IGPUtilities, ByVal value As IGPValue) As Object
             If Not ShapefileWorkspace.Exists(value.GetAsText()) Then Return Nothing
+            If TypeOf value Is DETin Then Return TinClass.Open(value.GetAsText())
             Return ShapefileWorkspace.Open(value.GetAsText())
         End Function
 

@@ -1,8 +1,8 @@
 ' Stand-in for the host's TIN (triangulated irregular network) datasets as a tool parameter sees them:
 ' ESRI.ArcGIS.Geodatabase.ITin (a TIN dataset), DETin (a TIN dataset value, held as its path text) and
 ' DETinType, ESRI.ArcGIS.Geoprocessing.GPTinLayerType, ESRI.ArcGIS.Carto.ITinLayer (a map layer
-' showing a TIN). No TIN dataset can be stored here: the shapefile workspace holds none, so no value
-' of these types names one that exists.
+' showing a TIN; TinLayerClass, Carto/TinLayer.vb). A TIN dataset here is a shapefile of points with Z
+' values (TinClass, Geodatabase/Tin.vb); a DETin value names one by its path or a TIN layer by its name.
 Namespace ESRI.ArcGIS.Geodatabase
     Public Interface ITin
     End Interface
