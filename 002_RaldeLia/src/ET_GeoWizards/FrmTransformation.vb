@@ -142,6 +142,7 @@ Partial Public Class FrmTransformation
         Dim lQ As Integer
         Dim paramsI As System.String()
         If Me.cmbLay.SelectedIndex Then
+            lQ = InStr(Me.cmbLay.Text & "|", "|")
             rsProj = Trim(Strings.Left(Me.cmbLay.Text, lQ - 1))
             mCoord_Sys_Env_Loaded = Get_ProjParams(rsProj)
         End If
@@ -190,6 +191,7 @@ Partial Public Class FrmTransformation
         If Me.cmbLay1.SelectedIndex Then
             Me.labX.Text = ""
             Me.labY.Text = ""
+            lQ = InStr(Me.cmbLay1.Text & "|", "|")
             rsProj = Trim(Strings.Left(Me.cmbLay1.Text, lQ - 1))
             mOutput_Coord_Sys_Env_Loaded = Get_ProjParams(rsProj)
         End If

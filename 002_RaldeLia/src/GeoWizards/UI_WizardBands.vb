@@ -15,7 +15,7 @@ Partial Friend Class UI_Wizard
         "CleanDangle CleanPolyline CleanPseudo Densify ExportNodes FlipPolylines Generalize Perpendiculars PointIntersection PointsOnPolylines RandomPointsOnPolyline Renode SmoothPolylines SnapPolyline SplitPolyline SplitPolylineBasic StationLines StationPoints",
         "AggregatePolygons CleanGaps CleanPolygon CreateCenterlines DissolvePolygons EliminatePolygons FillPolygonHoles GeneralizePolygons GetAdjacentPolygons LocatePolygons PartitionPolygonsWithPolylines PolygonCharacteristics RandomPointsInPolygons SmoothPolygons SnapPolygons TransferPolygonAttributes TriangulatePolygons",
         "BuildPolygons FeaturesToEHPolygons MultipointToPoint Points2LinesDirDist Points2Pies PointsToMultipoints PointsToPolygons PointsToPolylines PointsToRectangles PolygonToPolyline PolygonToPolylineAdvanced PolygonsToPoints PolylinesToPoints PolylinesToPolygons",
-        "BuildConvexHull CogoInverse FeatureDistance RemoveExactDuplicates",
+        "BuildConvexHull CogoInverse FeatureDistance FrmTransformation RemoveExactDuplicates",
         "ExportToGoogle Generate ImportFromGoogle Ungenerate",
         "CalibrateRoutes CreateRoutes DissolveEvents OverlayEvents",
         "PointGrid ReverseGeocode",

@@ -4,7 +4,7 @@ Namespace RaldeLia
 ''' chosen layer or into the output class picked through cmdResultShape.
 ''' </summary>
 Public Class CalculateSurfaceAreaWizard
-    Dim pInput As clsFileGeoDatabaseUtil.structFullPathName
+    Dim pInput As New clsFileGeoDatabaseUtil.structFullPathName
     Dim pWGTEGeneralFR As etgw_100_92.WGTEGeneralFR
     Public Sub New()
         MyBase.New()

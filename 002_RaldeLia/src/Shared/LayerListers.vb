@@ -30,7 +30,7 @@ Partial Public Module LayerListers
     Public ReadOnly GetAllFeatLayersCollection As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names("")
     Public ReadOnly GetCollectionContour2 As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(ESRI.ArcGIS.Geometry.esriGeometryType.esriGeometryPolyline)
     Public ReadOnly GetCoordinateSystemDescription As Func(Of Object, String) = AddressOf Global.RaldeLia.MapLayers.UnitName
-    Public ReadOnly GetFCListWidthDatasets As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(ESRI.ArcGIS.Geometry.esriGeometryType.esriGeometryPolyline)
+    Public ReadOnly GetFCListWidthDatasets As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(ESRI.ArcGIS.Geometry.esriGeometryType.esriGeometryPolygon)
     Public ReadOnly GetFeatClasses As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(filter)
     Public ReadOnly GetFeatLayer As Func(Of Object, ESRI.ArcGIS.Carto.IFeatureLayer) = AddressOf Global.RaldeLia.MapLayers.Find
     Public ReadOnly GetFeatureLayer As Func(Of Object, ESRI.ArcGIS.Carto.IFeatureLayer) = AddressOf Global.RaldeLia.MapLayers.Find
@@ -54,7 +54,7 @@ Partial Public Module LayerListers
     Public ReadOnly GetLayerNames As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names("")
     Public ReadOnly getLayerNamesWithM As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(ESRI.ArcGIS.Geometry.esriGeometryType.esriGeometryPolyline)
     Public ReadOnly GetLayers As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(filter)
-    Public ReadOnly GetLayersCollection As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(ESRI.ArcGIS.Geometry.esriGeometryType.esriGeometryPolyline)
+    Public ReadOnly GetLayersCollection As Func(Of Object, Collection) = Function(filter) If(Equals(filter, "TIN"), Global.RaldeLia.MapLayers.TinNames(), Global.RaldeLia.MapLayers.Names(ESRI.ArcGIS.Geometry.esriGeometryType.esriGeometryPolyline))
     Public ReadOnly GetLayerWithName As Func(Of Object, ESRI.ArcGIS.Carto.IFeatureLayer) = AddressOf Global.RaldeLia.MapLayers.Find
     Public ReadOnly getLinearUnitname As Func(Of Object, String) = AddressOf Global.RaldeLia.MapLayers.UnitName
     Public ReadOnly GetLineLayers As Func(Of Collection) = Function() Global.RaldeLia.MapLayers.Names(ESRI.ArcGIS.Geometry.esriGeometryType.esriGeometryPolyline)
@@ -249,8 +249,8 @@ Partial Public NotInheritable Class modUtilities
 End Class
 Partial Public NotInheritable Class ptfh
     Public Shared ReadOnly getAllLayerPoints As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(ESRI.ArcGIS.Geometry.esriGeometryType.esriGeometryPoint)
-    Public Shared ReadOnly getAllMapLayers As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names("")
-    Public Shared ReadOnly getMapLayerPos As Func(Of Object, ESRI.ArcGIS.Carto.IFeatureLayer) = AddressOf Global.RaldeLia.MapLayers.Find
+    Public Shared ReadOnly getAllMapLayers As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names("polyline polygon")
+    Public Shared ReadOnly getMapLayerPos As Func(Of Object, Integer) = AddressOf Global.RaldeLia.MapLayers.Position
 End Class
 Partial Public NotInheritable Class pUT
     Public Shared ReadOnly GetLayer As Func(Of Object, ESRI.ArcGIS.Carto.IFeatureLayer) = AddressOf Global.RaldeLia.MapLayers.Find
