@@ -10,7 +10,7 @@ Friend Module WizardDriver
     Function Open(Of T As Form)(ByVal band As Button) As T
         Dim launcher = CType(band.FindForm(), UI_Wizard)
         band.PerformClick()
-        Dim row = launcher.dgvWizards.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(0).Value) = GetType(T).Name)
+        Dim row = launcher.dgvWizards.Rows.Cast(Of DataGridViewRow)().Single(Function(r) {GetType(T).Name, GetType(T).FullName}.Contains(CStr(r.Cells(0).Value)))
         launcher.dgvWizards.CurrentCell = row.Cells(0)
         launcher.btnGo.PerformClick()
         Return Application.OpenForms.OfType(Of T)().Single()
