@@ -31,6 +31,12 @@ Public Class Host
         Application.MxDocument.FocusMap.AddLayer(layer)
     End Sub
 
+    ''' <summary>Adds the .dbf file at path to the focus map as a table, named as the file.</summary>
+    Public Sub AddTable(ByVal path As String)
+        Dim table As New StandaloneTableClass With {.Name = IO.Path.GetFileNameWithoutExtension(path), .Table = New DbfTable(path)}
+        CType(Application.MxDocument.FocusMap, IStandaloneTableCollection).AddStandaloneTable(table)
+    End Sub
+
     Public Sub Register(ByVal extension As Assembly)
         For Each t In CallRegistration(extension, GetType(ComRegisterFunctionAttribute))
             m_classes(t.GUID) = t

@@ -1,6 +1,6 @@
-' Stand-in for the host program's start and main window: the focus map's layers, the registered
-' commands as buttons on the toolbar area (a toolbar control's own window in its place), and the
-' registered menus and toolbars with their items.
+' Stand-in for the host program's start and main window: the focus map's layers (a .dbf named on the
+' command line is a table of the map), the registered commands as buttons on the toolbar area (a
+' toolbar control's own window in its place), and the registered menus and toolbars with their items.
 Imports System.Reflection
 Imports ESRI.ArcGIS.ADF.BaseClasses
 Imports ESRI.ArcGIS.Geoprocessing
@@ -12,7 +12,7 @@ Public Module Program
         Application.EnableVisualStyles()
         Dim host As New Host
         For Each path In args
-            host.AddShapefile(path)
+            If IO.Path.GetExtension(path).ToLowerInvariant() = ".dbf" Then host.AddTable(path) Else host.AddShapefile(path)
         Next
         host.Register(Assembly.Load("RaldeLia"))
         host.Load()

@@ -14,7 +14,7 @@ Namespace etgw_100_92
         Implements _WGTEGeneralFR
 
         ''' <summary>The feature class of the map's feature layer of this name, Nothing (with the reason in message) when there is none.</summary>
-        Private Shared Function LayerClass(ByVal map As IMap, ByVal layerName As String, ByRef message As String) As IFeatureClass
+        Friend Shared Function LayerClass(ByVal map As IMap, ByVal layerName As String, ByRef message As String) As IFeatureClass
             For i = 0 To map.LayerCount - 1
                 Dim layer = TryCast(map.Layer(i), IFeatureLayer)
                 If layer IsNot Nothing AndAlso layer.Name = layerName Then Return layer.FeatureClass

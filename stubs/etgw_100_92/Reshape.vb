@@ -83,12 +83,12 @@ Namespace etgw_100_92
         End Function
 
         ''' <summary>The NetTopologySuite geometry of a feature's shape.</summary>
-        Private Shared Function ShapeOf(ByVal feature As IFeature) As Nts.Geometry
+        Friend Shared Function ShapeOf(ByVal feature As IFeature) As Nts.Geometry
             Return DirectCast(feature.Shape, GeometryBase).Nts
         End Function
 
         ''' <summary>The features of a class that have a shape, in order.</summary>
-        Private Shared Function FeaturesOf(ByVal fc As IFeatureClass) As List(Of IFeature)
+        Friend Shared Function FeaturesOf(ByVal fc As IFeatureClass) As List(Of IFeature)
             Dim result As New List(Of IFeature)
             Dim cursor = fc.Search(Nothing, False)
             Dim feature = cursor.NextFeature()

@@ -173,22 +173,22 @@ Partial Public Class CalibrateRoutesWizard
             ErrMsg = String.Empty
             temp_result = "CalibrateRoutes_log.txt"
             strMop = GetResString(rString & 40)
-            dbOut = AddInfoMessage(strMop, Windows.Forms.Form.ActiveForm.Text, True)
+            dbOut = AddInfoMessage(strMop, Me.Text, True)
 
             ' The arguments are passed by position, so their order must match the
             ' ET_CalibrateRoutes signature. A Nothing result is reported as a failure below.
             loutputFeatureClass = CalibrateRoutes.ET_CalibrateRoutes(lFeatureClass, lFeatureClass1, lOutputFilename, lFieldName, lPointIdFieldName, temp_result, op, lFieldMZ, _SpatialReference, offset, Interpolate, isselect, lDistance)
 
-            ' The status form takes the active form's caption and opens at the wizard's top-left
+            ' The status form takes the wizard's caption and opens at the wizard's top-left
             ' corner. It is modal, so the wizard closes only after it is dismissed.
             Dim StatForm As New dbfrmStat
-            StatForm.Text = Windows.Forms.Form.ActiveForm.Text
+            StatForm.Text = Me.Text
 
 
             If Not loutputFeatureClass Is Nothing Then
                 StatForm.labMessage.Text = "CalibrateRoutes Completed!"
                 strMop = GetResString(rString & 41)
-                dbOut = AddInfoMessage(strMop, Windows.Forms.Form.ActiveForm.Text, True)
+                dbOut = AddInfoMessage(strMop, Me.Text, True)
 
                 strMop = GetResString(rString & 42)
                 dbOut = AddInfoMessage(strMop, String.Empty, False)
@@ -201,7 +201,7 @@ Partial Public Class CalibrateRoutesWizard
                     StatForm.labMessage.Text = ErrMsg
                 End If
                 strMop = GetResString(rString & 43)
-                dbOut = AddInfoMessage(strMop, Windows.Forms.Form.ActiveForm.Text, True)
+                dbOut = AddInfoMessage(strMop, Me.Text, True)
                 strMop = GetResString(rString & 42)
                 dbOut = AddInfoMessage(strMop, String.Empty, False)
             End If

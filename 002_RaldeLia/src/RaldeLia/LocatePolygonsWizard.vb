@@ -158,8 +158,8 @@ Public Class LocatePolygonsWizard
         Me.Close()
         ' This decrements the COM wrapper count for the document and map. Neither may be used
         ' after these lines.
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(myDoc)
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(myMap)
+        ComObjects.Release(myDoc)
+        ComObjects.Release(myMap)
     End Sub
 
 #End Region

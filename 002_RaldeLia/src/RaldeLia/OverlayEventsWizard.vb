@@ -175,8 +175,8 @@ Public Class OverlayEventsWizard
         ' This closes only after the modal result window returns. Then the document and map
         ' references taken in this method are released.
         Me.Close()
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(pMxDoc)
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(pMap)
+        ComObjects.Release(pMxDoc)
+        ComObjects.Release(pMap)
     End Sub
 
     Private Sub OnDropDown(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbLay.SelectedIndexChanged

@@ -203,8 +203,8 @@ Public Class ReverseGeocodeWizard
         Me.Close()
         ' These COM references are released after the form closes. They must not be touched after
         ' this point.
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(document)
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(pMap)
+        ComObjects.Release(document)
+        ComObjects.Release(pMap)
 
     End Sub
     Private Sub cmbLay_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbLay.SelectedIndexChanged

@@ -139,7 +139,7 @@ Namespace ESRI.ArcGIS.DataSourcesFile
         End Function
 
         ' A dbf column as the host shows it: text, whole numbers up to 9 digits, other numbers, dates.
-        Private Shared Function FieldOf(ByVal column As DbfField) As Field
+        Friend Shared Function FieldOf(ByVal column As DbfField) As Field
             Select Case column.FieldType
                 Case DbfType.Character, DbfType.Logical
                     Return NewField(column.Name, esriFieldType.esriFieldTypeString, column.Length, 0)

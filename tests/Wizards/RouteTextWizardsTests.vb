@@ -1,0 +1,206 @@
+Imports NetTopologySuite.Geometries
+Imports NetTopologySuite.IO.Esri
+Imports NetTopologySuite.IO.Esri.Dbf
+Imports NetTopologySuite.IO.Esri.Dbf.Fields
+Imports Nts = NetTopologySuite.Features
+Imports ArcMap
+Imports GeoWizards
+Imports RaldeLia
+
+Namespace WizardTests
+' The route, event and text wizards, each opened from the launcher in the host started on shapefiles
+' (and two event tables), run to Finish as a user would.
+Public Class RouteTextWizardsTests
+    Implements IDisposable
+
+    Private ReadOnly m_folder As String = Path.Combine(Path.GetTempPath(), "routewizard_" & Guid.NewGuid().ToString("N"))
+    Private Shared ReadOnly Factory As New GeometryFactory
+    Private ReadOnly m_launcher As UI_Wizard
+    Private Const Utm As String = "PROJCS[""WGS_1984_UTM_Zone_33N"",GEOGCS[""GCS_WGS_1984"",DATUM[""D_WGS_1984"",SPHEROID[""WGS_1984"",6378137.0,298.257223563]],PRIMEM[""Greenwich"",0.0],UNIT[""Degree"",0.0174532925199433]],PROJECTION[""Transverse_Mercator""],UNIT[""Meter"",1.0]]"
+
+    ' streets: lines of ROUTE 1 from (0,0) to (100,0) and on to (100,50), of ROUTE 2 from (50,100) to
+    ' (0,100); routes: route A along y = 0 from x 0 to 100 through x 50, its M values the x values;
+    ' marks: points of route A at x 20 (1 off it, measure 40) and x 80 (measure 160); wells: points 3
+    ' off route A at x 30 (ID 7) and far off (ID 8); zones: the square from x 20 to 40 across route A
+    ' (ZONE Z5); events: line events of route A of TYPE 1 from M 0 to 20 and from 10 to 30, and of TYPE
+    ' 2 from 50 to 60; tables pavement (asphalt from 0 to 50, gravel from 50 to 100) and speed (limit
+    ' 30 from 25 to 75) of route A.
+    Public Sub New()
+        Directory.CreateDirectory(m_folder)
+        Shapefile.WriteAllFeatures({Feature(Line(P(0, 0), P(100, 0)), "ROUTE", 1), Feature(Line(P(100, 0), P(100, 50)), "ROUTE", 1), Feature(Line(P(50, 100), P(0, 100)), "ROUTE", 2)}, Shp("streets"))
+        Shapefile.WriteAllFeatures({Feature(Line(M(0, 0, 0), M(50, 0, 50), M(100, 0, 100)), "NAME", "A")}, Shp("routes"))
+        Shapefile.WriteAllFeatures({New Nts.Feature(P(20, 1), New Nts.AttributesTable From {{"ROUTE", "A"}, {"KM", 40.0}}), New Nts.Feature(P(80, 0), New Nts.AttributesTable From {{"ROUTE", "A"}, {"KM", 160.0}})}, Shp("marks"))
+        Shapefile.WriteAllFeatures({Feature(P(30, 3), "ID", 7), Feature(P(500, 500), "ID", 8)}, Shp("wells"))
+        Shapefile.WriteAllFeatures({Feature(Factory.CreatePolygon({New Coordinate(20, -10), New Coordinate(40, -10), New Coordinate(40, 10), New Coordinate(20, 10), New Coordinate(20, -10)}), "ZONE", "Z5")}, Shp("zones"))
+        Shapefile.WriteAllFeatures({EventFeature(0, 20, 1), EventFeature(10, 30, 1), EventFeature(50, 60, 2)}, Shp("events"))
+        WriteTable("pavement", New DbfCharacterField("SURF", 20), {({"A", 0.0, 50.0, "asphalt"}), ({"A", 50.0, 100.0, "gravel"})})
+        WriteTable("speed", New DbfNumericDoubleField("LIMIT"), {({"A", 25.0, 75.0, 30.0})})
+        Dim h As New Host
+        For Each name In {"streets", "routes", "marks", "wells", "zones", "events"}
+            File.WriteAllText(Path.Combine(m_folder, name & ".prj"), Utm)
+            h.AddShapefile(Shp(name))
+        Next
+        h.AddTable(Path.Combine(m_folder, "pavement.dbf"))
+        h.AddTable(Path.Combine(m_folder, "speed.dbf"))
+        h.Register(GetType(ETGWCommand).Assembly)
+        h.Load()
+        m_launcher = New UI_Wizard
+        m_launcher.Show()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        m_launcher.Dispose()
+        Directory.Delete(m_folder, True)
+    End Sub
+
+    Private Function Shp(ByVal name As String) As String
+        Return Path.Combine(m_folder, name & ".shp")
+    End Function
+
+    Private Shared Function P(ByVal x As Double, ByVal y As Double) As Geometry
+        Return Factory.CreatePoint(New Coordinate(x, y))
+    End Function
+
+    Private Shared Function M(ByVal x As Double, ByVal y As Double, ByVal measure As Double) As Coordinate
+        Return New CoordinateM(x, y, measure)
+    End Function
+
+    Private Shared Function Line(ByVal ParamArray points As Object()) As Geometry
+        Return Factory.CreateLineString(points.Select(Function(p) If(TypeOf p Is Coordinate, DirectCast(p, Coordinate), DirectCast(p, Geometry).Coordinate)).ToArray())
+    End Function
+
+    Private Shared Function Feature(ByVal shape As Geometry, ByVal field As String, ByVal value As Object) As Nts.Feature
+        Return New Nts.Feature(shape, New Nts.AttributesTable From {{field, value}})
+    End Function
+
+    Private Shared Function EventFeature(ByVal fromM As Double, ByVal toM As Double, ByVal type As Integer) As Nts.Feature
+        Return New Nts.Feature(Line(M(fromM, 0, fromM), M(toM, 0, toM)), New Nts.AttributesTable From {{"RID", "A"}, {"TYPE", type}})
+    End Function
+
+    ' An event table: RID, FMEAS, TMEAS and one field of values.
+    Private Sub WriteTable(ByVal name As String, ByVal valueField As DbfField, ByVal rows As Object()())
+        Using writer As New DbfWriter(Path.Combine(m_folder, name & ".dbf"), {New DbfCharacterField("RID", 10), New DbfNumericDoubleField("FMEAS"), New DbfNumericDoubleField("TMEAS"), valueField}, Text.Encoding.UTF8)
+            For Each row In rows
+                For i = 0 To 3
+                    writer.Fields(i).Value = row(i)
+                Next
+                writer.Write()
+            Next
+        End Using
+    End Sub
+
+    Private Shared Function Measures(ByVal shape As Geometry) As Double()
+        Dim parts = Enumerable.Range(0, shape.NumGeometries).Select(Function(g) DirectCast(shape.GetGeometryN(g), LineString))
+        Return parts.SelectMany(Function(l) Enumerable.Range(0, l.NumPoints).Select(Function(i) l.CoordinateSequence.GetM(i))).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub CreateRoutes_FromTheLauncher_MeasuresEachRouteByLengthFromItsLowerLeftEnd()
+        Dim output = Shp("made")
+        Using wiz = Open(Of CreateRoutesWizard)(m_launcher.bndLinref)
+            wiz.cmbLay.SelectedItem = "streets"
+            wiz.cmbIdField.SelectedItem = "ROUTE"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), output)
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.op0.PerformClick()
+            wiz.Wizard1.btnNext.PerformClick()
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Dim routes = Shapefile.ReadAllFeatures(output)
+        Assert.Equal({0.0, 100.0, 150.0}, Measures(routes.Single(Function(r) CInt(r.Attributes("ROUTE")) = 1).Geometry))
+        Dim second = routes.Single(Function(r) CInt(r.Attributes("ROUTE")) = 2).Geometry
+        Assert.Equal({0.0, 50.0}, Measures(second))
+        Assert.Equal(0.0, second.Coordinates(0).X)
+    End Sub
+
+    <Fact>
+    Public Sub CalibrateRoutes_FromTheLauncher_MeasuresTheRouteFromItsMarksAndAddsItToTheMap()
+        Dim output = Shp("calibrated")
+        Using wiz = Open(Of CalibrateRoutesWizard)(m_launcher.bndLinref)
+            wiz.cmbLay.SelectedItem = "routes"
+            wiz.cmbIdField.SelectedItem = "NAME"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), output)
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.cmbLay1.SelectedItem = "marks"
+            wiz.cmbPointId.SelectedItem = "ROUTE"
+            wiz.cmbM.SelectedItem = "KM"
+            wiz.txtDistance.Text = "5"
+            wiz.Wizard1.btnNext.PerformClick()
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        ' The marks at 20 and 80 along measure 40 and 160: 2 a unit, carried on beyond them.
+        Assert.Equal({0.0, 100.0, 200.0}, Measures(Shapefile.ReadAllFeatures(output).Single().Geometry))
+        Assert.Equal("calibrated", CType(ESRI.ArcGIS.Framework.AppRef.Running.Document, ESRI.ArcGIS.ArcMapUI.IMxDocument).FocusMap.Layer(0).Name)
+    End Sub
+
+    <Fact>
+    Public Sub LocatePoints_FromTheLauncher_GivesAPointWithinTheDistanceItsRouteAndMeasure()
+        Dim output = Shp("located")
+        Using wiz = Open(Of LocatePointsWizard)(m_launcher.bndPoints)
+            wiz.cmbLay.SelectedItem = "wells"
+            wiz.cmbIdField.SelectedItem = "ID"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), output)
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.cmbLay1.SelectedItem = "routes"
+            wiz.txtDistance.Text = "10"
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Dim located = Shapefile.ReadAllFeatures(output).Single()
+        Assert.Equal(7, CInt(located.Attributes("ID")))
+        Assert.Equal("A", CStr(located.Attributes("RID")))
+        Assert.Equal(30.0, CDbl(located.Attributes("MEAS")), 6)
+        Assert.Equal(3.0, CDbl(located.Attributes("DISTANCE")), 6)
+    End Sub
+
+    <Fact>
+    Public Sub LocatePolygons_FromTheLauncher_GivesTheRoutesStretchInsideThePolygon()
+        Dim output = Shp("inzones")
+        Using wiz = Open(Of LocatePolygonsWizard)(m_launcher.bndPolygons)
+            wiz.cmbLay.SelectedItem = "zones"
+            wiz.cmbIdField.SelectedItem = "ZONE"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), output)
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.cmbLay1.SelectedItem = "routes"
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Dim stretch = Shapefile.ReadAllFeatures(output).Single()
+        Assert.Equal("Z5", stretch.Attributes("ZONE"))
+        Assert.Equal({20.0, 40.0, 40.0}, {"FMEAS", "TMEAS", "MEAS"}.Select(Function(f) CDbl(stretch.Attributes(f))))
+        Assert.Equal({20.0, 40.0}, Measures(stretch.Geometry))
+    End Sub
+
+    <Fact>
+    Public Sub DissolveEvents_FromTheLauncher_KeepsWhereEventsOfAValueOverlap()
+        Dim output = Shp("dissolved")
+        Using wiz = Open(Of DissolveEventsWizard)(m_launcher.bndLinref)
+            wiz.cmbLay.SelectedItem = "events"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), output)
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.cmbIdField.SelectedItem = "TYPE"
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Dim overlap = Shapefile.ReadAllFeatures(output).Single()
+        Assert.Equal({1.0, 10.0, 20.0}, {"TYPE", "FMEAS", "TMEAS"}.Select(Function(f) CDbl(overlap.Attributes(f))))
+        Assert.Equal({10.0, 20.0}, Measures(overlap.Geometry))
+    End Sub
+
+    <Fact>
+    Public Sub OverlayEvents_FromTheLauncher_WritesTheTableOfWhereBothTablesHaveEvents()
+        Dim output = Shp("overlay")
+        Using wiz = Open(Of OverlayEventsWizard)(m_launcher.bndLinref)
+            wiz.cmbLay.SelectedItem = "pavement"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), output)
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.cmbLay1.SelectedItem = "speed"
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Dim rows As New List(Of String)
+        Using reader As New DbfReader(Path.Combine(m_folder, "overlay.dbf"), Text.Encoding.UTF8)
+            While reader.Read()
+                rows.Add(String.Join(" ", reader.Fields.Select(Function(f) Convert.ToString(f.Value, Globalization.CultureInfo.InvariantCulture))))
+            End While
+        End Using
+        Assert.Equal({"A 25 50 asphalt 30", "A 50 75 gravel 30"}, rows)
+    End Sub
+End Class
+End Namespace
