@@ -22,7 +22,7 @@ Public Class RouteTextWizardsTests
     ' (0,100); routes: route A along y = 0 from x 0 to 100 through x 50, its M values the x values;
     ' marks: points of route A at x 20 (1 off it, measure 40) and x 80 (measure 160); wells: points 3
     ' off route A at x 30 (ID 7) and far off (ID 8); zones: the square from x 20 to 40 across route A
-    ' (ZONE Z5); events: line events of route A of TYPE 1 from M 0 to 20 and from 10 to 30, and of TYPE
+    ' (ZONE Z5, ZIP 12345, TOWN Rome); events: line events of route A of TYPE 1 from M 0 to 20 and from 10 to 30, and of TYPE
     ' 2 from 50 to 60; tables pavement (asphalt from 0 to 50, gravel from 50 to 100) and speed (limit
     ' 30 from 25 to 75) of route A.
     Public Sub New()
@@ -31,7 +31,7 @@ Public Class RouteTextWizardsTests
         Shapefile.WriteAllFeatures({Feature(Line(M(0, 0, 0), M(50, 0, 50), M(100, 0, 100)), "NAME", "A")}, Shp("routes"))
         Shapefile.WriteAllFeatures({New Nts.Feature(P(20, 1), New Nts.AttributesTable From {{"ROUTE", "A"}, {"KM", 40.0}}), New Nts.Feature(P(80, 0), New Nts.AttributesTable From {{"ROUTE", "A"}, {"KM", 160.0}})}, Shp("marks"))
         Shapefile.WriteAllFeatures({Feature(P(30, 3), "ID", 7), Feature(P(500, 500), "ID", 8)}, Shp("wells"))
-        Shapefile.WriteAllFeatures({Feature(Factory.CreatePolygon({New Coordinate(20, -10), New Coordinate(40, -10), New Coordinate(40, 10), New Coordinate(20, 10), New Coordinate(20, -10)}), "ZONE", "Z5")}, Shp("zones"))
+        Shapefile.WriteAllFeatures({New Nts.Feature(Factory.CreatePolygon({New Coordinate(20, -10), New Coordinate(40, -10), New Coordinate(40, 10), New Coordinate(20, 10), New Coordinate(20, -10)}), New Nts.AttributesTable From {{"ZONE", "Z5"}, {"ZIP", "12345"}, {"TOWN", "Rome"}})}, Shp("zones"))
         Shapefile.WriteAllFeatures({EventFeature(0, 20, 1), EventFeature(10, 30, 1), EventFeature(50, 60, 2)}, Shp("events"))
         WriteTable("pavement", New DbfCharacterField("SURF", 20), {({"A", 0.0, 50.0, "asphalt"}), ({"A", 50.0, 100.0, "gravel"})})
         WriteTable("speed", New DbfNumericDoubleField("LIMIT"), {({"A", 25.0, 75.0, 30.0})})
@@ -201,6 +201,114 @@ Public Class RouteTextWizardsTests
             End While
         End Using
         Assert.Equal({"A 25 50 asphalt 30", "A 50 75 gravel 30"}, rows)
+    End Sub
+
+    <Fact>
+    Public Sub ReverseGeocode_FromTheLauncher_GivesAPointTheAddressOfTheAreaItLiesIn()
+        Dim output = Shp("addressed")
+        Using wiz = Open(Of ReverseGeocodeWizard)(m_launcher.bndMisc)
+            wiz.cmbLay.SelectedItem = "wells"
+            wiz.cmbLay1.SelectedItem = "zones"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), output)
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.opTyp2.PerformClick()
+            wiz.lstFields1.SelectedItem = "ZIP"
+            wiz.lstFields2.SelectedItem = "TOWN"
+            wiz.txtTolerance.Text = "100"
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.lstRest.SelectedItem = "ZONE"
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Dim wells = Shapefile.ReadAllFeatures(output)
+        Assert.Equal({"12345", "Rome", "Z5"}, {"Zip5", "City", "ZONE"}.Select(Function(f) CStr(wells(0).Attributes(f))))
+        Assert.Equal(0.0, CDbl(wells(0).Attributes("DIST")))
+        Assert.Null(wells(1).Attributes("ZONE"))
+    End Sub
+
+    <Fact>
+    Public Sub Generate_FromTheLauncher_ReadsTheLinesOfAGenerateTextAndAddsThemToTheMap()
+        Dim source = Path.Combine(m_folder, "lines.txt")
+        File.WriteAllLines(source, {"1", "0,0", "10,0", "10,10", "END", "2", "0,20", "5,20", "END", "END"})
+        Dim output = Shp("generated")
+        Using wiz = Open(Of GenerateWizard)(m_launcher.bndInout)
+            AnsweringOpen(Sub() wiz.cmdSource.PerformClick(), source)
+            wiz.cmbType.SelectedIndex = 0
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), output)
+            wiz.Wizard1.btnNext.PerformClick()
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Assert.Equal({20.0, 5.0}, Shapefile.ReadAllGeometries(output).Select(Function(g) g.Length))
+        Assert.Equal("generated", CType(ESRI.ArcGIS.Framework.AppRef.Running.Document, ESRI.ArcGIS.ArcMapUI.IMxDocument).FocusMap.Layer(0).Name)
+    End Sub
+
+    <Fact>
+    Public Sub Ungenerate_FromTheLauncher_WritesTheLayersCoordinatesTabSeparated()
+        Dim output = Path.Combine(m_folder, "coords.txt")
+        Using wiz = Open(Of UngenerateWizard)(m_launcher.bndInout)
+            wiz.cmbLay.SelectedItem = "wells"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), output)
+            wiz.Wizard1.btnNext.PerformClick()
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Assert.Equal({"0" & vbTab & "30" & vbTab & "3", "1" & vbTab & "500" & vbTab & "500", "END"}, File.ReadAllLines(output))
+    End Sub
+
+    ' The checks of the wizards' own code: Next or Finish stays off until a value is given (an output,
+    ' a distance, a tolerance other than 0).
+    <Fact>
+    Public Sub RouteAndTextWizards_KeepNextOrFinishOffUntilTheirValuesAreGiven()
+        Using wiz = Open(Of CreateRoutesWizard)(m_launcher.bndLinref)
+            wiz.cmbLay.SelectedItem = "streets"
+            wiz.cmbIdField.SelectedItem = "ROUTE"
+            Assert.False(wiz.Wizard1.CurrentPage.NextEnabled)
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), Shp("unused"))
+            Assert.True(wiz.Wizard1.CurrentPage.NextEnabled)
+        End Using
+        Using wiz = Open(Of LocatePointsWizard)(m_launcher.bndPoints)
+            wiz.cmbLay.SelectedItem = "wells"
+            wiz.cmbIdField.SelectedItem = "ID"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), Shp("unused"))
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.cmbLay1.SelectedItem = "routes"
+            Assert.False(wiz.Wizard1.CurrentPage.FinishEnabled)
+            wiz.txtDistance.Text = "10"
+            Assert.True(wiz.Wizard1.CurrentPage.FinishEnabled)
+        End Using
+        Using wiz = Open(Of ReverseGeocodeWizard)(m_launcher.bndMisc)
+            wiz.cmbLay.SelectedItem = "wells"
+            wiz.cmbLay1.SelectedItem = "zones"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), Shp("unused"))
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.txtTolerance.Text = "0"
+            Assert.False(wiz.Wizard1.CurrentPage.NextEnabled)
+            wiz.txtTolerance.Text = "5"
+            Assert.True(wiz.Wizard1.CurrentPage.NextEnabled)
+        End Using
+        Using wiz = Open(Of GenerateWizard)(m_launcher.bndInout)
+            AnsweringOpen(Sub() wiz.cmdSource.PerformClick(), Shp("streets"))
+            Assert.False(wiz.Wizard1.CurrentPage.NextEnabled)
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), Shp("unused"))
+            Assert.True(wiz.Wizard1.CurrentPage.NextEnabled)
+        End Using
+    End Sub
+
+    ' Answers the open dialog that a press opens with a file name, as the driver answers a save dialog.
+    Private Shared Sub AnsweringOpen(ByVal press As Action, ByVal fileName As String)
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               Dim f = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Modal)
+                               Dim open = If(f Is Nothing, Nothing, AllControls(f).OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Open"))
+                               If open Is Nothing Then Return
+                               t.Stop()
+                               AllControls(f).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = fileName
+                               f.BeginInvoke(New Action(AddressOf open.PerformClick))
+                           End Sub
+        t.Start()
+        Try
+            press()
+        Finally
+            t.Dispose()
+        End Try
     End Sub
 End Class
 End Namespace

@@ -1,6 +1,7 @@
 ' The route, event, text and coordinate wizards' names: written once here, a feature class added to the
-' focus map as a layer (MapOutputs.AddToMap) and the map's tables (MapTables: their names, and whether
-' a dataset is in the map); the other names point at what the shared layer already holds (the save
+' focus map as a layer (MapOutputs.AddToMap), the map's tables (MapTables: their names, and whether a
+' dataset is in the map), the open and save dialogs of a text file and the text helpers of the text
+' wizards (TextFiles); the other names point at what the shared layer already holds (the save
 ' record's replace check, the spatial reference chooser and comparison, ShapeValues.HasM, the layer
 ' listers and finder, the log writer, the application), one-line delegates.
 Imports ESRI.ArcGIS.ArcMapUI
@@ -46,6 +47,47 @@ Namespace RaldeLia
                    IO.Path.GetFullPath(dataset.Workspace.PathName).TrimEnd(IO.Path.DirectorySeparatorChar) = folder Then Return True
             Next
             Return False
+        End Function
+    End Module
+
+    ''' <summary>The text files that the text wizards read and write, and the texts they check.</summary>
+    Public Module TextFiles
+        ''' <summary>Asks for a text file to read: its path, "" when the dialog is cancelled.</summary>
+        Public Function Open(ByVal title As Object, ByVal owner As Object) As String
+            Using dlg As New OpenFileDialog()
+                dlg.Title = CStr(title)
+                dlg.Filter = "Text (*.txt;*.csv;*.gen)|*.txt;*.csv;*.gen|All files (*.*)|*.*"
+                Return If(dlg.ShowDialog(TryCast(owner, IWin32Window)) = DialogResult.OK, dlg.FileName, "")
+            End Using
+        End Function
+
+        ''' <summary>Asks for a text file to write (confirming the replacement of one that exists): its path, "" when cancelled.</summary>
+        Public Function Save(ByVal title As Object, ByVal owner As Object) As String
+            Using dlg As New SaveFileDialog()
+                dlg.Title = CStr(title)
+                dlg.Filter = "Text (*.txt)|*.txt|All files (*.*)|*.*"
+                dlg.OverwritePrompt = True
+                Return If(dlg.ShowDialog(TryCast(owner, IWin32Window)) = DialogResult.OK, dlg.FileName, "")
+            End Using
+        End Function
+
+        ''' <summary>
+        ''' The key filter of a name (a field name): True (the key is dropped) for a key that cannot be
+        ''' in one. Letters, digits, "_" and control keys pass.
+        ''' </summary>
+        Public Function RejectNameKey(ByVal box As Object, ByVal key As Object) As Boolean
+            Dim c As Char = If(TypeOf key Is Char, CChar(key), ChrW(CInt(key)))
+            Return Not (Char.IsControl(c) OrElse Char.IsLetterOrDigit(c) OrElse c = "_"c)
+        End Function
+
+        ''' <summary>The text without its spaces (Nothing gives "").</summary>
+        Public Function RemoveSpaces(ByVal text As String) As String
+            Return If(text, "").Replace(" ", "")
+        End Function
+
+        ''' <summary>The decimal separator of the current culture.</summary>
+        Public Function DecimalSeparator() As String
+            Return Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
         End Function
     End Module
 
@@ -106,7 +148,34 @@ Partial Public Module RouteTextWizardNames
     Public ReadOnly GetTableFromMap As Func(Of Object, Collection) = AddressOf Global.RaldeLia.MapTables.Names
     Public ReadOnly EF_ExistInMap As Func(Of Object, Object, Object, Boolean) = AddressOf Global.RaldeLia.MapTables.InMap
     Public ReadOnly IsRouteLayer As Func(Of Object, Object, Object, Boolean) = AddressOf Global.RaldeLia.MapDatasets.CheckLayerInMap
+    Public ReadOnly GetFileNameToSaveAs As Func(Of Object, Object, String) = AddressOf Global.RaldeLia.TextFiles.Save
+    Public ReadOnly Property TheApplication As Object
+        Get
+            Return Global.RaldeLia.m_application
+        End Get
+    End Property
 End Module
+
+Partial Public NotInheritable Class GeneralFunctions
+    Public Shared ReadOnly Property ArcApplication As Object
+        Get
+            Return Global.RaldeLia.m_application
+        End Get
+    End Property
+    Public Shared ReadOnly SelectInputFile As Func(Of Object, Object, String) = AddressOf Global.RaldeLia.TextFiles.Open
+End Class
+
+Partial Public NotInheritable Class Utilities
+    Public Shared ReadOnly ValidateNameKey As Func(Of Object, Object, Boolean) = AddressOf Global.RaldeLia.TextFiles.RejectNameKey
+    Public Shared ReadOnly SelectSpatialReference As Func(Of ISpatialReference, Boolean, Boolean, Boolean, Integer, ISpatialReference) = AddressOf Global.RaldeLia.SpatialReferenceChoice.Choose
+    Public Shared ReadOnly RemoveSpaces As Func(Of String, String) = AddressOf Global.RaldeLia.TextFiles.RemoveSpaces
+    Public Shared ReadOnly DecimalSeparator As Func(Of String) = AddressOf Global.RaldeLia.TextFiles.DecimalSeparator
+End Class
+
+' UngenerateWizard keeps two references of the core's class under the name esriTools.esriToolsFR.
+Partial Public NotInheritable Class esriTools
+    Public Class esriToolsFR : Inherits Global.etgw_100_92.WGTEGeneralFR : End Class
+End Class
 
 Partial Public NotInheritable Class ETWGDB_Module
     Public Shared ReadOnly Property m_application As Object
