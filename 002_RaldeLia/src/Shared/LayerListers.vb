@@ -325,7 +325,7 @@ Namespace a
         Public Shared ReadOnly aed As Func(Of Object, String) = AddressOf Global.RaldeLia.MapLayers.UnitName
     End Class
     Partial Public NotInheritable Class j
-        Public Shared ReadOnly cs As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(ESRI.ArcGIS.Geometry.esriGeometryType.esriGeometryPolyline)
+        Public Shared ReadOnly cs As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names("")
         Public Shared ReadOnly ct As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(ESRI.ArcGIS.Geometry.esriGeometryType.esriGeometryPoint)
         Public Shared ReadOnly cu As Func(Of Object, ESRI.ArcGIS.Carto.IFeatureLayer) = AddressOf Global.RaldeLia.MapLayers.Find
     End Class
