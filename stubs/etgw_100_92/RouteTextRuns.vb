@@ -71,8 +71,8 @@ Namespace etgw_100_92
         ''' (the type codes are hidden strings, "": text, the plainest). The shapes are points where each id has one vertex, else lines,
         ''' polygons with closeShapes (or where the text gives polygons). The values are split at
         ''' delimiter (",", ";", a tab or a space; "" and any other: the first of these the line holds,
-        ''' else spaces). shapeType is the type the wizard shows; the run takes the shapes as the text
-        ''' gives them. scriptTemplate is a text the run needs not. sr is the output's spatial reference
+        ''' else spaces). shapeType is the type chosen; its codes are hidden strings (""), which takes
+        ''' the plainest: the shapes as the text gives them. scriptTemplate is a text the run needs not. sr is the output's spatial reference
         ''' (the map's when Nothing). False when the text gives no shape or the output cannot be written.
         ''' </summary>
         Public Function ET_Generate(ByVal source As String, ByVal outPath As String, ByVal shapeType As String, ByVal scriptTemplate As String, ByVal closeShapes As Boolean, ByVal withAttributes As Boolean, ByVal attributes As Object, ByVal delimiter As String, ByVal sr As ISpatialReference, ByVal map As IMap) As Boolean
