@@ -1,6 +1,6 @@
-' Stand-in for the host program's start and main window: the focus map's layers, the registered
-' commands as buttons on the toolbar area (a toolbar control's own window in its place), and the
-' registered menus and toolbars with their items.
+' Stand-in for the host program's start and main window: the focus map's layers (a .dbf named on the
+' command line is a table of the map), the registered commands as buttons on the toolbar area (a
+' toolbar control's own window in its place), and the registered menus and toolbars with their items.
 Imports System.Reflection
 Imports ESRI.ArcGIS.ADF.BaseClasses
 Imports ESRI.ArcGIS.Geoprocessing
@@ -13,7 +13,13 @@ Public Module Program
         Dim host As New Host
         ' "tin:points.shp" names a shapefile of points with Z as a TIN, which the host adds as a TIN layer.
         For Each path In args
-            If path.StartsWith("tin:") Then host.AddTin(path.Substring(4)) Else host.AddShapefile(path)
+            If path.StartsWith("tin:") Then
+                host.AddTin(path.Substring(4))
+            ElseIf IO.Path.GetExtension(path).ToLowerInvariant() = ".dbf" Then
+                host.AddTable(path)
+            Else
+                host.AddShapefile(path)
+            End If
         Next
         host.Register(Assembly.Load("RaldeLia"))
         host.Load()
