@@ -11,26 +11,14 @@ Namespace LauncherTests
 ' opened with Go in the host started on a shapefile: their lists of the map's layers and fields, the
 ' checks that keep Next/Finish off, and their Finish/OK ending them for the caller.
 Public Class DialogLauncherTests
-    Implements IDisposable
+    Inherits WizardTests.WizardFixture
 
-    Private ReadOnly m_folder As String = Path.Combine(Path.GetTempPath(), "dialoglauncher_" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly m_launcher As UI_Wizard
     Private Shared ReadOnly Parcels As Object() = {"parcels"}
 
     ' parcels: one square of side 4 with a field NAME.
     Public Sub New()
-        Directory.CreateDirectory(m_folder)
-        Dim file = Path.Combine(m_folder, "parcels.shp")
-        Dim square = New GeometryFactory().CreatePolygon({New Coordinate(0, 0), New Coordinate(4, 0), New Coordinate(4, 4), New Coordinate(0, 4), New Coordinate(0, 0)})
-        Shapefile.WriteAllFeatures({New Nts.Feature(square, New Nts.AttributesTable From {{"NAME", "p"}})}, file)
-        DialogTests.DialogTests.Started(file)
-        m_launcher = New UI_Wizard
-        m_launcher.Show()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        m_launcher.Dispose()
-        Directory.Delete(m_folder, True)
+        Write("parcels", {Square(0, 0, 4)}, Function(i) New Nts.AttributesTable From {{"NAME", "p"}})
+        Start("parcels")
     End Sub
 
     ' Presses the band, selects the row and presses Go, as a user does.

@@ -7,34 +7,18 @@ Imports RaldeLia
 
 Namespace WizardTests
 Public Class BuildConvexHullWizardTests
-    Implements IDisposable
-
-    Private ReadOnly m_folder As String = Path.Combine(Path.GetTempPath(), "hullwizard_" & Guid.NewGuid().ToString("N"))
-    Private Shared ReadOnly Factory As New GeometryFactory
-
-    Public Sub New()
-        Directory.CreateDirectory(m_folder)
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Directory.Delete(m_folder, True)
-    End Sub
+    Inherits WizardFixture
 
     ' The host as it starts on a points shapefile: the wizard finds the layer in its focus map.
-    Private Function StartedOnPoints() As Host
-        Dim file = Path.Combine(m_folder, "towns.shp")
-        Dim points = {New Coordinate(0, 0), New Coordinate(10, 0), New Coordinate(5, 8), New Coordinate(5, 2)}
-        Shapefile.WriteAllFeatures(points.Select(Function(c) New Nts.Feature(Factory.CreatePoint(c), New Nts.AttributesTable From {{"NAME", "t"}})), file)
-        Dim h As New Host
-        h.AddShapefile(file)
-        h.Register(GetType(ETGWCommand).Assembly)
-        h.Load()
-        Return h
-    End Function
+    Private Sub StartedOnPoints()
+        Write("towns", {P(0, 0), P(10, 0), P(5, 8), P(5, 2)}, Function(i) New Nts.AttributesTable From {{"NAME", "t"}})
+        AddLayers("towns")
+        LoadExtension()
+    End Sub
 
     ' Answers each modal window that opens while the press runs, as a user would: the save dialog
     ' with the given file name, a question with Yes, any other (the report) with its close.
-    Private Shared Function Answering(ByVal press As Action, ByVal saveAs As String) As List(Of String)
+    Private Shared Shadows Function Answering(ByVal press As Action, ByVal saveAs As String) As List(Of String)
         Dim seen As New List(Of String)
         Dim t As New Timer With {.Interval = 200}
         AddHandler t.Tick, Sub()
@@ -62,10 +46,6 @@ Public Class BuildConvexHullWizardTests
             t.Dispose()
         End Try
         Return seen
-    End Function
-
-    Private Shared Function AllControls(ByVal c As Control) As IEnumerable(Of Control)
-        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(AllControls(x)))
     End Function
 
     <Fact>

@@ -9,12 +9,7 @@ Namespace WizardTests
 ' The clean wizards, each opened from the launcher in the host started on polygon and polyline
 ' shapefiles, run to Finish as a user would.
 Public Class CleanWizardsTests
-    Implements IDisposable
-
-    Private ReadOnly m_folder As String = Path.Combine(Path.GetTempPath(), "cleanwizard_" & Guid.NewGuid().ToString("N"))
-    Private Shared ReadOnly Factory As New GeometryFactory
-    Private ReadOnly m_host As New Host
-    Private ReadOnly m_launcher As UI_Wizard
+    Inherits WizardFixture
 
     ' Two squares overlapping by 5x10; a C-shaped parcel whose mouth a strip closes, leaving a 6x2
     ' gap; two streets crossing at (5,5); two mains overlapping by 5; a track with a spur 1 long at
@@ -22,53 +17,23 @@ Public Class CleanWizardsTests
     ' contours of 100 with a gap of 0.5 between them; wells near the rail's end, near its middle and
     ' far from it.
     Public Sub New()
-        Directory.CreateDirectory(m_folder)
-        Write("lots", {Box(0, 0, 10, 10), Box(5, 0, 15, 10)})
-        Write("parcels", {Poly(0, 0, 10, 0, 10, 4, 4, 4, 4, 6, 10, 6, 10, 10, 0, 10), Box(10, 0, 14, 10)})
-        Write("streets", {Factory.CreateLineString({New Coordinate(0, 5), New Coordinate(10, 5)}), Factory.CreateLineString({New Coordinate(5, 0), New Coordinate(5, 10)})})
+        Write("lots", {EnvelopeRect(0, 0, 10, 10), EnvelopeRect(5, 0, 15, 10)})
+        Write("parcels", {Poly(0, 0, 10, 0, 10, 4, 4, 4, 4, 6, 10, 6, 10, 10, 0, 10), EnvelopeRect(10, 0, 14, 10)})
+        Write("streets", {Line(0, 5, 10, 5), Line(5, 0, 5, 10)})
         Write("mains", {Line(0, 0, 10, 0), Line(5, 0, 15, 0)})
         Write("tracks", {Line(0, 0, 20, 0), Line(5, 0, 5, 1), Line(10, 0.3, 10, 5)})
         Write("roads", {Line(0, 0.4, 9.6, 0.4)})
         Write("rails", {Line(10, -5, 10, 5)})
-        Shapefile.WriteAllFeatures({Line(0, 0, 5, 0), Line(5.5, 0, 10, 0)}.Select(Function(g) New Nts.Feature(g, New Nts.AttributesTable From {{"ELEV", 100.0}})), Path.Combine(m_folder, "contours.shp"))
-        Write("wells", {Factory.CreatePoint(New Coordinate(9.5, 4.6)), Factory.CreatePoint(New Coordinate(9.5, 0)), Factory.CreatePoint(New Coordinate(20, 20))})
-        For Each name In {"lots", "parcels", "streets", "mains", "tracks", "roads", "rails", "contours", "wells"}
-            m_host.AddShapefile(Path.Combine(m_folder, name & ".shp"))
-        Next
-        m_host.Register(GetType(ETGWCommand).Assembly)
-        m_host.Load()
-        m_launcher = New UI_Wizard
-        m_launcher.Show()
+        Write("contours", {Line(0, 0, 5, 0), Line(5.5, 0, 10, 0)}, Function(i) New Nts.AttributesTable From {{"ELEV", 100.0}})
+        Write("wells", {P(9.5, 4.6), P(9.5, 0), P(20, 20)})
+        Start("lots", "parcels", "streets", "mains", "tracks", "roads", "rails", "contours", "wells")
     End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        m_launcher.Dispose()
-        Directory.Delete(m_folder, True)
-    End Sub
-
-    Private Shared Function Box(ByVal x0 As Double, ByVal y0 As Double, ByVal x1 As Double, ByVal y1 As Double) As Geometry
-        Return Factory.ToGeometry(New Envelope(x0, x1, y0, y1))
-    End Function
 
     Private Shared Function Poly(ParamArray xy As Double()) As Geometry
         Dim ring = Enumerable.Range(0, xy.Length \ 2).Select(Function(i) New Coordinate(xy(2 * i), xy(2 * i + 1))).ToList()
         ring.Add(ring(0))
         Return Factory.CreatePolygon(ring.ToArray())
     End Function
-
-    Private Shared Function Line(ByVal x0 As Double, ByVal y0 As Double, ByVal x1 As Double, ByVal y1 As Double) As Geometry
-        Return Factory.CreateLineString({New Coordinate(x0, y0), New Coordinate(x1, y1)})
-    End Function
-
-    Private Sub Write(ByVal name As String, ByVal shapes As Geometry())
-        Shapefile.WriteAllFeatures(shapes.Select(Function(g, i) New Nts.Feature(g, New Nts.AttributesTable From {{"ID", i + 1}})), Path.Combine(m_folder, name & ".shp"))
-    End Sub
-
-    ' Chooses the layer and, through the save dialog, the output.
-    Private Sub Choose(ByVal layers As ComboBox, ByVal layer As String, ByVal browse As Button, ByVal output As String)
-        layers.SelectedItem = layer
-        Answering(Sub() browse.PerformClick(), output)
-    End Sub
 
     Private Shared Function Areas(ByVal file As String) As Double()
         Return Shapefile.ReadAllGeometries(file).Select(Function(g) Math.Round(g.Area, 6)).ToArray()

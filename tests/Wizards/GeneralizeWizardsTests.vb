@@ -10,49 +10,18 @@ Namespace WizardTests
 ' The generalize, smooth and duplicates wizards, each opened from the launcher in the host started on
 ' polyline (one with Z and M values), polygon and point shapefiles, run to Finish as a user would.
 Public Class GeneralizeWizardsTests
-    Implements IDisposable
-
-    Private ReadOnly m_folder As String = Path.Combine(Path.GetTempPath(), "genwizard_" & Guid.NewGuid().ToString("N"))
-    Private Shared ReadOnly Factory As New GeometryFactory
-    Private ReadOnly m_launcher As UI_Wizard
+    Inherits WizardFixture
 
     ' A road with a bend of 0.1 at (5,0.1); a square parcel with a vertex 0.1 off its bottom side;
     ' wells, the first two at one place, the third 1 from them; towns at (0,0) and (50,50).
     Public Sub New()
-        Directory.CreateDirectory(m_folder)
         Write("roads", {Factory.CreateLineString({New Coordinate(0, 0), New Coordinate(5, 0.1), New Coordinate(10, 0), New Coordinate(10, 10)})})
         Write("parcels", {Factory.CreatePolygon({New Coordinate(0, 0), New Coordinate(5, 0.1), New Coordinate(10, 0), New Coordinate(10, 10), New Coordinate(0, 10), New Coordinate(0, 0)})})
         Write("wells", {P(0, 0), P(0, 0), P(1, 0), P(50, 0), P(0, 50), P(50, 50)})
         Write("towns", {P(0, 0), P(50, 50)})
         Write("pipes", {Factory.CreateLineString({New CoordinateZM(0, 0, 5, 1), New CoordinateZM(10, 0, 6, 2), New CoordinateZM(10, 10, 7, 3)})})
         Write("lots", {Ring(0, 0, 0, 10, 11, 10, 10, 4, 10.8, 2, 10, 0), Ring(10, 0, 10.8, 2, 10, 4, 14, 4, 14, 0)})
-        Dim h As New Host
-        For Each name In {"roads", "parcels", "wells", "towns", "pipes", "lots"}
-            h.AddShapefile(Path.Combine(m_folder, name & ".shp"))
-        Next
-        h.Register(GetType(ETGWCommand).Assembly)
-        h.Load()
-        m_launcher = New UI_Wizard
-        m_launcher.Show()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        m_launcher.Dispose()
-        Directory.Delete(m_folder, True)
-    End Sub
-
-    Private Shared Function P(ByVal x As Double, ByVal y As Double) As Geometry
-        Return Factory.CreatePoint(New Coordinate(x, y))
-    End Function
-
-    Private Sub Write(ByVal name As String, ByVal shapes As Geometry())
-        Shapefile.WriteAllFeatures(shapes.Select(Function(g, i) New Nts.Feature(g, New Nts.AttributesTable From {{"ID", i + 1}})), Path.Combine(m_folder, name & ".shp"))
-    End Sub
-
-    ' Chooses the layer and, through the save dialog, the output.
-    Private Sub Choose(ByVal layers As ComboBox, ByVal layer As String, ByVal browse As Button, ByVal output As String)
-        layers.SelectedItem = layer
-        Answering(Sub() browse.PerformClick(), output)
+        Start("roads", "parcels", "wells", "towns", "pipes", "lots")
     End Sub
 
     ' The x,y of the vertices of a file's one shape.

@@ -7,30 +7,22 @@ Namespace WizardTests
 ' The import from Google wizard, opened from the launcher in the host, its file and output folder
 ' chosen in their dialogs, run to Finish as a user would.
 Public Class ImportFromGoogleWizardTests
-    Implements IDisposable
+    Inherits WizardFixture
 
-    Private ReadOnly m_folder As String = Path.Combine(Path.GetTempPath(), "kmlwizard_" & Guid.NewGuid().ToString("N"))
     Private ReadOnly m_directory As String = Environment.CurrentDirectory
-    Private ReadOnly m_launcher As UI_Wizard
-    Private ReadOnly m_host As New Host
 
     Public Sub New()
-        Directory.CreateDirectory(m_folder)
-        m_host.Register(GetType(ETGWCommand).Assembly)
-        m_host.Load()
-        m_launcher = New UI_Wizard
-        m_launcher.Show()
+        Launch()
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
-        m_launcher.Dispose()
+    Public Overrides Sub Dispose()
         Environment.CurrentDirectory = m_directory
-        Directory.Delete(m_folder, True)
+        MyBase.Dispose()
     End Sub
 
     ' Answers each modal window that opens while the press runs: the file dialog with the file's
     ' path and Open, the folder dialog (opening at the current folder) with OK, any other with its close.
-    Private Shared Sub Answering(ByVal press As Action, Optional ByVal file As String = "")
+    Private Shared Shadows Sub Answering(ByVal press As Action, Optional ByVal file As String = "")
         Dim t As New Timer With {.Interval = 200}
         AddHandler t.Tick, Sub()
                                Dim f = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Modal)
@@ -55,10 +47,6 @@ Public Class ImportFromGoogleWizardTests
             t.Dispose()
         End Try
     End Sub
-
-    Private Shared Function AllControls(ByVal c As Control) As IEnumerable(Of Control)
-        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(AllControls(x)))
-    End Function
 
     <Fact>
     Public Sub Finish_ImportsThePlacemarksAndLoadsTheirLayersIntoTheMap()

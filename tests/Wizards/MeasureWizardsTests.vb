@@ -9,41 +9,20 @@ Namespace WizardTests
 ' The measure wizards, each opened from the launcher in the host started on point and polyline
 ' shapefiles, run to Finish as a user would.
 Public Class MeasureWizardsTests
-    Implements IDisposable
-
-    Private ReadOnly m_folder As String = Path.Combine(Path.GetTempPath(), "measurewizard_" & Guid.NewGuid().ToString("N"))
-    Private Shared ReadOnly Factory As New GeometryFactory
-    Private ReadOnly m_launcher As UI_Wizard
+    Inherits WizardFixture
 
     ' stops: (0,0), (3,4), (20,0), ID 1 to 3 (object ids 0 to 2); roads: the line from (0,1) to (30,1);
     ' lots: the square 0..10. Each feature's N is twice its ID. roads has a projected coordinate system.
     Public Sub New()
-        Directory.CreateDirectory(m_folder)
         Write("stops", {P(0, 0), P(3, 4), P(20, 0)})
-        Write("roads", {Factory.CreateLineString({New Coordinate(0, 1), New Coordinate(30, 1)})})
-        Write("lots", {Factory.CreatePolygon({New Coordinate(0, 0), New Coordinate(10, 0), New Coordinate(10, 10), New Coordinate(0, 10), New Coordinate(0, 0)})})
-        File.WriteAllText(Path.Combine(m_folder, "roads.prj"), "PROJCS[""WGS_1984_UTM_Zone_33N"",GEOGCS[""GCS_WGS_1984"",DATUM[""D_WGS_1984"",SPHEROID[""WGS_1984"",6378137.0,298.257223563]],PRIMEM[""Greenwich"",0.0],UNIT[""Degree"",0.0174532925199433]],PROJECTION[""Transverse_Mercator""],UNIT[""Meter"",1.0]]")
-        Dim h As New Host
-        For Each name In {"stops", "roads", "lots"}
-            h.AddShapefile(Path.Combine(m_folder, name & ".shp"))
-        Next
-        h.Register(GetType(ETGWCommand).Assembly)
-        h.Load()
-        m_launcher = New UI_Wizard
-        m_launcher.Show()
+        Write("roads", {Line(0, 1, 30, 1)})
+        Write("lots", {Rect(0, 0, 10, 10)})
+        Project("roads")
+        Start("stops", "roads", "lots")
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
-        m_launcher.Dispose()
-        Directory.Delete(m_folder, True)
-    End Sub
-
-    Private Shared Function P(ByVal x As Double, ByVal y As Double) As Geometry
-        Return Factory.CreatePoint(New Coordinate(x, y))
-    End Function
-
-    Private Sub Write(ByVal name As String, ByVal shapes As Geometry())
-        Shapefile.WriteAllFeatures(shapes.Select(Function(g, i) New Nts.Feature(g, New Nts.AttributesTable From {{"ID", i + 1}, {"N", 2 * (i + 1)}})), Path.Combine(m_folder, name & ".shp"))
+    Private Shadows Sub Write(ByVal name As String, ByVal shapes As Geometry())
+        MyBase.Write(name, shapes, Function(i) New Nts.AttributesTable From {{"ID", i + 1}, {"N", 2 * (i + 1)}})
     End Sub
 
     <Fact>

@@ -9,46 +9,17 @@ Namespace WizardTests
 ' The misc wizards, each opened from the launcher in the host started on shapefiles, run to Finish as
 ' a user would.
 Public Class MiscWizardsTests
-    Implements IDisposable
-
-    Private ReadOnly m_folder As String = Path.Combine(Path.GetTempPath(), "miscwizard_" & Guid.NewGuid().ToString("N"))
-    Private Shared ReadOnly Factory As New GeometryFactory
-    Private ReadOnly m_launcher As UI_Wizard
+    Inherits WizardFixture
 
     ' parcels: the squares of side 1000 at x 0, 1000 (the first two sharing a side) and 3000; wells:
     ' two points 1 apart and one far off; tin: a triangle rising from 0 to 10; track: two lines of
     ' points (TRACK 1 and 2) with a height ELEV.
     Public Sub New()
-        Directory.CreateDirectory(m_folder)
         Write("parcels", {Square(0, 1000), Square(1000, 1000), Square(3000, 1000)})
         Write("wells", {P(0, 0), P(1, 0), P(500, 500)})
         Write("tin", {Factory.CreatePolygon({New CoordinateZ(0, 0, 0), New CoordinateZ(10, 0, 10), New CoordinateZ(0, 10, 10), New CoordinateZ(0, 0, 0)})})
-        Shapefile.WriteAllFeatures({P(0, 0), P(10, 0), P(0, 5), P(20, 0), P(20, 10)}.Select(Function(g, i) New Nts.Feature(g, New Nts.AttributesTable From {{"TRACK", If(i < 3, 1, 2)}, {"ELEV", i * 10.0}})), Path.Combine(m_folder, "track.shp"))
-        Dim h As New Host
-        For Each name In {"parcels", "wells", "tin", "track"}
-            h.AddShapefile(Path.Combine(m_folder, name & ".shp"))
-        Next
-        h.Register(GetType(ETGWCommand).Assembly)
-        h.Load()
-        m_launcher = New UI_Wizard
-        m_launcher.Show()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        m_launcher.Dispose()
-        Directory.Delete(m_folder, True)
-    End Sub
-
-    Private Shared Function Square(ByVal x As Double, ByVal size As Double) As Geometry
-        Return Factory.CreatePolygon({New Coordinate(x, 0), New Coordinate(x + size, 0), New Coordinate(x + size, size), New Coordinate(x, size), New Coordinate(x, 0)})
-    End Function
-
-    Private Shared Function P(ByVal x As Double, ByVal y As Double) As Geometry
-        Return Factory.CreatePoint(New Coordinate(x, y))
-    End Function
-
-    Private Sub Write(ByVal name As String, ByVal shapes As Geometry())
-        Shapefile.WriteAllFeatures(shapes.Select(Function(g, i) New Nts.Feature(g, New Nts.AttributesTable From {{"ID", i + 1}})), Path.Combine(m_folder, name & ".shp"))
+        Write("track", {P(0, 0), P(10, 0), P(0, 5), P(20, 0), P(20, 10)}, Function(i) New Nts.AttributesTable From {{"TRACK", If(i < 3, 1, 2)}, {"ELEV", i * 10.0}})
+        Start("parcels", "wells", "tin", "track")
     End Sub
 
     <Fact>

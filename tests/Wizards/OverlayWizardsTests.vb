@@ -9,45 +9,19 @@ Namespace WizardTests
 ' The overlay wizards, each opened from the launcher in the host started on polygon shapefiles, run to
 ' Finish as a user would.
 Public Class OverlayWizardsTests
-    Implements IDisposable
-
-    Private ReadOnly m_folder As String = Path.Combine(Path.GetTempPath(), "overlaywizard_" & Guid.NewGuid().ToString("N"))
-    Private Shared ReadOnly Factory As New GeometryFactory
-    Private ReadOnly m_launcher As UI_Wizard
+    Inherits WizardFixture
 
     ' parcels: the squares 0..10 (KIND "a") and 20..30 (KIND "b") along x; zones: the square 5..15;
     ' wells: the corners of the square 0..10 and its centre, ID 1 to 5.
     Public Sub New()
-        Directory.CreateDirectory(m_folder)
         Write("parcels", {Square(0, 10), Square(20, 10)}, {"a", "b"})
         Write("zones", {Square(5, 10)}, {"z"})
         Write("wells", {P(0, 0), P(10, 0), P(0, 10), P(10, 10), P(5, 5)}, {"p", "q", "r", "s", "t"})
-        Dim h As New Host
-        For Each name In {"parcels", "zones", "wells"}
-            h.AddShapefile(Path.Combine(m_folder, name & ".shp"))
-        Next
-        h.Register(GetType(ETGWCommand).Assembly)
-        h.Load()
-        m_launcher = New UI_Wizard
-        m_launcher.Show()
+        Start("parcels", "zones", "wells")
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
-        m_launcher.Dispose()
-        Directory.Delete(m_folder, True)
-    End Sub
-
-    ' The square of side size with its lower left corner at (x, 0).
-    Private Shared Function Square(ByVal x As Double, ByVal size As Double) As Geometry
-        Return Factory.CreatePolygon({New Coordinate(x, 0), New Coordinate(x + size, 0), New Coordinate(x + size, size), New Coordinate(x, size), New Coordinate(x, 0)})
-    End Function
-
-    Private Shared Function P(ByVal x As Double, ByVal y As Double) As Geometry
-        Return Factory.CreatePoint(New Coordinate(x, y))
-    End Function
-
-    Private Sub Write(ByVal name As String, ByVal shapes As Geometry(), ByVal kinds As String())
-        Shapefile.WriteAllFeatures(shapes.Select(Function(g, i) New Nts.Feature(g, New Nts.AttributesTable From {{"ID", i + 1}, {"KIND", kinds(i)}})), Path.Combine(m_folder, name & ".shp"))
+    Private Overloads Sub Write(ByVal name As String, ByVal shapes As Geometry(), ByVal kinds As String())
+        Write(name, shapes, Function(i) New Nts.AttributesTable From {{"ID", i + 1}, {"KIND", kinds(i)}})
     End Sub
 
     ' The wizard as the launcher opens it: its band (Geoproc unless named) pressed, its row chosen, Go.
@@ -62,7 +36,7 @@ Public Class OverlayWizardsTests
     ' Answers each modal window that opens while the press runs: a question with Yes (OK: Mono's
     ' question whether to replace a file), the save dialog with the file name, the folder dialog with OK
     ' (it opens at the current folder), any other (the report) with its close.
-    Private Sub Answering(ByVal press As Action, Optional ByVal saveAs As String = "")
+    Protected Overrides Sub Answering(ByVal press As Action, Optional ByVal saveAs As String = "")
         Dim t As New Timer With {.Interval = 200}
         AddHandler t.Tick, Sub()
                                Dim f = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Modal)
@@ -89,10 +63,6 @@ Public Class OverlayWizardsTests
             t.Dispose()
         End Try
     End Sub
-
-    Private Shared Function AllControls(ByVal c As Control) As IEnumerable(Of Control)
-        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(AllControls(x)))
-    End Function
 
     ' Runs a clip, erase or symmetrical difference wizard of parcels with zones to Finish.
     Private Sub RunClipErase(ByVal wiz As ClipEraseWizard, ByVal output As String)

@@ -9,58 +9,21 @@ Namespace WizardTests
 ' The point and polyline wizards, each opened from the launcher in the host started on point, polyline
 ' and polygon shapefiles (in a projected coordinate system, metres), run to Finish as a user would.
 Public Class PointLineWizardsTests
-    Implements IDisposable
-
-    Private ReadOnly m_folder As String = Path.Combine(Path.GetTempPath(), "pointlinewizard_" & Guid.NewGuid().ToString("N"))
-    Private Shared ReadOnly Factory As New GeometryFactory
-    Private ReadOnly m_host As New Host
-    Private ReadOnly m_launcher As UI_Wizard
+    Inherits WizardFixture
 
     ' wells: (0,0) twice, (5,5), (12,3), ZONE A, A, A, B, DIST 10, DIR 90, ANG 90, W 4, H 2 each;
     ' posts: (5,5.05); streets: (0,0)-(5,0), (5,0)-(10,0), (10,0)-(10,5), KIND "main" for the first
     ' two, "side" for the third; rivers: (0,0)-(10,0) and (10,5)-(0,5); zones: the squares 0..10 (A)
     ' and 10..20 by 0..10 (B).
     Public Sub New()
-        Directory.CreateDirectory(m_folder)
         Write("wells", {P(0, 0), P(0, 0), P(5, 5), P(12, 3)}, Function(i) New Nts.AttributesTable From {{"ID", i + 1}, {"ZONE", If(i < 3, "A", "B")}, {"DIST", 10.0}, {"DIR", 90.0}, {"ANG", 90.0}, {"W", 4.0}, {"H", 2.0}})
-        Write("posts", {P(5, 5.05)}, Function(i) New Nts.AttributesTable From {{"ID", i + 1}})
+        Write("posts", {P(5, 5.05)})
         Write("streets", {Line(0, 0, 5, 0), Line(5, 0, 10, 0), Line(10, 0, 10, 5)}, Function(i) New Nts.AttributesTable From {{"ID", i + 1}, {"KIND", If(i < 2, "main", "side")}})
-        Write("rivers", {Line(0, 0, 10, 0), Line(10, 5, 0, 5)}, Function(i) New Nts.AttributesTable From {{"ID", i + 1}})
-        Write("zones", {Box(0, 0, 10, 10), Box(10, 0, 20, 10)}, Function(i) New Nts.AttributesTable From {{"ID", i + 1}, {"ZONE", If(i = 0, "A", "B")}})
-        For Each name In {"wells", "posts", "streets", "rivers", "zones"}
-            File.WriteAllText(Path.Combine(m_folder, name & ".prj"), "PROJCS[""WGS_1984_UTM_Zone_33N"",GEOGCS[""GCS_WGS_1984"",DATUM[""D_WGS_1984"",SPHEROID[""WGS_1984"",6378137.0,298.257223563]],PRIMEM[""Greenwich"",0.0],UNIT[""Degree"",0.0174532925199433]],PROJECTION[""Transverse_Mercator""],UNIT[""Meter"",1.0]]")
-            m_host.AddShapefile(Path.Combine(m_folder, name & ".shp"))
-        Next
-        m_host.Register(GetType(ETGWCommand).Assembly)
-        m_host.Load()
-        m_launcher = New UI_Wizard
-        m_launcher.Show()
+        Write("rivers", {Line(0, 0, 10, 0), Line(10, 5, 0, 5)})
+        Write("zones", {EnvelopeRect(0, 0, 10, 10), EnvelopeRect(10, 0, 20, 10)}, Function(i) New Nts.AttributesTable From {{"ID", i + 1}, {"ZONE", If(i = 0, "A", "B")}})
+        Project("wells", "posts", "streets", "rivers", "zones")
+        Start("wells", "posts", "streets", "rivers", "zones")
     End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        m_launcher.Dispose()
-        Directory.Delete(m_folder, True)
-    End Sub
-
-    Private Shared Function P(ByVal x As Double, ByVal y As Double) As Geometry
-        Return Factory.CreatePoint(New Coordinate(x, y))
-    End Function
-
-    Private Shared Function Line(ByVal x0 As Double, ByVal y0 As Double, ByVal x1 As Double, ByVal y1 As Double) As Geometry
-        Return Factory.CreateLineString({New Coordinate(x0, y0), New Coordinate(x1, y1)})
-    End Function
-
-    Private Shared Function Box(ByVal x0 As Double, ByVal y0 As Double, ByVal x1 As Double, ByVal y1 As Double) As Geometry
-        Return Factory.ToGeometry(New Envelope(x0, x1, y0, y1))
-    End Function
-
-    Private Sub Write(ByVal name As String, ByVal shapes As Geometry(), ByVal attributes As Func(Of Integer, Nts.AttributesTable))
-        Shapefile.WriteAllFeatures(shapes.Select(Function(g, i) New Nts.Feature(g, attributes(i))), Path.Combine(m_folder, name & ".shp"))
-    End Sub
-
-    Private Function Output(ByVal name As String) As String
-        Return Path.Combine(m_folder, name & ".shp")
-    End Function
 
     Private Function LayerNames() As IEnumerable(Of String)
         Dim map = m_host.Application.MxDocument.FocusMap

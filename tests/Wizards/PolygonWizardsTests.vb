@@ -9,12 +9,7 @@ Namespace WizardTests
 ' The polygon wizards, each opened from the launcher in the host started on shapefiles, run to Finish
 ' as a user would; then the checks the wizards make before they run.
 Public Class PolygonWizardsTests
-    Implements IDisposable
-
-    Private ReadOnly m_folder As String = Path.Combine(Path.GetTempPath(), "polygonwizard_" & Guid.NewGuid().ToString("N"))
-    Private Shared ReadOnly Factory As New GeometryFactory
-    Private ReadOnly m_host As New Host
-    Private ReadOnly m_launcher As UI_Wizard
+    Inherits WizardFixture
 
     ' parcels: the squares of side 1000 at x 0, 1000 (the first two sharing a side, ZONE "A") and 3000
     ' (ZONE "B"), ID 1 to 3; plots: the squares 0..1000 and 1000..2000 and the sliver 500..2000 x
@@ -23,52 +18,20 @@ Public Class PolygonWizardsTests
     ' the first parcel; edge: the line x = 1003 along the first parcels' shared side; track: two tracks
     ' of points (TRACK 1 and 2).
     Public Sub New()
-        Directory.CreateDirectory(m_folder)
         Write("parcels", {Square(0, 0, 1000), Square(1000, 0, 1000), Square(3000, 0, 1000)}, {"A", "A", "B"})
-        Write("plots", {Square(0, 0, 1000), Square(1000, 0, 1000), Box(500, 1000, 2000, 1010)}, {"A", "B", "C"})
+        Write("plots", {Square(0, 0, 1000), Square(1000, 0, 1000), Rect(500, 1000, 2000, 1010)}, {"A", "B", "C"})
         Write("overlaps", {Square(0, 0, 2), Square(1, 1, 2)}, {"A", "B"})
-        Write("strip", {Box(0, 0, 100, 10)}, {"S"})
+        Write("strip", {Rect(0, 0, 100, 10)}, {"S"})
         Write("extra", {Square(3500, 0, 1000)}, {"E"})
         Write("cut", {Line(500, -100, 500, 1100)}, {"L"})
         Write("edge", {Line(1003, -100, 1003, 1100)}, {"L"})
-        Shapefile.WriteAllFeatures({P(0, 0), P(10, 0), P(0, 5), P(20, 0), P(20, 10)}.Select(Function(g, i) New Nts.Feature(g, New Nts.AttributesTable From {{"TRACK", If(i < 3, 1, 2)}})), Path.Combine(m_folder, "track.shp"))
-        For Each name In {"parcels", "plots", "overlaps", "strip", "extra", "cut", "edge", "track"}
-            m_host.AddShapefile(Path.Combine(m_folder, name & ".shp"))
-        Next
-        m_host.Register(GetType(ETGWCommand).Assembly)
-        m_host.Load()
-        m_launcher = New UI_Wizard
-        m_launcher.Show()
+        Write("track", {P(0, 0), P(10, 0), P(0, 5), P(20, 0), P(20, 10)}, Function(i) New Nts.AttributesTable From {{"TRACK", If(i < 3, 1, 2)}})
+        Start("parcels", "plots", "overlaps", "strip", "extra", "cut", "edge", "track")
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
-        m_launcher.Dispose()
-        Directory.Delete(m_folder, True)
+    Private Overloads Sub Write(ByVal name As String, ByVal shapes As Geometry(), ByVal zones As String())
+        Write(name, shapes, Function(i) New Nts.AttributesTable From {{"ID", i + 1}, {"ZONE", zones(i)}})
     End Sub
-
-    Private Shared Function Box(ByVal x0 As Double, ByVal y0 As Double, ByVal x1 As Double, ByVal y1 As Double) As Geometry
-        Return Factory.CreatePolygon({New Coordinate(x0, y0), New Coordinate(x1, y0), New Coordinate(x1, y1), New Coordinate(x0, y1), New Coordinate(x0, y0)})
-    End Function
-
-    Private Shared Function Square(ByVal x As Double, ByVal y As Double, ByVal size As Double) As Geometry
-        Return Box(x, y, x + size, y + size)
-    End Function
-
-    Private Shared Function Line(ByVal x0 As Double, ByVal y0 As Double, ByVal x1 As Double, ByVal y1 As Double) As Geometry
-        Return Factory.CreateLineString({New Coordinate(x0, y0), New Coordinate(x1, y1)})
-    End Function
-
-    Private Shared Function P(ByVal x As Double, ByVal y As Double) As Geometry
-        Return Factory.CreatePoint(New Coordinate(x, y))
-    End Function
-
-    Private Sub Write(ByVal name As String, ByVal shapes As Geometry(), ByVal zones As String())
-        Shapefile.WriteAllFeatures(shapes.Select(Function(g, i) New Nts.Feature(g, New Nts.AttributesTable From {{"ID", i + 1}, {"ZONE", zones(i)}})), Path.Combine(m_folder, name & ".shp"))
-    End Sub
-
-    Private Function Output(ByVal name As String) As String
-        Return Path.Combine(m_folder, name & ".shp")
-    End Function
 
     Private Shared Function Areas(ByVal path As String) As Double()
         Return Shapefile.ReadAllGeometries(path).Select(Function(g) Math.Round(g.Area, 3)).OrderBy(Function(a) a).ToArray()

@@ -11,12 +11,7 @@ Namespace WizardTests
 ' The route, event and text wizards, each opened from the launcher in the host started on shapefiles
 ' (and two event tables), run to Finish as a user would.
 Public Class RouteTextWizardsTests
-    Implements IDisposable
-
-    Private ReadOnly m_folder As String = Path.Combine(Path.GetTempPath(), "routewizard_" & Guid.NewGuid().ToString("N"))
-    Private Shared ReadOnly Factory As New GeometryFactory
-    Private ReadOnly m_launcher As UI_Wizard
-    Private Const Utm As String = "PROJCS[""WGS_1984_UTM_Zone_33N"",GEOGCS[""GCS_WGS_1984"",DATUM[""D_WGS_1984"",SPHEROID[""WGS_1984"",6378137.0,298.257223563]],PRIMEM[""Greenwich"",0.0],UNIT[""Degree"",0.0174532925199433]],PROJECTION[""Transverse_Mercator""],UNIT[""Meter"",1.0]]"
+    Inherits WizardFixture
 
     ' streets: lines of ROUTE 1 from (0,0) to (100,0) and on to (100,50), of ROUTE 2 from (50,100) to
     ' (0,100); routes: route A along y = 0 from x 0 to 100 through x 50, its M values the x values;
@@ -26,46 +21,31 @@ Public Class RouteTextWizardsTests
     ' 2 from 50 to 60; tables pavement (asphalt from 0 to 50, gravel from 50 to 100) and speed (limit
     ' 30 from 25 to 75) of route A.
     Public Sub New()
-        Directory.CreateDirectory(m_folder)
         Shapefile.WriteAllFeatures({Feature(Line(P(0, 0), P(100, 0)), "ROUTE", 1), Feature(Line(P(100, 0), P(100, 50)), "ROUTE", 1), Feature(Line(P(50, 100), P(0, 100)), "ROUTE", 2)}, Shp("streets"))
         Shapefile.WriteAllFeatures({Feature(Line(M(0, 0, 0), M(50, 0, 50), M(100, 0, 100)), "NAME", "A")}, Shp("routes"))
         Shapefile.WriteAllFeatures({New Nts.Feature(P(20, 1), New Nts.AttributesTable From {{"ROUTE", "A"}, {"KM", 40.0}}), New Nts.Feature(P(80, 0), New Nts.AttributesTable From {{"ROUTE", "A"}, {"KM", 160.0}})}, Shp("marks"))
         Shapefile.WriteAllFeatures({Feature(P(30, 3), "ID", 7), Feature(P(500, 500), "ID", 8)}, Shp("wells"))
-        Shapefile.WriteAllFeatures({New Nts.Feature(Factory.CreatePolygon({New Coordinate(20, -10), New Coordinate(40, -10), New Coordinate(40, 10), New Coordinate(20, 10), New Coordinate(20, -10)}), New Nts.AttributesTable From {{"ZONE", "Z5"}, {"ZIP", "12345"}, {"TOWN", "Rome"}})}, Shp("zones"))
+        Shapefile.WriteAllFeatures({New Nts.Feature(Rect(20, -10, 40, 10), New Nts.AttributesTable From {{"ZONE", "Z5"}, {"ZIP", "12345"}, {"TOWN", "Rome"}})}, Shp("zones"))
         Shapefile.WriteAllFeatures({EventFeature(0, 20, 1), EventFeature(10, 30, 1), EventFeature(50, 60, 2)}, Shp("events"))
         WriteTable("pavement", New DbfCharacterField("SURF", 20), {({"A", 0.0, 50.0, "asphalt"}), ({"A", 50.0, 100.0, "gravel"})})
         WriteTable("speed", New DbfNumericDoubleField("LIMIT"), {({"A", 25.0, 75.0, 30.0})})
-        Dim h As New Host
-        For Each name In {"streets", "routes", "marks", "wells", "zones", "events"}
-            File.WriteAllText(Path.Combine(m_folder, name & ".prj"), Utm)
-            h.AddShapefile(Shp(name))
-        Next
-        h.AddTable(Path.Combine(m_folder, "pavement.dbf"))
-        h.AddTable(Path.Combine(m_folder, "speed.dbf"))
-        h.Register(GetType(ETGWCommand).Assembly)
-        h.Load()
-        m_launcher = New UI_Wizard
-        m_launcher.Show()
+        Project("streets", "routes", "marks", "wells", "zones", "events")
+        AddLayers("streets", "routes", "marks", "wells", "zones", "events")
+        m_host.AddTable(Path.Combine(m_folder, "pavement.dbf"))
+        m_host.AddTable(Path.Combine(m_folder, "speed.dbf"))
+        Launch()
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
-        m_launcher.Dispose()
-        Directory.Delete(m_folder, True)
-    End Sub
-
+    ' The folder's shapefile of that name (the tests' own outputs are named output).
     Private Function Shp(ByVal name As String) As String
-        Return Path.Combine(m_folder, name & ".shp")
-    End Function
-
-    Private Shared Function P(ByVal x As Double, ByVal y As Double) As Geometry
-        Return Factory.CreatePoint(New Coordinate(x, y))
+        Return Output(name)
     End Function
 
     Private Shared Function M(ByVal x As Double, ByVal y As Double, ByVal measure As Double) As Coordinate
         Return New CoordinateM(x, y, measure)
     End Function
 
-    Private Shared Function Line(ByVal ParamArray points As Object()) As Geometry
+    Private Shared Shadows Function Line(ByVal ParamArray points As Object()) As Geometry
         Return Factory.CreateLineString(points.Select(Function(p) If(TypeOf p Is Coordinate, DirectCast(p, Coordinate), DirectCast(p, Geometry).Coordinate)).ToArray())
     End Function
 
