@@ -1,10 +1,4 @@
-Imports NetTopologySuite.Geometries
-Imports NetTopologySuite.IO.Esri
 Imports Nts = NetTopologySuite.Features
-Imports ArcMap
-Imports GeoWizards
-Imports RaldeLia
-Imports Tests.WizardTests.WizardDriver
 
 Namespace LauncherTests
 ' The smaller dialogs that the launcher lists beside the wizards (by their full class names), each

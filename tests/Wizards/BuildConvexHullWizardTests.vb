@@ -2,7 +2,6 @@ Imports System.Reflection
 Imports NetTopologySuite.Geometries
 Imports NetTopologySuite.IO.Esri
 Imports Nts = NetTopologySuite.Features
-Imports ArcMap
 Imports RaldeLia
 
 Namespace WizardTests

@@ -2,8 +2,6 @@ Imports System.Reflection
 Imports NetTopologySuite.Geometries
 Imports NetTopologySuite.IO.Esri
 Imports Nts = NetTopologySuite.Features
-Imports ArcMap
-Imports GeoWizards
 Imports RaldeLia
 
 Namespace WizardTests

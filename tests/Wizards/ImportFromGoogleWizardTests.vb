@@ -1,6 +1,4 @@
 Imports NetTopologySuite.IO.Esri
-Imports ArcMap
-Imports GeoWizards
 Imports RaldeLia
 
 Namespace WizardTests
@@ -23,29 +21,17 @@ Public Class ImportFromGoogleWizardTests
     ' Answers each modal window that opens while the press runs: the file dialog with the file's
     ' path and Open, the folder dialog (opening at the current folder) with OK, any other with its close.
     Private Shared Shadows Sub Answering(ByVal press As Action, Optional ByVal file As String = "")
-        Dim t As New Timer With {.Interval = 200}
-        AddHandler t.Tick, Sub()
-                               Dim f = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Modal)
-                               If f Is Nothing Then Return
-                               Dim buttons = AllControls(f).OfType(Of Button)().ToList()
-                               Dim open = buttons.FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Open")
-                               Dim ok = buttons.FirstOrDefault(Function(b) b.Text.Replace("&", "") = "OK")
-                               If open IsNot Nothing Then
-                                   AllControls(f).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = file
-                                   f.BeginInvoke(New Action(AddressOf open.PerformClick))
-                               ElseIf ok IsNot Nothing AndAlso AllControls(f).OfType(Of TreeView)().Any() Then
-                                   f.BeginInvoke(New Action(AddressOf ok.PerformClick))
-                               Else
-                                   f.Close()
-                               End If
-                           End Sub
-        t.Start()
-        Try
-            press()
-        Finally
-            t.Stop()
-            t.Dispose()
-        End Try
+        AnsweringEach(press, Sub(f)
+                                 Dim open = ButtonOf(f, "Open")
+                                 Dim ok = ButtonOf(f, "OK")
+                                 If open IsNot Nothing Then
+                                     EnterFileName(f, file, open)
+                                 ElseIf ok IsNot Nothing AndAlso AllControls(f).OfType(Of TreeView)().Any() Then
+                                     f.BeginInvoke(New Action(AddressOf ok.PerformClick))
+                                 Else
+                                     f.Close()
+                                 End If
+                             End Sub)
     End Sub
 
     <Fact>

@@ -1,8 +1,6 @@
 Imports NetTopologySuite.Geometries
 Imports NetTopologySuite.IO.Esri
 Imports Nts = NetTopologySuite.Features
-Imports ArcMap
-Imports GeoWizards
 Imports RaldeLia
 
 Namespace WizardTests
@@ -37,31 +35,20 @@ Public Class OverlayWizardsTests
     ' question whether to replace a file), the save dialog with the file name, the folder dialog with OK
     ' (it opens at the current folder), any other (the report) with its close.
     Protected Overrides Sub Answering(ByVal press As Action, Optional ByVal saveAs As String = "")
-        Dim t As New Timer With {.Interval = 200}
-        AddHandler t.Tick, Sub()
-                               Dim f = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Modal)
-                               If f Is Nothing Then Return
-                               Dim save = AllControls(f).OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Save")
-                               Dim yes = AllControls(f).OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes" OrElse (f.GetType().Name = "MessageBoxForm" AndAlso b.Text = "OK"))
-                               Dim ok = AllControls(f).OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = "OK")
-                               If yes IsNot Nothing Then
-                                   yes.PerformClick()
-                               ElseIf ok IsNot Nothing AndAlso AllControls(f).OfType(Of TreeView)().Any() Then
-                                   ok.PerformClick()
-                               ElseIf save IsNot Nothing Then
-                                   AllControls(f).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = saveAs
-                                   f.BeginInvoke(New Action(AddressOf save.PerformClick))
-                               Else
-                                   f.Close()
-                               End If
-                           End Sub
-        t.Start()
-        Try
-            press()
-        Finally
-            t.Stop()
-            t.Dispose()
-        End Try
+        AnsweringEach(press, Sub(f)
+                                 Dim save = ButtonOf(f, "Save")
+                                 Dim yes = AllControls(f).OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes" OrElse (f.GetType().Name = "MessageBoxForm" AndAlso b.Text = "OK"))
+                                 Dim ok = ButtonOf(f, "OK")
+                                 If yes IsNot Nothing Then
+                                     yes.PerformClick()
+                                 ElseIf ok IsNot Nothing AndAlso AllControls(f).OfType(Of TreeView)().Any() Then
+                                     ok.PerformClick()
+                                 ElseIf save IsNot Nothing Then
+                                     EnterFileName(f, saveAs, save)
+                                 Else
+                                     f.Close()
+                                 End If
+                             End Sub)
     End Sub
 
     ' Runs a clip, erase or symmetrical difference wizard of parcels with zones to Finish.

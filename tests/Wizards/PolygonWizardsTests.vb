@@ -1,8 +1,6 @@
 Imports NetTopologySuite.Geometries
 Imports NetTopologySuite.IO.Esri
 Imports Nts = NetTopologySuite.Features
-Imports ArcMap
-Imports GeoWizards
 Imports RaldeLia
 
 Namespace WizardTests

@@ -3,8 +3,6 @@ Imports NetTopologySuite.IO.Esri
 Imports NetTopologySuite.IO.Esri.Dbf
 Imports NetTopologySuite.IO.Esri.Dbf.Fields
 Imports Nts = NetTopologySuite.Features
-Imports ArcMap
-Imports GeoWizards
 Imports RaldeLia
 
 Namespace WizardTests

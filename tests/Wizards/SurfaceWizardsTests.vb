@@ -1,8 +1,6 @@
 Imports NetTopologySuite.Geometries
 Imports NetTopologySuite.IO.Esri
 Imports Nts = NetTopologySuite.Features
-Imports ArcMap
-Imports GeoWizards
 Imports RaldeLia
 
 Namespace WizardTests
@@ -43,21 +41,10 @@ Public Class SurfaceWizardsTests
 
     ' Answers the open dialog that a press opens with a file name (the driver answers save dialogs).
     Private Shared Sub AnsweringOpen(ByVal press As Action, ByVal fileName As String)
-        Dim t As New Timer With {.Interval = 200}
-        AddHandler t.Tick, Sub()
-                               Dim f = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Modal)
-                               Dim open = If(f Is Nothing, Nothing, AllControls(f).OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Open"))
-                               If open Is Nothing Then Return
-                               AllControls(f).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = fileName
-                               f.BeginInvoke(New Action(AddressOf open.PerformClick))
-                           End Sub
-        t.Start()
-        Try
-            press()
-        Finally
-            t.Stop()
-            t.Dispose()
-        End Try
+        AnsweringEach(press, Sub(f)
+                                 Dim open = ButtonOf(f, "Open")
+                                 If open IsNot Nothing Then EnterFileName(f, fileName, open)
+                             End Sub)
     End Sub
 
     <Fact>

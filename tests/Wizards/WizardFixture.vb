@@ -14,7 +14,7 @@ Public MustInherit Class WizardFixture
 
     Protected Shared ReadOnly Factory As New GeometryFactory
     ' A projected coordinate system (metres), as a shapefile's .prj holds it.
-    Protected Const Utm As String = "PROJCS[""WGS_1984_UTM_Zone_33N"",GEOGCS[""GCS_WGS_1984"",DATUM[""D_WGS_1984"",SPHEROID[""WGS_1984"",6378137.0,298.257223563]],PRIMEM[""Greenwich"",0.0],UNIT[""Degree"",0.0174532925199433]],PROJECTION[""Transverse_Mercator""],UNIT[""Meter"",1.0]]"
+    Private Const Utm As String = "PROJCS[""WGS_1984_UTM_Zone_33N"",GEOGCS[""GCS_WGS_1984"",DATUM[""D_WGS_1984"",SPHEROID[""WGS_1984"",6378137.0,298.257223563]],PRIMEM[""Greenwich"",0.0],UNIT[""Degree"",0.0174532925199433]],PROJECTION[""Transverse_Mercator""],UNIT[""Meter"",1.0]]"
     Protected ReadOnly m_folder As String = Path.Combine(Path.GetTempPath(), Me.GetType().Name.ToLowerInvariant() & "_" & Guid.NewGuid().ToString("N"))
     Protected ReadOnly m_host As New Host
     Friend m_launcher As UI_Wizard
@@ -34,19 +34,21 @@ Public MustInherit Class WizardFixture
         Launch()
     End Sub
 
+    ' Adds the folder's shapefiles of these names to the host's map, in this order.
     Protected Sub AddLayers(ByVal ParamArray names As String())
         For Each name In names
             m_host.AddShapefile(Output(name))
         Next
     End Sub
 
-    ' Registers and loads the extension in the host, then shows the launcher.
+    ' Loads the extension in the host, then shows the launcher.
     Protected Sub Launch()
         LoadExtension()
         m_launcher = New UI_Wizard
         m_launcher.Show()
     End Sub
 
+    ' Registers the extension in the host and loads it, as the host program does when it starts.
     Protected Sub LoadExtension()
         m_host.Register(GetType(ETGWCommand).Assembly)
         m_host.Load()
@@ -111,22 +113,27 @@ Public MustInherit Class WizardFixture
     ' Yes or OK (also the save dialog's question to replace a file), the save dialog with the file
     ' name, any other with its close.
     Protected Shared Sub AnsweringYesOrOK(ByVal press As Action, Optional ByVal saveAs As String = "")
+        AnsweringEach(press, Sub(f)
+                                 Dim buttons = AllControls(f).OfType(Of Button)().ToList()
+                                 Dim yes = buttons.FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes" OrElse b.Text = "OK")
+                                 Dim save = buttons.FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Save")
+                                 If yes IsNot Nothing Then
+                                     f.BeginInvoke(New Action(AddressOf yes.PerformClick))
+                                 ElseIf save IsNot Nothing Then
+                                     EnterFileName(f, saveAs, save)
+                                 Else
+                                     f.Close()
+                                 End If
+                             End Sub)
+    End Sub
+
+    ' Does the press while a timer hands the newest modal window, at each tick, to answer; a press
+    ' that the answer makes (and the window it opens) comes after the tick.
+    Protected Shared Sub AnsweringEach(ByVal press As Action, ByVal answer As Action(Of Form))
         Dim t As New Timer With {.Interval = 200}
         AddHandler t.Tick, Sub()
-                               ' The newest modal window only; a press that opens another goes after this tick.
                                Dim f = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(x) x.Modal)
-                               If f Is Nothing Then Return
-                               Dim buttons = AllControls(f).OfType(Of Button)().ToList()
-                               Dim yes = buttons.FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes" OrElse b.Text = "OK")
-                               Dim save = buttons.FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Save")
-                               If yes IsNot Nothing Then
-                                   f.BeginInvoke(New Action(AddressOf yes.PerformClick))
-                               ElseIf save IsNot Nothing Then
-                                   AllControls(f).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = saveAs
-                                   f.BeginInvoke(New Action(AddressOf save.PerformClick))
-                               Else
-                                   f.Close()
-                               End If
+                               If f IsNot Nothing Then answer(f)
                            End Sub
         t.Start()
         Try
@@ -135,6 +142,17 @@ Public MustInherit Class WizardFixture
             t.Stop()
             t.Dispose()
         End Try
+    End Sub
+
+    ' The button of the window whose text, without its access key's &, is text; Nothing if it has none.
+    Protected Shared Function ButtonOf(ByVal f As Form, ByVal text As String) As Button
+        Return AllControls(f).OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = text)
+    End Function
+
+    ' Types the name into the file dialog's name box and presses its button (Save, Open) after the tick.
+    Protected Shared Sub EnterFileName(ByVal dialog As Form, ByVal name As String, ByVal button As Button)
+        AllControls(dialog).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = name
+        dialog.BeginInvoke(New Action(AddressOf button.PerformClick))
     End Sub
 
     ' Chooses the layer and, through the save dialog, the output.
