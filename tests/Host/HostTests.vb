@@ -119,7 +119,8 @@ Public Class HostTests
         Try
             press()
             Dim waited = Stopwatch.StartNew()
-            While Not File.Exists(opened) AndAlso waited.Elapsed.TotalSeconds < 10
+            ' the shell makes the file before it writes the line: wait for the line
+            While (Not File.Exists(opened) OrElse New FileInfo(opened).Length = 0) AndAlso waited.Elapsed.TotalSeconds < 10
                 Threading.Thread.Sleep(100)
             End While
             Return If(File.Exists(opened), File.ReadAllText(opened).Trim(), "")
