@@ -23,7 +23,13 @@ Public Module Program
         Next
         host.Register(Assembly.Load("RaldeLia"))
         host.Load()
+        ' As the host program, it shows an error that the extension's windows or commands raise and goes on.
+        AddHandler Application.ThreadException, AddressOf ShowError
         Application.Run(New HostWindow(host))
+    End Sub
+
+    Public Sub ShowError(ByVal sender As Object, ByVal e As Threading.ThreadExceptionEventArgs)
+        MessageBox.Show(e.Exception.Message, "ArcMap", MessageBoxButtons.OK, MessageBoxIcon.Error)
     End Sub
 End Module
 

@@ -128,8 +128,9 @@ Partial Friend Class UI_Wizard
         ' A wizard that finds nothing to work on closes itself in its constructor.
         If form.IsDisposed Then Exit Sub
         ' A dialog that its accept button ends (by its DialogResult) ends so only when shown as one.
+        ' Go also closes the launcher (it is its cancel button): the wizard is shown over the window the launcher returns to.
         If form.AcceptButton Is Nothing Then
-            form.Show()
+            form.Show(Me.Owner)
         Else
             form.ShowDialog(Me)
             form.Dispose()
@@ -143,7 +144,8 @@ Partial Friend Class UI_Wizard
         If m_HelpDisplay Then
             Me.MinimumSize = Size.Empty
             Me.MaximumSize = Size.Empty
-            Me.Width = My.Settings.wizWidth
+            ' The list keeps the collapsed width beside the help (a session that ended collapsed saved that width).
+            Me.Width = Math.Max(My.Settings.wizWidth, 215 + grpHelp.Width)
             btnExpand.Image = My.Resources.arrows_close
         Else
             Me.MaximumSize = New Size(215, 1500)

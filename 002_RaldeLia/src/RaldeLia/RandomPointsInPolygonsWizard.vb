@@ -282,7 +282,7 @@ Public Class RandomPointsInPolygonsWizard
         CheckPage2()
     End Sub
 
-    Private Sub lstFields_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstFields.TextChanged
+    Private Sub lstFields_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstFields.TextChanged, lstFields.SelectedIndexChanged
         CheckPage2()
     End Sub
 

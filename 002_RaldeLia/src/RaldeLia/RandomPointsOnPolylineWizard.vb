@@ -260,7 +260,7 @@ Public Class RandomPointsOnPolylineWizard
         Call SnorlaTroGUI()
     End Sub
 
-    Private Sub lstFields_TextChanged(sender As Object, e As EventArgs) Handles lstFields.TextChanged
+    Private Sub lstFields_TextChanged(sender As Object, e As EventArgs) Handles lstFields.TextChanged, lstFields.SelectedIndexChanged
         Call SnorlaTroGUI()
     End Sub
 

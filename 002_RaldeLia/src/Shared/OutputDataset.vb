@@ -3,14 +3,16 @@ Namespace RaldeLia
     ''' The record of the output dataset that a wizard's save dialog chose: the full path of the
     ''' shapefile, its name without extension, its folder, the category of that location, and
     ''' whether a dataset of that name exists already (the user then agreed to replace it).
-    ''' Every record name the wizards use inherits this class.
+    ''' Every record name the wizards use inherits this class. The wizards read a record that no
+    ''' save dialog has filled yet (Nothing) as an empty one: its parts are read through the
+    ''' functions of OutputDatasetParts.
     ''' </summary>
     Public Class OutputDataset
-        Public fullName As String = ""
-        Public baseName As String = ""
-        Public locationPath As String = ""
-        Public locationCategory As String = ""
-        Public classReplace As Boolean
+        Friend m_fullName As String = ""
+        Friend m_baseName As String = ""
+        Friend m_locationPath As String = ""
+        Friend m_locationCategory As String = ""
+        Friend m_classReplace As Boolean
 
         Public Const ShapefileCategory As String = "Shapefile"
         ' The files a shapefile dataset is made of.
@@ -19,11 +21,11 @@ Namespace RaldeLia
         ''' <summary>Fills the record's parts from the path of a shapefile (".shp" is added when missing).</summary>
         Public Sub SetPath(ByVal path As String)
             If Not path.EndsWith(".shp", StringComparison.OrdinalIgnoreCase) Then path &= ".shp"
-            fullName = IO.Path.GetFullPath(path)
-            locationPath = IO.Path.GetDirectoryName(fullName)
-            baseName = IO.Path.GetFileNameWithoutExtension(fullName)
-            locationCategory = ShapefileCategory
-            classReplace = IO.File.Exists(fullName)
+            m_fullName = IO.Path.GetFullPath(path)
+            m_locationPath = IO.Path.GetDirectoryName(m_fullName)
+            m_baseName = IO.Path.GetFileNameWithoutExtension(m_fullName)
+            m_locationCategory = ShapefileCategory
+            m_classReplace = IO.File.Exists(m_fullName)
         End Sub
 
         ''' <summary>
@@ -64,3 +66,28 @@ Namespace RaldeLia
         End Function
     End Class
 End Namespace
+
+' The parts of an output record, read as the wizards read them: a record that is still Nothing reads
+' as an empty one ("" and False).
+Public Module OutputDatasetParts
+    <Runtime.CompilerServices.Extension()>
+    Public Function fullName(ByVal record As RaldeLia.OutputDataset) As String
+        Return If(record Is Nothing, "", record.m_fullName)
+    End Function
+    <Runtime.CompilerServices.Extension()>
+    Public Function baseName(ByVal record As RaldeLia.OutputDataset) As String
+        Return If(record Is Nothing, "", record.m_baseName)
+    End Function
+    <Runtime.CompilerServices.Extension()>
+    Public Function locationPath(ByVal record As RaldeLia.OutputDataset) As String
+        Return If(record Is Nothing, "", record.m_locationPath)
+    End Function
+    <Runtime.CompilerServices.Extension()>
+    Public Function locationCategory(ByVal record As RaldeLia.OutputDataset) As String
+        Return If(record Is Nothing, "", record.m_locationCategory)
+    End Function
+    <Runtime.CompilerServices.Extension()>
+    Public Function classReplace(ByVal record As RaldeLia.OutputDataset) As Boolean
+        Return record IsNot Nothing AndAlso record.m_classReplace
+    End Function
+End Module
