@@ -137,7 +137,8 @@ Public Class Host
 
     '''
     ''' Runs a factory's tool as the host does: only when the tool's IsLicensed says so, with its
-    ''' parameters given as text, validated, then executed. The messages say what happened.
+    ''' parameters given as text, validated, then executed only when Validate reported no error (else
+    ''' Validate's messages are returned). The messages say what happened.
     ''' </summary>
     Public Shared Function RunTool(ByVal factory As IGPFunctionFactory, ByVal name As String, ByVal values As IList(Of String)) As IGPMessages
         Dim messages As New GPMessages
@@ -151,7 +152,8 @@ Public Class Host
             CType(parameters.Element(i), IGPParameter).Value.SetAsText(values(i))
         Next
         Dim env As New GPEnvironmentManager
-        tool.Validate(parameters, True, env)
+        Dim validation = tool.Validate(parameters, True, env)
+        If Enumerable.Range(0, validation.Count).Any(Function(i) validation.GetMessage(i).IsError) Then Return validation
         tool.Execute(parameters, Nothing, env, messages)
         Return messages
     End Function

@@ -108,8 +108,9 @@ Namespace etgw_100_92
 
         ''' <summary>
         ''' Writes the lines of a class to outPath cleaned of dangles. An end of a line is free when no
-        ''' other line touches it. A free end within searchDistance of another line is first moved onto
-        ''' the nearest point of that line (an undershoot closed; it is then no longer free). A line
+        ''' other line touches it. A free end within searchDistance of another line, one that the line
+        ''' does not already meet, is first moved onto the nearest point of that line (an undershoot
+        ''' closed; it is then no longer free; a spur is not folded onto the line it stands on). A line
         ''' shorter than diameter with a free end is then left out; one with both ends free only when
         ''' not excludePipe. When repeat, that is done again until no line is left out. Returns the new
         ''' class, or Nothing with the reason in message.
@@ -118,7 +119,7 @@ Namespace etgw_100_92
             Try
                 Dim shapes = FeaturesOf(input).ToDictionary(Function(f) f, Function(f) ShapeOf(f))
                 For Each f In shapes.Keys.ToList()
-                    shapes(f) = MovedEnds(shapes(f), shapes.Where(Function(o) o.Key IsNot f).Select(Function(o) o.Value).ToList(), searchDistance, False, False)
+                    shapes(f) = MovedEnds(shapes(f), shapes.Where(Function(o) o.Key IsNot f AndAlso o.Value.Distance(shapes(f)) > 0).Select(Function(o) o.Value).ToList(), searchDistance, False, False)
                 Next
                 Dim removed As New HashSet(Of IFeature)
                 Do

@@ -38,9 +38,12 @@ Namespace etgw_100_92
             End Try
         End Function
 
-        ''' <summary>A Z or M value as a field holds it: empty where there is none.</summary>
+        ''' <summary>
+        ''' A Z or M value as a field holds it: empty where there is none (NaN, or the shapefile's
+        ''' no-data value, any below -1e38).
+        ''' </summary>
         Private Shared Function Measure(ByVal value As Double) As Object
-            Return If(Double.IsNaN(value), CObj(DBNull.Value), value)
+            Return If(Double.IsNaN(value) OrElse value < -1.0E+38, CObj(DBNull.Value), value)
         End Function
 
         ''' <summary>The geometry with x,y coordinates only.</summary>

@@ -1,6 +1,9 @@
 Imports ESRI.ArcGIS.ADF.CATIDs
 Imports ESRI.ArcGIS.Geoprocessing
 Imports ArcMap
+Imports NetTopologySuite.Features
+Imports NetTopologySuite.Geometries
+Imports NetTopologySuite.IO.Esri
 
 Namespace HostTests
 Public Class FactoryTests
@@ -38,6 +41,21 @@ Public Class FactoryTests
         Assert.Equal(1, messages.Count)
         Assert.True(messages.GetMessage(0).IsError)
         Assert.False(File.Exists(output))
+    End Sub
+
+    ' ETCalculateArea is always licensed and takes polygons only: Validate refuses a polyline
+    ' shapefile, so the host does not execute the tool and the shapefile keeps its fields.
+    <Fact>
+    Public Sub Host_RunsNoToolWhoseParametersCarryAnError()
+        Dim factory = StartedFactory()
+        Dim input = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".shp")
+        Dim line = New GeometryFactory().CreateLineString({New Coordinate(0, 0), New Coordinate(3, 4)})
+        Shapefile.WriteAllFeatures({New Feature(line, New AttributesTable From {{"NAME", "f0"}})}, input)
+
+        Dim messages = Host.RunTool(factory, "ETCalculateArea", {input, "", "", "AREA"})
+
+        Assert.True(messages.GetMessage(0).IsError)
+        Assert.Equal({"NAME"}, Shapefile.ReadAllFeatures(input).Single().Attributes.GetNames())
     End Sub
 End Class
 End Namespace

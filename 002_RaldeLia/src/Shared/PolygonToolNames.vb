@@ -3,7 +3,8 @@
 ' pie segments) reach the shared layer: one-line delegates to the tools' name objects
 ' (GPFunctionNames; GPToolNames.GetToolName), to DatasetPaths (a path's dataset name, the geodatabase it lies in, the fields an
 ' output of a kind holds), LayerMeasures.DefaultTolerance and SameSpatialReference. Written once here:
-' the licensed level's name (SecurityLevels) and FindCoOwnerFields (each field's name under its alias).
+' the licensed level's name (SecurityLevels), FindCoOwnerFields (each field's name under its alias) and
+' GetFeatureClassNameFromPath (the field rules an output path takes, by the geodatabase it lies in).
 Imports ESRI.ArcGIS.Geodatabase
 Imports ESRI.ArcGIS.Geometry
 Imports ESRI.ArcGIS.Geoprocessing
@@ -233,8 +234,9 @@ Namespace RaldeLia
         Public Shared Function Unqualify(ByVal path As String) As String
             Return DatasetPaths.DatasetName(path)
         End Function
+        ''' <summary>The field rules that an output path takes: "nooverride" for a shapefile, "ignorelength" in a geodatabase.</summary>
         Public Shared Function GetFeatureClassNameFromPath(ByVal path As String) As String
-            Return DatasetPaths.GeodatabaseOf(path)
+            Return If(DatasetPaths.GeodatabaseOf(path) = "", "nooverride", "ignorelength")
         End Function
         Public Shared Function SetOutPutFields(ByVal fields As IFields) As IFields
             Return DatasetPaths.ShapefileFields(fields)

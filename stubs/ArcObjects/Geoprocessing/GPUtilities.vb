@@ -99,12 +99,17 @@ Namespace ESRI.ArcGIS.Geoprocessing
             Return element
         End Function
 
+        ''' <summary>Whether the dataset, file (DEFile) or folder (DEWorkspace) that a value names exists.</summary>
         Public Function Exists(ByVal value As IGPValue) As Boolean Implements IGPUtilities.Exists
+            If TypeOf value Is DEFile Then Return IO.File.Exists(value.GetAsText())
+            If TypeOf value Is DEWorkspace Then Return IO.Directory.Exists(value.GetAsText())
             Return IsDataset(value) AndAlso Not value.IsEmpty() AndAlso (ShapefileWorkspace.Exists(value.GetAsText()) OrElse (TypeOf value Is DETin AndAlso ESRI.ArcGIS.Carto.TinLayerClass.Named(value.GetAsText()) IsNot Nothing))
         End Function
 
+        ''' <summary>Deletes the file or the shapefile that a value names, when it exists.</summary>
         Public Sub Delete(ByVal value As IGPValue) Implements IGPUtilities.Delete
-            If Exists(value) Then ShapefileWorkspace.Delete(value.GetAsText())
+            If Not Exists(value) Then Return
+            If TypeOf value Is DEFile Then IO.File.Delete(value.GetAsText()) Else ShapefileWorkspace.Delete(value.GetAsText())
         End Sub
 
         Private Shared Function IsDataset(ByVal value As IGPValue) As Boolean

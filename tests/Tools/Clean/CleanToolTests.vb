@@ -113,6 +113,18 @@ Public Class CleanToolTests
         Assert.Equal("8,0 8,5", XY(written(1).Geometry))
     End Sub
 
+    ' The spur (15,0)-(15,0.5), shorter than the diameter 2, meets the road at one end; its free end
+    ' lies 0.5 from that same road, within the search distance: it is not folded onto the road but
+    ' left out, and the road alone is written.
+    <Fact>
+    Public Sub CleanDangle_DropsAShortDangleThatLiesWithinTheSearchDistanceOfItsOwnLine()
+        Dim input = Make("roads", ShapeType.PolyLine, Nothing, Line(0, 0, 20, 0), Line(15, 0, 15, 0.5))
+
+        Run(New RaldeLia.LORBEVANCleanDangle, input, Shp("clean"), "0.5", "false", "false", "2")
+
+        Assert.Equal("0,0 20,0", XY(Read("clean").Single().Geometry))
+    End Sub
+
     <Fact>
     Public Sub CleanPseudo_JoinsTheTwoLinesMeetingAtAPseudoNodeOnly()
         Dim input = Make("roads", ShapeType.PolyLine, Nothing, Line(0, 0, 5, 0), Line(5, 0, 10, 0), Line(10, 0, 10, 5), Line(10, 0, 15, 0))

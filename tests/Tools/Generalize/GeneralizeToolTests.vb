@@ -242,5 +242,20 @@ Public Class GeneralizeToolTests
         Assert.Equal(8.0, Convert.ToDouble(written(1).Attributes("M")))
         Assert.Equal("f1", written(1).Attributes("NAME"))
     End Sub
+
+    ' A PointZ shapefile whose M is the shapefile's no-data value (any below -1e38): the Z is
+    ' written, the M empty.
+    <Fact>
+    Public Sub PointZMToPoint_PointZ_WritesTheZAndAnEmptyM()
+        Dim input = MakeShapefile("wells", ShapeType.PointZM, Factory.CreatePoint(New CoordinateZM(1, 2, 30, -1.0E+39)))
+        Dim output = Path.Combine(m_folder, "plain.shp")
+
+        Dim messages = RunTool(New RaldeLia.LORBEVANPointZMToPoint, True, input, output)
+
+        Assert.Equal(0, Errors(messages))
+        Dim written = Shapefile.ReadAllFeatures(output).Single()
+        Assert.Equal(30.0, Convert.ToDouble(written.Attributes("Z")))
+        Assert.Null(written.Attributes("M"))
+    End Sub
 End Class
 End Namespace

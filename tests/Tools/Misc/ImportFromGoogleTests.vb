@@ -36,5 +36,16 @@ Public Class ImportFromGoogleTests
         Assert.Equal("Lake", lake.Attributes("NAME"))
         Assert.Equal(4.0, lake.Geometry.Area)
     End Sub
+
+    ' The KML file and the folder exist: Validate reports neither as missing.
+    <Fact>
+    Public Sub Validate_FindsTheExistingFileAndFolder()
+        Dim input = Path.Combine(Folder, "trails.kml")
+        File.WriteAllText(input, Kml)
+
+        Dim result = Run(New RaldeLia.LORBEVANImportFromGoogle, {input, Folder})
+
+        Assert.DoesNotContain(Errors(result.Validate), Function(e) e.EndsWith("does not exist."))
+    End Sub
 End Class
 End Namespace

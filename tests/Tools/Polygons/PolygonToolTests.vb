@@ -245,5 +245,15 @@ Public Class PolygonToolTests
         Assert.Equal({"f0 7", "f1 9"}, written.Select(Function(f) CStr(f.Attributes("NAME")) & " " & Convert.ToString(f.Attributes("ID"))))
         Assert.DoesNotContain("BEARING", written(0).Attributes.GetNames())
     End Sub
+
+    <Fact>
+    Public Sub TransferAttributes_ValidateAcceptsAShapefileOutput()
+        Dim lots = MakeShapefile("lots", ShapeType.Polygon, {Box(1, 1, 4, 4)})
+        Dim zones = MakeShapefile("zones", ShapeType.Polygon, {Box(0, 0, 10, 10)}, {New Double() {7, 0, 0}})
+
+        Dim messages = RunTool(New RaldeLia.LORBEVANTransferAttributes, False, lots, zones, Output(), "ID First")
+
+        Assert.Equal(0, Errors(messages))
+    End Sub
 End Class
 End Namespace
