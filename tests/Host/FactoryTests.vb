@@ -43,19 +43,26 @@ Public Class FactoryTests
         Assert.False(File.Exists(output))
     End Sub
 
-    ' ETCalculateArea is always licensed and takes polygons only: Validate refuses a polyline
-    ' shapefile, so the host does not execute the tool and the shapefile keeps its fields.
+    ' ETCalculateArea is always licensed and takes polygons only. Given a polyline shapefile, Validate
+    ' reports an error and the host does not execute the tool: the shapefile keeps its fields. Given
+    ' the map's layer of a 3 by 3 square, it runs and writes the area 9.
     <Fact>
-    Public Sub Host_RunsNoToolWhoseParametersCarryAnError()
+    Public Sub Host_ExecutesAToolOnlyWhenValidateReportsNoError()
         Dim factory = StartedFactory()
-        Dim input = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".shp")
-        Dim line = New GeometryFactory().CreateLineString({New Coordinate(0, 0), New Coordinate(3, 4)})
-        Shapefile.WriteAllFeatures({New Feature(line, New AttributesTable From {{"NAME", "f0"}})}, input)
+        Dim folder = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))).FullName
+        Dim shapes = New GeometryFactory()
+        Dim road = Path.Combine(folder, "road.shp")
+        Shapefile.WriteAllFeatures({New Feature(shapes.CreateLineString({New Coordinate(0, 0), New Coordinate(3, 4)}), New AttributesTable From {{"NAME", "f0"}})}, road)
+        Dim lot = Path.Combine(folder, "lot.shp")
+        Shapefile.WriteAllFeatures({New Feature(shapes.ToGeometry(New Envelope(0, 3, 0, 3)), New AttributesTable From {{"NAME", "f0"}})}, lot)
+        Dim h As New Host
+        h.AddShapefile(lot)
 
-        Dim messages = Host.RunTool(factory, "ETCalculateArea", {input, "", "", "AREA"})
-
-        Assert.True(messages.GetMessage(0).IsError)
-        Assert.Equal({"NAME"}, Shapefile.ReadAllFeatures(input).Single().Attributes.GetNames())
+        Assert.True(Host.RunTool(factory, "ETCalculateArea", {road, "", "", "AREA"}).GetMessage(0).IsError)
+        Assert.Equal({"NAME"}, Shapefile.ReadAllFeatures(road).Single().Attributes.GetNames())
+        Host.RunTool(factory, "ETCalculateArea", {"lot", "", "", "AREA"})
+        Assert.Equal(9.0, CDbl(Shapefile.ReadAllFeatures(lot).Single().Attributes("AREA")))
+        Directory.Delete(folder, True)
     End Sub
 End Class
 End Namespace

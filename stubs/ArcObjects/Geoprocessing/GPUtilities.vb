@@ -99,10 +99,11 @@ Namespace ESRI.ArcGIS.Geoprocessing
             Return element
         End Function
 
-        ''' <summary>Whether the dataset, file (DEFile) or folder (DEWorkspace) that a value names exists.</summary>
+        ''' <summary>Whether the dataset, layer of the focus map, file (DEFile) or folder (DEWorkspace) that a value names exists.</summary>
         Public Function Exists(ByVal value As IGPValue) As Boolean Implements IGPUtilities.Exists
             If TypeOf value Is DEFile Then Return IO.File.Exists(value.GetAsText())
             If TypeOf value Is DEWorkspace Then Return IO.Directory.Exists(value.GetAsText())
+            If TypeOf value Is GPFeatureLayer AndAlso LayerNamed(value.GetAsText()) IsNot Nothing Then Return True
             Return IsDataset(value) AndAlso Not value.IsEmpty() AndAlso (ShapefileWorkspace.Exists(value.GetAsText()) OrElse (TypeOf value Is DETin AndAlso ESRI.ArcGIS.Carto.TinLayerClass.Named(value.GetAsText()) IsNot Nothing))
         End Function
 
