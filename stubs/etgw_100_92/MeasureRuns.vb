@@ -54,13 +54,13 @@ Namespace etgw_100_92
         End Function
 
         ''' <summary>
-        ''' Random points in each polygon of the layer, no two of a polygon closer than minDistance
-        ''' (ETGW_Core.RandomPointsInPolygon): as many as its field countField says when that names a
-        ''' field, else count.
+        ''' Random points in each polygon of the layer (ETGW_Core.RandomPointsInPolygon): as many as its
+        ''' field countField says when that names a field, else count; no more than maxObjectId in all
+        ''' (the wizard's maximum number of points).
         ''' </summary>
-        Public Function ET_RandomPointsInPolygonsRun(ByVal layerName As String, ByVal outPath As String, ByVal countField As String, ByVal count As Integer, ByVal map As IMap, ByRef message As String, ByVal minDistance As Integer) As Boolean
+        Public Function ET_RandomPointsInPolygonsRun(ByVal layerName As String, ByVal outPath As String, ByVal countField As String, ByVal count As Integer, ByVal map As IMap, ByRef message As String, ByVal maxObjectId As Integer) As Boolean
             Dim input = InputFor(map, layerName, outPath, message)
-            Return input IsNot Nothing AndAlso New ETGW_CoreClass().RandomPointsInPolygon(input, outPath, FieldOrNone(input, countField), minDistance, message, count) IsNot Nothing
+            Return input IsNot Nothing AndAlso New ETGW_CoreClass().RandomPointsInPolygon(input, outPath, FieldOrNone(input, countField), 0, message, count, maxObjectId) IsNot Nothing
         End Function
 
         ''' <summary>The perpendicular from each point of the point layer to the nearest line of the line layer within tolerance (ETGW_Core.Perpendiculars_PointsToPolylines). style names the kind of line drawn.</summary>
@@ -110,13 +110,13 @@ Namespace etgw_100_92
 
         ''' <summary>
         ''' Points along each line of the layer (ETGW_Core.PointsAlongPolylines): at its start and every
-        ''' interval (in the layer's units) from it, and at its end when the piece after the last point is
-        ''' at least endShare (0 to 1) of the interval. side names the lines' side the wizard asks for;
-        ''' the points lie on the lines.
+        ''' stationDistance (in the layer's units) from it, and at its end unless that lies within the
+        ''' snapping tolerance of the last point. side names the lines' side the wizard asks for; the
+        ''' points lie on the lines.
         ''' </summary>
-        Public Function ET_PointOnPolylineRun(ByVal layerName As String, ByVal outPath As String, ByVal endShare As Double, ByVal side As String, ByVal interval As Double, ByVal map As IMap, ByRef message As String) As Boolean
+        Public Function ET_PointOnPolylineRun(ByVal layerName As String, ByVal outPath As String, ByVal stationDistance As Double, ByVal side As String, ByVal tolerance As Double, ByVal map As IMap, ByRef message As String) As Boolean
             Dim input = InputFor(map, layerName, outPath, message)
-            Return input IsNot Nothing AndAlso New ETGW_CoreClass().PointsAlongPolylines(input, outPath, interval, "", endShare, message) IsNot Nothing
+            Return input IsNot Nothing AndAlso New ETGW_CoreClass().PointsAlongPolylines(input, outPath, stationDistance, "", tolerance / stationDistance, message) IsNot Nothing
         End Function
     End Class
 End Namespace

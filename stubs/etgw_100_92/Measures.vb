@@ -226,16 +226,17 @@ Namespace etgw_100_92
         ''' <summary>
         ''' Random points inside each polygon, with its attributes, no two of a polygon closer than
         ''' minDistance: as many as its field countField says (when named; fewer where no more fit),
-        ''' else count (none given: as many as fit; a place is tried until 1000 tries in a row find no room).
+        ''' else count (none given: as many as fit; a place is tried until 1000 tries in a row find no room);
+        ''' no more than maxPoints in all.
         ''' </summary>
-        Public Function RandomPointsInPolygon(ByVal polygonClass As IFeatureClass, ByVal outPath As String, ByVal countField As String, ByVal minDistance As Integer, ByRef message As String, Optional ByVal count As Integer = Integer.MaxValue) As IFeatureClass
+        Public Function RandomPointsInPolygon(ByVal polygonClass As IFeatureClass, ByVal outPath As String, ByVal countField As String, ByVal minDistance As Integer, ByRef message As String, Optional ByVal count As Integer = Integer.MaxValue, Optional ByVal maxPoints As Integer = Integer.MaxValue) As IFeatureClass
             Return ConversionOutput.Run(polygonClass, outPath, esriGeometryType.esriGeometryPoint, {esriGeometryType.esriGeometryPolygon}, message,
                 Sub(output, feature, shape)
                     Dim wanted = If(String.IsNullOrEmpty(countField), count, CountFor(polygonClass, feature, countField, 0))
                     Dim box = shape.EnvelopeInternal
                     Dim placed As New List(Of Nts.Point)
                     Dim misses = 0
-                    While placed.Count < wanted AndAlso misses < 1000
+                    While placed.Count < wanted AndAlso output.Count < maxPoints AndAlso misses < 1000
                         Dim p = ConvFactory.CreatePoint(New Nts.Coordinate(box.MinX + MeasureRandom.NextDouble() * box.Width, box.MinY + MeasureRandom.NextDouble() * box.Height))
                         If shape.Contains(p) AndAlso placed.All(Function(q) q.Distance(p) >= minDistance) Then
                             placed.Add(p)

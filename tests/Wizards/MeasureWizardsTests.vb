@@ -10,11 +10,12 @@ Public Class MeasureWizardsTests
     Inherits WizardFixture
 
     ' stops: (0,0), (3,4), (20,0), ID 1 to 3 (object ids 0 to 2); roads: the line from (0,1) to (30,1);
-    ' lots: the square 0..10. Each feature's N is twice its ID. roads has a projected coordinate system.
+    ' lots: the squares 0..10 and 20..30 by 0..10. Each feature's N is twice its ID. roads has a
+    ' projected coordinate system.
     Public Sub New()
         Write("stops", {P(0, 0), P(3, 4), P(20, 0)})
         Write("roads", {Line(0, 1, 30, 1)})
-        Write("lots", {Rect(0, 0, 10, 10)})
+        Write("lots", {Rect(0, 0, 10, 10), Rect(20, 0, 30, 10)})
         Project("roads")
         Start("stops", "roads", "lots")
     End Sub
@@ -137,23 +138,24 @@ Public Class MeasureWizardsTests
         Next
     End Sub
 
-    ' The count read from a field of each polygon, no two points closer than the distance given.
+    ' 5 points a polygon: with the maximum number of points left at 500, 5 in each lot; with a
+    ' maximum of 7, the 5 of the first lot and 2 of the second.
     <Fact>
-    Public Sub RandomPointsInPolygons_CountFromAField_PlacesThatManyApart()
-        Dim output = Path.Combine(m_folder, "inside.shp")
-        Using wiz = Open(Of RandomPointsInPolygonsWizard)(m_launcher.bndPolygons)
-            wiz.cmbLay.SelectedItem = "lots"
-            Answering(Sub() wiz.cmdResultShape.PerformClick(), output)
-            wiz.Wizard1.btnNext.PerformClick()
-            wiz.lstFields.SelectedItem = "N"
-            wiz.chkNumField.Checked = True
-            wiz.txtMax.Text = "1"
-            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
-        End Using
-        Dim points = Shapefile.ReadAllGeometries(output)
-        Assert.Equal(2, points.Length)
-        Assert.True(points(0).Distance(points(1)) >= 1)
-        Assert.All(points, Sub(g) Assert.True(g.Coordinate.X > 0 AndAlso g.Coordinate.X < 10 AndAlso g.Coordinate.Y > 0 AndAlso g.Coordinate.Y < 10))
+    Public Sub RandomPointsInPolygons_FiveAPolygon_PlacesFiveInEachUpToTheMaximum()
+        For Each max In {500, 7}
+            Dim output = Path.Combine(m_folder, "inside" & max & ".shp")
+            Using wiz = Open(Of RandomPointsInPolygonsWizard)(m_launcher.bndPolygons)
+                wiz.cmbLay.SelectedItem = "lots"
+                Answering(Sub() wiz.cmdResultShape.PerformClick(), output)
+                wiz.Wizard1.btnNext.PerformClick()
+                wiz.txtNumPoints.Text = "5"
+                wiz.txtMax.Text = CStr(max)
+                Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+            End Using
+            Dim points = Shapefile.ReadAllGeometries(output)
+            Assert.Equal({5, If(max = 7, 2, 5)}, {points.Count(Function(g) g.Coordinate.X < 10), points.Count(Function(g) g.Coordinate.X > 20)})
+            Assert.All(points, Sub(g) Assert.True(g.Coordinate.Y > 0 AndAlso g.Coordinate.Y < 10 AndAlso (g.Coordinate.X > 0 AndAlso g.Coordinate.X < 10 OrElse g.Coordinate.X > 20 AndAlso g.Coordinate.X < 30)))
+        Next
     End Sub
 
     <Fact>
@@ -247,19 +249,25 @@ Public Class MeasureWizardsTests
         End Using
     End Sub
 
-    ' Points every 12 along the line; the piece of 6 left at its end is half the interval, enough for an end point.
+    ' The wizard's defaults (station distance 1, tolerance 0): a point every 1 along the line of 30,
+    ' 0 to 30. Station distance 0.8 with tolerance 0.5: 0 to 29.6, the end 0.4 further snapped away.
     <Fact>
-    Public Sub PointsOnPolylines_FromTheLauncher_PlacesPointsAlongTheLine()
-        Dim output = Path.Combine(m_folder, "along.shp")
-        Using wiz = Open(Of PointsOnPolylinesWizard)(m_launcher.bndPolylines)
-            wiz.cmbLay.SelectedItem = "roads"
-            Answering(Sub() wiz.cmdResultShape.PerformClick(), output)
-            wiz.Wizard1.btnNext.PerformClick()
-            wiz.txtTolerance.Text = "12"
-            wiz.txtStationDist.Text = "0.5"
-            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
-        End Using
-        Assert.Equal({0.0, 12.0, 24.0, 30.0}, Shapefile.ReadAllFeatures(output).Select(Function(f) CDbl(f.Attributes("DISTANCE"))))
+    Public Sub PointsOnPolylines_FromTheLauncher_PlacesAPointEveryStationDistance()
+        For Each station In {"", "0.8"}
+            Dim output = Path.Combine(m_folder, "along" & station & ".shp")
+            Using wiz = Open(Of PointsOnPolylinesWizard)(m_launcher.bndPolylines)
+                wiz.cmbLay.SelectedItem = "roads"
+                Answering(Sub() wiz.cmdResultShape.PerformClick(), output)
+                wiz.Wizard1.btnNext.PerformClick()
+                If station <> "" Then
+                    wiz.txtStationDist.Text = station
+                    wiz.txtTolerance.Text = "0.5"
+                End If
+                Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+            End Using
+            Dim expected = If(station = "", Enumerable.Range(0, 31).Select(Function(i) CDbl(i)), Enumerable.Range(0, 38).Select(Function(i) Math.Round(i * 0.8, 6)))
+            Assert.Equal(expected, Shapefile.ReadAllFeatures(output).Select(Function(f) Math.Round(CDbl(f.Attributes("DISTANCE")), 6)))
+        Next
     End Sub
 End Class
 End Namespace
