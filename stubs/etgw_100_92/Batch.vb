@@ -186,10 +186,11 @@ Namespace etgw_100_92
         ''' holding that value (in orderField's order when useOrder is set, else in stored order), with
         ''' the attributes of its first point. zField names the field of the vertices' Z values, or
         ''' "Z:M" the Z field then the field of their M values; zmType the kind asked for: one ending in
-        ''' "M" but not "ZM" takes zField's one field as the M field (the points' own Z kept), one
-        ''' ending in "Z" leaves M out, any other ("ZM", or "" when the kind is a hidden text) takes
-        ''' both halves. Where no Z field is named a vertex keeps the point's own Z. Groups of one point
-        ''' give none.
+        ''' "M" but not "ZM", or naming the word M but not Z ("Use M from attribute field"), takes
+        ''' zField's one field as the M field (the points' own Z kept), one ending in "Z", or naming the
+        ''' word Z but not M, leaves M out, any other ("ZM", "Use M and Z from attributre field", or ""
+        ''' when the kind is a hidden text) takes both halves. Where no Z field is named a vertex keeps
+        ''' the point's own Z. Groups of one point give none.
         ''' </summary>
         Public Function PointToPolylineZM(ByVal input As IFeatureClass, ByVal outPath As String, ByVal idField As String, ByVal useOrder As Boolean, ByVal orderField As String, ByVal zField As String, ByVal zmType As String, ByRef message As String) As IFeatureClass
             Return PointsZMOutput(input, outPath, idField, useOrder, orderField, zField, zmType, esriGeometryType.esriGeometryPolyline, message,
@@ -209,9 +210,11 @@ Namespace etgw_100_92
         Private Shared Function PointsZMOutput(ByVal input As IFeatureClass, ByVal outPath As String, ByVal idField As String, ByVal useOrder As Boolean, ByVal orderField As String, ByVal zField As String, ByVal zmType As String, ByVal shapeType As esriGeometryType, ByRef message As String, ByVal write As Action(Of ConversionOutput, IFeature, Nts.Coordinate())) As IFeatureClass
             Dim names = If(zField, "").Split(":"c)
             Dim kind = If(zmType, "").ToUpperInvariant()
-            Dim mOnly = kind.EndsWith("M") AndAlso Not kind.EndsWith("ZM")
+            Dim words = kind.Split(" "c)
+            Dim mOnly = (kind.EndsWith("M") AndAlso Not kind.EndsWith("ZM")) OrElse (words.Contains("M") AndAlso Not words.Contains("Z"))
+            Dim zOnly = kind.EndsWith("Z") OrElse (words.Contains("Z") AndAlso Not words.Contains("M"))
             Dim zIndex = If(input Is Nothing OrElse mOnly, -1, input.FindField(names(0)))
-            Dim mIndex = If(input Is Nothing OrElse kind.EndsWith("Z"), -1, input.FindField(If(mOnly, names(0), names.ElementAtOrDefault(1))))
+            Dim mIndex = If(input Is Nothing OrElse zOnly, -1, input.FindField(If(mOnly, names(0), names.ElementAtOrDefault(1))))
             Return PointGroupsOutput(input, outPath, idField, If(useOrder, orderField, ""), shapeType, message,
                 Sub(output, first, points)
                     write(output, first, points.Select(Function(c) If(mIndex < 0, New Nts.CoordinateZ(c.X, c.Y, c.Z), c)).ToArray())

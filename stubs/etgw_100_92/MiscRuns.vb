@@ -75,8 +75,8 @@ Namespace etgw_100_92
         ''' Writes a line with Z values through the layer's points of each value of idField
         ''' (ETGW_Core.PointToPolylineZM), in orderField's order when useOrder; outputKind "0" makes
         ''' polylines, any other closes each group into a polygon (PointToPolygonZM). zFields names the
-        ''' Z field first (a second field after "," or "/" is the M field, which the core writes not);
-        ''' zmText, statusText and linkField are texts the run needs not.
+        ''' Z field first (a second field after "," or "/" is the M field); zmText the kind of values
+        ''' asked for (Z, M or both); statusText and linkField are texts the run needs not.
         ''' </summary>
         Public Function ET_PointToPolylineZMRun(ByVal layerName As String, ByVal outPath As String, ByVal idField As String, ByVal useOrder As Boolean, ByVal orderField As String, ByVal outputKind As String, ByVal statusText As String, ByVal zFields As String, ByVal zmText As String, ByVal linkField As String, ByVal map As IMap, ByRef message As String) As Boolean
             Dim input = InputFor(map, layerName, outPath, message)

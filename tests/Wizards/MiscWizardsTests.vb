@@ -90,21 +90,26 @@ Public Class MiscWizardsTests
         Assert.Equal(11000.0, Shapefile.ReadAllGeometries(output).Sum(Function(g) g.Length), 6)
     End Sub
 
+    ' The field ticked, Z or M, gives the heights as the lines' Z or M values, not both.
     <Fact>
-    Public Sub PointsToPolylinesZM_FromTheLauncher_JoinsEachTracksPointsWithTheirHeights()
-        Dim output = Path.Combine(m_folder, "tracks.shp")
-        Using wiz = Open(Of PointsToPolylinesZMWizard)(m_launcher.bndSurface)
-            wiz.cmbLay.SelectedItem = "track"
-            Answering(Sub() wiz.cmdResultShape.PerformClick(), output)
-            wiz.chkZ.Checked = True
-            wiz.cmbZ.SelectedItem = "ELEV"
-            wiz.Wizard1.btnNext.PerformClick()
-            wiz.cmbID.SelectedItem = "TRACK"
-            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
-        End Using
-        Dim lines = Shapefile.ReadAllGeometries(output)
-        Assert.Equal({0.0, 10.0, 20.0}, lines(0).Coordinates.Select(Function(c) c.Z))
-        Assert.Equal({30.0, 40.0}, lines(1).Coordinates.Select(Function(c) c.Z))
+    Public Sub PointsToPolylinesZM_FromTheLauncher_JoinsEachTracksPointsWithTheTickedValues()
+        For Each asM In {False, True}
+            Dim output = Path.Combine(m_folder, "tracks" & asM & ".shp")
+            Using wiz = Open(Of PointsToPolylinesZMWizard)(m_launcher.bndSurface)
+                wiz.cmbLay.SelectedItem = "track"
+                Answering(Sub() wiz.cmdResultShape.PerformClick(), output)
+                If asM Then wiz.chkM.Checked = True Else wiz.chkZ.Checked = True
+                If asM Then wiz.cmbM.SelectedItem = "ELEV" Else wiz.cmbZ.SelectedItem = "ELEV"
+                wiz.Wizard1.btnNext.PerformClick()
+                wiz.cmbID.SelectedItem = "TRACK"
+                Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+            End Using
+            Dim lines = Shapefile.ReadAllGeometries(output)
+            Dim values = Function(i As Integer, m As Boolean) lines(i).Coordinates.Select(Function(c) If(m, c.M, c.Z))
+            Assert.Equal({0.0, 10.0, 20.0}, values(0, asM))
+            Assert.Equal({30.0, 40.0}, values(1, asM))
+            Assert.DoesNotContain(20.0, values(0, Not asM))
+        Next
     End Sub
 End Class
 End Namespace
