@@ -68,17 +68,28 @@ Public Class ConversionWizardsTests
         Assert.Equal({"0 0", "10 0", "10 10", "20 0", "30 0"}, Places(output))
     End Sub
 
+    ' Each style: Verices (the default) the 4 corners of each ring, 12 in all; Interior a point
+    ' inside each parcel; Centroids the centroid of each.
     <Fact>
-    Public Sub PolygonsToPoints_WritesTheCentroidOfEachPolygon()
-        Dim output = Path.Combine(m_folder, "centres.shp")
-        Using wiz = Open(Of PolygonsToPointsWizard)(m_launcher.bndConvert)
-            Choose(wiz.cmbLay, "parcels", wiz.cmdResultShape, output)
-            wiz.Wizard1.btnNext.PerformClick()
-            wiz.opCenters.Checked = True
-            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
-        End Using
-        Dim points = Shapefile.ReadAllGeometries(output)
-        Assert.Equal(Input("parcels").Select(Function(p) p.Centroid.Coordinate), points.Select(Function(p) p.Coordinate))
+    Public Sub PolygonsToPoints_EachStyle_WritesItsPointsOfEachPolygon()
+        For Each style In {"opVerices", "opCentersIn", "opCenters"}
+            Dim output = Path.Combine(m_folder, style & ".shp")
+            Using wiz = Open(Of PolygonsToPointsWizard)(m_launcher.bndConvert)
+                Choose(wiz.cmbLay, "parcels", wiz.cmdResultShape, output)
+                wiz.Wizard1.btnNext.PerformClick()
+                CType(wiz.GroupBox1.Controls(style), RadioButton).Checked = True
+                Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+            End Using
+            Dim points = Shapefile.ReadAllGeometries(output)
+            Dim parcels = Input("parcels")
+            If style = "opVerices" Then
+                Assert.Equal({"0 0", "0 10", "10 0", "10 10", "2 2", "2 4", "20 0", "20 4", "24 0", "24 4", "4 2", "4 4"}, Places(output))
+            ElseIf style = "opCentersIn" Then
+                Assert.Equal({True, True}, parcels.Select(Function(p, i) p.Contains(points(i))))
+            Else
+                Assert.Equal(parcels.Select(Function(p) p.Centroid.Coordinate), points.Select(Function(p) p.Coordinate))
+            End If
+        Next
     End Sub
 
     <Fact>

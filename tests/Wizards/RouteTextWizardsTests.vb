@@ -147,19 +147,23 @@ Public Class RouteTextWizardsTests
         Assert.Equal({20.0, 40.0}, Measures(stretch.Geometry))
     End Sub
 
+    ' Merge (the default) spans each value's events from the least to the greatest measure;
+    ' Intersect keeps where events of a value overlap.
     <Fact>
-    Public Sub DissolveEvents_FromTheLauncher_KeepsWhereEventsOfAValueOverlap()
-        Dim output = Shp("dissolved")
-        Using wiz = Open(Of DissolveEventsWizard)(m_launcher.bndLinref)
-            wiz.cmbLay.SelectedItem = "events"
-            Answering(Sub() wiz.cmdResultShape.PerformClick(), output)
-            wiz.Wizard1.btnNext.PerformClick()
-            wiz.cmbIdField.SelectedItem = "TYPE"
-            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
-        End Using
-        Dim overlap = Shapefile.ReadAllFeatures(output).Single()
-        Assert.Equal({1.0, 10.0, 20.0}, {"TYPE", "FMEAS", "TMEAS"}.Select(Function(f) CDbl(overlap.Attributes(f))))
-        Assert.Equal({10.0, 20.0}, Measures(overlap.Geometry))
+    Public Sub DissolveEvents_MergeAndIntersect_SpanOrOverlapEachValuesEvents()
+        For Each intersect In {False, True}
+            Dim output = Shp("dissolved" & intersect)
+            Using wiz = Open(Of DissolveEventsWizard)(m_launcher.bndLinref)
+                wiz.cmbLay.SelectedItem = "events"
+                Answering(Sub() wiz.cmdResultShape.PerformClick(), output)
+                wiz.Wizard1.btnNext.PerformClick()
+                wiz.cmbIdField.SelectedItem = "TYPE"
+                wiz.op1.Checked = intersect
+                Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+            End Using
+            Dim events = Shapefile.ReadAllFeatures(output).Select(Function(e) String.Join(" ", {"TYPE", "FMEAS", "TMEAS"}.Select(Function(f) CDbl(e.Attributes(f)))))
+            Assert.Equal(If(intersect, {"1 10 20"}, {"1 0 30", "2 50 60"}), events)
+        Next
     End Sub
 
     <Fact>

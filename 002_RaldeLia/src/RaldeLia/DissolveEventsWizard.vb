@@ -143,10 +143,10 @@ Public Class DissolveEventsWizard
 
         If Me.op0.Checked = True Then
 
-            OutputType = "INTERSECT"
+            OutputType = "MERGE"
 
         ElseIf Me.op1.Checked = True Then
-            OutputType = "MERGE"
+            OutputType = "INTERSECT"
 
 
         Else

@@ -129,13 +129,13 @@ Public Class PolygonsToPointsWizard
         ' The radio buttons share GroupBox1, so exactly one is checked. The final branch covers
         ' opCentersIn.
         If opVerices.Checked = True Then
-            styleField = "INSIDE"
+            styleField = "ALL"
         ElseIf opLabels.Checked = True Then
             styleField = "LABEL"
         ElseIf opCenters.Checked = True Then
             styleField = "CENTROID"
         Else
-            styleField = "ALL"
+            styleField = "INSIDE"
         End If
 
         ' val first carries the duplicates flag into the run, then is overwritten with the run
