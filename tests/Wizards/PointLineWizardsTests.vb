@@ -268,6 +268,20 @@ Public Class PointLineWizardsTests
         End Using
     End Sub
 
+    ' Listers given the geometry in plain words: point intersection's second list offers the line
+    ' layers too, points to rectangles lists the point layers only.
+    <Fact>
+    Public Sub LayerLists_NamingTheGeometry_ListThoseLayers()
+        Using wiz = Open(Of PointIntersectionWizard)(m_launcher.bndPolylines)
+            wiz.cmbLay.SelectedItem = "wells"
+            Assert.Contains("streets", wiz.cmbLay1.Items.Cast(Of String)())
+            Assert.DoesNotContain("zones", wiz.cmbLay1.Items.Cast(Of String)())
+        End Using
+        Using wiz = Open(Of PointsToRectanglesWizard)(m_launcher.bndConvert)
+            Assert.Equal({"posts", "wells"}, wiz.cmbLay.Items.Cast(Of String)())
+        End Using
+    End Sub
+
     ' The wizards' point intersection keeps a tolerance that is a number of 0 or more.
     <Fact>
     Public Sub PointIntersection_ANegativeTolerance_KeepsFinishOff()

@@ -37,7 +37,7 @@ Partial Public Module LayerListers
     Public ReadOnly GetFeatureLayerA As Func(Of Object, ESRI.ArcGIS.Carto.IFeatureLayer) = AddressOf Global.RaldeLia.MapLayers.Find
     Public ReadOnly GetFeatureLayerByName As Func(Of Object, ESRI.ArcGIS.Carto.IFeatureLayer) = AddressOf Global.RaldeLia.MapLayers.Find
     Public ReadOnly GetFeatureLayerFromName As Func(Of Object, ESRI.ArcGIS.Carto.IFeatureLayer) = AddressOf Global.RaldeLia.MapLayers.Find
-    Public ReadOnly GetFeatureLayers As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(ESRI.ArcGIS.Geometry.esriGeometryType.esriGeometryPoint)
+    Public ReadOnly GetFeatureLayers As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(filter)
     Public ReadOnly getFeatureLayersByType As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(filter)
     Public ReadOnly getFeatureLayersFromTOCByString As Func(Of Object, ESRI.ArcGIS.Carto.IFeatureLayer) = AddressOf Global.RaldeLia.MapLayers.Find
     Public ReadOnly getFLayer As Func(Of Object, ESRI.ArcGIS.Carto.IFeatureLayer) = AddressOf Global.RaldeLia.MapLayers.Find
@@ -51,7 +51,7 @@ Partial Public Module LayerListers
     Public ReadOnly GetLayerByString As Func(Of Object, ESRI.ArcGIS.Carto.IFeatureLayer) = AddressOf Global.RaldeLia.MapLayers.Find
     Public ReadOnly GetLayerCollection As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(filter)
     Public ReadOnly GetLayerList As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(ESRI.ArcGIS.Geometry.esriGeometryType.esriGeometryPolygon)
-    Public ReadOnly GetLayerNames As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names("")
+    Public ReadOnly GetLayerNames As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(filter)
     Public ReadOnly getLayerNamesWithM As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(ESRI.ArcGIS.Geometry.esriGeometryType.esriGeometryPolyline)
     Public ReadOnly GetLayers As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(filter)
     Public ReadOnly GetLayersCollection As Func(Of Object, Collection) = Function(filter) If(Equals(filter, "TIN"), Global.RaldeLia.MapLayers.TinNames(), Global.RaldeLia.MapLayers.Names(ESRI.ArcGIS.Geometry.esriGeometryType.esriGeometryPolyline))
