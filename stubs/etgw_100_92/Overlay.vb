@@ -1,5 +1,5 @@
 ' Working replacement for the core component etgw_100_92: the overlay, split and merge family of
-' ETGW_Core: EraseIt, SymmetricalDifference, SplitByAttributes, SplitByLocation, Merge,
+' ETGW_Core: EraseIt, Buffer, SymmetricalDifference, SplitByAttributes, SplitByLocation, Merge,
 ' SelectAndExport (the features that meet a where clause), PointIntersection (where lines meet),
 ' Spatial_Join (each target feature with the attributes of the join feature nearest it) and
 ' SortShapes. Shapes are snapped to each other within the tolerance the caller gives before
@@ -112,6 +112,20 @@ Namespace etgw_100_92
             Catch ex As Exception
                 message = ex.Message
                 Return False
+            End Try
+        End Function
+
+        ''' <summary>
+        ''' Writes to outPath each feature of the input (any shape type) grown by distance, as a
+        ''' polygon with its attributes: NetTopologySuite's buffer, whose round parts are made of eight
+        ''' segments a quarter circle. Returns the new class, or Nothing with the reason in message.
+        ''' </summary>
+        Public Function Buffer(ByVal input As IFeatureClass, ByVal outPath As String, ByVal distance As Double, ByRef message As String) As IFeatureClass
+            Try
+                Return WriteReshaped(input, outPath, esriGeometryType.esriGeometryPolygon, False, False, Nothing, Function(f) {ShapeOf(f).Buffer(distance)})
+            Catch ex As Exception
+                message = ex.Message
+                Return Nothing
             End Try
         End Function
 

@@ -1,5 +1,5 @@
 ' Working replacement for the core component etgw_100_92: the overlay runs of WGTEGeneralFR that the
-' overlay wizards call (ET_ClipRun, ET_EraseRun2, ET_SymmDiffRun, ET_AppendLayersRun, ET_SplitByAttributesRun,
+' overlay wizards call (ET_ClipRun, ET_BufferRun, ET_EraseRun2, ET_SymmDiffRun, ET_AppendLayersRun, ET_SplitByAttributesRun,
 ' ET_ClipWithPolygonsRun) and the surface runs (ET_MeshRun, ET_TinRun,
 ' ET_PointToPointZMRun): each finds its layers by name in the
 ' map it is given (InputFor, GeneralizeRuns.vb, which deletes the output the wizard has had the user
@@ -45,6 +45,14 @@ Namespace etgw_100_92
         Public Function ET_ClipRun(ByVal layerName As String, ByVal clipLayer As String, ByVal outPath As String, ByVal statusText As String, ByVal fuzzy As Double, ByVal map As IMap, ByRef message As String) As Boolean
             Dim input, clipFC As IFeatureClass
             Return InputsFor(map, layerName, clipLayer, outPath, input, clipFC, message) AndAlso New ETGW_CoreClass().ClipIt(input, clipFC, outPath, fuzzy, message) IsNot Nothing
+        End Function
+
+        ''' <summary>Writes the layer's features grown by distance (ETGW_Core.Buffer) and adds the output to the map.</summary>
+        Public Function ET_BufferRun(ByVal layerName As String, ByVal outPath As String, ByVal distance As Double, ByVal map As IMap, ByRef message As String) As Boolean
+            Dim input = InputFor(map, layerName, outPath, message)
+            If input Is Nothing OrElse New ETGW_CoreClass().Buffer(input, outPath, distance, message) Is Nothing Then Return False
+            AddShapefileLayer(map, outPath)
+            Return True
         End Function
 
         ''' <summary>Takes the polygons of the erase layer away from the layer's features (ETGW_Core.EraseIt), snapped within fuzzy.</summary>

@@ -1,5 +1,6 @@
 ' Working replacement for the core component etgw_100_92: the runs of WGTEGeneralFR that the point and
 ' polyline wizards call (ET_CleanPointRun, ET_DissolvePolylinesRun, ET_FlipBasedOnPoint, ET_PointGrid,
+' ET_VectorGrid (the vector grid of the dialog a.ah),
 ' ET_PointIntersectionRun, ET_Points2LinesDirDistRun, ET_PointsToCircularPieSegmentsRun,
 ' ET_PointsToRectanglesRun, ET_SpiderAttributesRun, ET_SpiderDiagramRun, ET_SplitPolyline,
 ' ET_SplitPolylineVertex): each finds its layers by name in the map it is given (InputFor,
@@ -98,6 +99,24 @@ Namespace etgw_100_92
             End If
             ConversionOutput.DeleteShapefile(outPath)
             If New ETGW_CoreClass().PointGridExtents(outPath, extent, targetReference, cellShape, cellWidth, cellHeight, message) Is Nothing Then Return False
+            AddShapefileLayer(map, outPath)
+            Return True
+        End Function
+
+        ''' <summary>
+        ''' Writes a grid of polygon or polyline cells (geometryType "POLYGON" or "LINE") of cellWidth by
+        ''' cellHeight over the extent (ETGW_Core.VectorGridExtents) in the target spatial reference,
+        ''' and adds it to the map as a layer; the target must be the source's coordinate system, as for
+        ''' ET_PointGrid.
+        ''' </summary>
+        Public Function ET_VectorGrid(ByVal extent As IEnvelope, ByVal outPath As String, ByVal sourceReference As ISpatialReference, ByVal targetReference As ISpatialReference,
+                                      ByVal geometryType As String, ByVal cellWidth As Double, ByVal cellHeight As Double, ByRef message As String, ByVal map As IMap) As Boolean
+            If Not SameSystem(sourceReference, targetReference) Then
+                message = "The grid cannot be projected to " & targetReference.Name & " here"
+                Return False
+            End If
+            ConversionOutput.DeleteShapefile(outPath)
+            If New ETGW_CoreClass().VectorGridExtents(outPath, extent, targetReference, geometryType, cellWidth, cellHeight, message) Is Nothing Then Return False
             AddShapefileLayer(map, outPath)
             Return True
         End Function

@@ -1,6 +1,7 @@
 ' Working replacement for the core component etgw_100_92: the runs of WGTEGeneralFR that the polygon
 ' wizards call (ET_AggregatePolygonsRun, ET_BuildPolygonRun, ET_CenterlinesRun, ET_DissolvePolygonsRun,
 ' ET_EliminateRun2 with the statistics and selections that choose the polygons to eliminate,
+' ET_EliminationRun (small polygons of one layer absorbed into another's),
 ' ET_PartitionWithPolylineRun, ET_SmoothPolygonsRun, ET_PolygonGlobalSnap, ET_TransferAttributesRun,
 ' ET_TriangulatePolygonRun, ET_AdvancedMergeRun), with the core's constants and operator codes these
 ' wizards name. Each finds its layers by name in the map it is given (LayerClass, ConversionRuns.vb;
@@ -151,6 +152,25 @@ Namespace etgw_100_92
                     chosen = Function(f, shape) selected.Contains(f)
             End Select
             Return New ETGW_CoreClass().EliminatePolygons(input, outPath, chosen, mergeRule, mergeField, reportFolder, message) IsNot Nothing
+        End Function
+
+        ''' <summary>
+        ''' Absorbs the polygons of layerName whose area is under threshold into the polygons of
+        ''' targetName (the elimination of the dialog a.af): the layer's other polygons left out
+        ''' (ETGW_Core.EliminatePolygons, "Delete"), the rest put after the target's polygons with the
+        ''' target's fields (ETGW_Core.Merge), then each joined to the target's polygon with which it
+        ''' shares the longest stretch (ETGW_Core.EliminatePolygons); one that touches none stays as it
+        ''' is. Adds the output to the map.
+        ''' </summary>
+        Public Function ET_EliminationRun(ByVal layerName As String, ByVal targetName As String, ByVal outPath As String, ByVal threshold As Double, ByVal map As IMap, ByRef message As String) As Boolean
+            Dim core As New ETGW_CoreClass
+            Dim target = LayerClass(map, targetName, message)
+            If target Is Nothing OrElse Not Chained(map, layerName, outPath, message,
+                Function(fc, out, m) core.EliminatePolygons(fc, out, Function(f, shape) shape.Area >= threshold, "Delete", "", "", m.Text),
+                Function(fc, out, m) core.Merge(target, fc, out, m.Text),
+                Function(fc, out, m) core.EliminatePolygons(fc, out, Function(f, shape) ETGW_Core.FeaturesOf(fc).IndexOf(f) >= ETGW_Core.FeaturesOf(target).Count, "longestweed", "", "", m.Text)) Then Return False
+            AddShapefileLayer(map, outPath)
+            Return True
         End Function
 
         ''' <summary>The least, greatest and mean value ("min;max;mean") of a measure over the polygons of the map's layer; "" when there is none.</summary>

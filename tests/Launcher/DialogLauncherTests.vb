@@ -28,24 +28,16 @@ Public Class DialogLauncherTests
     End Function
 
     <Fact>
-    Public Sub BufferAndElimination_OpenUnderTheirFunctionNames_OnlyTheEliminationAsksForTheTargetLayer()
+    Public Sub BufferAndElimination_OpenUnderTheirFunctionNames_WithTheLayersInBothLists_AndRefuseNext()
         Using buffer = Opened(Of a.af)(m_launcher.bndGeoproc, "a.af(" & a.mc6.sGBufferName & ")")
             Assert.Equal(Parcels, buffer.cmbLay.Items.Cast(Of Object)().ToArray())
-            buffer.Wizard1.btnNext.PerformClick()
-            Assert.False(buffer.txtPar4.Visible)
+            Assert.Equal(Parcels, buffer.cmbLay1.Items.Cast(Of Object)().ToArray())
+            Assert.False(buffer.Wizard1.btnNext.Enabled)
             Assert.Equal(a.mc6.sGBufferName, buffer.Wizard1.HelpTitle)
         End Using
         Using elimination = Opened(Of a.af)(m_launcher.bndPolygons, "a.af(" & a.mc6.sGEliminationName & ")")
-            elimination.Wizard1.btnNext.PerformClick()
-            Assert.True(elimination.txtPar4.Visible)
+            Assert.False(elimination.Wizard1.btnNext.Enabled)
             Assert.Equal(a.mc6.sGEliminationName, elimination.Wizard1.HelpTitle)
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub BufferDialog_F1_OpensTheHelpFileInTheHelpViewer()
-        Using buffer = Opened(Of a.af)(m_launcher.bndGeoproc, "a.af(" & a.mc6.sGBufferName & ")")
-            Assert.EndsWith(Path.Combine("help", "VelriVan.chm"), HostTests.HostTests.HelpViewerOpened(Sub() Raise(buffer, "OnKeyDown", New KeyEventArgs(Keys.F1))))
         End Using
     End Sub
 
@@ -120,33 +112,6 @@ Public Class DialogLauncherTests
             wiz.cmd0.PerformClick()
             wiz.Wizard1.btnNext.PerformClick()
             Assert.Equal("NAME", wiz.pFlexGrid.Rows(0).Cells(0).Value)
-            wiz.Wizard1.btnFinish.PerformClick()
-            Assert.Equal(DialogResult.OK, wiz.DialogResult)
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub GridWizard_TakesAChangedExtentOnlyInOrder_AndCellSizesAboveZero()
-        Using wiz = Opened(Of a.ah)(m_launcher.bndMisc, "a.ah")
-            wiz.cmbLay.SelectedIndex = 1
-            Answering(Sub() wiz.cmdResultShape.PerformClick(), Path.Combine(m_folder, "grid.shp"))
-            Assert.True(wiz.WizardPage1.NextEnabled)
-            wiz.Wizard1.btnNext.PerformClick()
-            Assert.True(wiz.WizardPage2.NextEnabled)
-            wiz.chkChange.Checked = True
-            Assert.False(wiz.WizardPage2.NextEnabled)
-            wiz.txtXmin.Text = "5" : wiz.txtXmax.Text = "1" : wiz.txtYmin.Text = "0" : wiz.txtYmax.Text = "4"
-            Assert.False(wiz.WizardPage2.NextEnabled)
-            wiz.txtXmax.Text = "9"
-            Assert.True(wiz.WizardPage2.NextEnabled)
-            wiz.Wizard1.btnNext.PerformClick()
-            wiz.txtX.Text = "0"
-            wiz.btnY.PerformClick()
-            Assert.Equal("0", wiz.txtY.Text)
-            Assert.False(wiz.WizardPage3.FinishEnabled)
-            wiz.txtX.Text = "2"
-            wiz.btnY.PerformClick()
-            Assert.True(wiz.WizardPage3.FinishEnabled)
             wiz.Wizard1.btnFinish.PerformClick()
             Assert.Equal(DialogResult.OK, wiz.DialogResult)
         End Using

@@ -2,15 +2,15 @@ Imports GeoWizards
 
 Namespace WizardTests
 ''' <summary>
-''' Drives the wizards as a user does: opens one from the launcher's band with Go, and answers each
-''' modal window that a press opens (the save dialog with a file name, a question with Yes, any other
-''' window with its close).
+''' Drives the wizards as a user does: opens one from the launcher's band with Go (the row of its
+''' class, or the row of the name given), and answers each modal window that a press opens (the save
+''' dialog with a file name, a question with Yes, any other window with its close).
 ''' </summary>
 Friend Module WizardDriver
-    Function Open(Of T As Form)(ByVal band As Button) As T
+    Function Open(Of T As Form)(ByVal band As Button, Optional ByVal name As String = Nothing) As T
         Dim launcher = CType(band.FindForm(), UI_Wizard)
         band.PerformClick()
-        Dim row = launcher.dgvWizards.Rows.Cast(Of DataGridViewRow)().Single(Function(r) {GetType(T).Name, GetType(T).FullName}.Contains(CStr(r.Cells(0).Value)))
+        Dim row = launcher.dgvWizards.Rows.Cast(Of DataGridViewRow)().Single(Function(r) If(name Is Nothing, {GetType(T).Name, GetType(T).FullName}, {name}).Contains(CStr(r.Cells(0).Value)))
         launcher.dgvWizards.CurrentCell = row.Cells(0)
         launcher.btnGo.PerformClick()
         Return Application.OpenForms.OfType(Of T)().Single()

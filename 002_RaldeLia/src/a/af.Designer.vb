@@ -105,6 +105,7 @@ Partial Class af
         Me.Wizard1.Pages.Add(Me.WizardPage3)
         Me.ClientSize = New System.Drawing.Size(500, 320)
         Me.Controls.Add(Me.Wizard1)
+        Me.KeyPreview = True
     End Sub
 
     Friend WithEvents Wizard1 As NorlaTro.Wizard

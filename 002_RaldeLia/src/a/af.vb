@@ -54,6 +54,7 @@ Friend Class af
         ' Collection is 1-based, so indexing runs from 1 to Count.
         For i = 1 To pLayers.Count
             cmbLay.Items.Add(pLayers(i))
+            cmbLay1.Items.Add(pLayers(i))
         Next i
 
         ' build a new VelriVan Object
@@ -99,10 +100,67 @@ Friend Class af
         Me.WizardPage3.HelpText = Me.WizardPage1.HelpText
 
         AddHandler Me.KeyDown, AddressOf af_KeyDown
+        AddHandler Wizard1.HelpClick, AddressOf af_Help
+        AddHandler Wizard1.CancelClick, AddressOf af_Cancel
+        AddHandler Wizard1.FinishClick, AddressOf af_Finish
+        AddHandler Wizard1.OnMoveNext, AddressOf af_MoveNext
+        AddHandler cmdResultShape.Click, AddressOf cmdResultShape_Click
+        AddHandler cmbLay.SelectedIndexChanged, AddressOf af_Check
+        AddHandler cmbLay1.SelectedIndexChanged, AddressOf af_Check
+        AddHandler txtPar1.TextChanged, AddressOf af_Check
+        AddHandler txtPar1.KeyPress, AddressOf txtPar1_KeyPress
+        af_Check(Nothing, EventArgs.Empty)
     End Sub
 
     Private Sub af_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
-        If e.KeyCode = Keys.F1 Then ShowHelpTopic(Me.Handle.ToInt32, "")
+        If e.KeyCode = Keys.F1 Then af_Help()
+    End Sub
+
+    Private Sub af_Help()
+        ShowHelpTopic(Me.Handle.ToInt32, "")
+    End Sub
+
+    Private Sub af_Cancel()
+        Me.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Runs the function on the choices: the buffer of the second page's layer by the distance, or
+    ''' the first page's layer's polygons under the threshold (an area) absorbed into the second
+    ''' page's layer's polygons; the run adds the output to the map. Logs and reports the outcome.
+    ''' </summary>
+    Private Sub af_Finish()
+        Dim pApp As ESRI.ArcGIS.Framework.IApplication = i.cc
+        Dim pMap As ESRI.ArcGIS.Carto.IMap = CType(pApp.Document, ESRI.ArcGIS.ArcMapUI.IMxDocument).FocusMap
+        Dim sMessage As String = String.Empty
+        Dim bResult As Boolean
+        k.dd(an.afq(109206), Me.Text, True)
+        If m_sFun = mc6.sGBufferName Then
+            bResult = m_pEmptyGeoWiz.ET_BufferRun(cmbLay1.Text, m_sOperator_Shape.fullName, CDbl(txtPar1.Text), pMap, sMessage)
+        Else
+            bResult = m_pEmptyGeoWiz.ET_EliminationRun(cmbLay.Text, cmbLay1.Text, m_sOperator_Shape.fullName, CDbl(txtPar1.Text), pMap, sMessage)
+        End If
+        RaldeLia.DialogRuns.Ended(Me, bResult, sMessage)
+    End Sub
+
+    ''' <summary>The buffer's layer on the second page starts as the one chosen on the first.</summary>
+    Private Sub af_MoveNext(ByVal page As NorlaTro.WizardPage)
+        If page Is WizardPage2 AndAlso m_sFun = mc6.sGBufferName AndAlso cmbLay1.SelectedIndex < 0 Then cmbLay1.SelectedIndex = cmbLay.SelectedIndex
+    End Sub
+
+    Private Sub cmdResultShape_Click(ByVal sender As Object, ByVal e As EventArgs)
+        If i.cn("", m_sOperator_Shape, Me) Then txtResult.Text = m_sOperator_Shape.fullName
+        af_Check(sender, e)
+    End Sub
+
+    ''' <summary>Next needs a layer and an output, then the second layer and a distance or threshold above zero.</summary>
+    Private Sub af_Check(ByVal sender As Object, ByVal e As EventArgs)
+        WizardPage1.NextEnabled = cmbLay.SelectedIndex >= 0 AndAlso txtResult.Text <> ""
+        WizardPage2.NextEnabled = cmbLay1.SelectedIndex >= 0 AndAlso IsNumeric(txtPar1.Text) AndAlso CDbl(txtPar1.Text) > 0
+    End Sub
+
+    Private Sub txtPar1_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs)
+        e.Handled = RaldeLia.KeyFilter.Reject(sender, e.KeyChar)
     End Sub
 #End Region
 

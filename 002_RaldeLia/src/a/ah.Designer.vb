@@ -156,6 +156,7 @@ Partial Class ah
         Me.Wizard1.Pages.Add(Me.WizardPage3)
         Me.ClientSize = New System.Drawing.Size(500, 320)
         Me.Controls.Add(Me.Wizard1)
+        Me.KeyPreview = True
     End Sub
 
     Friend WithEvents Wizard1 As NorlaTro.Wizard

@@ -102,10 +102,20 @@ Friend Class ah
         Me.Close()
     End Sub
 
-    ''' <summary>The choices are made: the dialog ends with OK, its controls holding them for the caller.</summary>
+    ''' <summary>
+    ''' Writes the grid of polygon or polyline cells of the typed sizes over the layer's extent, or the
+    ''' typed one, in the output's coordinate system where one was chosen; the core's run adds it to
+    ''' the map. Logs and reports the outcome.
+    ''' </summary>
     Private Sub aca()
-        Me.DialogResult = DialogResult.OK
-        Me.Close()
+        Dim pApp As ESRI.ArcGIS.Framework.IApplication = i.cc
+        Dim pMap As ESRI.ArcGIS.Carto.IMap = CType(pApp.Document, ESRI.ArcGIS.ArcMapUI.IMxDocument).FocusMap
+        abt = CType(RaldeLia.MapLayers.Find(cmbLay.Text).FeatureClass, IGeoDataset).Extent
+        If chkChange.Checked Then abt = New EnvelopeClass With {.XMin = CDbl(txtXmin.Text), .XMax = CDbl(txtXmax.Text), .YMin = CDbl(txtYmin.Text), .YMax = CDbl(txtYmax.Text)}
+        Dim sMessage As String = String.Empty
+        k.dd(an.afq(109206), Me.Text, True)
+        Dim bResult = abu.ET_VectorGrid(abt, abq.fullName, abr, If(abs, abr), If(opPolygon.Checked, "POLYGON", "LINE"), CDbl(txtX.Text), CDbl(txtY.Text), sMessage, pMap)
+        RaldeLia.DialogRuns.Ended(Me, bResult, sMessage)
     End Sub
 
     ''' <summary>The extent page starts as the user left it; the cell size page in the input's units.</summary>

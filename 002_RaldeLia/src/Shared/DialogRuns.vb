@@ -1,0 +1,20 @@
+Namespace RaldeLia
+    ''' <summary>
+    ''' The end of the run of a smaller dialog (a.af, a.ah), as the wizards end theirs: the log's lines of
+    ''' the outcome, the report (the run's reason when it failed) placed on the dialog, then the dialog closed.
+    ''' </summary>
+    Public Module DialogRuns
+        Public Sub Ended(ByVal dialog As Form, ByVal result As Boolean, ByVal message As String)
+            a.k.dd(a.an.afq(If(result, 109219, 109519)), dialog.Text, True)
+            a.k.dd(a.an.afq(109238), "", False)
+            Using report As New a.t
+                report.Text = dialog.Text
+                report.gde.Text = If(result, a.an.afq(53674), If(message = String.Empty, a.an.afq(109329), message))
+                report.StartPosition = FormStartPosition.Manual
+                report.Location = dialog.Location
+                report.ShowDialog()
+            End Using
+            dialog.Close()
+        End Sub
+    End Module
+End Namespace
