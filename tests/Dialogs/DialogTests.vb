@@ -93,5 +93,22 @@ Public Class DialogTests
         Assert.False(m_isPropertyCreated)
     End Sub
 
+    <Fact>
+    Public Sub Request_SaveWritesTheThreeBoxesToTheFileChosen()
+        Dim file As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        Click(GetType(ETGWRequest), Sub(f)
+                                        Dim request = CType(f, VelriVanRequestForm)
+                                        request.txtPar0.Text = "Ann Lee"
+                                        request.txtPar1.Text = "Acme"
+                                        request.txtPar2.Text = "ann@acme.test"
+                                        WizardTests.WizardDriver.Answering(AddressOf request.cmbSave.PerformClick, file)
+                                    End Sub)
+        Try
+            Assert.Equal({"Ann Lee", "Acme", "ann@acme.test"}, IO.File.ReadAllLines(file))
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
 End Class
 End Namespace

@@ -74,6 +74,52 @@ Public Class DialogLauncherTests
         Next
     End Sub
 
+    ' The dialogs that only gather choices for a caller: each refuses Next until its first page's
+    ' choices are made and closes with its Cancel. The snap, coding and field-mapping ones, their
+    ' layers and output chosen, list the layer's fields on their second page, where Finish (once a
+    ' field is moved over, in those that move fields between lists) ends them with OK.
+    <Fact>
+    Public Sub GatheringDialogs_RefuseNextWithNothingChosen_AndCloseWithTheirFinishAndCancel()
+        Dim snapCodingAndMapper = {(m_launcher.bndBasic, "a.ET_Snap_Shape"), (m_launcher.bndBasic, "a.ET_Snap_Tol"), (m_launcher.bndBasic, "GeoWizard.Create_Coding_Frequency_Table"), (m_launcher.bndGeoproc, "VelriVan.FieldMapper")}
+        For Each place In snapCodingAndMapper.Concat({(m_launcher.bndMisc, "a.ac"), (m_launcher.bndBasic, "a.Form8"), (m_launcher.bndBasic, "VelriVan.frmWizard")})
+            Dim dialog = Gathering(place.Item1, place.Item2)
+            Assert.False(WizardOf(dialog).btnNext.Enabled)
+            WizardOf(dialog).btnCancel.PerformClick()
+            Assert.True(dialog.IsDisposed)
+        Next
+        For Each place In snapCodingAndMapper
+            Dim dialog = Gathering(place.Item1, place.Item2)
+            Dim wiz = WizardOf(dialog)
+            For Each layers In WizardTests.AllControls(dialog).OfType(Of ComboBox)()
+                layers.SelectedIndex = 0
+            Next
+            Dim browse = ButtonOf(dialog, "...")
+            If browse IsNot Nothing Then Answering(AddressOf browse.PerformClick, Output("out"))
+            wiz.btnNext.PerformClick()
+            Dim lists = WizardTests.AllControls(dialog).OfType(Of ListBox)()
+            Dim over = ButtonOf(dialog, ">")
+            If over IsNot Nothing Then
+                Assert.False(wiz.btnFinish.Enabled)
+                lists.First().SelectedItem = "NAME"
+                over.PerformClick()
+            End If
+            Assert.Contains("NAME", lists.SelectMany(Function(l) l.Items.Cast(Of String)()))
+            wiz.btnFinish.PerformClick()
+            Assert.Equal(DialogResult.OK, dialog.DialogResult)
+            Assert.True(dialog.IsDisposed)
+        Next
+    End Sub
+
+    ' The dialog that Go opens: the newest form.
+    Private Function Gathering(ByVal band As Button, ByVal row As String) As Form
+        Go(band, row)
+        Return Application.OpenForms.Cast(Of Form)().Last()
+    End Function
+
+    Private Shared Function WizardOf(ByVal dialog As Form) As NorlaTro.Wizard
+        Return dialog.Controls.OfType(Of NorlaTro.Wizard)().Single()
+    End Function
+
     <Fact>
     Public Sub ADialogOnAnEmptyMap_SaysSoAndOpensNothing()
         DialogTests.DialogTests.Started()

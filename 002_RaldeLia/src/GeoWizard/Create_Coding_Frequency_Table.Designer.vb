@@ -47,7 +47,7 @@ Partial Class Create_Coding_Frequency_Table
         Me.cmdResultShape.SetBounds(212, 81, 28, 21)
         Me.cmdResultShape.Text = "..."
         Me.WizardPage1.Controls.Add(Me.cmdResultShape)
-        Me.WizardPage1.NextEnabled = True
+        Me.WizardPage1.NextEnabled = False
         Me.WizardPage1.FinishEnabled = False
         Me.Wizard1.Pages.Add(Me.WizardPage1)
         Me.Label3.SetBounds(8, 16, 260, 16)
@@ -58,6 +58,8 @@ Partial Class Create_Coding_Frequency_Table
         Me.WizardPage2.Controls.Add(Me.lstOptions)
         Me.lstFields.SetBounds(137, 130, 125, 56)
         Me.WizardPage2.Controls.Add(Me.lstFields)
+        Me.lstOptions.Visible = False
+        Me.lstFields.Visible = False
         Me.WizardPage2.BackEnabled = True
         Me.WizardPage2.NextEnabled = False
         Me.WizardPage2.FinishEnabled = True

@@ -67,6 +67,8 @@ Partial Class Create_Coding_Frequency_Table
         Me.WizardPage1.HelpText = i100
         ' Both pages show the same help text.
         Me.WizardPage2.HelpText = Me.WizardPage1.HelpText
+        RaldeLia.GatheringDialogs.JoinButtons(Me, Wizard1, {cmbLay}, cmdResultShape, txtResult)
+        RaldeLia.GatheringDialogs.JoinGridLists(Wizard1, cmbLay, pFlexGrid, PairedField, lstFields, lstOptions)
 
     End Sub
 

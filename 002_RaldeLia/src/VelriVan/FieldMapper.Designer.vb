@@ -48,7 +48,7 @@ Partial Friend Class FieldMapper
         Me.WizardPage1.Controls.Add(Me.labS1)
         Me.cmbLay1.SetBounds(8, 81, 260, 21)
         Me.WizardPage1.Controls.Add(Me.cmbLay1)
-        Me.WizardPage1.NextEnabled = True
+        Me.WizardPage1.NextEnabled = False
         Me.WizardPage1.FinishEnabled = False
         Me.Wizard1.Pages.Add(Me.WizardPage1)
         Me.Label2.SetBounds(8, 16, 260, 16)
@@ -58,8 +58,10 @@ Partial Friend Class FieldMapper
         Me.lst2.SetBounds(137, 36, 125, 56)
         Me.WizardPage2.Controls.Add(Me.lst2)
         Me.cmd0.SetBounds(8, 96, 28, 21)
+        Me.cmd0.Text = ">"
         Me.WizardPage2.Controls.Add(Me.cmd0)
         Me.cmd1.SetBounds(40, 96, 28, 21)
+        Me.cmd1.Text = "<"
         Me.WizardPage2.Controls.Add(Me.cmd1)
         Me.Label1.SetBounds(8, 121, 260, 16)
         Me.WizardPage2.Controls.Add(Me.Label1)
@@ -68,8 +70,10 @@ Partial Friend Class FieldMapper
         Me.lstFields.SetBounds(137, 141, 125, 56)
         Me.WizardPage2.Controls.Add(Me.lstFields)
         Me.cmd3.SetBounds(8, 201, 28, 21)
+        Me.cmd3.Text = ">>"
         Me.WizardPage2.Controls.Add(Me.cmd3)
         Me.cmd4.SetBounds(40, 201, 28, 21)
+        Me.cmd4.Text = "<<"
         Me.WizardPage2.Controls.Add(Me.cmd4)
         Me.WizardPage2.BackEnabled = True
         Me.WizardPage2.NextEnabled = False

@@ -32,12 +32,17 @@ Partial Class FieldMapper
         ' Collection indexes start at 1, so the loop runs from 1 to Count inclusive.
         For l = 1 To lays.Count
             Me.cmbLay.Items.Add(lays(l))
+            Me.cmbLay1.Items.Add(lays(l))
         Next
 
         wgen = New WGTEGeneralFR
         Me.WizardPage1.HelpText = "example: Field1$Field2$Field3 Field4$Field5..."
         ' Both wizard pages show the same help text.
         Me.WizardPage2.HelpText = Me.WizardPage1.HelpText
+        RaldeLia.GatheringDialogs.JoinButtons(Me, Wizard1, {cmbLay, cmbLay1})
+        RaldeLia.GatheringDialogs.JoinFieldLists(Wizard1, cmbLay, lst1, lst2, cmd0, cmd1, cmd3, cmd4)
+        ' The second page shows the second layer's fields beside the first layer's.
+        AddHandler Wizard1.OnMoveNext, Sub(page) RaldeLia.DialogLists.ListFields(lstFields, cmbLay1.Text)
     End Sub
 
     Private fieldMap As Global.FieldMapping.fieldMapper

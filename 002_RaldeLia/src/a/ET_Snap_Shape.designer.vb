@@ -50,7 +50,7 @@ Partial Class ET_Snap_Shape
         Me.cmdResultShape.SetBounds(212, 81, 28, 21)
         Me.cmdResultShape.Text = "..."
         Me.WizardPage1.Controls.Add(Me.cmdResultShape)
-        Me.WizardPage1.NextEnabled = True
+        Me.WizardPage1.NextEnabled = False
         Me.WizardPage1.FinishEnabled = False
         Me.Wizard1.Pages.Add(Me.WizardPage1)
         Me.Label2.SetBounds(8, 16, 260, 16)
@@ -60,8 +60,10 @@ Partial Class ET_Snap_Shape
         Me.lst2.SetBounds(137, 36, 125, 56)
         Me.WizardPage2.Controls.Add(Me.lst2)
         Me.cmd0.SetBounds(8, 96, 28, 21)
+        Me.cmd0.Text = ">"
         Me.WizardPage2.Controls.Add(Me.cmd0)
         Me.cmd1.SetBounds(40, 96, 28, 21)
+        Me.cmd1.Text = "<"
         Me.WizardPage2.Controls.Add(Me.cmd1)
         Me.Label1.SetBounds(8, 121, 260, 16)
         Me.WizardPage2.Controls.Add(Me.Label1)
@@ -70,8 +72,10 @@ Partial Class ET_Snap_Shape
         Me.lstFields.SetBounds(137, 141, 125, 56)
         Me.WizardPage2.Controls.Add(Me.lstFields)
         Me.cmd3.SetBounds(8, 201, 28, 21)
+        Me.cmd3.Text = ">>"
         Me.WizardPage2.Controls.Add(Me.cmd3)
         Me.cmd4.SetBounds(40, 201, 28, 21)
+        Me.cmd4.Text = "<<"
         Me.WizardPage2.Controls.Add(Me.cmd4)
         Me.WizardPage2.BackEnabled = True
         Me.WizardPage2.NextEnabled = False

@@ -31,6 +31,8 @@ Partial Class ET_Snap_Shape
         pGeneral = New etgw_100_92.WGTEGeneralFRClass
         WizardPage1.HelpText = ""
         WizardPage2.HelpText = WizardPage1.HelpText
+        RaldeLia.GatheringDialogs.JoinButtons(Me, Wizard1, {cmbLay}, cmdResultShape, txtResult)
+        RaldeLia.GatheringDialogs.JoinFieldLists(Wizard1, cmbLay, lst1, lst2, cmd0, cmd1, cmd3, cmd4)
     End Sub
 
 End Class

@@ -34,6 +34,8 @@ Partial Class ET_Snap_Tol
         WizardPage1.HelpText = ""
         ' Copies page 1's text, so it must follow that assignment.
         WizardPage2.HelpText = WizardPage1.HelpText
+        RaldeLia.GatheringDialogs.JoinButtons(Me, Wizard1, {cmbLay}, cmdResultShape, txtResult)
+        RaldeLia.GatheringDialogs.JoinGridLists(Wizard1, cmbLay, pFlexGrid, Column1, lstFields, lstOptions)
     End Sub
 
 End Class

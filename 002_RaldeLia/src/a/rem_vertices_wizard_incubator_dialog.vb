@@ -12,5 +12,11 @@ Partial Class rem_vertices_wizard_incubator_dialog
         InitializeComponent()
     End Sub
 
+    ''' <summary>Save asks for a file and writes what the three boxes hold into it, a line each.</summary>
+    Private Sub cmbSave_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmbSave.Click
+        If SaveFD.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+        IO.File.WriteAllLines(SaveFD.FileName, {txtPar0.Text, txtPar1.Text, txtPar2.Text})
+    End Sub
+
 End Class
 End Namespace
