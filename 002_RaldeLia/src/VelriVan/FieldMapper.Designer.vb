@@ -69,10 +69,10 @@ Partial Friend Class FieldMapper
         Me.WizardPage2.Controls.Add(Me.lstOptions)
         Me.lstFields.SetBounds(137, 141, 125, 56)
         Me.WizardPage2.Controls.Add(Me.lstFields)
-        Me.cmd3.SetBounds(8, 201, 28, 21)
+        Me.cmd3.SetBounds(72, 96, 28, 21)
         Me.cmd3.Text = ">>"
         Me.WizardPage2.Controls.Add(Me.cmd3)
-        Me.cmd4.SetBounds(40, 201, 28, 21)
+        Me.cmd4.SetBounds(104, 96, 28, 21)
         Me.cmd4.Text = "<<"
         Me.WizardPage2.Controls.Add(Me.cmd4)
         Me.WizardPage2.BackEnabled = True
