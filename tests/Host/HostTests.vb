@@ -130,13 +130,24 @@ Public Class HostTests
         End Try
     End Function
 
+    ' The purchase address is a hidden string that is not shipped (""): the start has no file name to
+    ' open. Pressed on the host's window, the host shows that error in a message and stays.
     <Fact>
-    Public Sub Purchase_StartsTheShellOnThePurchaseAddress()
-        Dim purchase = Find(Of ETGWPurchase)(Started())
-        Assert.True(purchase.Enabled)
-        ' The address is a hidden string that is not shipped (""): the start has no file name to open.
+    Public Sub Purchase_PressedInTheHostWindow_ShowsTheErrorAndTheHostStays()
+        ' Not disposed: it holds the toolbar control's window, which the extension keeps.
+        Dim window As New HostWindow(Started())
+        window.Show()
+        Dim purchase = WizardTests.WizardDriver.AllControls(window).OfType(Of Button)().Single(Function(b) b.Text = "VelriVan.ETGWPurchase")
+        AddHandler Application.ThreadException, AddressOf Program.ShowError
+        Try
+            Dim message = PressAndClose(Sub() WizardTests.WizardDriver.Click(purchase), GetType(MessageBox).GetNestedType("MessageBoxForm", BindingFlags.NonPublic))
+            Assert.Equal("ArcMap", message.Text)
+        Finally
+            RemoveHandler Application.ThreadException, AddressOf Program.ShowError
+        End Try
+        Assert.True(window.Visible)
+        window.Hide()
         Assert.Equal("", ETGWUrls.PurchaseURL())
-        Assert.Throws(Of InvalidOperationException)(AddressOf purchase.OnClick)
     End Sub
 
     <Fact>

@@ -29,14 +29,20 @@ Public Class LauncherTests
         h.Register(GetType(ETGWCommand).Assembly)
         h.Load()
         Try
-            Using launcher As New UI_Wizard
-                launcher.Show()
-                launcher.bndBasic.PerformClick()
-                Assert.Contains("BuildConvexHullWizard", Names(launcher))
-                SelectWizard(launcher, "BuildConvexHullWizard")
-                launcher.btnGo.PerformClick()
+            ' Shown over a window as the toolbar control shows it, the launcher closes with Go and the
+            ' wizard comes up over that window.
+            Using window As New Form, launcher As New UI_Wizard
+                window.Show()
+                AddHandler launcher.Shown, Sub()
+                                               launcher.bndBasic.PerformClick()
+                                               Assert.Contains("BuildConvexHullWizard", Names(launcher))
+                                               SelectWizard(launcher, "BuildConvexHullWizard")
+                                               launcher.btnGo.PerformClick()
+                                           End Sub
+                launcher.ShowDialog(window)
                 Using wizard = Application.OpenForms.OfType(Of BuildConvexHullWizard)().Single()
                     Assert.Equal(New Object() {"towns"}, wizard.cmbLay.Items.Cast(Of Object)().ToArray())
+                    Assert.Same(window, wizard.Owner)
                 End Using
             End Using
         Finally
@@ -82,6 +88,24 @@ Public Class LauncherTests
             Assert.Equal(place, second.Bounds)
             Assert.Contains("CleanPolygonWizard", Names(second))
             Assert.Equal(DockStyle.Top, second.bndPolygons.Dock)
+        End Using
+    End Sub
+
+    ' A session that ended with the help hidden saved the collapsed width; Expand in the next one
+    ' sets the bands and the list beside the help.
+    <Fact>
+    Public Sub Expand_AfterACollapsedSession_ShowsTheListBesideTheHelp()
+        Using first As New UI_Wizard
+            first.Show()
+            If first.grpHelp.Visible Then first.btnExpand.PerformClick()
+            GetType(Form).GetMethod("OnDeactivate", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(first, {EventArgs.Empty})
+        End Using
+        Using second As New UI_Wizard
+            second.Show()
+            second.btnExpand.PerformClick()
+            Assert.True(second.grpHelp.Visible)
+            Assert.True(second.dgvWizards.Width > 100 AndAlso second.dgvWizards.PointToScreen(System.Drawing.Point.Empty).X + second.dgvWizards.Width <= second.grpHelp.PointToScreen(System.Drawing.Point.Empty).X)
+            GetType(Form).GetMethod("OnDeactivate", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(second, {EventArgs.Empty})
         End Using
     End Sub
 

@@ -118,6 +118,28 @@ Public Class CleanWizardsTests
         Assert.Equal(5.0, Lengths(overlaps).Sum())
     End Sub
 
+    ' With overlaps left unchecked (the default), no overlaps output is chosen: each wizard finishes
+    ' and writes its cleaned layer.
+    <Fact>
+    Public Sub CleanPolygonAndPolyline_OverlapsUnchecked_WriteTheCleanedLayer()
+        Using wiz = Open(Of CleanPolygonWizard)(m_launcher.bndPolygons)
+            Choose(wiz.cmbLay, "lots", wiz.cmdResultShape, Output("cleanlots"))
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.txtFuzzy.Text = "0"
+            wiz.Wizard1.btnNext.PerformClick()
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Using wiz = Open(Of CleanPolylineWizard)(m_launcher.bndPolylines)
+            Choose(wiz.cmbLay, "mains", wiz.cmdResultShape, Output("cleanlines"))
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.txtFuzzy.Text = "0"
+            wiz.Wizard1.btnNext.PerformClick()
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Assert.Equal({100.0, 50.0}, Areas(Output("cleanlots")))
+        Assert.Equal({10.0, 5.0}, Lengths(Output("cleanlines")))
+    End Sub
+
     ' Snapping to the nearest feature, the branch's end moves onto the track; the spur, shorter than
     ' the dangle tolerance, is left out.
     <Fact>

@@ -118,6 +118,24 @@ Public Class MeasureWizardsTests
         Assert.All(points, Sub(g) Assert.Equal(1.0, g.Coordinate.Y, 6))
     End Sub
 
+    ' With the count read from a field, choosing the field in its drop-down list enables Finish; each
+    ' road gets its N (2) points.
+    <Fact>
+    Public Sub RandomPointsOnPolyline_CountFromAField_FinishOnChoosingIt()
+        Dim output = Path.Combine(m_folder, "byfield.shp")
+        Using wiz = Open(Of RandomPointsOnPolylineWizard)(m_launcher.bndPolylines)
+            wiz.cmbLay.SelectedItem = "roads"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), output)
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.chkNumField.Checked = True
+            Assert.False(wiz.Wizard1.CurrentPage.FinishEnabled)
+            wiz.lstFields.SelectedItem = "N"
+            Assert.True(wiz.Wizard1.CurrentPage.FinishEnabled)
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Assert.Equal(2, Shapefile.ReadAllGeometries(output).Length)
+    End Sub
+
     ' The largest shift allowed between neighbouring points: 0 puts the three in one place, 1 keeps
     ' them in order along the line no more than 1 apart.
     <Fact>

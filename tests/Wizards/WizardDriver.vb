@@ -43,6 +43,15 @@ Friend Module WizardDriver
         End Try
     End Sub
 
+    ' A left press and release on the button, delivered through the window procedure of the message loop as the window system delivers them.
+    Sub Click(ByVal button As Control)
+        Dim deliver = GetType(NativeWindow).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+        Dim message = deliver.GetParameters()(1).ParameterType
+        For Each m In {&H201, &H202}
+            deliver.Invoke(Nothing, {button.Handle, [Enum].ToObject(message, m), New IntPtr(If(m = &H201, 1, 0)), New IntPtr(5 << 16 Or 5)})
+        Next
+    End Sub
+
     Function AllControls(ByVal c As Control) As IEnumerable(Of Control)
         Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(AllControls(x)))
     End Function
