@@ -67,15 +67,19 @@ Public Class DialogLauncherTests
     End Sub
 
     ' The dialogs that only gather choices for a caller: each refuses Next until its first page's
-    ' choices are made and closes with its Cancel. The snap, coding and field-mapping ones, their
+    ' choices are made, opens the help on F1 pressed in its first list (the form sees the key first)
+    ' and closes with its Cancel. The snap, coding and field-mapping ones, their
     ' layers and output chosen, list the layer's fields on their second page, where Finish (once a
     ' field is moved over, in those that move fields between lists) ends them with OK.
     <Fact>
     Public Sub GatheringDialogs_RefuseNextWithNothingChosen_AndCloseWithTheirFinishAndCancel()
         Dim snapCodingAndMapper = {(m_launcher.bndBasic, "a.ET_Snap_Shape"), (m_launcher.bndBasic, "a.ET_Snap_Tol"), (m_launcher.bndBasic, "GeoWizard.Create_Coding_Frequency_Table"), (m_launcher.bndGeoproc, "VelriVan.FieldMapper")}
+        Dim key = GetType(Control).GetMethod("ProcessKeyMessage", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         For Each place In snapCodingAndMapper.Concat({(m_launcher.bndMisc, "a.ac"), (m_launcher.bndBasic, "a.Form8"), (m_launcher.bndBasic, "VelriVan.frmWizard")})
             Dim dialog = Gathering(place.Item1, place.Item2)
             Assert.False(WizardOf(dialog).btnNext.Enabled)
+            Dim list = WizardTests.AllControls(dialog).OfType(Of ComboBox)().First()
+            Assert.EndsWith(Path.Combine("help", "VelriVan.chm"), HostTests.HostTests.HelpViewerOpened(Sub() key.Invoke(list, {Message.Create(list.Handle, &H100, New IntPtr(Keys.F1), IntPtr.Zero)})))
             WizardOf(dialog).btnCancel.PerformClick()
             Assert.True(dialog.IsDisposed)
         Next

@@ -11,6 +11,7 @@ Namespace RaldeLia
         ''' save dialog's button ("..."), an output, whose path that button puts into the output box.
         ''' </summary>
         Public Sub JoinButtons(ByVal dialog As Form, ByVal wizard As NorlaTro.Wizard, ByVal layers As ComboBox(), Optional ByVal browse As Button = Nothing, Optional ByVal output As TextBox = Nothing)
+            dialog.KeyPreview = True
             AddHandler dialog.KeyDown, Sub(sender, e) If e.KeyCode = Keys.F1 Then ETGWAppSc.NewHelp(dialog.Handle.ToInt32, "")
             AddHandler wizard.HelpClick, Sub() ETGWAppSc.NewHelp(dialog.Handle.ToInt32, "")
             AddHandler wizard.CancelClick, AddressOf dialog.Close

@@ -65,6 +65,7 @@ Partial Class frmWizard
         Me.Wizard1.Pages.Add(Me.WizardPage2)
         Me.ClientSize = New System.Drawing.Size(500, 320)
         Me.Controls.Add(Me.Wizard1)
+        Me.KeyPreview = True
     End Sub
 
     Friend WithEvents Wizard1 As NorlaTro.Wizard

@@ -101,6 +101,7 @@ Partial Class Form8
         Me.pFlexGrid.Columns.Add(Me.Column2)
         Me.ClientSize = New System.Drawing.Size(500, 320)
         Me.Controls.Add(Me.Wizard1)
+        Me.KeyPreview = True
     End Sub
 
     Friend WithEvents Wizard1 As NorlaTro.Wizard

@@ -93,6 +93,7 @@ Partial Class ac
         Me.pFlexGrid.Columns.Add(Me.Column3)
         Me.ClientSize = New System.Drawing.Size(500, 320)
         Me.Controls.Add(Me.Wizard1)
+        Me.KeyPreview = True
     End Sub
 
     Friend WithEvents Wizard1 As NorlaTro.Wizard
