@@ -142,8 +142,10 @@ Partial Friend Class UI_Wizard
         m_HelpDisplay = Not m_HelpDisplay
         grpHelp.Visible = m_HelpDisplay
         If m_HelpDisplay Then
+            ' Mono never takes a size limit back from the window system, so an empty maximum would leave
+            ' the collapsed one in force: the largest a window can be dragged to replaces it.
             Me.MinimumSize = Size.Empty
-            Me.MaximumSize = Size.Empty
+            Me.MaximumSize = SystemInformation.MaxWindowTrackSize
             ' The list keeps the collapsed width beside the help (a session that ended collapsed saved that width).
             Me.Width = Math.Max(My.Settings.wizWidth, 215 + grpHelp.Width)
             btnExpand.Image = My.Resources.arrows_close
