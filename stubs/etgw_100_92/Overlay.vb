@@ -117,12 +117,13 @@ Namespace etgw_100_92
 
         ''' <summary>
         ''' Writes to outPath each feature of the input (any shape type) grown by distance, as a
-        ''' polygon with its attributes: NetTopologySuite's buffer, whose round parts are made of eight
-        ''' segments a quarter circle. Returns the new class, or Nothing with the reason in message.
+        ''' polygon with its attributes: NetTopologySuite's buffer, whose round parts are made of 32
+        ''' segments a quarter circle (as the core's circles), within 0.05% of a true circle's area.
+        ''' Returns the new class, or Nothing with the reason in message.
         ''' </summary>
         Public Function Buffer(ByVal input As IFeatureClass, ByVal outPath As String, ByVal distance As Double, ByRef message As String) As IFeatureClass
             Try
-                Return WriteReshaped(input, outPath, esriGeometryType.esriGeometryPolygon, False, False, Nothing, Function(f) {ShapeOf(f).Buffer(distance)})
+                Return WriteReshaped(input, outPath, esriGeometryType.esriGeometryPolygon, False, False, Nothing, Function(f) {ShapeOf(f).Buffer(distance, 32)})
             Catch ex As Exception
                 message = ex.Message
                 Return Nothing

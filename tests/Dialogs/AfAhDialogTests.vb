@@ -23,9 +23,9 @@ Public Class AfAhDialogTests
         Return Enumerable.Range(0, map.LayerCount).Select(Function(i) map.Layer(i).Name).ToArray()
     End Function
 
-    ' A circle of radius 10 is drawn with 8 segments a quarter (32 in all), all its corners on the
-    ' circle: its area is 32 triangles of two radii at 2 pi / 32, 16 r² sin(pi / 16) = 312.145 (pi r²
-    ' = 314.159). Next stays off until a layer and an output, then a distance ("abc" is none), are given.
+    ' A circle of radius 10 is drawn with 32 segments a quarter (128 in all), all its corners on the
+    ' circle: its area is 128 triangles of two radii at 2 pi / 128, 64 r² sin(pi / 64) = 314.033, pi r²
+    ' (314.159) within 0.05%. Next stays off until a layer and an output, then a distance ("abc" is none), are given.
     <Fact>
     Public Sub Buffer_WritesACircleAroundEachPoint_AndAddsItToTheMap()
         Using wiz = Open(Of a.af)(m_launcher.bndGeoproc, "a.af(" & a.mc6.sGBufferName & ")")
@@ -42,7 +42,7 @@ Public Class AfAhDialogTests
         End Using
         Dim circles = Shapefile.ReadAllGeometries(Output("circles"))
         Assert.Equal(2, circles.Length)
-        Assert.All(circles, Sub(c) Assert.Equal(16 * 100 * Math.Sin(Math.PI / 16), c.Area, 6))
+        Assert.All(circles, Sub(c) Assert.Equal(64 * 100 * Math.Sin(Math.PI / 64), c.Area, 6))
         Assert.Equal(100.0, circles(1).Centroid.X, 6)
         Assert.Contains("circles", LayerNames())
     End Sub
