@@ -44,9 +44,15 @@ Public Class HostWindow
         Size = New Size(900, 600)
         Dim layers As New ListBox With {.Dock = DockStyle.Fill}
         Dim map = loaded.Application.MxDocument.FocusMap
-        For i = 0 To map.LayerCount - 1
-            layers.Items.Add(map.Layer(i).Name)
-        Next
+        ' Listed again each time the window is activated: a wizard adds its output to the map.
+        Dim listLayers = Sub()
+                             layers.Items.Clear()
+                             For i = 0 To map.LayerCount - 1
+                                 layers.Items.Add(map.Layer(i).Name)
+                             Next
+                         End Sub
+        listLayers()
+        AddHandler Activated, Sub() listLayers()
         Controls.Add(layers)
 
         Dim toolbox As New ListBox With {.Dock = DockStyle.Right, .Width = 260}
