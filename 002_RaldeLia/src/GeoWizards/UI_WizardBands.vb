@@ -146,7 +146,7 @@ Partial Friend Class UI_Wizard
             ' the collapsed one in force: the largest a window can be dragged to replaces it.
             Me.MinimumSize = Size.Empty
             Me.MaximumSize = SystemInformation.MaxWindowTrackSize
-            ' The list keeps the collapsed width beside the help (a session that ended collapsed saved that width).
+            ' At least the list's collapsed width beside the help (a session that ended collapsed saved only 215).
             Me.Width = Math.Max(My.Settings.wizWidth, 215 + grpHelp.Width)
             btnExpand.Image = My.Resources.arrows_close
         Else
