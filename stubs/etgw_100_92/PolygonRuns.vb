@@ -165,10 +165,16 @@ Namespace etgw_100_92
         Public Function ET_EliminationRun(ByVal layerName As String, ByVal targetName As String, ByVal outPath As String, ByVal threshold As Double, ByVal map As IMap, ByRef message As String) As Boolean
             Dim core As New ETGW_CoreClass
             Dim target = LayerClass(map, targetName, message)
-            If target Is Nothing OrElse Not Chained(map, layerName, outPath, message,
+            If target Is Nothing Then Return False
+            Dim targetCount = ETGW_Core.FeaturesOf(target).Count
+            If Not Chained(map, layerName, outPath, message,
                 Function(fc, out, m) core.EliminatePolygons(fc, out, Function(f, shape) shape.Area >= threshold, "Delete", "", "", m.Text),
                 Function(fc, out, m) core.Merge(target, fc, out, m.Text),
-                Function(fc, out, m) core.EliminatePolygons(fc, out, Function(f, shape) ETGW_Core.FeaturesOf(fc).IndexOf(f) >= ETGW_Core.FeaturesOf(target).Count, "longestweed", "", "", m.Text)) Then Return False
+                Function(fc, out, m)
+                    ' The target's polygons come first in the merged class; each of the others is absorbed.
+                    Dim absorbing As New HashSet(Of IFeature)(ETGW_Core.FeaturesOf(fc).Take(targetCount))
+                    Return core.EliminatePolygons(fc, out, Function(f, shape) Not absorbing.Contains(f), "longestweed", "", "", m.Text)
+                End Function) Then Return False
             AddShapefileLayer(map, outPath)
             Return True
         End Function

@@ -1,6 +1,4 @@
-Imports ESRI.ArcGIS.ArcMapUI
 Imports ESRI.ArcGIS.Carto
-Imports ESRI.ArcGIS.Framework
 Imports ESRI.ArcGIS.Geodatabase
 
 Namespace RaldeLia
@@ -8,9 +6,8 @@ Namespace RaldeLia
     Public Module MapDatasets
         ''' <summary>True when a feature layer of the focus map shows the dataset baseName at locationPath.</summary>
         Public Function CheckLayerInMap(ByVal locationPath As Object, ByVal baseName As Object, ByVal locationCategory As Object) As Boolean
-            Dim app As IApplication = TryCast(m_application, IApplication)
-            If app Is Nothing Then Return False
-            Dim map As IMap = CType(app.Document, IMxDocument).FocusMap
+            Dim map As IMap = MapLayers.FocusMap()
+            If map Is Nothing Then Return False
             Dim folder As String = IO.Path.GetFullPath(CStr(locationPath)).TrimEnd(IO.Path.DirectorySeparatorChar)
             For i As Integer = 0 To map.LayerCount - 1
                 Dim layer As IFeatureLayer = TryCast(map.Layer(i), IFeatureLayer)

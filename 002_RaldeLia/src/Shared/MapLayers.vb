@@ -11,7 +11,7 @@ Namespace RaldeLia
     ''' </summary>
     Public Module MapLayers
         ''' <summary>The focus map of the host's document (ETGWCommand.OnCreate sets the application).</summary>
-        Private Function FocusMap() As IMap
+        Public Function FocusMap() As IMap
             Dim app As IApplication = TryCast(m_application, IApplication)
             If app Is Nothing Then Return Nothing
             Return CType(app.Document, IMxDocument).FocusMap

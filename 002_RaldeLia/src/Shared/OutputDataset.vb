@@ -70,24 +70,25 @@ End Namespace
 ' The parts of an output record, read as the wizards read them: a record that is still Nothing reads
 ' as an empty one ("" and False).
 Public Module OutputDatasetParts
+    Private ReadOnly Unfilled As New RaldeLia.OutputDataset
     <Runtime.CompilerServices.Extension()>
     Public Function fullName(ByVal record As RaldeLia.OutputDataset) As String
-        Return If(record Is Nothing, "", record.m_fullName)
+        Return If(record, Unfilled).m_fullName
     End Function
     <Runtime.CompilerServices.Extension()>
     Public Function baseName(ByVal record As RaldeLia.OutputDataset) As String
-        Return If(record Is Nothing, "", record.m_baseName)
+        Return If(record, Unfilled).m_baseName
     End Function
     <Runtime.CompilerServices.Extension()>
     Public Function locationPath(ByVal record As RaldeLia.OutputDataset) As String
-        Return If(record Is Nothing, "", record.m_locationPath)
+        Return If(record, Unfilled).m_locationPath
     End Function
     <Runtime.CompilerServices.Extension()>
     Public Function locationCategory(ByVal record As RaldeLia.OutputDataset) As String
-        Return If(record Is Nothing, "", record.m_locationCategory)
+        Return If(record, Unfilled).m_locationCategory
     End Function
     <Runtime.CompilerServices.Extension()>
     Public Function classReplace(ByVal record As RaldeLia.OutputDataset) As Boolean
-        Return record IsNot Nothing AndAlso record.m_classReplace
+        Return If(record, Unfilled).m_classReplace
     End Function
 End Module

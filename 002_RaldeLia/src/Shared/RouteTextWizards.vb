@@ -4,9 +4,7 @@
 ' wizards (TextFiles); the other names point at what the shared layer already holds (the save
 ' record's replace check, the spatial reference chooser and comparison, ShapeValues.HasM, the layer
 ' listers and finder, the log writer, the application), one-line delegates.
-Imports ESRI.ArcGIS.ArcMapUI
 Imports ESRI.ArcGIS.Carto
-Imports ESRI.ArcGIS.Framework
 Imports ESRI.ArcGIS.Geodatabase
 Imports ESRI.ArcGIS.Geometry
 
@@ -21,9 +19,7 @@ Namespace RaldeLia
     ''' <summary>The tables of the focus map (not drawn: event tables and the like).</summary>
     Public Module MapTables
         Private Function Tables() As IStandaloneTableCollection
-            Dim app As IApplication = TryCast(m_application, IApplication)
-            If app Is Nothing Then Return Nothing
-            Return TryCast(CType(app.Document, IMxDocument).FocusMap, IStandaloneTableCollection)
+            Return TryCast(MapLayers.FocusMap(), IStandaloneTableCollection)
         End Function
 
         ''' <summary>The names of the focus map's tables in the order added. filter names no kind here: every table.</summary>

@@ -130,8 +130,7 @@ Friend Class af
     ''' page's layer's polygons; the run adds the output to the map. Logs and reports the outcome.
     ''' </summary>
     Private Sub af_Finish()
-        Dim pApp As ESRI.ArcGIS.Framework.IApplication = i.cc
-        Dim pMap As ESRI.ArcGIS.Carto.IMap = CType(pApp.Document, ESRI.ArcGIS.ArcMapUI.IMxDocument).FocusMap
+        Dim pMap As ESRI.ArcGIS.Carto.IMap = RaldeLia.MapLayers.FocusMap()
         Dim sMessage As String = String.Empty
         Dim bResult As Boolean
         k.dd(an.afq(109206), Me.Text, True)

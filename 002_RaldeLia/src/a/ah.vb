@@ -108,8 +108,7 @@ Friend Class ah
     ''' the map. Logs and reports the outcome.
     ''' </summary>
     Private Sub aca()
-        Dim pApp As ESRI.ArcGIS.Framework.IApplication = i.cc
-        Dim pMap As ESRI.ArcGIS.Carto.IMap = CType(pApp.Document, ESRI.ArcGIS.ArcMapUI.IMxDocument).FocusMap
+        Dim pMap As ESRI.ArcGIS.Carto.IMap = RaldeLia.MapLayers.FocusMap()
         abt = CType(RaldeLia.MapLayers.Find(cmbLay.Text).FeatureClass, IGeoDataset).Extent
         If chkChange.Checked Then abt = New EnvelopeClass With {.XMin = CDbl(txtXmin.Text), .XMax = CDbl(txtXmax.Text), .YMin = CDbl(txtYmin.Text), .YMax = CDbl(txtYmax.Text)}
         Dim sMessage As String = String.Empty
