@@ -267,11 +267,12 @@ Public Class MeasureWizardsTests
         End Using
     End Sub
 
-    ' The wizard's defaults (station distance 1, tolerance 0): a point every 1 along the line of 30,
-    ' 0 to 30. Station distance 0.8 with tolerance 0.5: 0 to 29.6, the end 0.4 further snapped away.
+    ' The station distance is a share of each line's length. The wizard's defaults (1, tolerance 0): the
+    ' two ends of the line of 30. 0.25: 0, 7.5, 15, 22.5 and the end, once. 0.3 with tolerance 4: 0, 9,
+    ' 18, 27, the end 3 further snapped away.
     <Fact>
-    Public Sub PointsOnPolylines_FromTheLauncher_PlacesAPointEveryStationDistance()
-        For Each station In {"", "0.8"}
+    Public Sub PointsOnPolylines_FromTheLauncher_PlacesAPointEveryShareOfTheLine()
+        For Each station In {"", "0.25", "0.3"}
             Dim output = Path.Combine(m_folder, "along" & station & ".shp")
             Using wiz = Open(Of PointsOnPolylinesWizard)(m_launcher.bndPolylines)
                 wiz.cmbLay.SelectedItem = "roads"
@@ -279,11 +280,11 @@ Public Class MeasureWizardsTests
                 wiz.Wizard1.btnNext.PerformClick()
                 If station <> "" Then
                     wiz.txtStationDist.Text = station
-                    wiz.txtTolerance.Text = "0.5"
+                    wiz.txtTolerance.Text = "4"
                 End If
                 Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
             End Using
-            Dim expected = If(station = "", Enumerable.Range(0, 31).Select(Function(i) CDbl(i)), Enumerable.Range(0, 38).Select(Function(i) Math.Round(i * 0.8, 6)))
+            Dim expected = If(station = "", {0.0, 30}, If(station = "0.25", {0.0, 7.5, 15, 22.5, 30}, {0.0, 9, 18, 27}))
             Assert.Equal(expected, Shapefile.ReadAllFeatures(output).Select(Function(f) Math.Round(CDbl(f.Attributes("DISTANCE")), 6)))
         Next
     End Sub
