@@ -74,24 +74,18 @@ Public Class DialogLauncherTests
     <Fact>
     Public Sub GatheringDialogs_RefuseNextWithNothingChosen_AndCloseWithTheirFinishAndCancel()
         Dim snapCodingAndMapper = {(m_launcher.bndBasic, "a.ET_Snap_Shape"), (m_launcher.bndBasic, "a.ET_Snap_Tol"), (m_launcher.bndBasic, "GeoWizard.Create_Coding_Frequency_Table"), (m_launcher.bndGeoproc, "VelriVan.FieldMapper")}
-        Dim key = GetType(Control).GetMethod("ProcessKeyMessage", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         For Each place In snapCodingAndMapper.Concat({(m_launcher.bndMisc, "a.ac"), (m_launcher.bndBasic, "a.Form8"), (m_launcher.bndBasic, "VelriVan.frmWizard")})
             Dim dialog = Gathering(place.Item1, place.Item2)
             Assert.False(WizardOf(dialog).btnNext.Enabled)
             Dim list = WizardTests.AllControls(dialog).OfType(Of ComboBox)().First()
-            Assert.EndsWith(Path.Combine("help", "VelriVan.chm"), HostTests.HostTests.HelpViewerOpened(Sub() key.Invoke(list, {Message.Create(list.Handle, &H100, New IntPtr(Keys.F1), IntPtr.Zero)})))
+            Assert.EndsWith(Path.Combine("help", "VelriVan.chm"), HostTests.HostTests.HelpViewerOpened(Sub() PressKey(list, Keys.F1)))
             WizardOf(dialog).btnCancel.PerformClick()
             Assert.True(dialog.IsDisposed)
         Next
         For Each place In snapCodingAndMapper
             Dim dialog = Gathering(place.Item1, place.Item2)
             Dim wiz = WizardOf(dialog)
-            For Each layers In WizardTests.AllControls(dialog).OfType(Of ComboBox)()
-                layers.SelectedIndex = 0
-            Next
-            Dim browse = ButtonOf(dialog, "...")
-            If browse IsNot Nothing Then Answering(AddressOf browse.PerformClick, Output("out"))
-            wiz.btnNext.PerformClick()
+            ToSecondPage(dialog)
             Dim lists = WizardTests.AllControls(dialog).OfType(Of ListBox)()
             Dim over = ButtonOf(dialog, ">")
             If over IsNot Nothing Then
@@ -105,6 +99,71 @@ Public Class DialogLauncherTests
             Assert.True(dialog.IsDisposed)
         Next
     End Sub
+
+    ' Chooses the first item of each layer list and, where the page has the save dialog's button, an
+    ' output, then presses Next.
+    Private Sub ToSecondPage(ByVal dialog As Form)
+        For Each layers In WizardTests.AllControls(dialog).OfType(Of ComboBox)()
+            layers.SelectedIndex = 0
+        Next
+        Dim browse = ButtonOf(dialog, "...")
+        If browse IsNot Nothing Then Answering(AddressOf browse.PerformClick, Output("out"))
+        WizardOf(dialog).btnNext.PerformClick()
+    End Sub
+
+    ' A field picked from the list over a cell of the grid's new row stays in the cell up to Finish:
+    ' the coding dialog's first pick (its click makes the cell current, no edit begun), and the snap
+    ' dialog's pick after Esc has ended the edit that its click on the current cell began.
+    <Fact>
+    Public Sub GridDialogs_KeepAFieldPickedForTheNewRow_UpToFinish()
+        Dim coding = Opened(Of GeoWizard.Create_Coding_Frequency_Table)(m_launcher.bndBasic, "GeoWizard.Create_Coding_Frequency_Table")
+        ToSecondPage(coding)
+        Dim paired = coding.pFlexGrid.Rows(0).Cells(coding.PairedField.Index)
+        ClickCell(paired)
+        PickItem(coding.lstFields, "NAME")
+        Assert.Equal("NAME", paired.Value)
+        Assert.Equal("NAME", AtFinish(coding, paired))
+        Dim snap = Opened(Of a.ET_Snap_Tol)(m_launcher.bndBasic, "a.ET_Snap_Tol")
+        ToSecondPage(snap)
+        Dim field = snap.pFlexGrid.Rows(0).Cells(snap.Column1.Index)
+        ClickCell(field)
+        Assert.True(field.IsInEditMode)
+        PressKey(snap.pFlexGrid, Keys.Escape)
+        Assert.False(field.IsInEditMode)
+        PickItem(snap.lstFields, "NAME")
+        Assert.Equal("NAME", field.Value)
+        Assert.Equal("NAME", AtFinish(snap, field))
+    End Sub
+
+    ' Presses the key in the control, as the window system hands it a key down.
+    Private Shared Sub PressKey(ByVal c As Control, ByVal key As Keys)
+        GetType(Control).GetMethod("ProcessKeyMessage", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {Message.Create(c.Handle, &H100, New IntPtr(key), IntPtr.Zero)})
+    End Sub
+
+    ' Clicks the cell as a user does: the mouse pressed, released and clicked over it.
+    Private Shared Sub ClickCell(ByVal cell As DataGridViewCell)
+        Dim shown = cell.DataGridView.GetCellDisplayRectangle(cell.ColumnIndex, cell.RowIndex, False)
+        Dim at As New MouseEventArgs(MouseButtons.Left, 1, shown.X + shown.Width \ 2, shown.Y + shown.Height \ 2, 0)
+        For Each method In {"OnMouseDown", "OnMouseUp", "OnMouseClick"}
+            Raise(cell.DataGridView, method, at)
+        Next
+    End Sub
+
+    ' Clicks the item of the list shown over a cell.
+    Private Shared Sub PickItem(ByVal list As ListBox, ByVal item As String)
+        Assert.True(list.Visible)
+        list.SelectedItem = item
+        Raise(list, "OnClick", EventArgs.Empty)
+    End Sub
+
+    ' Presses Finish: the cell's value as the dialog closes with OK.
+    Private Shared Function AtFinish(ByVal dialog As Form, ByVal cell As DataGridViewCell) As Object
+        Dim value As Object = Nothing
+        AddHandler dialog.FormClosing, Sub() value = cell.Value
+        WizardOf(dialog).btnFinish.PerformClick()
+        Assert.Equal(DialogResult.OK, dialog.DialogResult)
+        Return value
+    End Function
 
     ' The dialog that Go opens: the newest form.
     Private Function Gathering(ByVal band As Button, ByVal row As String) As Form
@@ -167,7 +226,7 @@ Public Class DialogLauncherTests
         End Using
     End Sub
 
-    ' Raises a control's event as a click of the user does (OnCellClick, OnClick).
+    ' Raises a control's event as a click of the user does (OnCellClick, OnClick, the mouse's).
     Private Shared Sub Raise(ByVal c As Control, ByVal method As String, ByVal e As EventArgs)
         c.GetType().GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {e})
     End Sub

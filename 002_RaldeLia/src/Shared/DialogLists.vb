@@ -34,10 +34,21 @@ Namespace RaldeLia
             list.BringToFront()
         End Sub
 
-        ''' <summary>Writes the list's chosen item into the cell it was shown for, and hides the list.</summary>
+        ''' <summary>
+        ''' Writes the list's chosen item into the cell it was shown for, and hides the list. A cell of the
+        ''' grid's new row is first made current, its edit begun and ended: Mono reads every cell of the
+        ''' new row as empty, and only an ended edit makes that row one of the grid's, a new row under it.
+        ''' </summary>
         Public Sub PickForCell(ByVal list As ListBox)
             Dim cell = TryCast(list.Tag, DataGridViewCell)
-            If cell IsNot Nothing AndAlso list.SelectedItem IsNot Nothing Then cell.Value = list.SelectedItem
+            If cell IsNot Nothing AndAlso list.SelectedItem IsNot Nothing Then
+                If cell.OwningRow.IsNewRow Then
+                    cell.DataGridView.CurrentCell = cell
+                    cell.DataGridView.BeginEdit(False)
+                    cell.DataGridView.EndEdit()
+                End If
+                cell.Value = list.SelectedItem
+            End If
             list.Visible = False
         End Sub
     End Module
