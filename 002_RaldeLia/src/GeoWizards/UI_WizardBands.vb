@@ -128,9 +128,12 @@ Partial Friend Class UI_Wizard
         ' A wizard that finds nothing to work on closes itself in its constructor.
         If form.IsDisposed Then Exit Sub
         ' A dialog that its accept button ends (by its DialogResult) ends so only when shown as one.
-        ' Go also closes the launcher (it is its cancel button): the wizard is shown over the window the launcher returns to.
+        ' Go also closes the launcher (it is its cancel button): the wizard is shown over the window the launcher returns to,
+        ' and activated when the launcher's window is destroyed, as Mono activates that window just before (FormClosed came
+        ' earlier, when the button set the DialogResult).
         If form.AcceptButton Is Nothing Then
             form.Show(Me.Owner)
+            AddHandler Me.HandleDestroyed, Sub() form.Activate()
         Else
             form.ShowDialog(Me)
             form.Dispose()
