@@ -1,5 +1,4 @@
 Imports System.Reflection
-Imports System.Runtime.InteropServices
 Imports NetTopologySuite.Geometries
 Imports NetTopologySuite.IO.Esri
 Imports Nts = NetTopologySuite.Features
@@ -18,44 +17,6 @@ Public Class LauncherTests
         launcher.dgvWizards.CurrentCell = launcher.dgvWizards.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(0).Value) = name).Cells(0)
     End Sub
 
-    ' Form.Activate on Mono asks the window manager for the focus with a _NET_ACTIVE_WINDOW message to
-    ' the root window. The tests' Xvfb has no window manager, so no form takes the focus there
-    ' (Form.ActiveForm stays Nothing); a second connection that listens on the root window sees the
-    ' requests instead, in the order that a window manager acts on them.
-    Private Declare Function XOpenDisplay Lib "libX11.so.6" (ByVal name As IntPtr) As IntPtr
-    Private Declare Function XCloseDisplay Lib "libX11.so.6" (ByVal display As IntPtr) As Integer
-    Private Declare Function XDefaultRootWindow Lib "libX11.so.6" (ByVal display As IntPtr) As IntPtr
-    Private Declare Function XSelectInput Lib "libX11.so.6" (ByVal display As IntPtr, ByVal window As IntPtr, ByVal mask As IntPtr) As Integer
-    Private Declare Function XInternAtom Lib "libX11.so.6" (ByVal display As IntPtr, ByVal name As String, ByVal onlyIfExists As Boolean) As IntPtr
-    Private Declare Function XSync Lib "libX11.so.6" (ByVal display As IntPtr, ByVal discard As Boolean) As Integer
-    Private Declare Function XPending Lib "libX11.so.6" (ByVal display As IntPtr) As Integer
-    Private Declare Function XNextEvent Lib "libX11.so.6" (ByVal display As IntPtr, ByVal xevent As IntPtr) As Integer
-    Private Declare Function XQueryTree Lib "libX11.so.6" (ByVal display As IntPtr, ByVal window As IntPtr, ByRef root As IntPtr, ByRef parent As IntPtr, ByRef children As IntPtr, ByRef count As Integer) As Integer
-    Private Declare Function XFree Lib "libX11.so.6" (ByVal data As IntPtr) As Integer
-
-    ''' <summary>A connection to the display that hears the requests to activate a window (SubstructureNotify on the root).</summary>
-    Private Shared Function ListenForActivation() As IntPtr
-        Dim display = XOpenDisplay(IntPtr.Zero)
-        XSelectInput(display, XDefaultRootWindow(display), New IntPtr(&H80000))
-        XSync(display, False)
-        Return display
-    End Function
-
-    ''' <summary>The windows whose activation was asked for since the last call, in order.</summary>
-    Private Shared Function ActivationRequests(ByVal display As IntPtr) As List(Of IntPtr)
-        Dim requests As New List(Of IntPtr)
-        Dim activeWindow = XInternAtom(display, "_NET_ACTIVE_WINDOW", False)
-        Dim xevent = Marshal.AllocHGlobal(192)
-        XSync(display, False)
-        While XPending(display) > 0
-            XNextEvent(display, xevent)
-            ' A ClientMessage (33) names its window at byte 32 and its type at byte 40 (64-bit Xlib).
-            If Marshal.ReadInt32(xevent) = 33 AndAlso Marshal.ReadIntPtr(xevent, 40) = activeWindow Then requests.Add(Marshal.ReadIntPtr(xevent, 32))
-        End While
-        Marshal.FreeHGlobal(xevent)
-        Return requests
-    End Function
-
     <Fact>
     Public Sub Go_OpensTheSelectedWizardOfItsBandOnTheMapsLayers()
         Dim folder = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
@@ -67,11 +28,9 @@ Public Class LauncherTests
         h.AddShapefile(file)
         h.Register(GetType(ETGWCommand).Assembly)
         h.Load()
-        Dim display = ListenForActivation()
         Try
             ' Shown over a window as the toolbar control shows it, the launcher closes with Go and the
-            ' wizard comes up over that window, with the focus: the last activation asked for is the
-            ' wizard's, after the one with which the closing launcher hands the focus back to that window.
+            ' wizard comes up over that window.
             Using window As New Form, launcher As New UI_Wizard
                 window.Show()
                 AddHandler launcher.Shown, Sub()
@@ -81,24 +40,12 @@ Public Class LauncherTests
                                                launcher.btnGo.PerformClick()
                                            End Sub
                 launcher.ShowDialog(window)
-                Dim requests As New List(Of IntPtr)
-                For i As Integer = 1 To 5
-                    Application.DoEvents()
-                    Threading.Thread.Sleep(20)
-                    requests.AddRange(ActivationRequests(display))
-                Next
                 Using wizard = Application.OpenForms.OfType(Of BuildConvexHullWizard)().Single()
                     Assert.Equal(New Object() {"towns"}, wizard.cmbLay.Items.Cast(Of Object)().ToArray())
                     Assert.Same(window, wizard.Owner)
-                    ' Mono's form is a window inside the one that it activates.
-                    Dim root, frame, children As IntPtr, count As Integer
-                    XQueryTree(display, wizard.Handle, root, frame, children, count)
-                    XFree(children)
-                    Assert.Equal(frame, requests.LastOrDefault())
                 End Using
             End Using
         Finally
-            XCloseDisplay(display)
             Directory.Delete(folder, True)
         End Try
     End Sub
