@@ -67,8 +67,7 @@ Public Class AfAhDialogTests
     ' F1 pressed on each dialog's first list (the form sees the key first) opens the help; Cancel closes.
     <Fact>
     Public Sub BufferAndGrid_F1OpensTheHelp_CancelCloses()
-        Dim key = GetType(Control).GetMethod("ProcessKeyMessage", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-        Dim f1 = Function(list As Control) HostTests.HostTests.HelpViewerOpened(Sub() key.Invoke(list, {Message.Create(list.Handle, &H100, New IntPtr(Keys.F1), IntPtr.Zero)}))
+        Dim f1 = Function(list As Control) HostTests.HostTests.HelpViewerOpened(Sub() LauncherTests.DialogLauncherTests.PressKey(list, Keys.F1))
         Using buffer = Open(Of a.af)(m_launcher.bndGeoproc, "a.af(" & a.mc6.sGBufferName & ")"), grid = Open(Of a.ah)(m_launcher.bndMisc, "a.ah")
             Assert.EndsWith(Path.Combine("help", "VelriVan.chm"), f1(buffer.cmbLay))
             Assert.EndsWith(Path.Combine("help", "VelriVan.chm"), f1(grid.cmbLay))

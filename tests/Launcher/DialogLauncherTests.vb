@@ -136,7 +136,7 @@ Public Class DialogLauncherTests
     End Sub
 
     ' Presses the key in the control, as the window system hands it a key down.
-    Private Shared Sub PressKey(ByVal c As Control, ByVal key As Keys)
+    Friend Shared Sub PressKey(ByVal c As Control, ByVal key As Keys)
         GetType(Control).GetMethod("ProcessKeyMessage", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {Message.Create(c.Handle, &H100, New IntPtr(key), IntPtr.Zero)})
     End Sub
 
