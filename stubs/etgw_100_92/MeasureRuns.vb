@@ -4,14 +4,11 @@
 ' ET_StationLinesRun, ET_StationPointsRun, ET_FeatureDistanceSame, ET_PointOnPolylineRun): each
 ' finds its layers by name in the map it is given (InputsFor, OverlayRuns.vb, which deletes the output
 ' the wizard has had the user confirm to replace) and hands on to the matching operation of ETGW_Core
-' (Measures.vb), with the first layer's spatial reference (ET_PointOnPolylineRun places its points
-' itself, a share of each line's length apart). ET_PointAngleAndPositionRun returns as an
+' (Measures.vb), with the first layer's spatial reference. ET_PointAngleAndPositionRun returns as an
 ' HRESULT (its wizard shows success on False); the others True when the output was written, else False
 ' with the reason in their message.
 Imports ESRI.ArcGIS.Carto
 Imports ESRI.ArcGIS.Geodatabase
-Imports ESRI.ArcGIS.Geometry
-Imports NetTopologySuite.LinearReferencing
 
 Namespace etgw_100_92
     Partial Public Class WGTEGeneralFR
@@ -112,25 +109,18 @@ Namespace etgw_100_92
         End Function
 
         ''' <summary>
-        ''' Points along each line of the layer: at its start and every stationDistance (a share of the
-        ''' line's length, 0 to 1) of its length after it, and at its end unless that lies within the
-        ''' snapping tolerance (in map units) of the last point; each with the line's attributes and
-        ''' DISTANCE (along the line, in map units). side names the lines' side the wizard asks for; the
-        ''' points lie on the lines.
+        ''' Points along each line of the layer (ETGW_Core.PointsAlong): at its start and every
+        ''' stationDistance (a share of the line's length, 0 to 1) of its length after it, and at its end
+        ''' unless that lies within the snapping tolerance (in map units) of the last point. side names
+        ''' the lines' side the wizard asks for; the points lie on the lines.
         ''' </summary>
         Public Function ET_PointOnPolylineRun(ByVal layerName As String, ByVal outPath As String, ByVal stationDistance As Double, ByVal side As String, ByVal tolerance As Double, ByVal map As IMap, ByRef message As String) As Boolean
             Dim input = InputFor(map, layerName, outPath, message)
-            Return input IsNot Nothing AndAlso ConversionOutput.Run(input, outPath, esriGeometryType.esriGeometryPoint, {esriGeometryType.esriGeometryPolyline}, message,
-                Sub(output, feature, shape)
+            Return input IsNot Nothing AndAlso ETGW_Core.PointsAlong(input, outPath,
+                Function(length)
                     If stationDistance <= 0 Then Throw New ArgumentException("the station distance must be greater than 0")
-                    Dim indexed As New LengthIndexedLine(shape)
-                    Dim places = Enumerable.Range(0, CInt(Math.Floor(1 / stationDistance + 0.000000001)) + 1).Select(Function(k) Math.Min(k * stationDistance, 1) * shape.Length).ToList()
-                    Dim rest = shape.Length - places.Last()
-                    If rest > 0.000000001 AndAlso rest >= tolerance Then places.Add(shape.Length)
-                    For Each place In places
-                        output.Add(feature, shape.Factory.CreatePoint(indexed.ExtractPoint(place)), place)
-                    Next
-                End Sub, Nothing, {ConversionOutput.NewField("DISTANCE", esriFieldType.esriFieldTypeDouble)}) IsNot Nothing
+                    Return Enumerable.Range(0, CInt(Math.Floor(1 / stationDistance + 0.000000001)) + 1).Select(Function(k) Math.Min(k * stationDistance, 1) * length).ToList()
+                End Function, tolerance, message) IsNot Nothing
         End Function
     End Class
 End Namespace

@@ -185,12 +185,21 @@ Namespace etgw_100_92
         ''' </summary>
         Public Function PointsAlongPolylines(ByVal lineClass As IFeatureClass, ByVal outPath As String, ByVal distance As Double, ByVal unit As String, ByVal threshold As Double, ByRef message As String) As IFeatureClass
             Dim interval = distance * If(unit = "KILOMETERS", 1000, If(unit = "FEET", 0.3048, 1))
+            Return PointsAlong(lineClass, outPath, Function(length) Stations(length, interval, False), threshold * interval, message)
+        End Function
+
+        ''' <summary>
+        ''' Points on each line at the distances along it that placesOf gives for its length, and at its
+        ''' end when the piece after the last of them is at least minRest. Each has the line's attributes
+        ''' and DISTANCE (along the line, in map units).
+        ''' </summary>
+        Friend Shared Function PointsAlong(ByVal lineClass As IFeatureClass, ByVal outPath As String, ByVal placesOf As Func(Of Double, List(Of Double)), ByVal minRest As Double, ByRef message As String) As IFeatureClass
             Return ConversionOutput.Run(lineClass, outPath, esriGeometryType.esriGeometryPoint, {esriGeometryType.esriGeometryPolyline}, message,
                 Sub(output, feature, shape)
                     Dim indexed As New LengthIndexedLine(shape)
-                    Dim places = Stations(shape.Length, interval, False)
+                    Dim places = placesOf(shape.Length)
                     Dim rest = shape.Length - places(places.Count - 1)
-                    If rest > 0.000000001 AndAlso rest >= threshold * interval Then places.Add(shape.Length)
+                    If rest > 0.000000001 AndAlso rest >= minRest Then places.Add(shape.Length)
                     For Each place In places
                         output.Add(feature, ConvFactory.CreatePoint(indexed.ExtractPoint(place)), place)
                     Next
