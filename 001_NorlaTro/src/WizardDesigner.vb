@@ -51,6 +51,15 @@ Public Class WizardDesigner
         Catch ex As Exception
         End Try
     End Sub 'Initialize
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            Dim selSvc As ISelectionService = CType(GetService(GetType(ISelectionService)), ISelectionService)
+            If Not selSvc Is Nothing Then
+                RemoveHandler selSvc.SelectionChanged, AddressOf OnSelectionChanged
+            End If
+        End If
+        MyBase.Dispose(disposing)
+    End Sub 'Dispose
     ' This overrides the HitTest method in the base class
     ' Only the navigation buttons receive the mouse
     Protected Overrides Function GetHitTest(ByVal point As Point) As Boolean
