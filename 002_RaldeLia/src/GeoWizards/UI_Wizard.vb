@@ -88,7 +88,7 @@ Partial Friend Class UI_Wizard
             Me.MinimumSize = New Size(215, 450)
             Me.Width = 215
             btnExpand.Image = My.Resources.arrows_open
-            m_ToolTip.RemoveAll()
+            m_ToolTip.SetToolTip(btnExpand, Nothing)
             m_ToolTip.SetToolTip(btnExpand, "")
         End If
     End Sub
