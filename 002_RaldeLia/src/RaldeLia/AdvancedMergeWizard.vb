@@ -106,10 +106,18 @@ Public Class AdvancedMergeWizard
             End If
         End If
 
-        ' CDbl uses the current culture and raises an exception for text it cannot read as a
-        ' number. The value set when the input layer was picked is replaced here by whatever the
-        ' box holds now.
-        fuzzyFactor = CDbl(txtFuzzy.Text)
+        ' CDbl uses the current culture; text it cannot read as a number leaves the wizard open
+        ' with its checks redone. The value set when the input layer was picked is replaced here by
+        ' whatever the box holds now.
+        Try
+            fuzzyFactor = CDbl(txtFuzzy.Text)
+        Catch ex As InvalidCastException
+            DisplayFields()
+            Exit Sub
+        Catch ex As OverflowException
+            DisplayFields()
+            Exit Sub
+        End Try
         Dim gpOperator As Short
 
         ' The four options share GroupBox1, so only one is checked, and opLow starts checked.
@@ -159,6 +167,7 @@ Public Class AdvancedMergeWizard
         formResult.Left = Me.Left
         formResult.Top = Me.Top
         formResult.ShowDialog()
+        formResult.Dispose()
 
         Me.Close()
         'libération des memoires
