@@ -151,7 +151,11 @@ Public Class AggregatePolygonsWizard
             ' gives 50 square units. The field starts as "0", which is passed through unchanged.
             myMaxArea = myTol * myTol * 2
         Else
-            myMaxArea = CType(txtArea.Text, Double)
+            If Not Double.TryParse(txtArea.Text, myMaxArea) Then
+                txtArea.Focus()
+                txtArea.SelectAll()
+                GoTo myExit_2
+            End If
         End If
 
         myAlias = String.Empty
@@ -194,6 +198,7 @@ Public Class AggregatePolygonsWizard
         FRMWKReport.Top = Me.Top
 
         Dim ResultDlg As DialogResult = FRMWKReport.ShowDialog()
+        FRMWKReport.Dispose()
 
         ' The wizard closes only after the report dialog is dismissed, whatever the result.
         Me.Close()
@@ -289,7 +294,8 @@ myExit_2:
         End If
 
         ' A zero tolerance disables Finish, so the default "0" must be changed first.
-        If Convert.ToDouble(txtTolerance.Text) = 0 Then
+        Dim tolValue As Double
+        If Not Double.TryParse(txtTolerance.Text, tolValue) OrElse tolValue = 0 Then
             Wizard1.CurrentPage.FinishEnabled = False
             Exit Sub
         End If
