@@ -146,10 +146,10 @@ Partial Public Class AnalizeTINWizard
             Pchk1 = chkArea.CheckState
             Pchk4 = chkElevation.CheckState
 
-            ' Both boxes are parsed even when hillshade is unchecked, and they keep their designer
-            ' defaults of 315 and 1 unless edited.
-            Pvalue2 = CDbl(txtAzimuth.Text)
-            Pvalue = CDbl(txtAltitude.Text)
+            ' Both boxes are parsed when they hold a number, even when hillshade is unchecked, and
+            ' they keep their designer defaults of 315 and 1 unless edited.
+            If IsNumeric(txtAzimuth.Text) Then Pvalue2 = CDbl(txtAzimuth.Text)
+            If IsNumeric(txtAltitude.Text) Then Pvalue = CDbl(txtAltitude.Text)
 
             additionParam = String.Empty
 
@@ -185,6 +185,7 @@ Partial Public Class AnalizeTINWizard
             VecR.Top = Me.Top
 
             Dim ResDialg As DialogResult = VecR.ShowDialog()
+            VecR.Dispose()
 
             ' The wizard closes only after the result dialog is dismissed, and the document and
             ' map references are released after that.
@@ -277,7 +278,7 @@ Partial Public Class AnalizeTINWizard
 
     ''' <summary>
     ''' Finish needs a selected layer and at least one function. When hillshade is checked, both
-    ''' azimuth and altitude must also be non-empty. Any failed rule disables Finish on the current
+    ''' azimuth and altitude must also be numbers. Any failed rule disables Finish on the current
     ''' page.
     ''' </summary>
     Private Sub setFinishEnabled()
@@ -294,7 +295,7 @@ Partial Public Class AnalizeTINWizard
         End If
 
         If chkHill.Checked = True Then
-            If txtAzimuth.Text = String.Empty Or txtAltitude.Text = String.Empty Then
+            If Not IsNumeric(txtAzimuth.Text) Or Not IsNumeric(txtAltitude.Text) Then
                 Wizard1.CurrentPage.FinishEnabled = False
                 Exit Sub
             End If
