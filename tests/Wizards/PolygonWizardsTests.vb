@@ -61,6 +61,22 @@ Public Class PolygonWizardsTests
         Assert.Equal({1.0, 3.0, 3.0}, Areas(Output("faces")))
     End Sub
 
+    ' The default tolerance of a layer without a coordinate system (0.001) is the one cleaned with:
+    ' the tip of the triangle 0.0005 off the square's side is moved onto it (area 50, not 49.9975).
+    <Fact>
+    Public Sub BuildPolygons_TheDefaultTolerance_SnapsTheTipWithinIt()
+        Dim tip = Factory.CreatePolygon({New Coordinate(10.0005, 5), New Coordinate(20, 0), New Coordinate(20, 10), New Coordinate(10.0005, 5)})
+        Write("tip", {Square(0, 0, 10), tip}, {"A", "B"})
+        AddLayers("tip")
+        Using wiz = Open(Of BuildPolygonsWizard)(m_launcher.bndConvert)
+            wiz.cmbLay.SelectedItem = "tip"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), Output("snapped"))
+            wiz.chkClean.Checked = True
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Assert.Equal({50.0, 100.0}, Areas(Output("snapped")))
+    End Sub
+
     ' The centerline of the rectangle 100 x 10 runs along y = 5 from x = 5 to 95; the corner branches
     ' (about 7 long) are shorter than the minimum 20 and dropped.
     <Fact>

@@ -144,6 +144,7 @@ Public Class BuildPolygonsWizard
                 Wizard1.labDescription.Text = eLanguage.GetString("frmBuildPolygons_MSG") & pOutputBP.fullName & eLanguage.GetString("frmBuildPolygons_MSG1")
                 Wizard1.labDescription.ForeColor = Color.Red
                 txtResult.Text = ""
+                Call verifyFuzzyTolerance()
                 Exit Sub
             End If
 
@@ -202,6 +203,7 @@ Public Class BuildPolygonsWizard
 
         'Showing the form
         Dim DResult As DialogResult = pBuildPolyForm.ShowDialog()
+        pBuildPolyForm.Dispose()
 
         ' The wizard closes only after the result dialog has been dismissed.
         Me.Close()
@@ -238,7 +240,7 @@ Public Class BuildPolygonsWizard
         'Fuzzy tolerance default value
         dTolerance = CalculateFuzzyTolerance(pFeatCl)
         'Initial value
-        txtFuzzy.Text = dTolerance.ToString("#,##0")
+        txtFuzzy.Text = dTolerance.ToString("#,##0.###############")
 
         ' The units label follows the spatial reference of the selected layer.
         pGeoDS = CType(pFeatCl, IGeoDataset)
@@ -371,7 +373,7 @@ Public Class BuildPolygonsWizard
             pFeatCl = pFeatLayer.FeatureClass
 
             dTolerance = CalculateFuzzyTolerance(pFeatCl)
-            txtFuzzy.Text = dTolerance.ToString("#,##0")
+            txtFuzzy.Text = dTolerance.ToString("#,##0.###############")
 
         End If
 
