@@ -163,6 +163,7 @@ Public Class BuildThiessenWizard
         ' ShowDialog blocks, so the wizard closes only after the result form is dismissed. The map
         ' objects are released after that.
         lDialogReturn = cpm.ShowDialog()
+        cpm.Dispose()
         Me.Close()
 
         RaldeLia.Tools.Utilities.ReleaseObject(lMxD)
@@ -237,13 +238,13 @@ Public Class BuildThiessenWizard
 #Region "[ Step3 ]"
     'verifica se o vbuffer foi preenchido corretamente para aparecer o botao finish
     Private Sub Step3()
-        ' Finish needs a layer and non-empty tolerance text, even while the tolerance box is
+        ' Finish needs a layer and a number as tolerance text, even while the tolerance box is
         ' hidden.
         If Me.cmbLay.SelectedIndex < 0 Then
             Me.Wizard1.CurrentPage.FinishEnabled = False
             Exit Sub
         End If
-        If Me.txtTolerance.Text = String.Empty Then
+        If Not IsNumeric(Me.txtTolerance.Text) Then
             Me.Wizard1.CurrentPage.FinishEnabled = False
             Exit Sub
         End If
