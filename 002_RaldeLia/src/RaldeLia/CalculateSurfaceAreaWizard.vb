@@ -93,6 +93,7 @@ Public Class CalculateSurfaceAreaWizard
                     Wizard1.labDescription.Text = gResourceManager.GetString("TOOLS_ExportFeatureLayerMSGWIdx4") & Me.pInput.fullName & gResourceManager.GetString("TOOLS_ExportFeatureLayerMSGWIdx5")
                     Wizard1.labDescription.ForeColor = Color.Red
                     Me.txtResult.Text = ""
+                    ENableFinish()
                     Exit Sub
                 End If
             End If
@@ -126,6 +127,7 @@ Public Class CalculateSurfaceAreaWizard
         enText.Top = Me.Top
         ' ShowDialog blocks, so the wizard closes only after the result form is dismissed.
         Dim nRC As System.Windows.Forms.DialogResult = enText.ShowDialog
+        enText.Dispose()
         Me.Close()
         Call ReleaseObject(pMxDoc)
         Call ReleaseObject(pMap)
