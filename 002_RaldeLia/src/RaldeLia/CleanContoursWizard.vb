@@ -133,6 +133,7 @@ Public Class CleanContoursWizard
         FrmT.Top = Me.Top
         Dim rtn_value As System.Windows.Forms.DialogResult
         rtn_value = FrmT.ShowDialog
+        FrmT.Dispose()
         ' The wizard closes only after the modal result dialog returns. The COM references are
         ' released after that.
         Me.Close()
@@ -208,10 +209,11 @@ Public Class CleanContoursWizard
         call_scroll()
     End Sub
     Private Sub call_scroll()
+        Dim tol As Double
         If txtTolerance.Text = String.Empty Then
             Wizard1.CurrentPage.FinishEnabled = False
             Exit Sub
-        ElseIf CDbl(txtTolerance.Text) = 0 Then
+        ElseIf Not Double.TryParse(txtTolerance.Text, tol) OrElse tol = 0 Then
             Wizard1.CurrentPage.FinishEnabled = False
             Exit Sub
         ElseIf lstFields.Text = String.Empty Then
