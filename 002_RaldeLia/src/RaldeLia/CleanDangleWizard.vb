@@ -170,6 +170,7 @@ Public Class CleanDangleWizard
         pDialog.Left = Me.Left
         pDialog.Top = Me.Top
         Dim diares As DialogResult = pDialog.ShowDialog
+        pDialog.Dispose()
 
 
         ' The wizard closes only after the modal result dialog is dismissed; the COM references
