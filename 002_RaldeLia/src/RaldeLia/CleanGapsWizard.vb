@@ -90,6 +90,7 @@ Public Class CleanGapsWizard
                 Wizard1.labDescription.Text = "" & cPath.fullName & " file does not exist.  Please select another file name."
                 Wizard1.labDescription.ForeColor = System.Drawing.Color.Red
                 Me.txtResult.Text = ""
+                checkFinish()
                 Exit Sub
             End If
         End If
@@ -121,6 +122,7 @@ Public Class CleanGapsWizard
         rh.Left = Me.Left
         rh.Top = Me.Top
         Dim r As DialogResult = rh.ShowDialog()
+        rh.Dispose()
         Me.Close()
         modAO.ReleaseComObject(pMxDoc)
         modAO.ReleaseComObject(pMap)
