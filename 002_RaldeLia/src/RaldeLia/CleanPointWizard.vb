@@ -180,6 +180,7 @@ Public Class CleanPointWizard
         frmReport.Top = Me.Top
         Dim dResult As System.Windows.Forms.DialogResult
         dResult = frmReport.ShowDialog()
+        frmReport.Dispose()
         Me.Close()
 
         'Release
