@@ -60,6 +60,25 @@ Public Class CleanWizardsTests
         Assert.Contains("overlaps", Enumerable.Range(0, map.LayerCount).Select(Function(i) map.Layer(i).Name))
     End Sub
 
+    ' An overlaps output chosen and then unchecked is not written: the dataset that exists there is
+    ' left as it was.
+    <Fact>
+    Public Sub CleanPolygon_OverlapsChosenThenUnchecked_LeavesThatDatasetAlone()
+        Write("kept", {EnvelopeRect(0, 0, 1, 1)})
+        Using wiz = Open(Of CleanPolygonWizard)(m_launcher.bndPolygons)
+            Choose(wiz.cmbLay, "lots", wiz.cmdResultShape, Path.Combine(m_folder, "clean.shp"))
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.txtFuzzy.Text = "0"
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.chkOverlaps.Checked = True
+            Answering(Sub() wiz.cmdOverlapShape.PerformClick(), Output("kept"))
+            wiz.chkOverlaps.Checked = False
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Assert.Equal({100.0, 50.0}, Areas(Path.Combine(m_folder, "clean.shp")))
+        Assert.Equal({1.0}, Areas(Output("kept")))
+    End Sub
+
     ' A tolerance that is no number of 0 or more keeps the wizard from going on, in red.
     <Fact>
     Public Sub CleanPolygon_ANegativeTolerance_KeepsNextOff()

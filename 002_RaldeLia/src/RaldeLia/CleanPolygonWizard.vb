@@ -137,7 +137,7 @@ Public Class CleanPolygonWizard
             fullNameOverlapsOut = ""
         End If
 
-        If etShpOverlaps.classReplace Then
+        If bCheckOverlaps AndAlso etShpOverlaps.classReplace Then
             If Not ETGlobals.CanReplaceOutput(etShpOverlaps.locationPath, etShpOverlaps.baseName, etShpOverlaps.locationCategory) Then
                 Wizard1.labDescription.Text = "Error: runtime error. Please contact technical support. The "
                 Wizard1.labDescription.Text = Wizard1.labDescription.Text & etShpOverlaps.fullName & " exists inside the MXD."
@@ -185,6 +185,7 @@ Public Class CleanPolygonWizard
         eh.Top = Me.Top
         ' Modal, so the wizard closes only after the user dismisses the result.
         eh.ShowDialog()
+        eh.Dispose()
 
         Me.Close()
 
@@ -212,9 +213,9 @@ Public Class CleanPolygonWizard
         fuzzyTol = SystemFunctions.GetXYTol_IFC(pFeatParam)
         ' Assigning the text raises txtFuzzy_TextChanged, so FuzzyChange runs against the current
         ' page and can enable Next before an output is chosen. SetEnableState must stay after this
-        ' so it has the last word. The format keeps six decimals, so a tolerance of 0.00000012
-        ' shows as "0".
-        txtFuzzy.Text = fuzzyTol.ToString("0.######")
+        ' so it has the last word. The format keeps twenty decimals, so a tolerance of 0.00000012
+        ' shows as "0.00000012".
+        txtFuzzy.Text = fuzzyTol.ToString("0.####################")
 
         pGeoDs = pFeatParam
         pSR2 = pGeoDs.SpatialReference
@@ -282,7 +283,7 @@ Public Class CleanPolygonWizard
             pFeatParam = pFLay.FeatureClass
 
             e1 = SystemFunctions.GetXYTol_IFC(pFeatParam)
-            txtFuzzy.Text = e1.ToString("0.######")
+            txtFuzzy.Text = e1.ToString("0.####################")
         End If
 
         FuzzyChange()
