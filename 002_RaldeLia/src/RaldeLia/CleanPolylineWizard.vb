@@ -125,7 +125,7 @@ Public Class CleanPolylineWizard
 
 
         'If we are loading the output layer, we need to check it
-        If (CleanPolylineOverlapFullName.classReplace = True) Then
+        If (bCreateOverlaps = True AndAlso CleanPolylineOverlapFullName.classReplace = True) Then
             If (CheckDestinationFeatureClass(CleanPolylineOverlapFullName.locationPath, CleanPolylineOverlapFullName.baseName, CleanPolylineOverlapFullName.locationCategory) = False) Then
                 Wizard1.labDescription.Text = msgLayer + CleanPolylineOverlapFullName.fullName + msgInvalidPath
                 Wizard1.labDescription.ForeColor = Color.Red
@@ -183,6 +183,7 @@ Public Class CleanPolylineWizard
         oDesForm18a.Top = Me.Top
 
         Dim x18 As System.Windows.Forms.DialogResult = oDesForm18a.ShowDialog()
+        oDesForm18a.Dispose()
 
         'Clean up
         Me.Close()
@@ -212,9 +213,9 @@ Public Class CleanPolylineWizard
         v = getFeatureClassMeasure(pCleanPolylineFeatureClass)
 
         ' Setting Text raises TextChanged, so SetPage2Routine runs here before lblUnits is
-        ' updated. The format keeps at most three decimals and drops a leading zero: 0.25 shows as
-        ' ".25" and 1234.5678 as "1234.568".
-        Me.txtFuzzy.Text = v.ToString("########.###")
+        ' updated. The format keeps up to fifteen decimals and drops a leading zero: 0.25 shows as
+        ' ".25" and 0.00000012 as ".00000012".
+        Me.txtFuzzy.Text = v.ToString("########.###############")
 
         pGeoDataset = CType(pCleanPolylineFeatureClass, IGeoDataset)
         pSpatialRef = CType(pGeoDataset.SpatialReference, ISpatialReference2)
@@ -279,7 +280,7 @@ Public Class CleanPolylineWizard
             pCleanPolylineFeatureClass = pCleanPolylineFLayer.FeatureClass
             v = getFeatureClassMeasure(pCleanPolylineFeatureClass)
 
-            Me.txtFuzzy.Text = v.ToString("########.###")
+            Me.txtFuzzy.Text = v.ToString("########.###############")
         End If
 
         SetPage2Routine()
