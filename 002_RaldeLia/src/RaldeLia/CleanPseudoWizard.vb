@@ -190,8 +190,8 @@ Handles Wizard1.OnMoveNext
             TransferFields(i) = Me.lst2.Items.Item(i).ToString
         Next
         ' Create collections
-        Dim colFieldInfo As Object = CreateObject("System.Collections.ArrayList")
-        Dim colPairedFields As Object = CreateObject("System.Collections.ArrayList")
+        Dim colFieldInfo As Object = New System.Collections.Specialized.OrderedDictionary
+        Dim colPairedFields As Object = New System.Collections.Specialized.OrderedDictionary
 
         With pFlexGrid
             'create array of WizardFieldsNameType pairs
@@ -267,6 +267,7 @@ Handles Wizard1.OnMoveNext
         frmTd.Left = Me.Left
         frmTd.Top = Me.Top
         Dim dr As DialogResult = frmTd.ShowDialog
+        frmTd.Dispose()
 
         Me.Close()
 
