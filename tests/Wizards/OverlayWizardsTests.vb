@@ -82,7 +82,7 @@ Public Class OverlayWizardsTests
         Assert.Equal(100 + 50 + 50, Shapefile.ReadAllGeometries(output).Sum(Function(g) g.Area), 6)
     End Sub
 
-    ' A tolerance that is no number leaves Finish where it was and Next off.
+    ' A tolerance that is no number turns Next and Finish off.
     <Fact>
     Public Sub ClipErase_ToleranceNotANumber_TurnsNextOff()
         Using wiz = Open(Of ClipEraseWizard)()

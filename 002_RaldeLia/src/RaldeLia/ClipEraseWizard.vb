@@ -192,8 +192,8 @@ Public Class ClipEraseWizard
             Else
                 FinalProgress.ResultText.Text = sDescriptionError
             End If
+            UpdateMessages(cnLog("PDES1004"), sTitle)
         End If
-        UpdateMessages(cnLog("PDES1004"), sTitle)
 
         'Show the final progress Form
         FinalProgress.StartPosition = FormStartPosition.Manual
@@ -201,6 +201,7 @@ Public Class ClipEraseWizard
         FinalProgress.Left = Me.Left
         FinalProgress.Top = Me.Top
         Dim result As DialogResult = FinalProgress.ShowDialog
+        FinalProgress.Dispose()
 
         ' The wizard closes once the result dialog is dismissed, whatever button was used.
         Me.Close()
@@ -318,7 +319,7 @@ Public Class ClipEraseWizard
     End Sub
 
     ''' <summary>
-    ''' A failed check shows the message in red, disables Next and returns without changing Finish.
+    ''' A failed check shows the message in red, disables Next and Finish, and returns.
     ''' A passing check with a message shows it as a red warning but still lets the user go on.
     ''' Finish is enabled only when a second layer is selected.
     ''' </summary>
@@ -337,6 +338,7 @@ Public Class ClipEraseWizard
                 Me.Wizard1.labDescription.Text = s
                 Me.Wizard1.labDescription.ForeColor = Color.Red
                 Me.Wizard1.CurrentPage.NextEnabled = False
+                Me.Wizard1.CurrentPage.FinishEnabled = False
                 Exit Sub
             End If
         End If
