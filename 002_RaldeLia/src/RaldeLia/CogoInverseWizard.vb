@@ -166,6 +166,14 @@ Partial Public Class CogoInverseWizard
 
         Dim linearUnits As Integer
         Dim angularUnits As Integer
+        If Not IsNumeric(txtLinear.Text) Then
+            txtLinear.Focus()
+            Exit Sub
+        End If
+        If Not IsNumeric(txtAngular.Text) Then
+            txtAngular.Focus()
+            Exit Sub
+        End If
         linearUnits = CInt(txtLinear.Text)
         angularUnits = CInt(txtAngular.Text)
 
@@ -205,6 +213,7 @@ Partial Public Class CogoInverseWizard
         frmLinReport.Top = Me.Top
         ' ShowDialog blocks, so the wizard closes only after the report is dismissed.
         Dim oRes As System.Windows.Forms.DialogResult = frmLinReport.ShowDialog()
+        frmLinReport.Dispose()
         Me.Close()
 
         ' pMxDoc and pMap are not used after this point, so releasing them after Close is fine.
