@@ -87,6 +87,7 @@ Public Class ConnectPointsWizard
                 Wizard1.labDescription.Text = "Cannot replace " & SaveResults.fullName & ". Please select another output."
                 Wizard1.labDescription.ForeColor = System.Drawing.Color.Red
                 txtResult.Text = ""
+                CheckFinishEnabled()
                 Exit Sub
             End If
         End If
@@ -94,7 +95,9 @@ Public Class ConnectPointsWizard
         ' An empty cut-off box passes 0 to the tool. Any other text is converted with the current
         ' culture's number format.
         If txtCutOff.Text <> String.Empty Then
-            dCutOff = Convert.ToDouble(txtCutOff.Text)
+            If Not Double.TryParse(txtCutOff.Text, dCutOff) Then
+                dCutOff = 0
+            End If
         Else
             dCutOff = 0
         End If
@@ -127,6 +130,7 @@ Public Class ConnectPointsWizard
         frmResult.Left = Me.Left
         frmResult.Top = Me.Top
         frmResult.ShowDialog()
+        frmResult.Dispose()
         Close()
         ReleaseObject(pMxDoc)
         ReleaseObject(pMap)
