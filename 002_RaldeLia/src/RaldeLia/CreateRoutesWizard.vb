@@ -202,6 +202,7 @@ Public Class CreateRoutesWizard
         dialog2.Top = Me.Top
 
         Dim jj As System.Windows.Forms.DialogResult = dialog2.ShowDialog
+        dialog2.Dispose()
 
         ' The wizard closes only after the result dialog is dismissed.
         Me.Close()
@@ -327,7 +328,7 @@ Public Class CreateRoutesWizard
         If pSpatialReference Is Nothing Then
             '-- pulso el boton cancelar, dejamos los datos tal cual
             pSpatialReference = sRef
-            Call setOptionsUsingM()
+            Call setStatusNextButtons()
             Exit Sub
         End If
 
@@ -344,7 +345,7 @@ Public Class CreateRoutesWizard
             Me.labSRef.Text = pSpatialReference.Name
         End If
 
-        Call setOptionsUsingM()
+        Call setStatusNextButtons()
 
     End Sub
 #End Region
@@ -462,6 +463,10 @@ Public Class CreateRoutesWizard
 
     Private Sub cmbMTo_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmbMTo.SelectedIndexChanged
         Call setOptionsUsingM()
+    End Sub
+
+    Private Sub cmbIdField_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmbIdField.SelectedIndexChanged
+        Call setStatusNextButtons()
     End Sub
 
 End Class
