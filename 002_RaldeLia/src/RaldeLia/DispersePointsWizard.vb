@@ -120,10 +120,14 @@ Public Class DispersePointsWizard
             End If
         End If
 
-        ' The string-to-Double conversion relies on the KeyPress filter limiting what can be
-        ' typed, and on Finish being disabled while the box is empty; either way the distance is
-        ' in the layer's own units.
-        Dim Distance As Double = Me.txtTolerance.Text
+        ' Text that does not parse as a number stops the run before anything is computed; the
+        ' distance is in the layer's own units.
+        Dim Distance As Double
+        If Double.TryParse(Me.txtTolerance.Text, Distance) = False Then
+            Wizard1.labDescription.Text = "Invalid tolerance value !"
+            Wizard1.labDescription.ForeColor = System.Drawing.Color.Red
+            Exit Sub
+        End If
         Dim msgError As String = String.Empty
 
         arg = "PointDispersionOutput"
@@ -160,6 +164,7 @@ Public Class DispersePointsWizard
         frmMsg.Left = Me.Left
         frmMsg.Top = Me.Top
         frmMsg.ShowDialog()
+        frmMsg.Dispose()
 
         'Then make the wizard disappear
         Me.Close()
