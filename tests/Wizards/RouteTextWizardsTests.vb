@@ -166,6 +166,19 @@ Public Class RouteTextWizardsTests
         Next
     End Sub
 
+    ' The second page keeps Finish off until a field to dissolve by is chosen.
+    <Fact>
+    Public Sub DissolveEvents_NoFieldChosen_KeepsFinishOff()
+        Using wiz = Open(Of DissolveEventsWizard)(m_launcher.bndLinref)
+            wiz.cmbLay.SelectedItem = "events"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), Shp("dissolved"))
+            wiz.Wizard1.btnNext.PerformClick()
+            Assert.False(wiz.Wizard1.CurrentPage.FinishEnabled)
+            wiz.cmbIdField.SelectedItem = "TYPE"
+            Assert.True(wiz.Wizard1.CurrentPage.FinishEnabled)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub OverlayEvents_FromTheLauncher_WritesTheTableOfWhereBothTablesHaveEvents()
         Dim output = Shp("overlay")

@@ -189,6 +189,7 @@ Public Class DissolveEventsWizard
         frmResult.Top = Me.Top
         ' The wizard closes only after the modal summary is dismissed.
         Dim dr = frmResult.ShowDialog()
+        frmResult.Dispose()
         Me.Close()
 
         ' The map and document are released last, after every use of them.
@@ -255,9 +256,10 @@ Public Class DissolveEventsWizard
 
     Private Sub OnMovePage2()
 
-        ' With no field selected, only Next is disabled; Finish keeps its current state.
+        ' With no field selected, Next and Finish are disabled.
         If Me.cmbIdField.SelectedIndex < 0 Then
             Me.Wizard1.CurrentPage.NextEnabled = False
+            Me.Wizard1.CurrentPage.FinishEnabled = False
         Else
             Me.Wizard1.CurrentPage.FinishEnabled = True
         End If
