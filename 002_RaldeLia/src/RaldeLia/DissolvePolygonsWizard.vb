@@ -185,7 +185,7 @@ Public Class DissolvePolygonsWizard
             Dim aStats As Object = CreateObject("System.Collections.ArrayList")
 
             ' Each grid row pairs a field name (column 0) with its summary rule (column 1). Any
-            ' exception here is caught silently and the wizard stays open.
+            ' exception here is shown in a message and the wizard stays open.
             For i As Integer = 0 To pFlexGrid.RowCount - 1
 
                 Dim ftn As String = pFlexGrid.Rows(i).Cells(0).Value.ToString
@@ -241,12 +241,14 @@ Public Class DissolvePolygonsWizard
             ResultFRM.Top = Me.Top
             Dim rest As DialogResult
             rest = ResultFRM.ShowDialog()
+            ResultFRM.Dispose()
 
             ' The wizard closes only after the result dialog is dismissed.
             Me.Close()
             '--------------------------------------------------------------------------------
 
-        Catch
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, Me.Text)
 
         Finally
             ' This runs on every path, including the early Exit Sub above.
@@ -472,6 +474,9 @@ Public Class DissolvePolygonsWizard
                             Dim Field() As String = New String() {LabelManager.getLanguageLable(189749), LabelManager.getLanguageLable(189767)}
 
                             lstOptions.DataSource = Field
+
+                        Case Else
+                            Exit Sub
 
                     End Select
 
