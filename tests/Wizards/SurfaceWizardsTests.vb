@@ -143,6 +143,20 @@ Public Class SurfaceWizardsTests
         Assert.Equal(100 * Math.Sqrt(2), written.Sum(Function(f) CDbl(f.Attributes("ET_AREA3D"))), 6)
     End Sub
 
+    ' An output that exists, whose replacement the save dialog confirmed, is replaced by the triangles.
+    <Fact>
+    Public Sub ESRITINToPolygonZ_ConfirmedReplacement_ReplacesTheOutputThatExists()
+        Write("triangles", {Line(0, 0, 1, 1)})
+        Using wiz = Open(Of ESRITINToPolygonZWizard)(m_launcher.bndSurface)
+            wiz.cmbLay.SelectedItem = "terrain"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), Output("triangles"))
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.chkElevation.Checked = True
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Assert.Equal(2, Shapefile.ReadAllGeometries(Output("triangles")).Length)
+    End Sub
+
     <Fact>
     Public Sub FeaturesTo3D_FromTheLauncher_GivesTheLineTheHeightsOfThePointsSurface()
         Using wiz = Open(Of FeaturesTo3DWizard)(m_launcher.bndSurface)

@@ -94,10 +94,10 @@ Public Class ESRITINToPolygonZWizard
         Dim FileOutName As String
         ' ESRIOutGDBTIN is assigned in cmdResultShape_Click through prepareDesPathName.
         Dim outName As String = ESRIOutGDBTIN.FullName
-        ' When classReplace is True and a class with this base name already exists in the output
+        ' When classReplace is False and a class with this base name already exists in the output
         ' location, the run is refused and the path box is cleared, so Next stays off until a new
         ' output is chosen.
-        If ESRIOutGDBTIN.classReplace = True Then
+        If ESRIOutGDBTIN.classReplace = False Then
             If GPGeodatabase.isIn(ESRIOutGDBTIN.locationPath, ESRIOutGDBTIN.BaseName, ESRIOutGDBTIN.locationCategory) = True Then
                 Wizard1.labDescription.Text = "ArcGIS table named " + ESRIOutGDBTIN.FullName + " already exists. Select a different name"
                 Wizard1.labDescription.ForeColor = System.Drawing.Color.Red
@@ -124,8 +124,10 @@ Public Class ESRITINToPolygonZWizard
         adda = chkArea.Checked
         ' CType parses with the current culture, so the decimal separator follows the user's
         ' regional settings.
-        az = CType(txtAzimuth.Text, Double)
-        al = CType(txtAltitude.Text, Double)
+        If addh = True Then
+            az = CType(txtAzimuth.Text, Double)
+            al = CType(txtAltitude.Text, Double)
+        End If
 
         Dim b As Boolean
 
@@ -164,6 +166,7 @@ Public Class ESRITINToPolygonZWizard
         ' The report is modal, so the wizard closes and releases its map references only after the
         ' user dismisses it.
         Dim result1 As Windows.Forms.DialogResult = finrep1.ShowDialog()
+        finrep1.Dispose()
         Me.Close()
         releaseObject(pMxDocument)
         releaseObject(pMap)
@@ -227,8 +230,8 @@ Public Class ESRITINToPolygonZWizard
 #Region "Buttons settings"
     ''' <summary>
     ''' Finish needs a selected layer and at least one property. If hillshade is checked, it also
-    ''' needs non-empty azimuth and altitude text. Every checkbox and angle text change reruns this
-    ''' check.
+    ''' needs azimuth and altitude texts that are numbers. Every checkbox and angle text change
+    ''' reruns this check.
     ''' </summary>
     Private Sub ChangeStatus2()
         If cmbLay.SelectedIndex < 0 Then
@@ -241,7 +244,7 @@ Public Class ESRITINToPolygonZWizard
             Exit Sub
         End If
         If chkHill.Checked = True Then
-            If txtAzimuth.Text = String.Empty Or txtAltitude.Text = String.Empty Then
+            If Not IsNumeric(txtAzimuth.Text) Or Not IsNumeric(txtAltitude.Text) Then
                 Wizard1.CurrentPage.FinishEnabled = False
                 Exit Sub
             End If
