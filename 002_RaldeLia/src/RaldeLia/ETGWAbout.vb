@@ -132,6 +132,7 @@ Namespace RaldeLia
             End If
             ' The form is shown modally, so ArcMap waits until it is closed.
             myframe.ShowDialog()
+            myframe.Dispose()
         End Sub
 
 
