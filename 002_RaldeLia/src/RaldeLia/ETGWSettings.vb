@@ -74,6 +74,7 @@ Public NotInheritable Class ETGWSettings
         If Not sForm Is Nothing And Not sForm.IsDisposed Then
             Dim dr As DialogResult
             dr = sForm.ShowDialog()
+            sForm.Dispose()
         End If
     End Sub
 
