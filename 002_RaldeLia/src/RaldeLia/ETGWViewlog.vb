@@ -110,6 +110,7 @@ Public NotInheritable Class ETGWViewlog
         If Not viewLogForm Is Nothing And Not viewLogForm.IsDisposed Then
             ' ShowDialog is modal and blocks here until the log dialog closes.
             Dim result As DialogResult = viewLogForm.ShowDialog
+            viewLogForm.Dispose()
 
 
         End If
