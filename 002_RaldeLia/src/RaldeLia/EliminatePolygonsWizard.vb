@@ -219,6 +219,7 @@ Namespace RaldeLia
             ErrorFeedback.Left = Me.Left
             ErrorFeedback.Top = Me.Top
             Dim iresult2 As DialogResult = ErrorFeedback.ShowDialog
+            ErrorFeedback.Dispose()
             ' The wizard closes only after the feedback dialog is dismissed, and the document and
             ' map are released after that.
             Me.Close()
@@ -344,11 +345,13 @@ Namespace RaldeLia
             If gQueryDefinition Is Nothing Or ipLayerField = "" Then
                 Dim iresult As MsgBoxResult = MsgBox(pLanguage.getTranslationNoAutoSize(191254), MsgBoxStyle.OkOnly, pLanguage.getTranslationNoAutoSize(109593))    '"Select at least one polygon at your layer before starting."
                 Me.labSelected.Text = "0"
+                GP1LimitExitCols5()
                 Exit Sub
             End If
             If ipLayerField <> cmbLay.Text Then
                 Dim iresult As MsgBoxResult = MsgBox(pLanguage.getTranslationNoAutoSize(191289) & cmbLay.Text & pLanguage.getTranslationNoAutoSize(191316), MsgBoxStyle.OkOnly, pLanguage.getTranslationNoAutoSize(109593))
                 Me.labSelected.Text = "0"
+                GP1LimitExitCols5()
                 Exit Sub
             End If
 
@@ -464,6 +467,10 @@ Namespace RaldeLia
 
             ' Accepted ratios lie in [min, max). Anything outside is replaced by min × 1.2 and no
             ' selection is run, so the count from the previous run stays in labSelected.
+            If Not IsNumeric(Me.txtRatio.Text) Then
+                Me.txtRatio.Text = CStr(min_value * 1.2)
+                Exit Sub
+            End If
             If CDbl(Me.txtRatio.Text) >= max Then
                 Dim i As MsgBoxResult = MsgBox(pLanguage.getTranslationNoAutoSize(191485), MsgBoxStyle.OkOnly, pLanguage.getTranslationNoAutoSize(214))      'The ratio that you have informed is bigger than all polygons 
                 Me.txtRatio.Text = CStr(min_value * 1.2)
@@ -571,6 +578,10 @@ Namespace RaldeLia
 
         Private Sub opIdentify_Click(sender As Object, e As EventArgs) Handles opIdentify.Click
             cmbField.Visible = False
+        End Sub
+
+        Private Sub cmbField_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbField.SelectedIndexChanged
+            GP1LimitExitCols5b()
         End Sub
 
 #End Region
