@@ -202,7 +202,7 @@ Public Class ExportToGoogleWizard
 
     ''' <summary>
     ''' Collects the page 1 settings, hides the form, runs the export, shows the result form at the
-    ''' wizard's position, then closes. Exceptions end the handler without a message.
+    ''' wizard's position, then closes. Exceptions show a message and bring the wizard back.
     ''' </summary>
     Private Sub Wizard1_FinishClick() Handles Wizard1.FinishClick
         Dim pApp As IApplication = CType(gApp, IApplication)
@@ -272,6 +272,8 @@ Public Class ExportToGoogleWizard
             Me.Close()
             Return
         Catch ex As Exception
+            ShowMessage(LocalStrings.GetText(109519) + ex.Message, Me.Text, True)
+            If Not Me.IsDisposed Then Me.Show()
             Return
         Finally
             'Dispose
@@ -364,6 +366,7 @@ Public Class ExportToGoogleWizard
         Dim theDir As String
         Dim sTime As Double = DateAndTime.Timer
         theDir = String.Empty
+        Dim cWriter As XmlTextWriter = Nothing
 
         Try
             Dim sTime2 As Double
@@ -413,7 +416,7 @@ Public Class ExportToGoogleWizard
                 .Animation = esriProgressAnimationTypes.esriProgressSpiral
             End With
 
-            Dim cWriter As XmlTextWriter = New XmlTextWriter(sOutputFile, System.Text.Encoding.UTF8)
+            cWriter = New XmlTextWriter(sOutputFile, System.Text.Encoding.UTF8)
             cWriter.Formatting = Formatting.Indented
 
 
@@ -652,7 +655,11 @@ Public Class ExportToGoogleWizard
             LaunchKMLMaker = False
         Finally
             ' This also runs after success, so the dialog is hidden on every exit.
-            cProgressDialog.HideDialog()
+            If cProgressDialog IsNot Nothing Then cProgressDialog.HideDialog()
+            If cWriter IsNot Nothing Then cWriter.Close()
+            If theDir <> String.Empty AndAlso My.Computer.FileSystem.DirectoryExists(theDir) Then
+                My.Computer.FileSystem.DeleteDirectory(theDir, FileIO.DeleteDirectoryOption.DeleteAllContents)
+            End If
         End Try
 
     End Function
@@ -962,7 +969,7 @@ Public Class ExportToGoogleWizard
                 result = style + LocalStrings.GetText(41477) + ccValue
 
             ElseIf sRenderType = LocalStrings.GetText(42644) Then
-                If Row.Value(fieldIndex) Is Nothing Then
+                If Row.Value(fieldIndex) Is Nothing OrElse IsDBNull(Row.Value(fieldIndex)) Then
                     Return String.Empty
                 End If
 
@@ -995,7 +1002,7 @@ Public Class ExportToGoogleWizard
 
                         If bFinalDecision Then
                             'Normalized by a field
-                            If Row.Value(fieldIndex2) Is Nothing Then
+                            If Row.Value(fieldIndex2) Is Nothing OrElse IsDBNull(Row.Value(fieldIndex2)) Then
                                 Return String.Empty
                             End If
                             sum = CDbl(Row.Value(fieldIndex2))
@@ -1006,7 +1013,7 @@ Public Class ExportToGoogleWizard
                             ' to a class whose bounds contain 0.25.
                             ratio = sValue / sum
 
-                            If minc = 0 Then
+                            If minc = 1 Then
                                 If ratio <= maxc Then
                                     ccValue = aKey
                                     result = style + LocalStrings.GetText(41477) + ccValue
@@ -1097,8 +1104,8 @@ Public Class ExportToGoogleWizard
     End Function
 
     ''' <summary>
-    ''' Returns a cursor over the features sorted on the single field fClause. Only the
-    ''' GetText(143678) option sorts the selection set; every other option sorts the table filtered
+    ''' Returns a cursor over the features sorted on the single field fClause. The GetText(143678)
+    ''' and GetText(143685) options sort the selection set; every other option sorts the table filtered
     ''' by qf. Returns Nothing after a message on error.
     ''' </summary>
     Private Function GetFeatures(ByVal pFClass As IFeatureClass, ByVal fClause As String, ByVal sortOrder As Integer, ByVal selectionType As String, ByVal pSelection As ISelectionSet, ByVal qf As IQueryFilter) As IFeatureCursor
@@ -1111,7 +1118,7 @@ Public Class ExportToGoogleWizard
 
             With tableSort
 
-                If selectionType = LocalStrings.GetText(143678) Then
+                If selectionType = LocalStrings.GetText(143678) Or selectionType = LocalStrings.GetText(143685) Then
                     .SelectionSet = pSelection
                 Else
                     .Table = pTable
@@ -1196,7 +1203,7 @@ Public Class ExportToGoogleWizard
                         pFlexGrid.Rows(i).Cells(10).Value = 0.8
                     End If
                 Else
-                    pFlexGrid.Rows(i).Cells(2).Value = 0.8
+                    pFlexGrid.Rows(i).Cells(10).Value = 0.8
                 End If
             Next
 
@@ -1263,7 +1270,7 @@ Public Class ExportToGoogleWizard
 
                 'Handle Z fields dropdown
                 If Not (objKMLLayer.hasZ) Then arrZfrom.Remove(LocalStrings.GetText(43099))
-                If objKMLLayer.numFields.Count < 1 Then arrZfrom.Remove(LocalStrings.GetText(7853))
+                If objKMLLayer.numFields.Count < 1 Then arrZfrom.Remove(LocalStrings.GetText(43085))
                 ' Layers without Z values lose GetText(43099) from the sources above.
                 lstOptions.DataSource = arrZfrom
 
@@ -1569,8 +1576,8 @@ Public Class ExportToGoogleWizard
     ''' <summary>
     ''' Writes one GetText(46871) element per layer, plus one nested element per class for
     ''' non-simple renderers, and the features through WriteFeature. The caller's closing of
-    ''' Document and root relies on every element opened here being closed. Any exception ends the
-    ''' layer silently.
+    ''' Document and root relies on every element opened here being closed. Any exception is passed
+    ''' on to the caller.
     ''' </summary>
     Private Sub GenerateKML(ByRef objKMLLayer As KMLLayer, ByRef pFeatCursor As IFeatureCursor, ByVal nFeatures As Integer, ByRef cWriter As XmlTextWriter, _
                                 ByVal nPrec As Integer, ByVal dZConstant As Double, ByVal sAltitudeMode As String, ByVal sExtrude As String, _
@@ -1623,6 +1630,10 @@ Public Class ExportToGoogleWizard
                 Else
                     'One folder per class
                     sStyleName = GetField(oFeat, objKMLLayer.layerName, objKMLLayer.styleDictionary)
+                    If sStyleName = String.Empty Then
+                        oFeat = pFeatCursor.NextFeature()
+                        Continue Do
+                    End If
                     ' The part after the GetText(41477) separator is the class key. A new folder
                     ' starts whenever it differs from the previous feature's key, so one folder
                     ' per class needs the cursor sorted by class.
@@ -1661,13 +1672,14 @@ Public Class ExportToGoogleWizard
 
             pStepPro.Hide()
 
-            ' This closes the last class element; the next line closes the layer element.
-            If sRenderType <> LocalStrings.GetText(42655) Then
+            ' This closes the last class element, if one was opened; the next line closes the layer element.
+            If sRenderType <> LocalStrings.GetText(42655) AndAlso sLastFolder <> String.Empty Then
                 cWriter.WriteEndElement()
             End If
             cWriter.WriteEndElement()
 
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
