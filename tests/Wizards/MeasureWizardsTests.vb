@@ -267,6 +267,18 @@ Public Class MeasureWizardsTests
         End Using
     End Sub
 
+    ' Reaching the distance page checks its distance too: the box's first text, 0, keeps Finish off.
+    <Fact>
+    Public Sub FeatureDistance_DistancePageReached_KeepsFinishOffForItsFirstDistance()
+        Using wiz = Open(Of FeatureDistanceWizard)(m_launcher.bndBasic)
+            wiz.cmbLay.SelectedItem = "stops"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), Path.Combine(m_folder, "n.shp"))
+            wiz.Wizard1.btnNext.PerformClick()
+            Assert.Equal("0", wiz.txtInterval.Text)
+            Assert.False(wiz.Wizard1.CurrentPage.FinishEnabled)
+        End Using
+    End Sub
+
     ' The station distance is a share of each line's length. The wizard's defaults (1, tolerance 0): the
     ' two ends of the line of 30. 0.25: 0, 7.5, 15, 22.5 and the end, once. 0.3 with tolerance 4: 0, 9,
     ' 18, 27, the end 3 further snapped away.

@@ -88,7 +88,7 @@ Public Class FeatureDistanceWizard
 #End Region
 #Region "OnMoveNext Event Procudeure"
     ''' <summary>
-    ''' The Finish state is re-evaluated only when moving on from page two.
+    ''' The Finish state is re-evaluated when page two is reached (the page the event passes).
     ''' </summary>
     Private Sub Wizard1_OnMoveNext(ByVal currentPage As NorlaTro.WizardPage) Handles Wizard1.OnMoveNext
 
@@ -156,6 +156,7 @@ Public Class FeatureDistanceWizard
         d1.Left = Me.Left
         d1.Top = Me.Top
         d1.ShowDialog()
+        d1.Dispose()
         Me.Close()
         'release the objects to free memory space
         Dim pObj As Object = pDoc
@@ -265,7 +266,7 @@ Public Class FeatureDistanceWizard
             Exit Sub
         End If
         Dim val As Double
-        val = Convert.ToDouble(Me.txtInterval.Text)
+        If Not Double.TryParse(Me.txtInterval.Text, val) Then val = 0
         If val = 0 Then
             Me.Wizard1.CurrentPage.FinishEnabled = False
             Exit Sub
