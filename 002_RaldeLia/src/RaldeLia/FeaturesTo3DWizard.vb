@@ -147,6 +147,7 @@ Public Class FeaturesTo3DWizard
 
                 Wizard1.labDescription.ForeColor = Color.Red
                 Me.txtResult.Text = ""
+                Call setbtnEnabled()
                 Exit Sub
             End If
         End If
@@ -193,6 +194,7 @@ Public Class FeaturesTo3DWizard
         Dim drv As System.Windows.Forms.DialogResult
         ' The wizard closes after this dialog returns, whether the run succeeded or failed.
         drv = _frmMsg.ShowDialog()
+        _frmMsg.Dispose()
 
         'Call Close ActiveWizard
         Me.Close()
@@ -273,6 +275,11 @@ Public Class FeaturesTo3DWizard
         ' enable/disable buttons
         Call setbtnEnabled()
 
+    End Sub
+
+    Private Sub cmbLay1_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmbLay1.SelectedIndexChanged
+        ' enable/disable buttons
+        Call setbtnEnabled()
     End Sub
 End Class
 End Namespace
