@@ -194,6 +194,7 @@ Public Class FeaturesToEHPolygonsWizard
                 Wizard1.SetHelpTitle(GetString(110463) & pSaveTb.FullName & GetString(110498))
                 Wizard1.SetHelpForeColor(Color.Red)
                 txtResult.Text = ""
+                FinishButt()
                 Exit Sub
             End If
         End If
@@ -245,6 +246,7 @@ Public Class FeaturesToEHPolygonsWizard
         frmP.Left = Me.Left
         frmP.Top = Me.Top
         Dim result As DialogResult = frmP.ShowDialog()
+        frmP.Dispose()
 
         Me.Close()
 
