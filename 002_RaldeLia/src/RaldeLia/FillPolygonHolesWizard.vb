@@ -156,6 +156,7 @@ Public Class FillPolygonHolesWizard
         etfrm.Left = Me.Left
         etfrm.Top = Me.Top
         Dim drt = etfrm.ShowDialog()
+        etfrm.Dispose()
 
         ' The wizard closes only after the result dialog is dismissed; the map objects are
         ' released after that.
