@@ -138,10 +138,11 @@ Public Class FlipPolylinesWizard
         Else
             If pstr3 = String.Empty Then
                 pFrmTbl.gde.Text = "There are no segments to flip." + vbNewLine
+                WriteLogLine("NO LINES NEED TO BE FLIPPED" & vbTab, pagetitle, True)
             Else
                 pFrmTbl.gde.Text = pstr3
+                WriteLogLine(pstr3 & vbTab, pagetitle, True)
             End If
-            WriteLogLine("NO LINES NEED TO BE FLIPPED" & vbTab, pagetitle, True)
             WriteLogLine(String.Empty, "", False)
         End If
         '
@@ -152,6 +153,7 @@ Public Class FlipPolylinesWizard
         Dim dlgresult As System.Windows.Forms.DialogResult
         ' ShowDialog blocks, so the wizard closes only after the summary is dismissed.
         dlgresult = pFrmTbl.ShowDialog()
+        pFrmTbl.Dispose()
         Me.Close()
         ReleaseComObject(pMxDoc)
         ReleaseComObject(pMap)
