@@ -143,6 +143,7 @@ Public Class GeneralizePolygonsWizard
         Ffrm.Top = Me.Top
 
         Dim rs As DialogResult = Ffrm.ShowDialog()
+        Ffrm.Dispose()
 
         ' The wizard closes after the result dialog is dismissed, whatever the outcome.
         Me.Close()
@@ -218,7 +219,8 @@ Public Class GeneralizePolygonsWizard
             Me.Wizard1.CurrentPage.FinishEnabled = False
             Return
         End If
-        If Convert.ToDouble(txtTolerance.Text) = 0 Then
+        Dim tolerance As Double
+        If Not Double.TryParse(txtTolerance.Text, tolerance) OrElse tolerance = 0 Then
             Me.Wizard1.CurrentPage.FinishEnabled = False
         Else
             Me.Wizard1.CurrentPage.FinishEnabled = True
