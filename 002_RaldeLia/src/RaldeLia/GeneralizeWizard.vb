@@ -146,6 +146,7 @@ Public Class GeneralizeWizard
         dlg.Top = Me.Top
         Dim result As Windows.Forms.DialogResult
         result = dlg.ShowDialog()
+        dlg.Dispose()
         Me.Close()
 
         ReleaseComObj(pMxDoc)
@@ -171,8 +172,10 @@ Public Class GeneralizeWizard
         Dim pSelectionSet As ESRI.ArcGIS.Geodatabase.ISelectionSet
         pSelectionSet = pFeatSel.SelectionSet
 
-        ' Disabling the box does not clear Checked, and cmdOK_Click reads Checked directly.
+        ' Disabling the box does not clear Checked, and cmdOK_Click reads Checked directly, so a
+        ' disabled box is unchecked.
         chkSel.Enabled = pSelectionSet.Count > 0
+        If Not chkSel.Enabled Then chkSel.Checked = False
 
         labS1.Visible = True
 
@@ -242,9 +245,9 @@ Public Class GeneralizeWizard
             Exit Sub
         End If
         Dim dblTolerance As Double
-        ' Zero or text that does not parse keeps Finish off. Any other parsed value, a negative
-        ' one included, turns Finish on and replaces any red message with the page help.
-        If Not Double.TryParse(txtTolerance.Text, dblTolerance) OrElse dblTolerance = 0 Then
+        ' Zero, a negative value or text that does not parse keeps Finish off. Any other parsed
+        ' value turns Finish on and replaces any red message with the page help.
+        If Not Double.TryParse(txtTolerance.Text, dblTolerance) OrElse dblTolerance <= 0 Then
             Wizard1.CurrentPage.FinishEnabled = False
         Else
             Wizard1.labDescription.Text = Wizard1.CurrentPage.HelpText
