@@ -236,6 +236,23 @@ Public Class RouteTextWizardsTests
         Assert.Equal("generated", CType(ESRI.ArcGIS.Framework.AppRef.Running.Document, ESRI.ArcGIS.ArcMapUI.IMxDocument).FocusMap.Layer(0).Name)
     End Sub
 
+    ' With the attributes box checked, Finish writes the table's columns as fields of the shapes.
+    <Fact>
+    Public Sub Generate_WithAttributes_WritesTheColumnsAsFields()
+        Dim source = Path.Combine(m_folder, "table.txt")
+        File.WriteAllLines(source, {"ID;X;Y;NAME", "1;0;0;north", "2;5;5;south"})
+        Dim output = Shp("joined")
+        Using wiz = Open(Of GenerateWizard)(m_launcher.bndInout)
+            AnsweringOpen(Sub() wiz.cmdSource.PerformClick(), source)
+            wiz.cmbType.SelectedIndex = 0
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), output)
+            wiz.Wizard1.btnNext.PerformClick()
+            GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(wiz.chkAtt, {EventArgs.Empty})
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Assert.Equal({"north", "south"}, Shapefile.ReadAllFeatures(output).Select(Function(f) CStr(f.Attributes("NAME"))))
+    End Sub
+
     <Fact>
     Public Sub Ungenerate_FromTheLauncher_WritesTheLayersCoordinatesTabSeparated()
         Dim output = Path.Combine(m_folder, "coords.txt")

@@ -115,7 +115,7 @@ Public Class GenerateWizard
         sEdEx = SniffDelimiter(txtSource.Text)
 
         bOpenF = chkAtt.Checked
-        pTable = CreateObject("ADODB.Recordset")
+        pTable = CreateObject("Scripting.Dictionary")
         If bOpenF Then
             bOpenF = tabulateTable(pTable)
             If bOpenF Then
@@ -154,6 +154,7 @@ Public Class GenerateWizard
         Dim dr As System.Windows.Forms.DialogResult
 
         dr = pAct.ShowDialog()
+        pAct.Dispose()
         Me.Close()
 
         Utilities.ReleaseObject(CObj(pMxDoc))
@@ -246,6 +247,8 @@ Public Class GenerateWizard
             xInt = e.ColumnIndex
             yInt = e.RowIndex
 
+            sCellContent = String.Empty
+            sOptionSelected = String.Empty
             If Me.pFlexGrid.Item(0, yInt).Value IsNot Nothing Then
                 sCellContent = Me.pFlexGrid.Item(0, yInt).Value.ToString
             End If
@@ -445,6 +448,7 @@ Public Class GenerateWizard
         Dim dr As System.Windows.Forms.DialogResult
 
         dr = fVisual.ShowDialog()
+        fVisual.Dispose()
 
     End Sub
 
@@ -479,6 +483,7 @@ Public Class GenerateWizard
                     myline = objReader.ReadLine()
                     Li = Li + 1
                 End While
+                objReader.Close()
             Else
                 content = MsgBox(My.Resources.resPreviewFile, MsgBoxStyle.OkOnly)
                 ReadFileT = ""
@@ -553,9 +558,10 @@ Public Class GenerateWizard
 
                 If Len(myline) = 0 Then
                     'Ensures no blank lines are selected as the first line for column definitions.
-                    While Len(myline) = 0 Or Not objReader.EndOfStream
+                    While Len(myline) = 0 And Not objReader.EndOfStream
                         myline = objReader.ReadLine()
                         If objReader.EndOfStream Then
+                            objReader.Close()
                             Return My.Resources.resNoText
                         End If
                     End While
@@ -577,9 +583,9 @@ Public Class GenerateWizard
 
                     If iFields = 0 And iValues = 0 And iNum = 0 Then
                     Else
-                        ' When the locale decimal separator is ";", the semicolon counts are
-                        ' dropped, so such a line can only vote comma or tab.
-                        If Utilities.DecimalSeparator() = ";" Then iFields = 0
+                        ' When the locale decimal separator is "," and the line has semicolons,
+                        ' the comma counts are dropped, so such a line can only vote semicolon or tab.
+                        If Utilities.DecimalSeparator() = "," And iFields > 0 Then iValues = 0
 
                         ' A tie between ";" and "," goes on to the comma/tab test, and a tie with
                         ' tab counts as a tab vote.
@@ -599,6 +605,7 @@ Public Class GenerateWizard
                     myline = objReader.ReadLine
                     i += 1
                 End While
+                objReader.Close()
 
                 If iRepeatS > iTyS Then
                     If iRepeatS > iRepeatA Then
@@ -634,16 +641,18 @@ Public Class GenerateWizard
                 myline = objReader.ReadLine()
 
                 If Len(myline) = 0 Then
-                    While Len(myline) = 0 Or Not objReader.EndOfStream
+                    While Len(myline) = 0 And Not objReader.EndOfStream
                         myline = objReader.ReadLine()
                     End While
 
                     If Len(myline) = 0 Then
+                        objReader.Close()
                         Return String.Empty
                     End If
                 End If
 
                 sSecondLine = objReader.ReadLine()
+                objReader.Close()
                 myline = Utilities.RemoveSpaces(myline)
                 sSecondLine = Utilities.RemoveSpaces(sSecondLine)
                 Return myline
@@ -788,7 +797,7 @@ Public Class GenerateWizard
                     If dNewDict.ContainsKey(sNameFinal) Then
                         iTime = 1
                         While dNewDict.ContainsKey(sNameFinal) And iTime <= 98
-                            sNameFinal = Strings.Left(sNameFir, 8) & iTime
+                            sNameFinal = Replace(Strings.Left(sNameFir, 8), "-", "_") & iTime
                             iTime = iTime + 1
                         End While
                     End If
@@ -818,7 +827,7 @@ Public Class GenerateWizard
                         iTime = 1
 
                         While dNewDict.ContainsKey(sNameFinal) And iTime <= 98
-                            sNameFinal = sNameFir & iTime
+                            sNameFinal = Replace(sNameFir, "-", "_") & iTime
                             iTime = iTime + 1
                         End While
 
