@@ -163,6 +163,7 @@ Public Class ImportFromGoogleWizard
             lafrmSummary.Left = Me.Left
             lafrmSummary.Top = Me.Top
             lafrmSummary.ShowDialog()
+            lafrmSummary.Dispose()
             Me.Close()
 
         Catch ex As Exception
@@ -320,6 +321,7 @@ Public Class ImportFromGoogleWizard
                     lzBadFileName = lzBadFileEnum.Next
 
                 End While
+                lzZip.CloseArchive()
 
             Else
                 lzFileList.Add(piFilePath)
@@ -489,6 +491,7 @@ Public Class ImportFromGoogleWizard
 
 
         ' Cancelling stops only this level's loop. A nested folder has its own dialog and tracker.
+        Try
         For lzpI = 0 To piXnf.ChildNodes.Count - 1
             If lzContinue = False Then Exit For
 
@@ -504,7 +507,8 @@ Public Class ImportFromGoogleWizard
 
                 Case "Schema"
                     ' Schemas are keyed "#" plus id, or "#" plus name when there is no id,
-                    ' matching the "#id" form of schemaUrl. A second schema with the same key
+                    ' matching the "#id" form of schemaUrl; a schema with a parent is also keyed "#"
+                    ' plus name, the name of its elements. A second schema with the same key
                     ' makes Add throw, which ends the import with failure.
                     lzFcName = laXn.Attributes("name").Value
                     lzCompleName = String.Empty
@@ -537,6 +541,7 @@ Public Class ImportFromGoogleWizard
                     Else
                         lzCompleName = "#" & lzCompleName
                         laNetDic.Add(lzCompleName, laStyleDic)
+                        If Not laXn.Attributes.GetNamedItem("parent") Is Nothing Then laNetDic("#" & lzFcName) = laStyleDic
                         Continue For
                     End If
 
@@ -653,6 +658,8 @@ Public Class ImportFromGoogleWizard
                                         If laNodeList.Count > 0 Then
                                             lamDic = dGetValues(laNodeList)
                                         End If
+                                    Else
+                                        lzFcName = String.Empty
                                     End If
 
                                 Else
@@ -683,7 +690,7 @@ Public Class ImportFromGoogleWizard
                                                     If larykplit(0) = laNametxt Then
                                                         laHydnDicBuffer = laHydnDic(laKpass)
 
-                                                        lzIdentical = deIdenticalLists(laHydnDicBuffer, laPropTypeDic)
+                                                        lzIdentical = deIdenticalLists(laHydnDicBuffer, laPropTypeDic) AndAlso deIdenticalLists(laPropTypeDic, laHydnDicBuffer)
                                                         If lzIdentical Then
                                                             lzFcName = laKpass
                                                             Exit For
@@ -795,8 +802,10 @@ Public Class ImportFromGoogleWizard
 
         Next
 
-        lzFdlg.HideDialog()
-        ComRelease(lzFdlg)
+        Finally
+            lzFdlg.HideDialog()
+            ComRelease(lzFdlg)
+        End Try
         Return True
     End Function
 
@@ -845,9 +854,7 @@ Public Class ImportFromGoogleWizard
 
                 ' Tuples with fewer than two numeric values are skipped.
                 If UBound(lagecoord) > 0 Then
-                    If IsNumeric(lagecoord(0)) And IsNumeric(lagecoord(1)) Then
-                        laFCoord = CDbl(lagecoord(0))
-                        laSCoord = CDbl(lagecoord(1))
+                    If Double.TryParse(lagecoord(0), System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, laFCoord) And Double.TryParse(lagecoord(1), System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, laSCoord) Then
                         laValidCoord = True
                     Else
                         laValidCoord = False
@@ -860,8 +867,7 @@ Public Class ImportFromGoogleWizard
 
                 ' Z is read only when there are exactly three values, so "x,y,z,extra" gets Z = 0.
                 If UBound(lagecoord) = 2 Then
-                    If IsNumeric(lagecoord(2)) Then
-                        laTCoord = CDbl(lagecoord(2))
+                    If Double.TryParse(lagecoord(2), System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, laTCoord) Then
                     Else
                         laTCoord = 0
                     End If
@@ -1004,8 +1010,8 @@ Public Class ImportFromGoogleWizard
         laNS.AddNamespace("kml", lzNamespace)
 
         laNod = New Generic.Dictionary(Of String, String)
-        ' Expects laNetDic to hold "#" plus the element name, which is the key used for a schema
-        ' stored without an id.
+        ' Expects laNetDic to hold "#" plus the element name, the key of a schema stored without an
+        ' id and also of a schema that defines an element (one with a parent).
         Dim lzSchemaKey As String = "#" & piXCurrentNode.Name
         laDic = laNetDic(lzSchemaKey)
         For Each lzProperty As String In laDic.Keys
@@ -1319,6 +1325,7 @@ Public Class ImportFromGoogleWizard
 
                 If piFieldType = "string" Or piFieldType = "wstring" Then
                     .Type_2 = esriFieldType.esriFieldTypeString
+                    .Length_2 = piPrecision
                     .DefaultValue_2 = piStringValue
 
                 ElseIf piFieldType = "double" Or piFieldType = "float" Then
@@ -1339,6 +1346,7 @@ Public Class ImportFromGoogleWizard
                 Else
 
                     .Type_2 = esriFieldType.esriFieldTypeString
+                    .Length_2 = piPrecision
                     .DefaultValue_2 = piStringValue
                 End If
             End With
@@ -1490,19 +1498,19 @@ Public Class ImportFromGoogleWizard
                         If laField.Type < esriFieldType.esriFieldTypeString Then
                             ' The esriFieldType values below esriFieldTypeString are the numeric
                             ' types, and a non-numeric text is stored as 0.
-                            If IsNumeric(Trim(laKey)) = False Then laKey = "0"
+                            If Not Double.TryParse(laKey, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, Nothing) Then laKey = "0"
 
                         End If
 
                         If laField.Type = esriFieldType.esriFieldTypeInteger Then
                             ' CLng rounds, e.g. "12.7" is stored as 13.
-                            laBufferFeature.Value(laIndex) = CLng(laKey)
+                            laBufferFeature.Value(laIndex) = CLng(Double.Parse(laKey, System.Globalization.CultureInfo.InvariantCulture))
 
                         ElseIf laField.Type = esriFieldType.esriFieldTypeSmallInteger Then
-                            laBufferFeature.Value(laIndex) = CInt(laKey)
+                            laBufferFeature.Value(laIndex) = CInt(Double.Parse(laKey, System.Globalization.CultureInfo.InvariantCulture))
 
                         ElseIf laField.Type = esriFieldType.esriFieldTypeDouble Or laField.Type = esriFieldType.esriFieldTypeSingle Then
-                            laBufferFeature.Value(laIndex) = CDbl(laKey)
+                            laBufferFeature.Value(laIndex) = Double.Parse(laKey, System.Globalization.CultureInfo.InvariantCulture)
                         Else
                             laBufferFeature.Value(laIndex) = laKey
 
