@@ -52,7 +52,7 @@ Public Class LORBEVANAggregatePolygons
 
     Private ReadOnly Property HelpFile As String Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.HelpFile
         Get
-            Return My.Application.Info.DirectoryPath & "Aggregate Polygons.html"
+            Return System.IO.Path.Combine(My.Application.Info.DirectoryPath, "Aggregate Polygons.html")
         End Get
     End Property
 
@@ -276,7 +276,7 @@ Public Class LORBEVANAggregatePolygons
             ' first.
             tool = New etgw_100_92.ETGW_CoreClass
             Dim wfc As IFeatureClass = Nothing
-            ' From here on, m_pParameters holds the run's values, not the cached definitions.
+            ' Until the run ends, m_pParameters holds the run's values, not the cached definitions.
             m_pParameters = paramvalues
             Dim pParam As IGPParameter = m_pParameters.Element(0)
             m_val = pParam.Value
@@ -341,6 +341,9 @@ Public Class LORBEVANAggregatePolygons
         Catch
             message.AddError(2, "Exception: " & Err.Description)
 
+        Finally
+            ' The run's values are dropped so the next validate rebuilds the definitions.
+            m_pParameters = Nothing
         End Try
     End Sub
 End Class
