@@ -14,8 +14,7 @@ Public Class LORBEVANAnalyzeTIN
     ''' </summary>
     Private ipGPValue As ESRI.ArcGIS.Geodatabase.IGPValue
     ''' <summary>
-    ''' Holds the parameter definitions cached by Validate. Execute replaces it with the runtime
-    ''' parameter values.
+    ''' Holds the parameter definitions cached by Validate.
     ''' </summary>
     Private ipArrayPV As ESRI.ArcGIS.esriSystem.IArray
     Private ipGPUtilities As ESRI.ArcGIS.Geoprocessing.GPUtilities = New ESRI.ArcGIS.Geoprocessing.GPUtilities
@@ -375,7 +374,7 @@ Public Class LORBEVANAnalyzeTIN
         Try
             ipLORBEVANCore = New etgw_100_92.ETGW_Core
             'Get the values from the paramater array
-            ipArrayPV = paramvalues
+            Dim ipArrayPV As ESRI.ArcGIS.esriSystem.IArray = paramvalues
             'input name
             ipParam = ipArrayPV.Element(0)
             ipGPValue = ipParam.Value
@@ -400,6 +399,7 @@ Public Class LORBEVANAnalyzeTIN
                     ipGPUtilities.Delete(ipGPValue)
                 Else
                     message.AddError(2, pFldName & ObfusString.CreateString(68634))
+                    Exit Sub
                 End If
             End If
             '-----------------------------------------------------------------------------
