@@ -325,7 +325,7 @@ Public Class LORBEVANBuildPolygons
 
         Try
             Engine = New etgw_100_92.ETGW_CoreClass
-            pGPParams = paramvalues
+            Dim pGPParams As IArray = paramvalues
 
             Dim param As IGPParameter = pGPParams.Element(0)
             value = param.Value
@@ -353,6 +353,7 @@ Public Class LORBEVANBuildPolygons
 
                 Else
                     message.AddError(2, strOUTFeatureClassName & GWTexts(68634))
+                    Exit Sub
 
                 End If
             End If
