@@ -342,7 +342,7 @@ NextParam:
             pETGW_Core = New etgw_100_92.ETGW_Core
 
 
-            pGPparameterArr = paramvalues
+            Dim pGPparameterArr As IArray = paramvalues
             'Assign the Input Feature Class
             gpParam = CType(pGPparameterArr.Element(0), IGPParameter)
             pGPval = gpParam.Value
@@ -370,6 +370,7 @@ NextParam:
                     m_gpUtilities.Delete(pGPval)
                 Else
                     message.AddError(2, pOut_Workspace & ET._ETBM.ET_RM_DeleteFirst)
+                    Exit Sub
                 End If
             End If
 
