@@ -167,6 +167,9 @@ Public Class LORBEVANCleanGaps
 							If _sPath.Contains(ET_ResourceManager.GetString("ET_Suff_FldSep")) Then
 								_sPath = NorlaTroProOptions.cSuffix(_sPath)
 								msg = m_pDataLayer.SetAsText(_sPath)
+								If msg IsNot Nothing AndAlso msg.IsError Then
+									m_outputMsgs.ReplaceError(errorcounter, 2, msg.Description)
+								End If
 							End If
 						End If
 
@@ -266,7 +269,7 @@ Public Class LORBEVANCleanGaps
 
 			' Get the parameter values
 
-			m_paramvalues = paramvalues
+			Dim m_paramvalues As IArray = paramvalues
 
 			' [in] input feature Layer 
 			Dim parameter As IGPParameter = m_paramvalues.Element(0)
@@ -300,6 +303,7 @@ Public Class LORBEVANCleanGaps
 					m_pUtils.Delete(m_pDataLayer)
 				Else
 					message.AddError(2, _name & ET_ResourceManager.GetString("GPMSG_Err01_Overwrite"))
+					Return
 				End If
 			End If
 
