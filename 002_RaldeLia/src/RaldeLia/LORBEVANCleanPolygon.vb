@@ -290,9 +290,8 @@ Namespace RaldeLia
             Dim Tol As Double
             Try
                 m_pCore = New ETGW_Core
-                ' Validate also uses m_paramvalues as its template, so after this it holds these
-                ' run values.
-                m_paramvalues = paramvalues
+                ' A local: the field of this name keeps the definitions that Validate caches.
+                Dim m_paramvalues As IArray = paramvalues
                 Dim pParam As IGPParameter
                 pParam = m_paramvalues.Element(0)
                 m_pGPValue = pParam.Value
@@ -318,6 +317,7 @@ Namespace RaldeLia
                         m_pGPUtilities.Delete(m_pGPValue)
                     Else
                         message.AddError(2, OutFeatureClass & ET_Arabic.LoadResString(68634))
+                        Return
                     End If
                 End If
                 'tolerance
@@ -346,6 +346,7 @@ Namespace RaldeLia
                         m_pGPUtilities.Delete(m_pGPValue)
                     Else
                         message.AddError(2, OutHoles & ET_Arabic.LoadResString(68634))
+                        Return
                     End If
                 End If
                 ' Whitespace alone counts as no holes output, so bMulit is True only for a real
