@@ -180,8 +180,7 @@ Public Class LORBEVANCleanPolyline : Implements IGPFunction
 
         Try
 
-            ' Built lazily on first validation. Execute replaces it with the live parameter
-            ' values.
+            ' Built lazily on first validation.
             If inputParameters Is Nothing Then inputParameters = IGPFunction_ParameterInfo
             returnErrorArray = GPUtilities.InternalValidate(inputParameters, _
                                                  paramvalues, _
@@ -402,7 +401,7 @@ Public Class LORBEVANCleanPolyline : Implements IGPFunction
         Try
             ' A fresh core object is made for each run.
             GeoETTools = New etgw_100_92.ETGW_CoreClass
-            inputParameters = paramvalues
+            Dim inputParameters As IArray = paramvalues
 
             Dim gpParameter As IGPParameter
 
@@ -431,6 +430,7 @@ Public Class LORBEVANCleanPolyline : Implements IGPFunction
                     GPUtilities.Delete(pVariableValue)
                 Else
                     message.AddError(2, outputLayer & LORBEVANMessages(46))
+                    Exit Sub
                 End If
             End If
 
@@ -455,6 +455,7 @@ Public Class LORBEVANCleanPolyline : Implements IGPFunction
                     GPUtilities.Delete(pVariableValue)
                 Else
                     message.AddError(2, Err_Layer & LORBEVANMessages(46))
+                    Exit Sub
                 End If
             End If
 
