@@ -263,8 +263,7 @@ Public Class LORBEVANCleanPseudo
                             ElseIf (LFileName = "SourceVPFFieldNames") Then
                                 LNewOof = ETGW_Utilities.SetVPFFieldType(LcloneNewOofFields)
                             Else
-                                Messages.ReplaceError(i, 2, inputParam.DisplayName + " does not exist. No field names update.")
-                                Exit For
+                                LNewOof = Nothing
                             End If
 
                             If (Not LNewOof Is Nothing) Then
@@ -326,7 +325,7 @@ Public Class LORBEVANCleanPseudo
 
         Try
             VelriVan = New etgw_100_92.ETGW_CoreClass
-            infoarray = paramvalues
+            Dim infoarray As IArray = paramvalues
 
             'Get the first layer
             lyrParam = infoarray.Element(0)
@@ -360,6 +359,7 @@ Public Class LORBEVANCleanPseudo
                     m_GPUtilities.Delete(eValue)
                 Else
                     message.AddError(2, OutputName + " exists. Unable to overwrite.")
+                    Exit Sub
                 End If
             End If
 
