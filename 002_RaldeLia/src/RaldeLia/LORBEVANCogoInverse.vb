@@ -383,7 +383,7 @@ Public Class LORBEVANCogoInverse
         Try
 
             pfuncs = New etgw_100_92.ETGW_Core
-            pParameters = paramvalues
+            Dim pParameters As IArray = paramvalues
             Dim pParam0 As IGPParameter = CType(pParameters.Element(0), IGPParameter)
             pGPVar = pParam0.Value
             ' Values can arrive as variables, for example from a model. They must be unpacked to
@@ -413,6 +413,7 @@ Public Class LORBEVANCogoInverse
                     CType(pGPUtilities, IGPUtilities).Delete(pGPVar)
                 Else
                     message.AddError(2, t2_outputfclass + " : already exists")
+                    Exit Sub
                 End If
             End If
             Dim pParam2 As IGPParameter = CType(pParameters.Element(2), IGPParameter)
