@@ -292,9 +292,9 @@ Public Class LORBEVANConnectPoints
         Dim pFC As ESRI.ArcGIS.Geodatabase.IFeatureClass = Nothing
         Try
             etgw = New etgw_100_92.ETGW_CoreClass
-            ' From here the field holds the values of this run, in the same order as the parameter
-            ' info.
-            m_siParameterInfo = paramvalues
+            ' The values of this run, in the same order as the parameter info. A local: the field
+            ' of this name keeps the definitions that Validate caches.
+            Dim m_siParameterInfo As ESRI.ArcGIS.esriSystem.IArray = paramvalues
             Dim gpParam As ESRI.ArcGIS.Geoprocessing.IGPParameter
 
             gpParam = CType(m_siParameterInfo.Element(0), ESRI.ArcGIS.Geoprocessing.IGPParameter)
@@ -326,6 +326,7 @@ Public Class LORBEVANConnectPoints
                     m_ipGPUtilities.Delete(m_ipData)
                 Else
                     message.AddError(2, pOutput & TextResources.GetText(68634)) 'Overwriting is not allowed, Output xxx already exists!
+                    Exit Sub
                 End If
             End If
 
