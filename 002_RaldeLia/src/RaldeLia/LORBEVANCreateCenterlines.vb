@@ -419,6 +419,7 @@ Namespace RaldeLia
             pGPUtilities.Delete(inValue)
           Else
             message.AddError(2, inputLanelineFCName & ResourceManager.GetString("datasetexists_not_overwriting"))
+            Exit Sub
           End If
         End If
 
@@ -463,6 +464,9 @@ Namespace RaldeLia
         ' Any exception during execution is reported as a tool error rather than thrown to the
         ' framework.
         message.AddError(2, ResourceManager.GetString("LORBEVAN_tool_execute_exception") & ex.Message)
+      Finally
+        ' The run's values are dropped, so the next Validate builds the definitions again.
+        Me.paramvalues = Nothing
       End Try
     End Sub
 
