@@ -248,7 +248,7 @@ Public Class LORBEVANDensify
             FCore = New ETGW_Core
             ' Execute works on the values passed at run time, not on the definitions cached by
             ' Validate.
-            m_paramvalues = paramvalues
+            Dim m_paramvalues As IArray = paramvalues
             Dim gpParam As IGPParameter
             Dim GPParamValue As IGPValue
             Dim GPVariable As IGPVariable
@@ -279,6 +279,7 @@ Public Class LORBEVANDensify
                     m_pGPUtils.Delete(GPParamValue)
                 Else
                     message.AddError(2, FClassOut & CommonMessage3)
+                    Exit Sub
                 End If
             End If
 
