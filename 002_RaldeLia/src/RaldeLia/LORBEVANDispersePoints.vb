@@ -173,8 +173,7 @@ Public Class LORBEVANDispersePoints
         Try
             'The  variable used to initialize the parameter info
             If pParamArray Is Nothing Then
-                ' Parameter info is built once and then reused. Execute replaces it with the
-                ' actual values.
+                ' Parameter info is built once and then reused.
                 pParamArray = ParameterInfo
             End If
 
@@ -241,15 +240,15 @@ Public Class LORBEVANDispersePoints
                     Dim pFields As ESRI.ArcGIS.Geodatabase.IFields = Nothing
                     Dim pInFields As ESRI.ArcGIS.Geodatabase.IFields
 
-                    ' The name taken from the output path must be exactly "Points" or
-                    ' "MultiPoints". Each picks its own field list builder, and any other name is
-                    ' reported as an error on this parameter.
-                    If sName = "Points" Then
+                    ' The input geometry type must be point or multipoint. Each picks its own
+                    ' field list builder, and any other type is reported as an error on this
+                    ' parameter.
+                    If pDEFC.ShapeType = esriGeometryType.esriGeometryPoint Then
 
                         pInFields = pNewFieldsEdit
                         pFields = LORBEVANTools.CreateGPDispersePointsFieldList(pInFields)
 
-                    ElseIf sName = "MultiPoints" Then
+                    ElseIf pDEFC.ShapeType = esriGeometryType.esriGeometryMultipoint Then
 
                         pInFields = pNewFieldsEdit
                         pFields = LORBEVANTools.CreateGPDispersePointsFieldList2(pInFields)
@@ -338,10 +337,8 @@ Public Class LORBEVANDispersePoints
             ' run first.
             pCore = New etgw_100_92.ETGW_Core
 
-            'Make a copy of all the values to the paramArray (this is used internally by revalidate)
-            'We don't allow any other tools to be executed in this dialog so there is not risk
-            'of any other tools updating the values under the hood.
-            pParamArray = paramvalues
+            ' A local: the field of this name keeps the definitions that Validate caches.
+            Dim pParamArray As ESRI.ArcGIS.esriSystem.IArray = paramvalues
             'Make string variables for each parameter
             ' It's always a good idea to put your params in meaningful variables
 
@@ -374,6 +371,7 @@ Public Class LORBEVANDispersePoints
                     pGPUtilities.Delete(pInputLayer)
                 Else
                     message.AddError(2, sOutputFeatureClass & ": Output Feature class already exists and Overwrite option is not enabled.")
+                    Return
                 End If
             End If
             'Get Parameter
