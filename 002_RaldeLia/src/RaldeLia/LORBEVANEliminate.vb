@@ -433,7 +433,7 @@ Namespace RaldeLia
             Dim pParameter As IGPParameter
             Try
                 p_pETGW_Core = New ETGW_Core
-                p_pParamArray = paramvalues
+                Dim p_pParamArray As IArray = paramvalues
                 'in
                 pParameter = p_pParamArray.Element(0)
                 pParam = pParameter.Value
@@ -455,6 +455,11 @@ Namespace RaldeLia
                 End If
                 Dim strOut As String
                 strOut = pParam.GetAsText
+                If strOut.Contains(ET_Language.ReadLangString(41678)) Then
+                    strOut = LORBEVAN_Tools.ET_ResolvePath(strOut)
+                    Dim pGPMessageOut As IGPMessage
+                    pGPMessageOut = pParam.SetAsText(strOut)
+                End If
                 Dim psettings As IGeoProcessorSettings
                 psettings = envMgr
                 ' An existing output is deleted before elimination runs when overwrite is on, so a
