@@ -323,7 +323,7 @@ Public Class LORBEVANErase
 
             m_pWizardTool = New etgw_100_92.ETGW_Core
 
-            m_pArguments = paramvalues
+            Dim m_pArguments As IArray = paramvalues
             Dim pParam As IGPParameter
 
             '***getting inFeat
@@ -357,6 +357,7 @@ Public Class LORBEVANErase
                     m_pGPUtilities.[Delete](m_pGPValue)
                 Else
                     message.AddError(2, pOutName & " already exists. Unable to continue.")
+                    Exit Sub
                 End If
             End If
 
