@@ -50,7 +50,7 @@ Public Class LORBEVANEsriTINToPolygonZ
     'with the Help Context property
     ReadOnly Property HelpFile() As String Implements IGPFunction.HelpFile
         Get
-            Return My.Application.Info.DirectoryPath + "VelriVan.chm"
+            Return System.IO.Path.Combine(My.Application.Info.DirectoryPath, "VelriVan.chm")
         End Get
     End Property
 
@@ -368,9 +368,6 @@ Public Class LORBEVANEsriTINToPolygonZ
             m_Core = New ETGW_Core
 
             'READ Input Parameter Values
-            m_paramInfo = paramvalues
-            ' From here on, m_paramInfo holds the runtime values instead of the parameter
-            ' definitions built in ParameterInfo.
             pParam = paramvalues.Element(0)
 
             m_Value = pParam.Value
@@ -406,6 +403,7 @@ Public Class LORBEVANEsriTINToPolygonZ
                     m_GPUtils.Delete(m_Value)
                 Else
                     message.AddError(2, Out_FeatCl & " already exists. Please delete existing dataset first ")
+                    Exit Sub
                 End If
             End If
 
