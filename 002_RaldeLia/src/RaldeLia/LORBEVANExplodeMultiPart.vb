@@ -182,10 +182,10 @@ Namespace RaldeLia
                                         Dim pFlds As IFieldsEdit = pClone.Clone
                                         Dim pEditflds As IFields = Nothing
 
-                                        ' Only these two names pick a field builder. Any other
-                                        ' name puts an error on the output parameter and returns
+                                        ' Only these two postfixes pick a field builder. Any other
+                                        ' postfix puts an error on the output parameter and returns
                                         ' at once, so later parameters are not checked.
-                                        Select Case sFileName
+                                        Select Case System.IO.Path.GetExtension(sFileName).TrimStart("."c).ToLowerInvariant()
                                             Case "txt"
                                                 pEditflds = ET.General.CreateCustomFields(pFlds)
                                             Case "dbf"
@@ -244,7 +244,7 @@ Namespace RaldeLia
                 ' The core object is created here as well, so Execute does not depend on
                 ' IsLicensed having run on this instance.
                 ETGWCore = New etgw_100_92.ETGW_Core
-                pParameters = paramvalues
+                Dim pParameters As IArray = paramvalues
                 Dim pParam As IGPParameter
                 pParam = pParameters.Element(0)
                 pInputValue = pParam.Value
@@ -276,6 +276,7 @@ Namespace RaldeLia
                         pGpUtilities.Delete(pInputValue)
                     Else
                         message.AddError(2, sOutputFC & RM.GetString("GPFUNCTION_AlreadyExists"))
+                        Return
                     End If
                 End If
 
