@@ -641,9 +641,9 @@ Implements ESRI.ArcGIS.Geoprocessing.IGPFunction
         Dim pInFeatureClass As IFeatureClass = Nothing
         Try
             pCore = New ETGW_Core
-            ' From here on, paramArray holds this run's values, and every read below goes through
-            ' it.
-            [paramArray] = paramvalues
+            ' paramArray holds this run's values, and every read below goes through it. A local:
+            ' the field of this name keeps the definitions that Validate caches.
+            Dim [paramArray] As IArray = paramvalues
             'Parameter 0 - Input layer
             Dim pGPParam As IGPParameter = [paramArray].Element(0)
             pIGPValue = pGPParam.Value
@@ -675,6 +675,7 @@ Implements ESRI.ArcGIS.Geoprocessing.IGPFunction
                     gpUtil.Delete(pIGPValue)
                 Else
                     message.AddError(2, pIGPString & " already exists.")
+                    Exit Sub
                 End If
             End If
 
@@ -896,8 +897,10 @@ Implements ESRI.ArcGIS.Geoprocessing.IGPFunction
             ' With no spatial reference, or with an unknown coordinate system, the run ends here
             ' before any file is created, since no conversion to geographic coordinates can be set
             ' up.
-            If pInSpRef Is Nothing Then Exit Sub
-            If TypeOf (pInSpRef) Is IUnknownCoordinateSystem Then Exit Sub
+            If pInSpRef Is Nothing OrElse TypeOf (pInSpRef) Is IUnknownCoordinateSystem Then
+                message.AddError(2, "Input has no spatial reference or an unknown coordinate system.")
+                Exit Sub
+            End If
             ' An input already in 4326 needs no transformation. transDirection is set only when a
             ' transformation is looked up; the other branches leave it at its LayerProps default.
             If pInSpRef.FactoryCode = pOutSpRef.FactoryCode Then
@@ -1013,8 +1016,11 @@ Implements ESRI.ArcGIS.Geoprocessing.IGPFunction
     'Writes the features to a kml file; for kmz output the kml file is written to a temp folder and zipped into the output file
     Private Function KmlFeatureWriter(ByRef pInFC As IFeatureClass, ByVal sOutFile As String, ByRef XmlParams As ES.ET_ArcMapGlobalFunctions.LayerProps, ByVal nDecimal As Integer) As Boolean
         ' Any exception inside returns False, and Execute turns that into an error message.
+        Dim sOutTemp As String = String.Empty
+        Dim xmlFeatWrite As XmlTextWriter = Nothing
+        Dim oProgDlg As IProgressDialog2 = Nothing
+        Dim pFeatCur As IFeatureCursor = Nothing
         Try
-            Dim sOutTemp As String = String.Empty
             Dim sKmlFile As String
             Dim sExt As String = UCase(Right(sOutFile, 3))
             'Create temp out folder and kmlFile if output is kmz
@@ -1053,7 +1059,6 @@ Implements ESRI.ArcGIS.Geoprocessing.IGPFunction
             Dim pCancelTracker As ITrackCancel = New CancelTracker
             pCancelTracker.CheckTime = 10
             Dim oProgDlgFact As IProgressDialogFactory = New ProgressDialogFactoryClass
-            Dim oProgDlg As IProgressDialog2
             oProgDlg = oProgDlgFact.Create(pCancelTracker, 0)
             Dim sTitle As String = "Converting to KML file"
             With oProgDlg
@@ -1066,7 +1071,7 @@ Implements ESRI.ArcGIS.Geoprocessing.IGPFunction
             Dim bContinue As Boolean = True
 
             ' Create xml doc with root, Document, Style, and Folder elements, the folder having feature and schema elements
-            Dim xmlFeatWrite As New XmlTextWriter(sKmlFile, Encoding.UTF8)
+            xmlFeatWrite = New XmlTextWriter(sKmlFile, Encoding.UTF8)
             xmlFeatWrite.Formatting = Formatting.Indented
             xmlFeatWrite.WriteStartDocument()
             xmlFeatWrite.WriteStartElement("kml")
@@ -1114,7 +1119,6 @@ Implements ESRI.ArcGIS.Geoprocessing.IGPFunction
             End If
 
             Dim pFeatCtr As Integer = 0
-            Dim pFeatCur As IFeatureCursor = Nothing
             ' Obtain the cursor and loop through all the features of the feature class
             pFeatCur = pInFC.Search(Nothing, False)
 
@@ -1153,6 +1157,8 @@ Implements ESRI.ArcGIS.Geoprocessing.IGPFunction
                 pFeature = pFeatCur.NextFeature
                 pFeatCtr = pFeatCtr + 1
             End While
+            ComObjects.Release(pFeatCur)
+            pFeatCur = Nothing
             xmlFeatWrite.WriteEndElement() 'end folder
             xmlFeatWrite.WriteEndElement() 'end document
             xmlFeatWrite.Flush()
@@ -1173,6 +1179,12 @@ Implements ESRI.ArcGIS.Geoprocessing.IGPFunction
             oProgDlg.HideDialog()
             Return True
         Catch
+            If xmlFeatWrite IsNot Nothing Then xmlFeatWrite.Close()
+            If pFeatCur IsNot Nothing Then ComObjects.Release(pFeatCur)
+            If oProgDlg IsNot Nothing Then oProgDlg.HideDialog()
+            If sOutTemp <> String.Empty AndAlso My.Computer.FileSystem.DirectoryExists(sOutTemp) Then
+                My.Computer.FileSystem.DeleteDirectory(sOutTemp, FileIO.DeleteDirectoryOption.DeleteAllContents)
+            End If
             Return False
         End Try
     End Function

@@ -231,6 +231,16 @@ Public Class MiscToolTests
         Next
     End Sub
 
+    ' A layer without a coordinate system cannot be put into degrees: the run says so and writes nothing.
+    <Fact>
+    Public Sub ExportToGoogleEarth_LayerWithoutCoordinateSystem_ReportsAnErrorAndWritesNothing()
+        Dim input = MakeShapefile("wells", Pt(10.5, 45.25))
+        Dim output = Path.Combine(Folder, "wells.kml")
+
+        Assert.Single(Errors(Run(New RaldeLia.LORBEVANExportToGoogleEarth, {input, output, Nothing, "NAME"}).Execute))
+        Assert.False(File.Exists(output))
+    End Sub
+
     <Fact>
     Public Sub ReleaseLicense_FailsAsThereIsNoLicence()
         Dim result = Run(New RaldeLia.LORBEVANReleaseLicense, {})
