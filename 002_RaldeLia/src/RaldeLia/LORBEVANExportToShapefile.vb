@@ -246,7 +246,7 @@ Public Class LORBEVANExportToShapefile
         Try
             pETCore = New etgw_100_92.ETGW_Core
 
-            pGPParameters = paramvalues
+            Dim pGPParameters As IArray = paramvalues
             Dim pParamVal As IGPParameter = pGPParameters.Element(0)
             m_pInval = pParamVal.Value
             ' In a model the value may be a variable, so it is unpacked to the underlying value
