@@ -270,7 +270,7 @@ Public Class LORBEVANFeaturesToCircles
         Try
             etEngine = New etgw_100_92.ETGW_CoreClass
 
-            paraArray = paramvalues
+            Dim paraArray As IArray = paramvalues
             Dim ipgpval As IGPParameter = paraArray.Element(0)
             m_value = (ipgpval).Value
             ' check if its a Variable, then Unpack it to get the path value
@@ -293,6 +293,7 @@ Public Class LORBEVANFeaturesToCircles
                     geoUtils.Delete(m_value)
                 Else
                     message.AddError(2, p_outLayer & GP_FileExists_RM)
+                    Exit Sub
                 End If
             End If
 
