@@ -247,9 +247,8 @@ Public Class LORBEVANFeaturesToConvexPolygons
         Dim pInFC As IFeatureClass = Nothing
         Try
             pETGWCore = New ETGW_Core
-            ' The cached parameter array is replaced with the runtime values, so the indexes below
-            ' refer to the supplied parameters.
-            pParamarray = paramvalues
+            ' A local: the field of this name keeps the definitions that Validate caches.
+            Dim pParamarray As IArray = paramvalues
 
             'Determine input feature class    
             Dim pParam As IGPParameter = pParamarray.Element(0)
@@ -281,6 +280,7 @@ Public Class LORBEVANFeaturesToConvexPolygons
                     Call pGPUtils.Delete(pInputVariable)
                 Else
                     message.AddError(2, pOutFCName & et_resources11.LORBEVANMergeDuplicateRecords_05)
+                    Exit Sub
                 End If
             End If
             Dim pOutputPath As String = String.Empty
