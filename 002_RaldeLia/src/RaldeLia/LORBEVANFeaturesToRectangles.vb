@@ -294,8 +294,7 @@ Public Class LORBEVANFeaturesToRectangles
         Dim stg As String
         Try
             pTransEnt = New etgw_100_92.ETGW_CoreClass
-            m_pa = paramvalues
-            ipu = CType(m_pa.Element(0), IGPParameter)
+            ipu = CType(paramvalues.Element(0), IGPParameter)
             m_v = ipu.Value
             toa = TryCast(m_v, IGPVariable)
             ' A model variable wraps the real value, so it is unpacked before the layer is
@@ -306,7 +305,7 @@ Public Class LORBEVANFeaturesToRectangles
             ' Fills both the feature class and any query filter held by the layer; only the class
             ' is passed to the core.
             m_gpu.DecodeFeatureLayer(m_v, nty, ntx)
-            ipu = CType(m_pa.Element(1), IGPParameter)
+            ipu = CType(paramvalues.Element(1), IGPParameter)
             m_v = ipu.Value
             tob = TryCast(m_v, IGPVariable)
             ' Unpacked for the same reason as the input, so GetAsText returns the output path.
@@ -325,9 +324,10 @@ Public Class LORBEVANFeaturesToRectangles
                     m_gpu.Delete(m_v)
                 Else
                     message.AddError(2, siv & ModETGlobals.pStrToOutput0124)
+                    Exit Sub
                 End If
             End If
-            ipu = CType(m_pa.Element(2), IGPParameter)
+            ipu = CType(paramvalues.Element(2), IGPParameter)
             m_v = ipu.Value
             toc = TryCast(m_v, IGPVariable)
             ' Unpacked so the option text, not the variable, is compared below.
