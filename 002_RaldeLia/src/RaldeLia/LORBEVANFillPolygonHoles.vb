@@ -43,7 +43,7 @@ Public Class LORBEVANFillPolygonHoles
     End Property
     Private ReadOnly Property IGPFunction_HelpFile() As String Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.HelpFile
         Get
-            Return My.Application.Info.DirectoryPath & "VelriVan.chm"
+            Return System.IO.Path.Combine(My.Application.Info.DirectoryPath, "VelriVan.chm")
         End Get
     End Property
     Private ReadOnly Property IGPFunction_MetadataFile() As String Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.MetadataFile
@@ -220,8 +220,8 @@ Public Class LORBEVANFillPolygonHoles
         Try
             pETWLZ = New etgw_100_92.ETGW_CoreClass
             Dim arealimit As Double
-            ' From here the field holds the runtime values rather than the parameter definitions.
-            pEnumEnvvar = paramvalues
+            ' A local: the field of this name keeps the definitions that Validate caches.
+            Dim pEnumEnvvar As IArray = paramvalues
             'Featureclass
             Dim pParam As IGPParameter
             pParam = pEnumEnvvar.Element(0)
@@ -251,6 +251,7 @@ Public Class LORBEVANFillPolygonHoles
                     pGPUtil.Delete(source2)
                 Else
                     message.AddError(2, pgpstring + " already exists. Operation failed. (Aynı isimde bir dosya olmaması gerekiyor.)")
+                    Return
                 End If
             End If
             pParam = pEnumEnvvar.Element(2)
