@@ -263,7 +263,7 @@ Public Class LORBEVANGeneralize
             ' A new core instance is created per run, so Execute does not rely on IsLicensed
             ' having created one.
             et_core = New etgw_100_92.ETGW_CoreClass
-            pParamsArr = paramvalues
+            Dim pParamsArr As IArray = paramvalues
 
             'in_features
             Dim param As ESRI.ArcGIS.Geoprocessing.IGPParameter = pParamsArr.Element(0)
@@ -292,6 +292,7 @@ Public Class LORBEVANGeneralize
                     gpUtilities.Delete(pArgValue)
                 Else
                     message.AddError(2, pCatPath & (" exists.Overwriting existing file is not permitted.")) 'Do not localize
+                    Return
                 End If
             End If
 
