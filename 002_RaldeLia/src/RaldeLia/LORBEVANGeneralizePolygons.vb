@@ -17,7 +17,7 @@ Namespace RaldeLia
 #Region "Class Variables"
         ''' <summary>
         ''' m_value is scratch for whichever parameter is being handled. m_paramvalues holds the
-        ''' definitions in Validate and the incoming values in Execute.
+        ''' definitions that Validate caches; Execute reads a local of the same name.
         ''' </summary>
         Private m_value As IGPValue
         Private m_paramvalues As IArray
@@ -281,7 +281,7 @@ FunctionNameContinue:
             Dim outFC As IFeatureClass = Nothing
             Try
                 GPSDE = New ETGW_CoreClass
-                m_paramvalues = paramvalues
+                Dim m_paramvalues As IArray = paramvalues
                 ' Holds the value of the current parameter 
                 ' Get the input polygon
                 Dim ipvd As IGPParameter = CType(m_paramvalues.Element(0), IGPParameter)
@@ -320,6 +320,7 @@ FunctionNameContinue:
                         m_gpUtilities.Delete(m_value)
                     Else
                         message.AddError(2, FCName & Translate(68634))
+                        Exit Sub
                     End If
                 End If
 
