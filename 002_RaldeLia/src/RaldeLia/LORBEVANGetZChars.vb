@@ -382,9 +382,8 @@ Public Class LORBEVANGetZChars
     Dim pFeatClass As IFeatureClass = Nothing
     Try
       m_ETGW_Core = New ETGW_Core
-      ' From here on, m_ParameterInfo holds the runtime values rather than the parameter
-      ' definitions.
-      m_ParameterInfo = paramvalues
+      ' A local: the field of this name keeps the definitions that Validate caches.
+      Dim m_ParameterInfo As IArray = paramvalues
       Dim outFC1 As IFeatureClass
       Dim pGPParam As IGPParameter = m_ParameterInfo.Element(0)
       m_Parameters = pGPParam.Value
@@ -412,6 +411,7 @@ Public Class LORBEVANGetZChars
           m_GPUtilities.Delete(m_Parameters)
         Else
           message.AddError(2, pFullPath & Common.StringTable.GetText(68634))
+          Return
         End If
       End If
       pGPParam = m_ParameterInfo.Element(2)
