@@ -147,8 +147,7 @@ Public Class LORBEVANImportFromGoogle
         Dim errMsg As String = ""
         Try
 
-            ' This is filled lazily from ParameterInfo. Execute later replaces it with the actual
-            ' parameter array, so any Validate call after that reads that array instead.
+            ' This is filled lazily from ParameterInfo.
             If m_paramvalues Is Nothing Then m_paramvalues = IGPFunction_ParameterInfo
             ' The standard checks run first. The checks below then replace or add to their
             ' messages, and message i belongs to parameter i.
@@ -185,7 +184,7 @@ Public Class LORBEVANImportFromGoogle
                             Exit Select
 
                         Case 1
-                            If Not m_LORBEVANUtilities.Exists(m_value) = True Then pMsgs.AddError(2, pGPParam.Name & " does not exist.")
+                            If Not m_LORBEVANUtilities.Exists(m_value) = True Then pMsgs.ReplaceError(i, 2, pGPParam.Name & " does not exist.")
                             Dim pGXDataset As IDataElement = m_value
                             Dim sPath As String = pGXDataset.CatalogPath
                             If m_value.DataType.Name = "File Geodatabase Workspace" Then
@@ -199,11 +198,11 @@ Public Class LORBEVANImportFromGoogle
                                         Dim wherefrom As String = "PGDB_OR_SDE"
                                         Exit Select
                                     Case Else
-                                        pMsgs.AddError(2, pGPParam.Name & " is not a shapefile based workspace.")
+                                        pMsgs.ReplaceError(i, 2, pGPParam.Name & " is not a shapefile based workspace.")
                                         Exit Select
                                 End Select
                             Else
-                                pMsgs.AddError(2, pGPParam.Name & " is not a shapefile based workspace.")
+                                pMsgs.ReplaceError(i, 2, pGPParam.Name & " is not a shapefile based workspace.")
                             End If
 
                             ' Any message for this parameter whose text contains "Partial" is
@@ -233,7 +232,7 @@ Public Class LORBEVANImportFromGoogle
 
         Try
             fIGW = New ImportFromGoogleWizard
-            m_paramvalues = paramvalues
+            Dim m_paramvalues As ESRI.ArcGIS.esriSystem.IArray = paramvalues
 
             Dim pGPParam As ESRI.ArcGIS.Geoprocessing.IGPParameter = m_paramvalues.Element(0)
 
