@@ -206,8 +206,6 @@ FinExch:
         Try
 
             ET = New ETGW_Core
-            ' The stored parameters are replaced with this run's parameters.
-            m_paramvalues = paramvalues
 
             ' *** Input layer 0 ***
 #Region "Get Input Layer to IFeatureClass"
@@ -244,6 +242,7 @@ FinExch:
                     pGPUtil.Delete(m_Value)
                 Else
                     message.AddError(2, OutputTableName & Enc_String(68634))
+                    Exit Sub
                 End If
             End If
 
