@@ -362,7 +362,7 @@ Public Class LORBEVANLinesFromPointDirDist
             pCore = New ETGW_CoreClass
 
             'store paramvalues
-            pParameterInfo = paramvalues
+            Dim pParameterInfo As IArray = paramvalues
 
             'Input Point Feature Class
             Dim ppParam As IGPParameter = pParameterInfo.Element(0)
@@ -395,6 +395,7 @@ Public Class LORBEVANLinesFromPointDirDist
                     pGeoProcessorHelper.Delete(pGPValue)
                 Else
                     message.AddError(2, pStrOut & " : Απαγορεύεται η αντικατάσταση")
+                    Exit Try
                 End If
             End If
 
