@@ -24,8 +24,7 @@ Public Class LORBEVANMeasurePoints
     Private pOut As IGPValue
 
     ''' <summary>
-    ''' Filled from ParameterInfo on the first Validate if still Nothing. Execute replaces it with
-    ''' the runtime values array.
+    ''' Filled from ParameterInfo on the first Validate if still Nothing. Execute leaves it as it is.
     ''' </summary>
     Private pArguments As IArray
 
@@ -482,7 +481,7 @@ Public Class LORBEVANMeasurePoints
 
 
             'Get parameters
-            pArguments = paramvalues
+            Dim pArguments As IArray = paramvalues
 
             Dim TmpFC As IFeatureClass = Nothing
 
@@ -517,6 +516,7 @@ Public Class LORBEVANMeasurePoints
                     pGPUtilities.Delete(pOut)
                 Else
                     message.AddError(2, Out_FC & chr(32) & chr(208) & chr(180) & chr(208) & chr(190) & chr(208) & chr(187) & chr(208) & chr(182) & chr(208) & chr(181) & chr(208) & chr(189) & chr(32) & chr(209) & chr(131) & chr(208) & chr(190) & chr(208) & chr(180) & chr(208) & chr(184) & chr(208) & chr(189) & chr(208) & chr(181) & chr(209) & chr(129) & chr(209) & chr(130) & chr(209) & chr(140) & chr(32) & chr(209) & chr(129) & chr(32) & chr(208) & chr(190) & chr(208) & chr(177) & chr(209) & chr(139) & chr(209) & chr(135) & chr(208) & chr(189) & chr(209) & chr(139) & chr(188) & chr(32) & chr(208) & chr(184) & chr(208) & chr(188) & chr(208) & chr(181) & chr(208) & chr(189) & chr(208) & chr(181) & chr(208) & chr(188) & "!")
+                    Return
                 End If
             End If
 
