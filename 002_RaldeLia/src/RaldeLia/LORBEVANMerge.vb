@@ -47,7 +47,7 @@ Public Class LORBEVANMerge
     End Property
     Private ReadOnly Property IGPFunction_HelpFile() As String Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.HelpFile
         Get
-            Return My.Application.Info.DirectoryPath & "Help\Help.chm"
+            Return System.IO.Path.Combine(My.Application.Info.DirectoryPath, "Help\Help.chm")
 
         End Get
     End Property
@@ -317,8 +317,9 @@ Public Class LORBEVANMerge
             Dim pfClass1 As IFeatureClass = Nothing
             Dim pFClass2 As IFeatureClass = Nothing
 
-            ' At run time the array passed in replaces any template stored during validation.
-            m_pParamvalues = paramvalues
+            ' At run time the array passed in is read here; the definitions stored during
+            ' validation are kept.
+            Dim m_pParamvalues As IArray = paramvalues
 
             'get the inputs
             Dim pParam As IGPParameter
