@@ -322,7 +322,7 @@ Public Class LORBEVANMergeMulti
         Try
             objETGW_Core = New etgw_100_92.ETGW_Core
 
-            pParamArray = paramvalues
+            Dim pParamArray As ESRI.ArcGIS.esriSystem.IArray = paramvalues
             pGPParameter = pParamArray.Element(0)
             pInVal = pGPParameter.Value
             ' Inside a model a parameter can hold a variable rather than a value. It is unpacked
@@ -373,6 +373,7 @@ Public Class LORBEVANMergeMulti
                     pGPUtilities.Delete(pInVal)
                 Else
                     message.AddError(2, outName + Ent3("asd205"))
+                    Exit Sub
                 End If
             End If
             Dim ErrSt As String = String.Empty
