@@ -26,9 +26,8 @@ Public Class LORBEVANPartitionPolygons
     ''' </summary>
     Private pInValue As IGPValue
     ''' <summary>
-    ''' Starts as the parameter definitions from ParameterInfo. Execute replaces it with the runtime
-    ''' values, so a later Validate on the same instance reuses those values instead of rebuilding
-    ''' the definitions.
+    ''' The parameter definitions from ParameterInfo, built on the first Validate. Execute leaves
+    ''' them as they are.
     ''' </summary>
     Private inArray As IArray
     Private pGPUtilities As IGPUtilities = New GPUtilitiesClass
@@ -293,9 +292,8 @@ Public Class LORBEVANPartitionPolygons
         Try
 
             pEtgw = New ETGW_Core
-            ' The runtime values replace the cached definitions for the rest of this instance's
-            ' life.
-            inArray = paramvalues
+            ' The runtime values are read here; the cached definitions are kept.
+            Dim inArray As IArray = paramvalues
 
             'InputTable
             Dim pPolyPara As IGPParameter = CType(inArray.Element(0), IGPParameter)
@@ -337,6 +335,7 @@ Public Class LORBEVANPartitionPolygons
                     pGPUtilities.Delete(pInValue)
                 Else
                     message.AddError(2, outName & LORBEVANLocalizedStrings.FCAlreadyExist)
+                    Exit Sub
                 End If
             End If
 
