@@ -97,7 +97,7 @@ Public Class LORBEVANPerpendicularsToPolylines
 
       ET = New etgw_100_92.ETGW_CoreClass
 
-      m_ParameterInfo = paramvalues
+      Dim m_ParameterInfo As IArray = paramvalues
 
       Dim pStInFeatClass As IFeatureClass = Nothing
       Dim pParam As IGPParameter
@@ -135,6 +135,7 @@ Public Class LORBEVANPerpendicularsToPolylines
           m_GPUtilities.Delete(m_Value)
         Else
           message.AddError(2, strOutDataSetName & " existiert bereits.")
+          Exit Sub
         End If
       End If
 
@@ -250,7 +251,7 @@ Public Class LORBEVANPerpendicularsToPolylines
     gpMessages = New GPMessages
 
     Try
-      ' ParameterInfo is built on demand when no earlier Execute call has set it.
+      ' ParameterInfo is built on the first call and kept as the definitions.
       If m_ParameterInfo Is Nothing Then m_ParameterInfo = ParameterInfo
       ' InternalValidate returns one message per parameter. This keeps GetMessage(iPos) and
       ' ReplaceError(iPos, ...) aligned with parameter positions.
