@@ -488,9 +488,9 @@ Public Class LORBEVANPointAngleAndPosition
 
             pGP = New etgw_100_92.ETGW_CoreClass
 
-            ' Storing the runtime values here means later Validate calls on this instance use them
-            ' as the reference array instead of ParameterInfo.
-            pParamvalues = paramvalues
+            ' The runtime values are read through a local, so the reference array that Validate
+            ' built from ParameterInfo is kept.
+            Dim pParamvalues As IArray = paramvalues
 
             Dim pParam As IGPParameter
             pParam = pParamvalues.Element(0)
@@ -531,6 +531,7 @@ Public Class LORBEVANPointAngleAndPosition
                     cls_GPX.Delete(pGPX)
                 Else
                     message.AddError(2, pOutputFcStr & ETgw.StringTable.GetText(68634))
+                    Return
                 End If
             End If
 
