@@ -23,8 +23,7 @@ Public Class LORBEVANPointCoordinates
     'Properties
     Private m_FeatureClass As IGPValue
     ''' <summary>
-    ''' Built from ParameterInfo on the first Validate. Execute replaces it with the values actually
-    ''' passed in.
+    ''' Built from ParameterInfo on the first Validate. Execute leaves it as it is.
     ''' </summary>
     Private m_GPParameters As IArray
     Private m_GPUtilities As GPUtilities = New GPUtilities
@@ -324,6 +323,8 @@ Public Class LORBEVANPointCoordinates
 
                         Dim pTable As IDETable = m_GPUtilities.DecodeDETable(pDiTable)
                         Dim strType As String = m_FeatureClass.GetAsText()
+                        ' A blank file type falls back to the first type, as in Execute.
+                        If Len(strType) = 0 Then strType = ResourceStringLoader.s6353
                         Dim pFieldsE As IFieldsEdit = CType(pTable.Fields, IFieldsEdit)
                         Dim fld As IFieldEdit
                         Dim flt As Integer
@@ -455,7 +456,7 @@ Public Class LORBEVANPointCoordinates
             ' A new core object is created on every run.
             m_ET_GWObj = New etgw_100_92.ETGW_Core
 
-            m_GPParameters = paramvalues
+            Dim m_GPParameters As IArray = paramvalues
             Dim pGPParam As IGPParameter = m_GPParameters.Element(0)
             m_FeatureClass = pGPParam.Value
             ' Values from a model can arrive as GP variables and must be unpacked to reach the
