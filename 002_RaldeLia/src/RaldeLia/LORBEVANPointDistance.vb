@@ -335,24 +335,23 @@ Namespace RaldeLia
 
             Try
                 pGPCore = New etgw_100_92.ETGW_CoreClass
-                ' The runtime values replace the stored array, so the Element(n) reads below
-                ' follow the same order as ParameterInfo.
-                Me.paramArr = paramvalues
+                ' The Element(n) reads below take the runtime values, which follow the same
+                ' order as ParameterInfo.
 
-                Dim gpParam As IGPParameter = CType(Me.paramArr.Element(0), IGPParameter)
+                Dim gpParam As IGPParameter = CType(paramvalues.Element(0), IGPParameter)
                 Me.gpv = gpParam.Value
                 ' Each parameter may arrive as a model variable and is unpacked before it is
                 ' decoded.
                 If TypeOf Me.gpv Is IGPVariable Then Me.gpv = pUtil.UnpackGPValue(Me.gpv)
                 pUtil.DecodeFeatureLayer(Me.gpv, inLayer, Nothing)
 
-                gpParam = CType(Me.paramArr.Element(1), IGPParameter)
+                gpParam = CType(paramvalues.Element(1), IGPParameter)
                 Me.gpv = gpParam.Value
                 If TypeOf Me.gpv Is IGPVariable Then Me.gpv = pUtil.UnpackGPValue(Me.gpv)
                 Dim inStdtblFC As IFeatureClass = Nothing
                 pUtil.DecodeFeatureLayer(Me.gpv, inStdtblFC, Nothing)
 
-                gpParam = CType(Me.paramArr.Element(2), IGPParameter)
+                gpParam = CType(paramvalues.Element(2), IGPParameter)
                 Me.gpv = gpParam.Value
                 If TypeOf Me.gpv Is IGPVariable Then Me.gpv = pUtil.UnpackGPValue(Me.gpv)
                 Dim outFcName As String = gpv.GetAsText
@@ -366,17 +365,18 @@ Namespace RaldeLia
                         pUtil.Delete(gpv)
                     Else
                         message.AddError(2, outFcName & ("' output feature class already exists"))
+                        Exit Sub
                     End If
                 End If
 
-                gpParam = CType(Me.paramArr.Element(3), IGPParameter)
+                gpParam = CType(paramvalues.Element(3), IGPParameter)
                 Me.gpv = gpParam.Value
                 If TypeOf Me.gpv Is IGPVariable Then Me.gpv = pUtil.UnpackGPValue(Me.gpv)
                 ' The radius text is converted with CDbl, so non-numeric text throws into the
                 ' Catch below.
                 searchdist = CDbl(gpv.GetAsText)
 
-                gpParam = CType(Me.paramArr.Element(4), IGPParameter)
+                gpParam = CType(paramvalues.Element(4), IGPParameter)
                 Me.gpv = gpParam.Value
                 If TypeOf Me.gpv Is IGPVariable Then Me.gpv = pUtil.UnpackGPValue(Me.gpv)
                 Dim ptFColds As IGeoDataset = CType(inLayer, IGeoDataset)
