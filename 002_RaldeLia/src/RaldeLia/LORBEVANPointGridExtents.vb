@@ -399,8 +399,6 @@ Public Class LORBEVANPointGridExtents: Implements IGPFunction
             '------------------------------------------------------------------------------
             ' Output Feature Class
             '------------------------------------------------------------------------------
-            ProcParams = paramvalues
-
             Dim pParam1 As IGPParameter
             pParam1 = paramvalues.Element(0)
             pGPValOutGridFC = pParam1.Value
@@ -423,6 +421,7 @@ Public Class LORBEVANPointGridExtents: Implements IGPFunction
                     gpUtlts.Delete(pGPValOutGridFC)
                 Else
                     message.AddError(2, strOutputGridFC + eX(68634))
+                    Return
                 End If
             End If
             '------------------------------------------------------------------------------
