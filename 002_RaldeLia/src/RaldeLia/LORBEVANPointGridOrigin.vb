@@ -281,7 +281,16 @@ Public Class LORBEVANPointGridOrigin
                             Dim cloneValue As IClone = m_Value
                             Dim newValue As IGPValue = cloneValue.Clone
                             Dim dfc As IDEFeatureClass = newValue
-                            dfc.ShapeType = esriGeometryType.esriGeometryPoint
+                            Dim geomText As String = m_GPUtils.UnpackGPValue(paramvalues.Element(2)).GetAsText
+                            If geomText = RaldeLia.etEnvironment.etASCII_POINT Then
+                                dfc.ShapeType = esriGeometryType.esriGeometryPoint
+                            ElseIf geomText = RaldeLia.etEnvironment.etASCII_LINE Then
+                                dfc.ShapeType = esriGeometryType.esriGeometryPolyline
+                            ElseIf geomText = RaldeLia.etEnvironment.etASCII_POLYGON Then
+                                dfc.ShapeType = esriGeometryType.esriGeometryPolygon
+                            Else
+                                dfc.ShapeType = esriGeometryType.esriGeometryPoint
+                            End If
 
                             Dim dt As IDETable = dfc
                             dt.Fields = fields
@@ -330,9 +339,8 @@ Public Class LORBEVANPointGridOrigin
         Try
             m_VelriVan = New etgw_100_92.ETGW_Core
 
-            'Capture the parameter values array here so it can be accessed
-            'from other sub procedures.
-            m_Parameters = paramvalues
+            'Capture the parameter values array here; the definitions in m_Parameters are kept.
+            Dim m_Parameters As IArray = paramvalues
 
             Dim param As IGPParameter
             Dim iFC As IFeatureClass
@@ -361,6 +369,7 @@ Public Class LORBEVANPointGridOrigin
                     m_GPUtils.Delete(m_Value)
                 Else
                     message.AddError(2, Target_Feature_Class & RaldeLia.etString.etCANNOT_WRITE)
+                    Exit Sub
                 End If
             End If
           
