@@ -322,7 +322,7 @@ Public Class LORBEVANPointToMultipoint
         Try
             m_etgwCore = New etgw_100_92.ETGW_CoreClass
 
-            m_pEnumGPParameters = paramvalues
+            Dim m_pEnumGPParameters As IArray = paramvalues
             pGPParam = m_pEnumGPParameters.Element(0)
             m_pGPValue = pGPParam.Value
             ' A value can arrive wrapped in an IGPVariable; it is unpacked before it is decoded.
@@ -353,6 +353,7 @@ Public Class LORBEVANPointToMultipoint
                     m_pUtilities.Delete(m_pGPValue)
                 Else
                     message.AddError(2, sResultFC & " already exist!")
+                    Exit Sub
                 End If
             End If
 
