@@ -340,7 +340,7 @@ Public Class LORBEVANPointToPointZM
             'Gets the input point feature class as from the first parameter.
             Dim tempval_str As String = String.Empty
 
-            cs_pGPParameterArr_obj = paramvalues
+            Dim cs_pGPParameterArr_obj As esriSystem.IArray = paramvalues
             Dim GPParam_obj As Geoprocessing.IGPParameter = cs_pGPParameterArr_obj.Element(0)
 
             cs_InputPointFeatures_obj = GPParam_obj.Value
@@ -370,6 +370,7 @@ Public Class LORBEVANPointToPointZM
                     cs_GPUtilities1_obj.Delete(cs_InputPointFeatures_obj)
                 Else
                     message.AddError(2, outfile & My.reso.GetString("GPFunction_CovertError1"))
+                    Exit Sub
                 End If
             End If
 
