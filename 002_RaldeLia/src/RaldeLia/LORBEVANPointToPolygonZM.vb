@@ -392,7 +392,7 @@ Public Class LORBEVANPointToPolygonZM
 
         Try
             m_core = New ETGW_Core
-            m_parameters = paramvalues
+            Dim m_parameters As IArray = paramvalues
             Dim pGpParameter As IGPParameter
             pGpParameter = CType(m_parameters.Element(0), IGPParameter)
             m_value = pGpParameter.Value
@@ -421,6 +421,7 @@ Public Class LORBEVANPointToPolygonZM
                     m_gpUtilities.Delete(m_value)
                 Else
                     message.AddError(2, strOutput & ETSetting.c68634)
+                    Exit Sub
                 End If
             End If
 
