@@ -28,8 +28,7 @@ Public Class LORBEVANPointToPolyline
     ''' </summary>
     Private m_gpValue As IGPValue
     ''' <summary>
-    ''' Validate fills this from ParameterInfo once and keeps it; Execute replaces it with the
-    ''' run-time values.
+    ''' Validate fills this from ParameterInfo once and keeps it; Execute leaves it as it is.
     ''' </summary>
     Private m_paramvalues As IArray
     Private m_pUtils As GPUtilities = New GPUtilitiesClass()
@@ -370,7 +369,7 @@ Public Class LORBEVANPointToPolyline
 
         Try
             m_cNorlaTroGW = New ETGW_Core
-            m_paramvalues = paramvalues
+            Dim m_paramvalues As IArray = paramvalues
 
             'get the feature class
             pParameter = m_paramvalues.Element(0)
@@ -407,6 +406,7 @@ Public Class LORBEVANPointToPolyline
                     m_pUtils.Delete(m_gpValue)
                 Else
                     message.AddError(2, strOutFeatureClass + Chr(32) + Chr(97) + Chr(108) + Chr(114) + Chr(101) + Chr(97) + Chr(100) + Chr(121) + Chr(32) + Chr(101) + Chr(120) + Chr(105) + Chr(115) + Chr(116) + Chr(115) + Chr(46) + Chr(32) + Chr(85) + Chr(115) + Chr(101) + Chr(32) + Chr(116) + Chr(104) + Chr(101) + Chr(32) + Chr(79) + Chr(118) + Chr(101) + Chr(114) + Chr(119) + Chr(114) + Chr(105) + Chr(116) + Chr(101) + Chr(32) + Chr(111) + Chr(117) + Chr(116) + Chr(112) + Chr(117) + Chr(116) + Chr(32) + Chr(101) + Chr(110) + Chr(118) + Chr(105) + Chr(114) + Chr(111) + Chr(110) + Chr(109) + Chr(101) + Chr(110) + Chr(116))
+                    Exit Sub
                 End If
             Else
 
