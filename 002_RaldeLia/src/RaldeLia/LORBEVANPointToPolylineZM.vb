@@ -355,8 +355,7 @@ Public Class LORBEVANPointToPolylineZM
 
         Try
 
-            ' The parameter list is built on the first validation and reused afterwards. Note that
-            ' execute assigns the run's values to this same field.
+            ' The parameter list is built on the first validation and reused afterwards.
             If Me.m_parameterInfos Is Nothing Then
                 Me.m_parameterInfos = Me.parameterInfo
             End If
@@ -508,10 +507,12 @@ Public Class LORBEVANPointToPolylineZM
                             Dim ET_Pointtopolyline_ZM_OutPut_Feature As ESRI.ArcGIS.Geodatabase.IDEFeatureClass = CType(ETPointToPolyOutZM_IGPVal_Org, ESRI.ArcGIS.Geodatabase.IDEFeatureClass)
 
                             ET_Pointtopolyline_ZM_OutPut_Feature.ShapeType = esriGeometryType.esriGeometryPolyline
+                            ET_Pointtopolyline_ZM_OutPut_Feature.HasZ = False
+                            ET_Pointtopolyline_ZM_OutPut_Feature.HasM = False
 
                             ' The texts compared here must equal the codes in the parameter 3
-                            ' domain. Text that matches none of them leaves both flags as they
-                            ' were on the cloned value.
+                            ' domain. Text that matches none of them leaves both flags
+                            ' cleared.
                             Select Case ET_PointToPolylineZM_OutPut_Coordinate_System
 
                                 Case (LS_PolylineZ)
@@ -648,7 +649,7 @@ Public Class LORBEVANPointToPolylineZM
 
             ' From here on, elements 0 to 7 are read by position, in the order defined in
             ' parameterInfo.
-            Me.m_parameterInfos = paramvalues
+            Dim m_parameterInfos As ESRI.ArcGIS.esriSystem.IArray = paramvalues
 
 
             LORBEVANParam = CType(m_parameterInfos.Element(0), ESRI.ArcGIS.Geoprocessing.IGPParameter)
