@@ -297,7 +297,7 @@ Hatakodu:
             'Three objects are passed into this interface - Array of parameters, TrackCancel object and Messages object.
             'The Messages object is where errors and warnings are added.
             m_etgw_100_92 = New etgw_100_92.ETGW_Core
-            pParamArr = paramvalues
+            Dim pParamArr As IArray = paramvalues
             Dim feature As IFeatureClass
 
             'Get in_features parameter.
@@ -333,6 +333,7 @@ Hatakodu:
                     pGP.Delete(pParam)
                 Else
                     message.AddError(2, strFeaturesSaved & StringTable.GetString(68634))
+                    Return
                 End If
             End If
 
