@@ -362,8 +362,8 @@ Public Class LORBEVANPointsAlongPolylines : Implements IGPFunction
 
         Try
             pEtgw = New ETGW_CoreClass
-            ' From here on m_ParamArray holds the run's values instead of the definitions.
-            m_ParamArray = paramvalues
+            ' From here on the local m_ParamArray holds the run's values; the definitions are kept.
+            Dim m_ParamArray As IArray = paramvalues
 
             'Decode FC from in_polylines 
             pParam = CType(m_ParamArray.Element(0), IGPParameter)
@@ -394,6 +394,7 @@ Public Class LORBEVANPointsAlongPolylines : Implements IGPFunction
                     m_GPUtilities.Delete(m_Pvalue)
                 Else
                     message.AddError(2, "The output file " & pOutFC & " already exists.")
+                    Exit Sub
                 End If
             End If
 
