@@ -350,9 +350,9 @@ Public Class LORBEVANPointsToPieSegments
 		Dim pFeaturclass As IFeatureClass = Nothing
 		Try
 			ETGWCore = New ETGW_Core
-			' From here inputiArray holds the parameter values passed in, not the definitions that
-			' Validate cached from ParameterInfo.
-			Me.inputiArray = paramvalues
+			' From here the local inputiArray holds the parameter values passed in; the definitions
+			' that Validate cached from ParameterInfo are kept.
+			Dim inputiArray As IArray = paramvalues
 			Dim chihao As IFeatureClass
 			'--------------
 			'get the parameters values that were gathered in the earlier routine, exposing their properties and values
@@ -384,6 +384,7 @@ Public Class LORBEVANPointsToPieSegments
 					gpUtilities.Delete(pValue)
 				Else
 					message.AddError(2, tempString & ETTranslate(68634))
+					Exit Sub
 				End If
 			End If
 			Dim idValue As String
