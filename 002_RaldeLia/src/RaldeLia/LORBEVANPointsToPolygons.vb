@@ -23,8 +23,8 @@ Public Class LORBEVANPointsToPolygons
     ''' </summary>
     Private pValue As IGPValue
     ''' <summary>
-    ''' Holds the parameter definitions during Validate and the supplied parameter values during
-    ''' Execute.
+    ''' Holds the parameter definitions, built on the first Validate. Execute reads the supplied
+    ''' parameter values into a local of the same name.
     ''' </summary>
     Private [paramArray] As IArray
     Dim gpUtils As IGPUtilities = New GPUtilitiesClass
@@ -370,8 +370,8 @@ Public Class LORBEVANPointsToPolygons
 
         Try
             etgw = New ETGW_Core
-            ' During Execute the parameter array holds the actual values, not the definitions.
-            [paramArray] = paramvalues
+            ' During Execute the local parameter array holds the actual values, not the definitions.
+            Dim [paramArray] As IArray = paramvalues
 
 
             Const cntInputLayer As Integer = 0
@@ -405,6 +405,7 @@ Public Class LORBEVANPointsToPolygons
                     gpUtils.Delete(pValue)
                 Else
                     message.AddError(2, strOutput & ModTextParser._ConvertedText(68634))
+                    Exit Sub
                 End If
             End If
 
