@@ -224,8 +224,7 @@ Public Class LORBEVANPointsToRectangles
 
         Try
 
-            ' Built lazily on the first validation and reused. Execute replaces it with the
-            ' runtime values.
+            ' Built lazily on the first validation and reused. Execute leaves it as it is.
             If (m_parameters Is Nothing) Then
                 m_parameters = ParameterInfo
             End If
@@ -384,7 +383,7 @@ Public Class LORBEVANPointsToRectangles
             ' IsLicensed.
             velriVanTools = New etgw_100_92.ETGW_CoreClass
 
-            m_parameters = paramvalues
+            Dim m_parameters As IArray = paramvalues
             Dim fcOutput As IFeatureClass
             Dim gpParameter As IGPParameter = DirectCast(m_parameters.Element(0), IGPParameter)
 
@@ -415,6 +414,7 @@ Public Class LORBEVANPointsToRectangles
                     GPUtilities.Delete(value)
                 Else
                     message.AddError(2, fcOutputFileName & ET_ResourceManager.GetString("LORBEVANPointsToRectangles_OutputExists"))
+                    Exit Sub
                 End If
             End If
 
