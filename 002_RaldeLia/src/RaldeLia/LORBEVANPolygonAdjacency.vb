@@ -163,8 +163,7 @@ Public Class LORBEVANPolygonAdjacency : Implements IGPFunction
         Dim pGPMessages As IGPMessages = New GPMessages
         Try
             Dim _Param As IGPParameter
-            ' The schema is built once and cached; Execute later replaces it with the runtime
-            ' values, and after that Validate uses those values.
+            ' The schema is built once and cached; Execute leaves it as it is.
             If pGPParameters Is Nothing Then pGPParameters = CType(IGPFunction_ParameterInfo, IArray)
             ' InternalValidate runs first so that there is one message per parameter, and
             ' GetMessage(i) and ReplaceError(i, ...) address the same index as the parameter.
@@ -277,9 +276,9 @@ Public Class LORBEVANPolygonAdjacency : Implements IGPFunction
 
         Try
             pCore = New ETGW_Core
-            ' Runtime values replace the cached parameter array, so the indices below follow the
+            ' Runtime values are read through a local; the indices below follow the
             ' ParameterInfo order: 0 input, 1 output, 2 ID field.
-            pGPParameters = paramvalues
+            Dim pGPParameters As IArray = paramvalues
             '//1 in value
             Dim pGPParameter As IGPParameter = CType(pGPParameters.Element(0), IGPParameter)
             pGPInValuepolygon = pGPParameter.Value
@@ -310,6 +309,7 @@ Public Class LORBEVANPolygonAdjacency : Implements IGPFunction
                     pGPUtilities.Delete(pGPInValuepolygon)
                 Else
                     message.AddError(2, OutFC + AO.Assistant.GetEtString(20278))
+                    Return
                 End If
             End If
 
