@@ -137,8 +137,7 @@ Public Class LORBEVANPolygonCharacteristics : Implements ESRI.ArcGIS.Geoprocessi
             Dim pEParam As ESRI.ArcGIS.Geoprocessing.IGPParameter
             Dim pValue As ESRI.ArcGIS.Geoprocessing.IGPParameter
 
-            ' The parameter definitions are built once and kept. Execute later overwrites
-            ' pEParamArr with the run's own values.
+            ' The parameter definitions are built once and kept.
             If pEParamArr Is Nothing Then
                 pEParamArr = Me.ParameterInfo
             End If
@@ -177,8 +176,8 @@ Public Class LORBEVANPolygonCharacteristics : Implements ESRI.ArcGIS.Geoprocessi
                             Dim pDEFieldName As ESRI.ArcGIS.esriSystem.IClone = pValueIn
                             Dim pValueOut As ESRI.ArcGIS.Geodatabase.IGPValue = pDEFieldName.Clone
                             Dim pTable As ESRI.ArcGIS.Geodatabase.IDETable = pGPUtiliti.DecodeDETable(pValueOut)
-                            Dim pTableFields As ESRI.ArcGIS.Geodatabase.IFieldsEdit = pTable.Fields
                             If Not (pTable Is Nothing) Then
+                                Dim pTableFields As ESRI.ArcGIS.Geodatabase.IFieldsEdit = pTable.Fields
                                 Dim fldsIndx As Long
                                 Dim pFldEd As ESRI.ArcGIS.Geodatabase.IFieldEdit
 
@@ -254,7 +253,7 @@ Public Class LORBEVANPolygonCharacteristics : Implements ESRI.ArcGIS.Geoprocessi
         Try
 
             pETGWCore = New ETGW_Core
-            pEParamArr = paramvalues
+            Dim pEParamArr As ESRI.ArcGIS.esriSystem.IArray = paramvalues
             Dim pGPParam As ESRI.ArcGIS.Geoprocessing.IGPParameter
 
             'Open FC IN
