@@ -267,9 +267,9 @@ Public Class LORBEVANPolygonToPoints
                             pFieldsEdit02.AddField(CType(FieldTmp, IField))
                         End If
 
-                        ' m_Category is only assigned at index 2, which the loop reaches after
-                        ' this one, so this test sees the scale from the previous Validate call;
-                        ' on the first call it is still empty and the 1:500 fields are not added.
+                        ' Index 2 is only reached after this one, so the scale is read here
+                        ' from parameter 2 before the test.
+                        m_Category = Me.m_pGPUtilities.UnpackGPValue(paramvalues.Element(2)).GetAsText
                         If m_Category = "1:500" Then
                             index = pFieldsEdit02.FindField("AL")
                             If index = -1 Then
@@ -345,8 +345,8 @@ Public Class LORBEVANPolygonToPoints
         Try
 
             m_VelriVan = New ETGW.ETGW_CoreClass
-            ' From here m_pTaskArgs holds this run's values rather than the definitions built by
-            ' ParameterInfo.
+            ' From here until Execute returns, m_pTaskArgs holds this run's values rather than the
+            ' definitions built by ParameterInfo.
             m_pTaskArgs = paramvalues
 
 
@@ -373,6 +373,7 @@ Public Class LORBEVANPolygonToPoints
                     Me.m_pGPUtilities.Delete(m_val)
                 Else
                     message.AddError(2, StrOutputFeatureClass & " väljundandmestik on antud asukohas olemas. Kontrollige Geoprocessing internatsiooniliste seadistuste dialoogis Overwrite  Output valiku olekut,..")
+                    Exit Sub
                 End If
             End If
 
@@ -402,6 +403,8 @@ Public Class LORBEVANPolygonToPoints
             ' Any exception is reported as an error message with Err.Description and is not
             ' rethrown.
             message.AddError(2, "Geoprocessing lõppes ebaõnnestumisega , .... " & Err.Description)
+        Finally
+            m_pTaskArgs = Nothing
         End Try
     End Sub
 

@@ -109,6 +109,16 @@ Public Class ConversionToolTests
     End Sub
 
     <Fact>
+    Public Sub PolygonToPoints_KeepsAnExistingOutputWhenTheEnvironmentDoesNotOverwrite()
+        ' The tool's own overwrite flag is on, the environment's is off: an error, and the output stays.
+        Dim existing = MakeShapefile("lot_points", Factory.CreatePoint(Pt(5, 5)))
+        Dim result = RunTool(New RaldeLia.LORBEVANPolygonToPoints, MakeShapefile("lots", Factory.CreatePolygon(Square(20, 0, 4))), existing, "1:500", "true")
+
+        Assert.Equal(1, Errors(result.Executed))
+        Assert.Equal({Pt(5, 5)}, Shapefile.ReadAllFeatures(existing).Select(Function(f) f.Geometry.Coordinate).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub ExportNodes_WritesTheNodesOfTheKindsAskedForWithTheirBranchCount()
         ' Ends: (0,0) one, (10,0) three (a cross node), (20,0) two (a line node), (10,10) and (30,0) one.
         Dim input = MakeShapefile("pipes", Factory.CreateLineString({Pt(0, 0), Pt(10, 0)}), Factory.CreateLineString({Pt(10, 0), Pt(20, 0)}),
