@@ -48,7 +48,7 @@ Namespace RaldeLia
 
         Public ReadOnly Property HelpFile() As String Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.HelpFile
             Get
-                Return My.Application.Info.DirectoryPath & "ET_GeoWizards_Help.chm"
+                Return System.IO.Path.Combine(My.Application.Info.DirectoryPath, "ET_GeoWizards_Help.chm")
             End Get
         End Property
 
@@ -263,11 +263,10 @@ NEXTOBJ:
                 pEtCore = New etgw_100_92.ETGW_Core
                 '..........................................
                 'Retrieve parameters...
-                Me.paramvalues = paramvalues
                 Dim pOutputFC As IFeatureClass
 
                 '------------------------------------------------------
-                Dim param As IGPParameter = CType(Me.paramvalues.Element(0), IGPParameter)
+                Dim param As IGPParameter = CType(paramvalues.Element(0), IGPParameter)
                 TargetValue = param.Value
                 Dim GPVariable As IGPVariable = TryCast(TargetValue, IGPVariable)
                 ' Inside a model the value may be a variable, so it is unpacked to reach the
@@ -280,7 +279,7 @@ NEXTOBJ:
                 GPUtilities.DecodeFeatureLayer(TargetValue, pFeatureClass, pQueryFilter)
                 '------------------------------------------------------
                 'Retrieve parameters...
-                param = CType(Me.paramvalues.Element(1), IGPParameter)
+                param = CType(paramvalues.Element(1), IGPParameter)
                 TargetValue = param.Value
 
                 GPVariable = TryCast(TargetValue, IGPVariable)
@@ -299,6 +298,7 @@ NEXTOBJ:
                         GPUtilities.Delete(TargetValue)
                     Else
                         message.AddError(2, strOutputFC & LanguageTextDictionnary.Item("GPLib.MessageAlreadyExists"))
+                        Exit Sub
                     End If
                 End If
 
