@@ -441,7 +441,7 @@ Public Class LORBEVANPolygonToPolylineAdvanced
             m_core = New ETGW_CoreClass
             Dim inputFeatures As IFeatureClass = Nothing
             Dim outputFeatures As IFeatureClass
-            pVarsArray = paramvalues
+            Dim pVarsArray As IArray = paramvalues
 
             Dim param As IGPParameter = CType(pVarsArray.Element(0), IGPParameter)
             m_paramvalues = param.Value
@@ -469,13 +469,14 @@ Public Class LORBEVANPolygonToPolylineAdvanced
             Dim envman As IGeoProcessorSettings = CType(envMgr, IGeoProcessorSettings)
 
             ' With overwrite on, the existing output is deleted before the core writes it. With
-            ' overwrite off, only an error message is added.
+            ' overwrite off, an error message is added and the tool stops.
             If m_gpu.Exists(m_paramvalues) Then
                 If envman.OverwriteOutput Then
                     message.AddWarning(MyString & " already exists. It will be overwritten.")
                     m_gpu.Delete(m_paramvalues)
                 Else
                     message.AddError(2, MyString & " already exists. Change output name or turn on Overwrite Existing Files in Geoprocessing Options.")
+                    Return
                 End If
             End If
 
@@ -523,6 +524,7 @@ Public Class LORBEVANPolygonToPolylineAdvanced
                     m_gpu.Delete(m_paramvalues)
                 Else
                     message.AddError(2, OutputString & " already exists. Change output name or turn on Overwrite Existing Files in Geoprocessing Options.")
+                    Return
                 End If
             End If
 
