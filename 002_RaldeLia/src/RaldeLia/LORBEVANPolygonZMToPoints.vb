@@ -136,8 +136,7 @@ Public Class LORBEVANPolygonZMToPoints
         Dim newComponentGPMessage As IGPMessage
         Dim Messages As IGPMessages = New GPMessagesClass
         Try
-            ' Parameter definitions are built once and then reused. After Execute has run, this
-            ' holds the runtime values array, and ParameterInfo is not rebuilt.
+            ' Parameter definitions are built once and then reused.
             If Me.pGPParameterArray Is Nothing Then
                 Me.pGPParameterArray = Me.ParameterInfo
             End If
@@ -344,10 +343,8 @@ Public Class LORBEVANPolygonZMToPoints
         Try
             newVelriVan = New etgw.ETGW_Core
 
-            Me.pGPParameterArray = paramvalues
-
             Dim gpParameterInputFeatures As IGPParameter
-            gpParameterInputFeatures = CType(Me.pGPParameterArray.Element(0), IGPParameter)
+            gpParameterInputFeatures = CType(paramvalues.Element(0), IGPParameter)
             Me.gp_value_InputFeatures = gpParameterInputFeatures.Value
 
             ' Values that come from model variables are unpacked to their underlying value before
@@ -360,7 +357,7 @@ Public Class LORBEVANPolygonZMToPoints
             ' inputFClass is filled by reference and stays Nothing if decoding fails.
             Me.GPUtildistance.DecodeFeatureLayer(Me.gp_value_InputFeatures, inputFClass, queryFilter)
 
-            Dim gpParameterNeighFClass As IGPParameter = CType(Me.pGPParameterArray.Element(1), IGPParameter)
+            Dim gpParameterNeighFClass As IGPParameter = CType(paramvalues.Element(1), IGPParameter)
             ' From here the field holds the output value, not the input layer.
             Me.gp_value_InputFeatures = gpParameterNeighFClass.Value
             If TypeOf Me.gp_value_InputFeatures Is IGPVariable Then
@@ -377,6 +374,7 @@ Public Class LORBEVANPolygonZMToPoints
                     Me.GPUtildistance.Delete(Me.gp_value_InputFeatures)
                 Else
                     message.AddError(2, pOutputFeatureClassName + ": existiert bereits!")
+                    Exit Sub
                 End If
             End If
 
