@@ -300,14 +300,14 @@ Public Class LORBEVANPolylineCoordinates
                                 If fIndex = -1 Then
                                     Dim pNewField As IFieldEdit = New Field
                                     pNewField.Name = InputPath + "_Front_X"
-                                    pNewField.Type = esriFieldType.esriFieldTypeString
+                                    pNewField.Type = esriFieldType.esriFieldTypeDouble
                                     pTable.AddField(pNewField)
                                 End If
                                 fIndex = pTable.FindField(InputPath + "_Front_Y")
                                 If fIndex = -1 Then
                                     Dim pNewField As IFieldEdit = New Field
                                     pNewField.Name = InputPath + "_Front_Y"
-                                    pNewField.Type = esriFieldType.esriFieldTypeString
+                                    pNewField.Type = esriFieldType.esriFieldTypeDouble
                                     pTable.AddField(pNewField)
                                 End If
                             End If
@@ -342,8 +342,9 @@ Public Class LORBEVANPolylineCoordinates
             cETWizGW = New ETGW_Core
             Dim pParam As IGPParameter
 
-            ' From here on, the cached array holds the values passed to this run.
-            m_pInArgArray = paramvalues
+            ' From here on, the local array holds the values passed to this run; the cached
+            ' definitions are kept.
+            Dim m_pInArgArray As IArray = paramvalues
 
             Dim ActiveFeature As IFeatureClass = Nothing
             pParam = m_pInArgArray.Element(0)
