@@ -280,6 +280,7 @@ Public Class LORBEVANPolylineToPoints : Implements ESRI.ArcGIS.Geoprocessing.IGP
                                 pSourceFields.AddField(pNewField)
                             End If
                             ' This field is added only for two of the three point type choices.
+                            mPointType = pGPUtilities.UnpackGPValue(paramvalues.Element(2)).GetAsText
                             If mPointType = ResourceText.GetText(71693) Or mPointType = ResourceText.GetText(72446) Then
                                 pID = pSourceFields.FindField(ResourceText.GetText(71793))
                                 If pID = -1 Then
@@ -336,7 +337,7 @@ CONTINE_STOP:
             pNorlaTro = New etgw_100_92.ETGW_CoreClass
             ' From here on the parameters are read from the values passed in, by the same
             ' positions as in ParameterInfo.
-            pEnumGPParameter = paramvalues
+            Dim pEnumGPParameter As ESRI.ArcGIS.esriSystem.IArray = paramvalues
             ' Source
             pParam = pEnumGPParameter.Element(0)
             pValue = pParam.Value
@@ -364,6 +365,7 @@ CONTINE_STOP:
                     pGPUtilities.Delete(pValue)
                 Else
                     message.AddError(2, pPathstring & ResourceText.GetText(68634))
+                    Exit Sub
                 End If
             End If
 
