@@ -45,7 +45,7 @@ Public Class LORBEVANPolylineToPolygon
 
     Private ReadOnly Property HelpFile() As String Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.HelpFile
         Get
-            Return My.Application.Info.DirectoryPath & "VelriVan.chm"
+            Return System.IO.Path.Combine(My.Application.Info.DirectoryPath, "VelriVan.chm")
         End Get
     End Property
 
@@ -268,13 +268,11 @@ Public Class LORBEVANPolylineToPolygon
 
             Me.m_ETGW_Core = New etgw_100_92.ETGW_CoreClass
 
-            Me.m_paramvalues = paramvalues
-
             Dim pGPParam As IGPParameter
             Dim cGPParam As IGPVariable
 
             ' 0 Input Feature Class
-            pGPParam = Me.m_paramvalues.Element(0)
+            pGPParam = paramvalues.Element(0)
             Me.m_Value = pGPParam.Value
             ' A parameter can hold a variable instead of a value. In that case it is unpacked to
             ' reach the real value.
@@ -287,7 +285,7 @@ Public Class LORBEVANPolylineToPolygon
             Me.m_GPUtilities.DecodeFeatureLayer(Me.m_Value, InputFC, pQueryFilter)
 
             ' 1 Output Feature Class
-            pGPParam = Me.m_paramvalues.Element(1)
+            pGPParam = paramvalues.Element(1)
             Me.m_Value = pGPParam.Value
             If TypeOf Me.m_Value Is IGPVariable Then Me.m_Value = Me.m_GPUtilities.UnpackGPValue(Me.m_Value)
             OutFeatureClassText = Me.m_Value.GetAsText
@@ -301,11 +299,12 @@ Public Class LORBEVANPolylineToPolygon
                     Me.m_GPUtilities.Delete(Me.m_Value)
                 Else
                     message.AddError(2, OutFeatureClassText & " already exists.")
+                    Exit Sub
                 End If
             End If
 
             ' 2 Adjust Extent
-            pGPParam = Me.m_paramvalues.Element(2)
+            pGPParam = paramvalues.Element(2)
             Me.m_Value = pGPParam.Value
             cGPParam = TryCast(Me.m_Value, IGPVariable)
             If Not cGPParam Is Nothing Then
@@ -317,7 +316,7 @@ Public Class LORBEVANPolylineToPolygon
             AdjustExtent = IAdjustExtent.Value
 
             ' 3 Extension
-            pGPParam = Me.m_paramvalues.Element(3)
+            pGPParam = paramvalues.Element(3)
             Me.m_Value = pGPParam.Value
             cGPParam = TryCast(Me.m_Value, IGPVariable)
             If Not cGPParam Is Nothing Then
