@@ -133,8 +133,7 @@ Namespace RaldeLia
 
         ''' <summary>
         ''' Me.paramvalues holds the tool's parameter definitions, built on the first call. The
-        ''' paramvalues argument holds the user's current values. After Execute has run,
-        ''' Me.paramvalues is the array Execute received.
+        ''' paramvalues argument holds the user's current values.
         ''' </summary>
         Function Validate(ByVal paramvalues As ESRI.ArcGIS.esriSystem.IArray, ByVal updateValues As Boolean, ByVal envMgr As ESRI.ArcGIS.Geoprocessing.IGPEnvironmentManager) As ESRI.ArcGIS.Geodatabase.IGPMessages Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.Validate
             Dim gpMessages As IGPMessages = New GPMessages
@@ -257,7 +256,7 @@ Namespace RaldeLia
                                     If lngTryCastLongValue = -1 Then
                                         pField = New Field
                                         pField.Name = "Shape_Length"
-                                        pField.Type = esriFieldType.esriFieldTypeString
+                                        pField.Type = esriFieldType.esriFieldTypeDouble
                                         newField.AddField(pField)
                                     End If
 
@@ -375,11 +374,10 @@ Namespace RaldeLia
             Try
 
                 m_ETGWCore = New ETGW_Core
-                Me.paramvalues = paramvalues
 
 
                 ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
-                Dim inputIGPVariant As IGPParameter = Me.paramvalues.Element(0)
+                Dim inputIGPVariant As IGPParameter = paramvalues.Element(0)
 
                 ' A value can arrive as a variable. Unpacking yields the underlying value before
                 ' the layer is decoded.
@@ -391,7 +389,7 @@ Namespace RaldeLia
                 ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
                 Dim strOutputFileName As String
                 Dim gpEnvMgr As IGeoProcessorSettings
-                inputIGPVariant = Me.paramvalues.Element(1)
+                inputIGPVariant = paramvalues.Element(1)
                 Me.inputVariant = inputIGPVariant.Value
                 If TypeOf (Me.inputVariant) Is IGPVariable Then
                     Me.inputVariant = gpUtilities.UnpackGPValue(Me.inputVariant)
@@ -408,6 +406,7 @@ Namespace RaldeLia
                         gpUtilities.Delete(Me.inputVariant)
                     Else
                         message.AddError(2, strOutputFileName & " currently exists.")
+                        Exit Sub
                     End If
                 End If
 
