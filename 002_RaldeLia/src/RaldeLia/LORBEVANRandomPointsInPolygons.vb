@@ -385,7 +385,7 @@ Public Class LORBEVANRandomPointsInPolygons
             cETcore = New etgw_100_92.ETGW_CoreClass
 
             ' Execute works from the values passed in, not from the definitions, and also replaces
-            ' the cached array used by Validate.
+            ' the cached array used by Validate until it finishes.
             pParameters = paramvalues
 
             'get input layer
@@ -424,6 +424,7 @@ Public Class LORBEVANRandomPointsInPolygons
                     pGPUtilities.Delete(m_value)
                 Else
                     message.AddError(2, strOutputShapefile & " exists and cannot be overwritten")
+                    Exit Sub
                 End If
             End If
 
@@ -486,6 +487,8 @@ Public Class LORBEVANRandomPointsInPolygons
         Catch ex As Exception
             ' Exceptions are reported as tool errors instead of being rethrown to the caller.
             message.AddError(2, "An error occured: " & Err.Description)
+        Finally
+            pParameters = Nothing
         End Try
 
     End Sub
