@@ -334,6 +334,7 @@ Public Class LORBEVANRemoveDuplicates
                     m_gpUtilities.Delete(m_value)
                 Else
                     message.AddError(2, sOutPath & "alreadyexists.")
+                    Exit Sub
                 End If
             End If
 
@@ -352,6 +353,8 @@ Public Class LORBEVANRemoveDuplicates
         Catch ex As Exception
             ' Err.Description carries the message of the exception just caught.
             message.AddError(2, "Anerroroccurred." & Err.Description)
+        Finally
+            m_paramvarray = Nothing
         End Try
     End Sub
 
