@@ -311,7 +311,7 @@ Namespace RaldeLia
                     ' Replacing the whole collection gives the preview the renamed schema. For
                     ' example, OBJECTID, Shape, NAME with NAME renamed to BEZ becomes OBJECTID,
                     ' Shape, BEZ, in the same order.
-                    pOutputTable.Fields = pFieldsEdit
+                    If msg_3 <> "" Then pOutputTable.Fields = pFieldsEdit
 
                     ' Index 3 is the derived out_Features parameter. Packing the edited clone
                     ' there shows the renamed schema before the tool runs.
@@ -388,6 +388,8 @@ Namespace RaldeLia
             ' Unexpected exceptions are logged as tool messages and not rethrown.
             message.AddError(2, "function General error: " & vbNewLine & Err.Description)
 
+        Finally
+            m_pParameterInfo = Nothing
         End Try
     End Sub
 
