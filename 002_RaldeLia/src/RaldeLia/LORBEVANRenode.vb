@@ -206,7 +206,7 @@ Public Class LORBEVANRenode
                             ElseIf inOrigFieldsName = ET.nameret(41129) Then
                                 fldout = ETUtilities.clean_fields_u100(CType(fldInputClone, IFields))
                             Else
-                                returnMessages.ReplaceError(2, 2, tmpParamval.DisplayName & ET.nameret(68409))
+                                returnMessages.ReplaceError(intIndex, 2, tmpParamval.DisplayName & ET.nameret(68409))
                             End If
                             If fldout IsNot Nothing Then
                                 fldInputClone = CType(fldout, IFieldsEdit)
@@ -317,6 +317,7 @@ Public Class LORBEVANRenode
                     m_gpUtilities.Delete(inOutValue)
                 Else
                     message.AddError(2, outputDataset & ET.nameret(68634))
+                    Return
                 End If
             End If
 
@@ -333,6 +334,8 @@ Public Class LORBEVANRenode
             ' Errors from any step are reported as a tool message rather than thrown to the
             ' caller.
             message.AddError(2, ET.nameret(94252) & Err.Description)
+        Finally
+            parameterInfoArray = Nothing
         End Try
     End Sub
 
