@@ -198,10 +198,9 @@ Public Class LORBEVANSelectAndExport
                         If gpUtilities.Exists(pValue) = False Then GoTo skip0
                         strName = pValue.GetAsText
 
-                        ' The text is rewritten only when it holds a backslash. Any other value
-                        ' stays as typed.
+                        ' The text is written back as typed, never cut to its folder part.
                         If strName.Contains("\") Then
-                            strName = GetPathPart(strName)
+                            Dim strFolder As String = GetPathPart(strName)
                             Dim pOutputError As IGPMessage = pValue.SetAsText(strName)
                         End If
 skip0:
@@ -342,6 +341,14 @@ skip0:
                 pValue = gpUtilities.UnpackGPValue(pValue)
             End If
             Dim pWhere As String = pValue.GetAsText
+            ' Keep the layer's own filter so that only the features it admits are exported.
+            If pQFClass IsNot Nothing AndAlso Not String.IsNullOrEmpty(pQFClass.WhereClause) Then
+                If String.IsNullOrEmpty(pWhere) Then
+                    pWhere = pQFClass.WhereClause
+                Else
+                    pWhere = "(" & pQFClass.WhereClause & ") AND (" & pWhere & ")"
+                End If
+            End If
 
             Dim strError As String = String.Empty
             ' A Nothing return means failure, and strError carries the reason added to the error
@@ -356,6 +363,8 @@ skip0:
         Catch ex As Exception
             ' Exceptions are reported through the message set and are not rethrown.
             message.AddError(2, "NicHt bekannter Fehler bei der Ausführung. " & Err.Description)
+        Finally
+            pArrayCache = Nothing
         End Try
     End Sub
 

@@ -39,6 +39,7 @@ Namespace ESRI.ArcGIS.Geodatabase
 
     ''' <summary>A filter on the features of a class; an empty one passes every feature.</summary>
     Public Interface IQueryFilter
+        Property WhereClause() As String
     End Interface
 
     Public Class FeatureClass

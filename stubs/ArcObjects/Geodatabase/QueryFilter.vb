@@ -10,7 +10,7 @@ Namespace ESRI.ArcGIS.Geodatabase
         Implements IQueryFilter2
 
         ''' <summary>The where clause; an empty one passes every feature.</summary>
-        Public Property WhereClause() As String = ""
+        Public Property WhereClause() As String = "" Implements IQueryFilter.WhereClause
 
         ''' <summary>The features (of a class with these fields) whose attribute values meet the where clause.</summary>
         Friend Function Filter(ByVal fields As IFields, ByVal features As List(Of Feature)) As List(Of Feature)
