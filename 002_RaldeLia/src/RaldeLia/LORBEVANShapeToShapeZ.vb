@@ -22,7 +22,7 @@ Namespace RaldeLia
 
         ''' <summary>
         ''' Validate builds this from ParameterInfo on its first call. Execute replaces it with the
-        ''' runtime values, so after Execute it holds values rather than definitions.
+        ''' runtime values and clears it when it finishes.
         ''' </summary>
         Dim m_Parameters As IArray
 
@@ -352,6 +352,7 @@ GoExit:
                         m_gpUtilities.Delete(pCFEP)
                     Else
                         message.AddError(2, psOutFeat & ET.ET_GW_IsNotOverWritten)
+                        Exit Sub
                     End If
                 End If
 
@@ -378,6 +379,8 @@ GoExit:
                 ' Errors are reported through the message list instead of being thrown to the
                 ' caller.
                 message.AddError(2, ET.ET_GW_AHasOccured & Err.Description)
+            Finally
+                m_Parameters = Nothing
             End Try
         End Sub
 
