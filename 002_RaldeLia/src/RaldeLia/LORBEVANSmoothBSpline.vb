@@ -264,9 +264,10 @@ Public Class LORBEVANSmoothBSpline : Implements IGPFunction
                     ' never touch the input table.
                     fieldsEdit = cloneFields.Clone
                     modifyFields = Nothing
-                    If sValue = ETWZ_Parameter_NO Then
+                    Dim sAddFields As String = m_gpUtilities.UnpackGPValue(paramvalues.Element(4)).GetAsText
+                    If sAddFields = ETWZ_Parameter_NO Then
                         modifyFields = ET.ReadOnlyFields(fieldsEdit)
-                    ElseIf sValue = ETWZ_Parameter_YES Then
+                    ElseIf sAddFields = ETWZ_Parameter_YES Then
                         modifyFields = ET.ModifyFields(fieldsEdit)
                     Else
                         gpMessages.ReplaceError(i, 2, pGPParam.DisplayName & ETWZ_Messages_IsInvalidEx)
@@ -361,6 +362,7 @@ Public Class LORBEVANSmoothBSpline : Implements IGPFunction
                     m_gpUtilities.Delete(m_pInputValue)
                 Else
                     message.AddError(2, sInputLayer & ETWZ_Messages_Exists)
+                    Exit Sub
                 End If
             End If
             pGPParam = m_paramvalues.Element(2)
@@ -402,6 +404,8 @@ Public Class LORBEVANSmoothBSpline : Implements IGPFunction
         Catch ex As Exception
             ' Err.Description holds the text of the exception caught here.
             message.AddError(2, ETWZ_Messages_Error & Err.Description)
+        Finally
+            m_paramvalues = Nothing
         End Try
 
     End Sub
