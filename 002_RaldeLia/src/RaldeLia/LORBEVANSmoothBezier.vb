@@ -47,7 +47,7 @@ Public Class LORBEVANSmoothBezier
     ' Return the help file location for your function
     Private ReadOnly Property HelpFile As String Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.HelpFile
         Get
-            HelpFile = My.Application.Info.DirectoryPath & "VelriVan Help.chm"
+            HelpFile = Path.Combine(My.Application.Info.DirectoryPath, "VelriVan Help.chm")
         End Get
     End Property
 
@@ -329,6 +329,7 @@ Public Class LORBEVANSmoothBezier
                     CType(m_pGPUtil, IGPUtilities).Delete(m_pInVarIn)
                 Else
                     message.AddError(2, strRes & " already exists")
+                    Exit Sub
                 End If
             End If
 
@@ -361,6 +362,8 @@ Public Class LORBEVANSmoothBezier
             ' Every exception in Execute, including one raised during smoothing, is reported with
             ' this parameter-reading text and code 2.
             message.AddError(2, "Error while getting the parameter values:" & Err.Description)
+        Finally
+            m_pParameters = Nothing
         End Try
 
     End Sub
