@@ -22,7 +22,7 @@ Public Class LORBEVANSmoothPolygonsBS
     Private m_InputParameter As IGPValue
     ''' <summary>
     ''' Holds the parameter definitions built on the first Validate call. Execute replaces it with
-    ''' the run-time values.
+    ''' the run-time values and clears it when it finishes.
     ''' </summary>
     Private m_pParamarray As IArray
     Private m_Utilities As GPUtilities
@@ -362,6 +362,7 @@ Public Class LORBEVANSmoothPolygonsBS
                     m_Utilities.Delete(m_InputParameter)
                 Else
                     message.AddError(2, path & idx59)
+                    Exit Sub
                 End If
             End If
 
@@ -418,6 +419,8 @@ Public Class LORBEVANSmoothPolygonsBS
         Catch
             ' Exceptions are turned into a geoprocessing error instead of escaping Execute.
             Call message.AddError(2, (cidx5 & Err.Description))
+        Finally
+            m_pParamarray = Nothing
         End Try
 
     End Sub
