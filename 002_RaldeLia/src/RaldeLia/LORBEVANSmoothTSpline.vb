@@ -340,6 +340,7 @@ Public Class LORBEVANSmoothTSpline
                 Else
                     ' Add error message.
                     message.AddError(2, strOutputFC & ET_StringTable.Res_LORBEVANFunctions.ET_Exists)
+                    Exit Sub
                 End If
             End If
 
@@ -386,6 +387,8 @@ Public Class LORBEVANSmoothTSpline
             ' Any exception during execution is reported as a geoprocessing error rather than
             ' being rethrown.
             message.AddError(2, ET_StringTable.Res_LORBEVANFunctions.LORBEVANFunctionError & Err.Description)
+        Finally
+            m_paramvalues = Nothing
         End Try
     End Sub
 #End Region
