@@ -397,6 +397,7 @@ Public Class LORBEVANSnapPoints
                     pGPUtilities.Delete(pVar)
                 Else
                     message.AddError(2, sOutputPointfc & S45)
+                    Exit Sub
                 End If
             End If
 
@@ -437,6 +438,8 @@ Public Class LORBEVANSnapPoints
             ' Any exception during execution is reported as an error message instead of being
             ' rethrown.
             message.AddError(2, S20 & Err.Description)
+        Finally
+            pArg = Nothing
         End Try
     End Sub
 
