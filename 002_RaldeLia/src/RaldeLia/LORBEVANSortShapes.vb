@@ -264,7 +264,8 @@ Public Class LORBEVANSortShapes
                                 ' is never read.
                                 Dim Hashstore As New Dictionary(Of String, String)
 
-                                For JO As Integer = 0 To Table.RecordCount - 1
+                                Dim JO As Integer = 0
+                                Do While JO < Table.RecordCount
                                     loopfieldmatch = Table.GetValue(JO, 0)
                                     If (loopfieldmatch.IsEmpty = False) Then
                                         stFieldTest = loopfieldmatch.GetAsText
@@ -274,6 +275,7 @@ Public Class LORBEVANSortShapes
                                             ' is dropped from the table.
                                             Case -1
                                                 Table.RemoveRecord(JO)
+                                                JO -= 1
                                             Case Else
                                                 Dim loopsort As ESRI.ArcGIS.Geodatabase.IGPValue = Table.GetValue(JO, 1)
                                                 ' A field with no direction gets the first direction
@@ -291,12 +293,14 @@ Public Class LORBEVANSortShapes
                                                 ' row is kept and later repeats are removed.
                                                 If Hashstore.ContainsKey(stFieldTest) = True Then
                                                     Table.RemoveRecord(JO)
+                                                    JO -= 1
                                                 Else
                                                     Hashstore.Add(stFieldTest, st)
                                                 End If
                                         End Select
                                     End If
-                                Next
+                                    JO += 1
+                                Loop
                                 Dim newfields As ESRI.ArcGIS.Geodatabase.IFields = Nothing
                                 ' Only the two recognised output workspace kinds get their fields
                                 ' adjusted. Any other output location fails validation on the sort
@@ -390,6 +394,7 @@ Public Class LORBEVANSortShapes
                     gpUtilities.Delete(parameters)
                 Else
                     message.AddError(2, outputpath & ReadDictionary(68634))
+                    Exit Sub
                 End If
             End If
 
@@ -441,6 +446,8 @@ Public Class LORBEVANSortShapes
             ' Unexpected failures are reported as a tool error with the runtime error text instead
             ' of being rethrown.
             message.AddError(2, ReadDictionary(77508) & Err.Description)
+        Finally
+            m_paramInfo = Nothing
         End Try
 
     End Sub

@@ -179,12 +179,14 @@ Public Class OverlayToolTests
         Assert.Equal(0.0, Convert.ToDouble(written(0).Attributes("ET_Dist")))
     End Sub
 
-    <Fact>
-    Public Sub SortShapes_ValidateDropsTheSortRowsThatNameNoFieldOfTheInput()
+    <Theory>
+    <InlineData("NAME x;DEPTH y")>
+    <InlineData("DEPTH y;NAME x;NAME z")>
+    Public Sub SortShapes_ValidateDropsTheSortRowsThatNameNoFieldOfTheInput(ByVal rows As String)
         Dim input = MakeShapefile("wells", "NAME", {"b", "a"}, Factory.CreatePoint(New Coordinate(1, 1)), Factory.CreatePoint(New Coordinate(2, 2)))
         Dim tool As IGPFunction = New RaldeLia.LORBEVANSortShapes
         Dim params = tool.ParameterInfo
-        Dim values = {input, Shp("sorted"), "NAME x;DEPTH y"}
+        Dim values = {input, Shp("sorted"), rows}
         For i = 0 To 2
             DirectCast(params.Element(i), IGPParameter).Value.SetAsText(values(i))
         Next
