@@ -14,8 +14,8 @@ Public Class LORBEVANSpatialJoin
     ''' </summary>
     Private pParam As ESRI.ArcGIS.Geodatabase.IGPValue
     ''' <summary>
-    ''' Parameter template; Execute replaces it with the run's values, so later Validate calls on
-    ''' the same instance validate against those.
+    ''' Parameter template; Execute replaces it with the run's values and clears it when it
+    ''' finishes.
     ''' </summary>
     Private pParams As ESRI.ArcGIS.esriSystem.IArray
     Private pGPUtil As New ESRI.ArcGIS.Geoprocessing.GPUtilities
@@ -295,6 +295,7 @@ Public Class LORBEVANSpatialJoin
                     End If
 
                     pNFO1 = pGPUtil.DecodeDETable(pInVal2)
+                    If pNFO1 Is Nothing Then Continue For
                     pFlds = pNFO1.Fields
                     pOldFlds1 = CType(pNFO.Fields, ESRI.ArcGIS.Geodatabase.IFieldsEdit)
 
@@ -380,13 +381,13 @@ Public Class LORBEVANSpatialJoin
 
 
             Next
-            Validate = pMsg
+            Return pMsg
 
 
         Catch ex As Exception
             ' Messages gathered before the exception are kept and the error is appended.
             pMsg.AddError(2, ET.Messages.ValidateFailed & Err.Description & ".")
-            Validate = pMsg
+            Return pMsg
         End Try
 
     End Function
@@ -448,6 +449,7 @@ Public Class LORBEVANSpatialJoin
                     pGPUtil.Delete(pParam)
                 Else
                     message.AddError(2, sOutputFC & ET.Messages.ExistsOutput)
+                    Exit Sub
                 End If
             End If
 
@@ -498,6 +500,8 @@ Public Class LORBEVANSpatialJoin
         Catch ex As Exception
             ' Any exception becomes an error message rather than propagating to the framework.
             message.AddError(2, ET.Messages.ExecuteFailed & Err.Description)
+        Finally
+            pParams = Nothing
         End Try
     End Sub
 
