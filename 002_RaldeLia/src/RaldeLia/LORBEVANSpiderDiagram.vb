@@ -22,7 +22,7 @@ Public Class LORBEVANSpiderDiagram
     Dim pGPValue As IGPValue
     ''' <summary>
     ''' Validate builds it from ParameterInfo only when it is Nothing, and Execute overwrites it
-    ''' with the run's parameter values.
+    ''' with the run's parameter values and clears it when it finishes.
     ''' </summary>
     Dim pArguArray As IArray
     Dim pGPUtilities As IGPUtilities
@@ -410,6 +410,7 @@ NextI:
                     pGPUtilities.Delete(pGPValue)
                 Else
                     message.AddError(2, etgwAusgabeFeatureClass & "already exists. Unable to overwrite File")
+                    Exit Sub
                 End If
             End If
 
@@ -463,6 +464,8 @@ NextI:
             ' Any exception during execution becomes a single error message with the runtime
             ' description.
             message.AddError(2, Execute_inGP_Error & Err.Description)
+        Finally
+            pArguArray = Nothing
         End Try
     End Sub
 #End Region
