@@ -229,7 +229,8 @@ Public Class LORBEVANSpiderLink
         Try
 
             ' Built on first use so that InternalValidate has the declared parameters to compare
-            ' against. Execute later overwrites this field with the run's values.
+            ' against. Execute later overwrites this field with the run's values
+            ' and clears it when it finishes.
             If Me.pParamValues Is Nothing Then Me.pParamValues = Me.IGPFunction_ParameterInfo
 
             ' InternalValidate returns one message per parameter, so GetMessage(iLoop) below lines
@@ -479,6 +480,7 @@ Err_Handler:
                     pGPUtilities.Delete(pValue)
                 Else
                     message.AddError(2, pOutName & gcOUTPUTALREADYEXISTS)
+                    Exit Sub
                 End If
             End If
             'createOLLinks
@@ -525,6 +527,8 @@ Err_Handler:
             ' Every exception is reported as a tool error instead of being raised to the caller.
             message.AddError(2, "Error in Generating Spider Link Features: " & Err.Description)
             Exit Sub
+        Finally
+            pParamValues = Nothing
         End Try
 
 
