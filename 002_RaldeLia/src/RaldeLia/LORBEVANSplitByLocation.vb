@@ -50,7 +50,7 @@ Public Class LORBEVANSplitByLocation
 
     Private ReadOnly Property IGPFunction_HelpFile() As String Implements IGPFunction.HelpFile
         Get
-            Return My.Application.Info.DirectoryPath & "RaldeLia-EN.chm"
+            Return System.IO.Path.Combine(My.Application.Info.DirectoryPath, "RaldeLia-EN.chm")
         End Get
     End Property
 
@@ -424,6 +424,8 @@ Public Class LORBEVANSplitByLocation
             ' Any exception is turned into an error message, so the tool finishes as failed
             ' instead of throwing.
             message.AddError(2, "An error has occurred, check parameters and data. " & Err.Description)
+        Finally
+            pArrayParameters = Nothing
         End Try
 
     End Sub
