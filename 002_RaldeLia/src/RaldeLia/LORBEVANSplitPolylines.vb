@@ -28,7 +28,7 @@ Public Class LORBEVANSplitPolylines
     Private pEnumGPParam As IGPValue
     ''' <summary>
     ''' Validate fills this lazily from ParameterInfo. Execute overwrites it with the runtime values
-    ''' array.
+    ''' array and clears it when it finishes.
     ''' </summary>
     Private [paramArray] As IArray
     Private pGPUtils As New GPUtilities
@@ -259,7 +259,7 @@ Public Class LORBEVANSplitPolylines
                 If pGPEnv.OverwriteOutput = True Then
                     message.AddWarning(v & Chr(32) & Chr(42) & Chr(60) & Chr(111) & Chr(117) & Chr(116) & Chr(112) & Chr(117) & Chr(116) & Chr(62) & Chr(60) & Chr(47) & Chr(111) & Chr(117) & Chr(116) & Chr(112) & Chr(117) & Chr(116) & Chr(62) & Chr(42) & Chr(32) & Chr(105) & Chr(115) & Chr(32) & Chr(97) & Chr(108) & Chr(114) & Chr(101) & Chr(97) & Chr(100) & Chr(121) & Chr(32) & Chr(97) & Chr(32) & Chr(99) & Chr(108) & Chr(105) & Chr(112) & Chr(32) & Chr(111) & Chr(114) & Chr(32) & Chr(112) & Chr(114) & Chr(111) & Chr(106) & Chr(101) & Chr(99) & Chr(116) & Chr(105) & Chr(111) & Chr(110) & Chr(32) & Chr(116) & Chr(111) & Chr(32) & Chr(111) & Chr(117) & Chr(116) & Chr(112) & Chr(117) & Chr(116) & Chr(32) & Chr(108) & Chr(97) & Chr(121) & Chr(101) & Chr(114) & Chr(32) & Chr(105) & Chr(110) & Chr(32) & Chr(116) & Chr(104) & Chr(101) & Chr(32) & Chr(87) & Chr(111) & Chr(114) & Chr(107) & Chr(115) & Chr(112) & Chr(97) & Chr(99) & Chr(101))
                     pGPUtils.Delete(pEnumGPParam)
-                Else : message.AddError(2, v & Chr(32) & Chr(42) & Chr(60) & Chr(111) & Chr(117) & Chr(116) & Chr(112) & Chr(117) & Chr(116) & Chr(62) & Chr(60) & Chr(47) & Chr(111) & Chr(117) & Chr(116) & Chr(112) & Chr(117) & Chr(116) & Chr(62) & Chr(42) & Chr(32) & Chr(105) & Chr(115) & Chr(32) & Chr(97) & Chr(108) & Chr(114) & Chr(101) & Chr(97) & Chr(100) & Chr(121) & Chr(32) & Chr(97) & Chr(32) & Chr(99) & Chr(108) & Chr(105) & Chr(112) & Chr(32) & Chr(111) & Chr(114) & Chr(32) & Chr(112) & Chr(114) & Chr(111) & Chr(106) & Chr(101) & Chr(99) & Chr(116) & Chr(105) & Chr(111) & Chr(110) & Chr(32) & Chr(116) & Chr(111) & Chr(32) & Chr(111) & Chr(117) & Chr(116) & Chr(112) & Chr(117) & Chr(116) & Chr(32) & Chr(108) & Chr(97) & Chr(121) & Chr(101) & Chr(114) & Chr(32) & Chr(105) & Chr(110) & Chr(32) & Chr(116) & Chr(104) & Chr(101) & Chr(32) & Chr(87) & Chr(111) & Chr(114) & Chr(107) & Chr(115) & Chr(112) & Chr(97) & Chr(99) & Chr(101)) : End If
+                Else : message.AddError(2, v & Chr(32) & Chr(42) & Chr(60) & Chr(111) & Chr(117) & Chr(116) & Chr(112) & Chr(117) & Chr(116) & Chr(62) & Chr(60) & Chr(47) & Chr(111) & Chr(117) & Chr(116) & Chr(112) & Chr(117) & Chr(116) & Chr(62) & Chr(42) & Chr(32) & Chr(105) & Chr(115) & Chr(32) & Chr(97) & Chr(108) & Chr(114) & Chr(101) & Chr(97) & Chr(100) & Chr(121) & Chr(32) & Chr(97) & Chr(32) & Chr(99) & Chr(108) & Chr(105) & Chr(112) & Chr(32) & Chr(111) & Chr(114) & Chr(32) & Chr(112) & Chr(114) & Chr(111) & Chr(106) & Chr(101) & Chr(99) & Chr(116) & Chr(105) & Chr(111) & Chr(110) & Chr(32) & Chr(116) & Chr(111) & Chr(32) & Chr(111) & Chr(117) & Chr(116) & Chr(112) & Chr(117) & Chr(116) & Chr(32) & Chr(108) & Chr(97) & Chr(121) & Chr(101) & Chr(114) & Chr(32) & Chr(105) & Chr(110) & Chr(32) & Chr(116) & Chr(104) & Chr(101) & Chr(32) & Chr(87) & Chr(111) & Chr(114) & Chr(107) & Chr(115) & Chr(112) & Chr(97) & Chr(99) & Chr(101)) : Exit Sub : End If
             End If
 
             pGPParam = [paramArray].Element(3) : pEnumGPParam = pGPParam.Value
@@ -273,7 +273,8 @@ Public Class LORBEVANSplitPolylines
             ' ErrMsg is reset first so that only text from this call is shown. A result of Nothing
             ' means the split failed, and ErrMsg explains why.
             ErrMsg = String.Empty : OutFC = pETGW.SplitPolylineLayer(InFC, Clip, v, SnapDist, ErrMsg) : If OutFC Is Nothing Then : message.AddError(2, Chr(86) & Chr(97) & Chr(108) & Chr(117) & Chr(101) & Chr(58) & Chr(32) & ErrMsg) : Exit Sub : End If
-        Catch : message.AddError(2, Chr(69) & Chr(120) & Chr(101) & Chr(99) & Chr(117) & Chr(116) & Chr(101) & Chr(32) & Chr(69) & Chr(114) & Chr(114) & Chr(111) & Chr(114) & Chr(58) & Chr(32) & Err.Description) : End Try
+        Catch : message.AddError(2, Chr(69) & Chr(120) & Chr(101) & Chr(99) & Chr(117) & Chr(116) & Chr(101) & Chr(32) & Chr(69) & Chr(114) & Chr(114) & Chr(111) & Chr(114) & Chr(58) & Chr(32) & Err.Description)
+        Finally : [paramArray] = Nothing : End Try
     End Sub
 #End Region
 End Class

@@ -222,6 +222,17 @@ Public Class BuilderToolTests
     End Sub
 
     <Fact>
+    Public Sub SplitPolylines_LeavesAnOutputThatExistsAsItIsWhenOverwriteIsOff()
+        Dim roads = MakeShapefile("roads", {Line(Pt(0, 0), Pt(10, 0))})
+        Dim stops = MakeShapefile("stops", Points(Pt(4, 0)))
+        Dim pieces = MakeShapefile("pieces", {Line(Pt(0, 5), Pt(1, 5))})
+        Dim result = RunTool(New RaldeLia.LORBEVANSplitPolylines, roads, stops, pieces, "0.5")
+
+        Assert.Equal(1, Errors(result.Executed))
+        Assert.Equal({1.0}, Shapefile.ReadAllFeatures(pieces).Select(Function(f) f.Geometry.Length).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub SplitPolylinesBasic_SplitsEachLineAtItsVertices()
         Dim input = MakeShapefile("tracks", {Line(Pt(0, 0), Pt(3, 4), Pt(3, 10)), Line(Pt(20, 0), Pt(21, 0))})
         ' Split option as the host offers it: its codes are hidden strings (""), so the host's own
