@@ -284,8 +284,8 @@ Public Class LORBEVANSplitPolylinesBasic
         Dim pFLayer As IFeatureClass = Nothing
         Try
             Cor = New etgw_100_92.ETGW_CoreClass
-            ' From here on the cached array holds these values, and Validate reuses it instead of
-            ' rebuilding ParameterInfo.
+            ' Until Execute finishes the cached array holds these values; then it is cleared, so
+            ' Validate rebuilds ParameterInfo.
             m_pGPParameter_Array = paramvalues
             Dim m_GPParameter As IGPParameter
             m_GPParameter = m_pGPParameter_Array.Element(0)
@@ -324,6 +324,7 @@ Public Class LORBEVANSplitPolylinesBasic
                     Me.m_pGPUtilities.Delete(Me.m_gpValue)
                 Else
                     message.AddError(2, sOutput & st1070.ini1070(68634))
+                    Return
                 End If
             End If
 
@@ -376,6 +377,8 @@ Public Class LORBEVANSplitPolylinesBasic
         Catch
             ' Any exception during execution becomes one error that carries Err.Description.
             message.AddError(2, st1070.ini1070(94252) & Err.Description)
+        Finally
+            m_pGPParameter_Array = Nothing
         End Try
     End Sub
 
