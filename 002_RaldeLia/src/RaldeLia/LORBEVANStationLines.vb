@@ -23,7 +23,8 @@ Public Class LORBEVANStationLines
     ''' </summary>
     Private gpvin As IGPValue
     ''' <summary>
-    ''' Built lazily by Validate; Execute replaces it with the runtime parameter values.
+    ''' Built lazily by Validate; Execute replaces it with the runtime parameter values and
+    ''' clears it when it finishes.
     ''' </summary>
     Private input_ParameterInfo As IArray
 
@@ -59,7 +60,7 @@ Public Class LORBEVANStationLines
 
     Private ReadOnly Property MetadataFile() As String Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.MetadataFile
         Get
-            Return "ET_Create_Symbology_For_Unique_Values.XML"
+            Return "ET_Station_Lines.XML"
         End Get
     End Property
 
@@ -520,6 +521,7 @@ Public Class LORBEVANStationLines
                     pUtilities.Delete(gpvin)
                 Else
                     message.AddError(2, sOutPFeatureClass + ET_ERROR_10130)
+                    Return
                 End If
             End If
 
@@ -588,6 +590,8 @@ Public Class LORBEVANStationLines
         Catch
             ' Any exception is turned into an error message; Execute does not rethrow.
             message.AddError(2, ET_ERROR_10170 + Err.Description)
+        Finally
+            input_ParameterInfo = Nothing
         End Try
     End Sub
 
