@@ -205,11 +205,6 @@ Public Class LORBEVANStationPoints
                     ' A missing input leaves pFeatCls as Nothing, which silently skips the
                     ' coordinate system comparison at index 3.
                     If p_gputility.Exists(p_igpID) = False Then Continue For
-                    tempString = p_igpID.GetAsText
-                    If tempString.Contains("\") Then
-                        tempString = ETShared.cETShared.getParentString(tempString)
-                        p_igpID.SetAsText(tempString)
-                    End If
                     Dim pQueryFilter As IQueryFilter = Nothing
                     ' pFeatCls is filled here and read at i = 3, so the input must stay before the
                     ' coordinate system in the loop.
@@ -270,7 +265,7 @@ Public Class LORBEVANStationPoints
                     If index = -1 Then
                         field = New ESRI.ArcGIS.Geodatabase.Field
                         field.Name = "Easting"
-                        field.Type = esriFieldType.esriFieldTypeInteger
+                        field.Type = esriFieldType.esriFieldTypeDouble
                         newFields.AddField(field)
                     End If
                     index = newFields.FindField("IP_X")
@@ -434,6 +429,8 @@ Public Class LORBEVANStationPoints
 
         Catch
             message.AddError(2, "Execute Failed" & Err.Description)
+        Finally
+            p_iarParameters = Nothing
         End Try
 
     End Sub
