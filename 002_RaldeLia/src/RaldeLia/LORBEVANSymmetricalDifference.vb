@@ -414,6 +414,7 @@ Public Class LORBEVANSymmetricalDifference : Implements IGPFunction
                     message.AddWarning(String.Concat(outFCName, ET_Lang.Instance.getLangString("68571")))
                     GPUTIL.Delete(paramvar)
                 Else : message.AddError(2, String.Concat(outFCName, ET_Lang.Instance.getLangString("68634")))
+                    Exit Sub
                 End If
             End If
 
@@ -439,6 +440,8 @@ Public Class LORBEVANSymmetricalDifference : Implements IGPFunction
 
         Catch ex As Exception
             message.AddError(2, String.Concat(ET_Lang.Instance.getLangString("85028"), Err.Description))
+        Finally
+            Me.pParams = Nothing
         End Try
 
     End Sub
