@@ -284,7 +284,7 @@ Public Class LORBEVANThinPoints
             ' first.
             m_ETCore = New etgw_100_92.ETGW_CoreClass
 
-            ' The runtime values replace the cached definitions used by Validate.
+            ' The runtime values replace the cached definitions until Execute finishes.
             m_paramvalues = paramvalues
 
             'Shape
@@ -318,6 +318,7 @@ Public Class LORBEVANThinPoints
                     m_GPUtilities.Delete(m_value)
                 Else
                     message.AddError(2, outFeatureClass & wiadomosci_g6c)
+                    Return
                 End If
             End If
 
@@ -358,6 +359,8 @@ Public Class LORBEVANThinPoints
             ' Any exception during the run is reported as a tool error rather than being thrown to
             ' the host.
             message.AddError(2, wiadomosci_g6e + Err.Description)
+        Finally
+            m_paramvalues = Nothing
         End Try
 
 
