@@ -23,7 +23,8 @@ Public Class LORBEVANTransferAttributes
     ''' </summary>
     Private _inputs As IGPValue
     ''' <summary>
-    ''' Filled on the first Validate call. Execute replaces it with the runtime values.
+    ''' Filled on the first Validate call. Execute replaces it with the runtime values and clears
+    ''' it when it finishes.
     ''' </summary>
     Private _parameterInfo As IArray
     Private _gpUtilities As GPUtilities
@@ -198,7 +199,7 @@ Public Class LORBEVANTransferAttributes
                 'Set the value of the value table as the one defined above
                 parameter.Value = vtlt
                 parameter.Direction = esriGPParameterDirection.esriGPParameterDirectionInput
-                parameter.DisplayName = "Ausgabefeatureklasse"
+                parameter.DisplayName = "Felder und Zusammenführungsmodus"
                 parameter.Enabled = True
                 ' Ties the field picker to parameter 1, so the listed fields are the target
                 ' polygon fields. Validate looks the names up there too.
@@ -372,7 +373,8 @@ Public Class LORBEVANTransferAttributes
                             concatenatedDataTypes = String.Empty
                             Dim fieldDataTypePairs As New Dictionary(Of String, String)
 
-                            For ite = 0 To gpValueTable.RecordCount - 1
+                            ite = 0
+                            Do While ite < gpValueTable.RecordCount
                                 Dim valueFieldName As IGPValue
                                 valueFieldName = gpValueTable.GetValue(ite, 0)
 
@@ -426,15 +428,18 @@ Public Class LORBEVANTransferAttributes
                                         ' the target polygons lack are removed as well.
                                         If fieldDataTypePairs.ContainsKey(pFieldName) Then
                                             gpValueTable.RemoveRecord(ite)
+                                            ite -= 1
                                         Else
                                             fieldDataTypePairs.Add(pFieldName, concatenatedDataTypes)
                                         End If
 
                                     Else
                                         gpValueTable.RemoveRecord(ite)
+                                        ite -= 1
                                     End If
                                 End If
-                            Next ite
+                                ite += 1
+                            Loop
 
                             Dim outPFields As IFields = Nothing
                             ' Only the output names "nooverride" and "ignorelength" produce output
@@ -577,6 +582,7 @@ Public Class LORBEVANTransferAttributes
                     _gpUtilities.Delete(_inputs)
                 Else
                     message.AddError(2, outFeature & GetString("ExistAlreadly"))
+                    Exit Sub
                 End If
             End If
 
@@ -635,6 +641,8 @@ Public Class LORBEVANTransferAttributes
             ' Any exception is reported as one error carrying Err.Description.
             message.AddError(2, GetString("anError") + Err.Description)
 
+        Finally
+            _parameterInfo = Nothing
         End Try
 
     End Sub
