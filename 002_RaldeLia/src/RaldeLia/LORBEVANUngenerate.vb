@@ -46,7 +46,7 @@ Public Class LORBEVANUngenerate
     Private pVar As ESRI.ArcGIS.Geodatabase.IGPValue
     ''' <summary>
     ''' Validate fills this with the parameter definitions when it is still Nothing. Execute
-    ''' replaces it with the run's values, so later Validate calls index into those instead.
+    ''' replaces it with the run's values and clears it when it finishes.
     ''' </summary>
     Private pParams As IArray
     Private pGPUtils As ESRI.ArcGIS.Geoprocessing.GPUtilities = New ESRI.ArcGIS.Geoprocessing.GPUtilitiesClass
@@ -201,9 +201,9 @@ Public Class LORBEVANUngenerate
                         ' decoded.
                         If Not pGPUtils.Exists(pVar) Then Continue For
                         Dim Path As String = pVar.GetAsText
-                        ' Any path containing ".gdb" is cut back to its parent. For example,
-                        ' "data.gdb\Parcels" becomes "data.gdb".
-                        If Path.Contains(".gdb") Then
+                        ' Only a path ending in ".gdb" is cut back to its parent. A feature class
+                        ' inside it, such as "data.gdb\Parcels", is kept whole.
+                        If Path.EndsWith(".gdb", StringComparison.OrdinalIgnoreCase) Then
                             Path = System.IO.Path.GetDirectoryName(Path)
                             Dim Replace As IGPMessage = (pVar.SetAsText(Path))
                         End If
@@ -282,6 +282,8 @@ Public Class LORBEVANUngenerate
         Catch
             ' Err.Description here carries the message of the exception that was caught.
             message.AddError(2, "Error checking edit sessions in edit_helper " & Err.Description)
+        Finally
+            pParams = Nothing
         End Try
 
     End Sub
