@@ -20,7 +20,7 @@ Public Class LORBEVANVectorGridExtents
     Private pInputGPValue As IGPValue
     ''' <summary>
     ''' Validate fills this from ParameterInfo on first use. Execute replaces it with the runtime
-    ''' values.
+    ''' values and clears it when it finishes.
     ''' </summary>
     Private pParamArray As IArray
     Private pGPUtilities As IGPUtilities = New GPUtilitiesClass()
@@ -220,7 +220,7 @@ Public Class LORBEVANVectorGridExtents
                                 If ix = -1 Then
                                     Dim dField As IFieldEdit = New Field
                                     dField.Name = "ExtentID"
-                                    dField.Type = esriFieldType.esriFieldTypeGeometry
+                                    dField.Type = esriFieldType.esriFieldTypeInteger
                                     dFields.AddField(dField)
                                 End If
                                 ix = dFields.FindField("Description")
@@ -247,9 +247,9 @@ Public Class LORBEVANVectorGridExtents
                                 Dim geomTxt As String = pgptxt.GetAsText
                                 Select Case geomTxt
                                     Case ET_LANG("LORBEVAN_POLYGON")
-                                        pDEout.ShapeType = esriGeometryType.esriGeometryPolyline
-                                    Case ET_LANG("LORBEVAN_LINE")
                                         pDEout.ShapeType = esriGeometryType.esriGeometryPolygon
+                                    Case ET_LANG("LORBEVAN_LINE")
+                                        pDEout.ShapeType = esriGeometryType.esriGeometryPolyline
                                 End Select
                                 Dim tbl As IDETable = pDEout
                                 tbl.Fields = dFields
@@ -337,6 +337,7 @@ Public Class LORBEVANVectorGridExtents
                     pGPUtilities.Delete(pInputGPValue)
                 Else
                     message.AddError(2, gpFCpath & ET_LANG("ET_GPALREADYEXISTS"))
+                    Exit Sub
                 End If
             End If
 
@@ -419,6 +420,8 @@ Public Class LORBEVANVectorGridExtents
             ' Err.Description holds the text of the exception that was caught.
             message.AddError(2, ET_LANG("ET_GPEXECUTEERROR") & Err.Description)
 
+        Finally
+            pParamArray = Nothing
         End Try
 
     End Sub
