@@ -52,7 +52,7 @@ Namespace RaldeLia
 
         Public ReadOnly Property HelpFile() As String Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.HelpFile
             Get
-                Return My.Application.Info.DirectoryPath & "toolspack\et_geowizards.pdf"
+                Return My.Application.Info.DirectoryPath & "\toolspack\et_geowizards.pdf"
             End Get
         End Property
 
@@ -273,7 +273,7 @@ Namespace RaldeLia
                             If fieldIdx = -1 Then
                                 Dim NewField As IFieldEdit = New Field
                                 NewField.Name = "GRID_NAME"
-                                NewField.Type = esriFieldType.esriFieldTypeGeometry
+                                NewField.Type = esriFieldType.esriFieldTypeString
                                 fieldsCls.AddField(NewField)
                             End If
                             fieldIdx = fieldsCls.FindField("MINSIZE")
@@ -362,6 +362,7 @@ Namespace RaldeLia
                         pUtil.Delete(pInputGPValue)
                     Else
                         message.AddError(2, inputPath & " already exists")
+                        Exit Sub
                     End If
                 End If
 
@@ -476,6 +477,8 @@ Namespace RaldeLia
                 ' Err.Description holds the message of the exception caught here. It is appended
                 ' directly after the error code.
                 message.AddError(2, "A geoprocessing error has occured in this command, Error code: ET102" & Err.Description)
+            Finally
+                pParamArray = Nothing
             End Try
 
         End Sub
