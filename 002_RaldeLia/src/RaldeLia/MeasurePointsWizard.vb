@@ -192,6 +192,7 @@ Public Class MeasurePointsWizard
         frmResume.Left = Me.Left
         frmResume.Top = Me.Top
         Dim fres As DialogResult = frmResume.ShowDialog()
+        frmResume.Dispose()
 
         ' COM references are released only after the summary dialog has closed and the form is
         ' closed.
@@ -271,8 +272,8 @@ Public Class MeasurePointsWizard
         Dim pSR As ISpatialReference
         Dim pEnv As IEnvelope
         Try
-            ' Any exception below is swallowed, leaving the tolerance controls hidden and Finish
-            ' as it was.
+            ' On any exception below, the tolerance is cleared, its controls hidden and Finish
+            ' disabled.
             If pEnv1.IsEmpty Then
                 Me.Close()
                 MsgBox(ERMSG_LAYERS_DESELECT, MsgBoxStyle.Information, STR_INTEREST_POINTS)
@@ -324,6 +325,11 @@ Public Class MeasurePointsWizard
             Exit Sub
 
         Catch
+            Me.txtTolerance.Text = String.Empty
+            Me.labTolerance.Visible = False
+            Me.txtTolerance.Visible = False
+            Me.lblUnits.Visible = False
+            Me.Wizard1.CurrentPage.FinishEnabled = False
         End Try
     End Sub
 
@@ -340,14 +346,15 @@ Public Class MeasurePointsWizard
 
     Private Sub checklab1()
 
-        ' Finish needs a second layer and a non-empty tolerance; the value itself is not
+        ' Finish needs a second layer and a numeric tolerance; the value itself is not
         ' range-checked here.
         If Me.cmbLay1.SelectedIndex < 0 Then
             Me.Wizard1.CurrentPage.FinishEnabled = False
             Exit Sub
         End If
 
-        If Me.txtTolerance.Text = String.Empty Then
+        Dim tol As Double
+        If Not Double.TryParse(Me.txtTolerance.Text, tol) Then
             Me.Wizard1.CurrentPage.FinishEnabled = False
             Exit Sub
         Else
