@@ -150,6 +150,7 @@ Public Class MergeLayersWizard
         frmStat.Top = Me.Top
         Dim dlgRes As DialogResult
         dlgRes = frmStat.ShowDialog
+        frmStat.Dispose()
         '**********************************************
         Me.Close()
         ' The COM references are released only after the summary dialog returns and the form is
@@ -210,7 +211,7 @@ Public Class MergeLayersWizard
     Private Sub ValidateFinishPage2()
 
         If txtResult.Text = String.Empty Then
-            Me.Wizard1.CurrentPage.NextEnabled = False
+            Me.Wizard1.CurrentPage.FinishEnabled = False
             Exit Sub
         End If
         Me.Wizard1.CurrentPage.FinishEnabled = True
