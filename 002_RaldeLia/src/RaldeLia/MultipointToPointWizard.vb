@@ -142,6 +142,7 @@ Public Class MultipointToPointWizard
 
         ' ShowDialog blocks, so the wizard closes only after the report is dismissed.
         Dim res As Windows.Forms.DialogResult = frmReport.ShowDialog
+        frmReport.Dispose()
         Me.Close()
         ' The COM references are released after the form closes.
         ReleaseObject(pMxDoc)
