@@ -171,6 +171,7 @@ Public Class OverlayEventsWizard
         pFRM.Left = Me.Left
         pFRM.Top = Me.Top
         Dim result As DialogResult = pFRM.ShowDialog()
+        pFRM.Dispose()
 
         ' This closes only after the modal result window returns. Then the document and map
         ' references taken in this method are released.
@@ -239,7 +240,7 @@ Public Class OverlayEventsWizard
     Private Sub setFinishEnabled()
 
         If Me.cmbLay1.SelectedIndex < 0 Then
-            Me.Wizard1.CurrentPage.NextEnabled = False
+            Me.Wizard1.CurrentPage.FinishEnabled = False
         Else
             Me.Wizard1.CurrentPage.FinishEnabled = True
         End If
