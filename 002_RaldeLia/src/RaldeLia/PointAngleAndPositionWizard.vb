@@ -181,6 +181,7 @@ Public Class PointAngleAndPositionWizard
         pTXT.Top = Me.Top
 
         pTXT.ShowDialog()
+        pTXT.Dispose()
 
         ' The dialog is modal, so the wizard closes only after the results are dismissed. The
         ' document and map are released after that.
@@ -298,6 +299,8 @@ Public Class PointAngleAndPositionWizard
             Me.lblUnits.Visible = True
             SnapTolerance()
         Catch ex As Exception
+            Dim msgResult As MsgBoxResult
+            msgResult = MsgBox(ex.Message, MsgBoxStyle.Exclamation, FileIdc.msg214)
         End Try
     End Sub
 
