@@ -196,6 +196,7 @@ Public Class PointDistanceWizard
         pForm.Left = Me.Left
         pForm.Top = Me.Top
         pForm.ShowDialog()
+        pForm.Dispose()
 
         Me.Close()
 
@@ -308,7 +309,8 @@ Public Class PointDistanceWizard
 
             Me.CheckFinishButton()
 
-        Catch
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, LocalizeString_Localized(214))
         Finally
 
         End Try
