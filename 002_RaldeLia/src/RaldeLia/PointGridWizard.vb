@@ -98,7 +98,7 @@ Public Class PointGridWizard
         'Envelopeを作成
         pEvn = New EnvelopeClass
         ' The text is converted to Double implicitly. On page 3, Finish is enabled only after
-        ' MatchUpValue has parsed these boxes with CDbl.
+        ' MatchUpValue has parsed these boxes as numbers.
         pEvn.XMin = txtXmin.Text
         pEvn.XMax = txtXmax.Text
         pEvn.YMin = txtYmin.Text
@@ -178,6 +178,7 @@ Public Class PointGridWizard
         pShowLabel.Left = Me.Left
         pShowLabel.Top = Me.Top
         Dim er As DialogResult = pShowLabel.ShowDialog()
+        pShowLabel.Dispose()
 
         ' The wizard closes after the result dialog is dismissed. The COM references are released
         ' afterwards.
@@ -251,8 +252,9 @@ Public Class PointGridWizard
     End Sub
 
     Private Sub btnOutCS_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOutCS.Click
-        ' The dialog starts from the source system. When it returns Nothing, the target is reset
-        ' to the source at the Else branch below.
+        ' The dialog starts from the source system. When it returns Nothing, the previous target
+        ' is kept at the Else branch below.
+        Dim pPrevTargetRef As ISpatialReference = pTargetSpatialRef
         pTargetSpatialRef = ET.Call_SpatialReferenceDialog(pSpatialReference, pSpatialReference.HasXYPrecision, pSpatialReference.HasZPrecision, pSpatialReference.HasMPrecision, Me.Handle.ToInt32)
         Dim strNowUnits As String
         Dim strTargetUnits As String
@@ -286,7 +288,7 @@ Public Class PointGridWizard
                 End If
             End If
         Else
-            pTargetSpatialRef = pSpatialReference
+            pTargetSpatialRef = pPrevTargetRef
         End If
         Call SetAvailableCS()
     End Sub
@@ -465,7 +467,7 @@ Public Class PointGridWizard
     Private Sub MatchUpValue()
         If Wizard1.CurrentPage Is WizardPage3 Then
 
-            If txtXmin.Text = String.Empty Or txtXmax.Text = String.Empty Or txtYmin.Text = String.Empty Or txtYmax.Text = String.Empty Then
+            If Not IsNumeric(txtXmin.Text) Or Not IsNumeric(txtXmax.Text) Or Not IsNumeric(txtYmin.Text) Or Not IsNumeric(txtYmax.Text) Then
                 Wizard1.CurrentPage.FinishEnabled = False
                 Exit Sub
             End If
@@ -499,8 +501,8 @@ Public Class PointGridWizard
                 Wizard1.labDescription.Text = Wizard1.CurrentPage.HelpText
                 Wizard1.labDescription.ForeColor = System.Drawing.SystemColors.ControlText
             End If
-            ' An empty or non-positive width disables Finish without a message.
-            If Me.txtX.Text = String.Empty Then
+            ' An empty, non-numeric or non-positive width disables Finish without a message.
+            If Not IsNumeric(Me.txtX.Text) Then
                 Wizard1.CurrentPage.FinishEnabled = False
                 Exit Sub
             Else
@@ -523,7 +525,7 @@ Public Class PointGridWizard
             End If
             '
             If Me.opRectangle.Checked = True Then
-                If Me.txtY.Text = String.Empty Then
+                If Not IsNumeric(Me.txtY.Text) Then
                     Wizard1.CurrentPage.FinishEnabled = False
                     Exit Sub
                 Else
