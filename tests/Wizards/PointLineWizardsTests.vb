@@ -103,6 +103,22 @@ Public Class PointLineWizardsTests
         Assert.Equal(3, CInt(Shapefile.ReadAllFeatures(Output("meet")).Single().Attributes("ID")))
     End Sub
 
+    ' The tolerance the wizard proposes for the wells, a millimetre, keeps the well at (5,5) half a
+    ' millimetre from the pin.
+    <Fact>
+    Public Sub PointIntersection_ProposedTolerance_KeepsThePointHalfAMillimetreAway()
+        Write("pins", {P(5, 5.0005)})
+        Project("pins")
+        AddLayers("pins")
+        Using wiz = Open(Of PointIntersectionWizard)(m_launcher.bndPolylines)
+            wiz.cmbLay.SelectedItem = "wells"
+            wiz.cmbLay1.SelectedItem = "pins"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), Output("near"))
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Assert.Equal(3, CInt(Shapefile.ReadAllFeatures(Output("near")).Single().Attributes("ID")))
+    End Sub
+
     ' Azimuth 90 degrees from north toward east, 10 long: from (5,5) to (15,5).
     <Fact>
     Public Sub Points2LinesDirDist_DrawsEachLineByItsDirectionAndDistance()

@@ -189,6 +189,7 @@ Public Class PointIntersectionWizard
         Dim dr As DialogResult
         ' Modal, so the wizard closes only after the report is dismissed.
         dr = frm.ShowDialog()
+        frm.Dispose()
         Me.Close()
         ReleaseComObject(pMxDoc)
         ReleaseComObject(pMap)
@@ -239,7 +240,7 @@ Public Class PointIntersectionWizard
 
         ' Recomputed on every base layer change, so a tolerance the user typed is overwritten.
         fuzzyValue = ComputefuzzyTolerance(pFeatCls)
-        txtFuzzy.Text = CStr(fuzzyValue.ToString("0.0"))
+        txtFuzzy.Text = CStr(fuzzyValue.ToString("0.###############"))
 
         pGeoDS = CType(pFeatCls, IGeoDataset)
         pSpaRef = pGeoDS.SpatialReference
