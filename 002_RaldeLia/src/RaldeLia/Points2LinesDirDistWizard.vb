@@ -190,6 +190,7 @@ Public Class Points2LinesDirDistWizard
             .Top = Me.Top
             Dim dlgResult As DialogResult = pFRep.ShowDialog()
         End With
+        pFRep.Dispose()
 
         Me.Close()
 
