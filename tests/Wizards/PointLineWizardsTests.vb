@@ -153,6 +153,27 @@ Public Class PointLineWizardsTests
         Assert.True(pie.Centroid.X > 5 AndAlso Math.Abs(pie.Centroid.Y - 5) < 0.000001)
     End Sub
 
+    ' The third unit, DMS, reads the direction 45.3 as 45 degrees 30 minutes: the pie opens toward
+    ' azimuth 45.5.
+    <Fact>
+    Public Sub Points2Pies_DmsUnit_ReadsTheDirectionAsDegreesAndMinutes()
+        Write("bearings", {P(0, 0)}, Function(i) New Nts.AttributesTable From {{"ID", 1}, {"DIST", 10.0}, {"DIR", 45.3}, {"ANG", 90.0}})
+        Project("bearings")
+        AddLayers("bearings")
+        Using wiz = Open(Of Points2PiesWizard)(m_launcher.bndConvert)
+            wiz.cmbLay.SelectedItem = "bearings"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), Output("dmspies"))
+            wiz.cmbDir.SelectedItem = "DIR"
+            wiz.cmbDist.SelectedItem = "DIST"
+            wiz.cmbAng.SelectedItem = "ANG"
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.opUnit2.Checked = True
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Dim centre = Shapefile.ReadAllGeometries(Output("dmspies")).Single().Centroid
+        Assert.Equal(45.5, Math.Atan2(centre.X, centre.Y) * 180 / Math.PI, 2)
+    End Sub
+
     ' Rectangles 4 by 2 centred on each well.
     <Fact>
     Public Sub PointsToRectangles_CentresARectangleOnEachPoint()

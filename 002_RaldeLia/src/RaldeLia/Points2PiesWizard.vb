@@ -142,7 +142,7 @@ Public Class Points2PiesWizard
         ElseIf opUnit1.Checked = True Then
             Def01NameV4 = "r" 'Radians
         ElseIf opUnit2.Checked = True Then
-            Def01NameV4 = "d"
+            Def01NameV4 = "dms"
         ElseIf opUnit3.Checked = True Then
             Def01NameV4 = "dm"
         Else
@@ -191,6 +191,7 @@ Public Class Points2PiesWizard
         FeedBackForm.Top = Me.Top
         'Display the result box and wait ok is clicked
         Dim Reply As System.Windows.Forms.DialogResult = FeedBackForm.ShowDialog
+        FeedBackForm.Dispose()
         ' ShowDialog is modal, so the wizard closes only after the feedback box is dismissed.
         Me.Close()
         ' Cleanup
