@@ -180,6 +180,7 @@ Public Class PointsOnPolylinesWizard
 
         Dim naviError As DialogResult
         naviError = myGPShowResult.ShowDialog()
+        myGPShowResult.Dispose()
 
         ' ShowDialog blocks, so the wizard closes only after the result dialog is dismissed.
         Me.Close()
@@ -245,6 +246,8 @@ Public Class PointsOnPolylinesWizard
     End Sub
     Private Sub DefaultStationDistValue()
         If Me.txtStationDist.Text = String.Empty Then
+            Me.Wizard1.CurrentPage.FinishEnabled = False
+        ElseIf Not IsNumeric(Me.txtStationDist.Text) Then
             Me.Wizard1.CurrentPage.FinishEnabled = False
         Else
             ' Station distance is kept within 0 to 1: below 0 becomes "0", above 1 becomes
