@@ -242,13 +242,16 @@ Public Class PointsToRectanglesWizard
             frm.Top = Me.Top
 
             Dim d As DialogResult = frm.ShowDialog()
+            frm.Dispose()
 
             ' The wizard closes once the result dialog is dismissed, whether or not the run
             ' succeeded.
             Me.Close()
 
-        Catch
+        Catch ex As Exception
             'Error handler
+            ShowMsgBox(msgCML(109238), "", False)
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, Me.Text)
         Finally
             ' Runs on every path out of the Try, including the Exit Sub taken when the output
             ' check fails, so the map reference is always released.
