@@ -90,6 +90,26 @@ Public Class MiscWizardsTests
         Assert.Equal(11000.0, Shapefile.ReadAllGeometries(output).Sum(Function(g) g.Length), 6)
     End Sub
 
+    ' An existing shapefile chosen for the overlaps, then the overlaps unticked: it is left as it was.
+    <Fact>
+    Public Sub PolygonToPolylineAdvanced_OverlapsUnticked_LeavesTheChosenOverlapsFile()
+        Dim output = Path.Combine(m_folder, "outlines.shp")
+        Dim overlaps = Path.Combine(m_folder, "overlaps.shp")
+        Write("overlaps", {P(7, 7)})
+        Using wiz = Open(Of PolygonToPolylineAdvancedWizard)(m_launcher.bndConvert)
+            wiz.cmbLay.SelectedItem = "parcels"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), output)
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.cmbField.SelectedItem = "ID"
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.chkOverlaps.Checked = True
+            Answering(Sub() wiz.cmdOverlapShape.PerformClick(), overlaps)
+            wiz.chkOverlaps.Checked = False
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Assert.True(Shapefile.ReadAllGeometries(overlaps).Single().EqualsExact(P(7, 7)))
+    End Sub
+
     ' The field ticked, Z or M, gives the heights as the lines' Z or M values, not both.
     <Fact>
     Public Sub PointsToPolylinesZM_FromTheLauncher_JoinsEachTracksPointsWithTheTickedValues()

@@ -137,7 +137,7 @@ Public Class PolygonToPolylineAdvancedWizard
         End If
 
         'Check if existing overlaps shape can be replaced
-        If resultShape.classReplace Then
+        If blnOverlaps AndAlso resultShape.classReplace Then
             ' The overlaps dataset is cleared the same way, and a failure also stops before the
             ' conversion runs.
             If Not fDeleteExisting(resultShape.locationPath, resultShape.baseName, resultShape.locationCategory) Then
@@ -186,6 +186,7 @@ Public Class PolygonToPolylineAdvancedWizard
         myResult.Top = Me.Top
         ' ShowDialog blocks until the result window is closed; only then does the wizard close.
         myResult.ShowDialog()
+        myResult.Dispose()
         Me.Close()
 
         ' The COM references are released after the map is no longer used.
