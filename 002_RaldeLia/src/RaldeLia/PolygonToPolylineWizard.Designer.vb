@@ -55,7 +55,7 @@ Namespace RaldeLia
         Me.WizardPage1.Controls.Add(Me.cmbLay)
         Me.WizardPage1.Controls.Add(Me.labS1)
         Me.WizardPage1.Controls.Add(Me.labS0)
-        Me.WizardPage1.FinishEnabled = True
+        Me.WizardPage1.FinishEnabled = False
         Me.WizardPage1.HelpText = "Converting bound polygons to polylines allows applying topology rules. NOTES: 1) I" & _
             "t is important to find out how many line segments compose the original contours," & _
             " this determines its accuracy. 2) On one polyline bound to a polygon, if other po" & _
