@@ -180,6 +180,7 @@ Public Class PolygonsToPointsWizard
         showresultform.Top = Me.Top
         ' ShowDialog blocks, so the wizard closes only after the result is dismissed.
         Dim asul As DialogResult = showresultform.ShowDialog
+        showresultform.Dispose()
         Me.Close()
         ComObjects.Release(CType(pMxDoc, Object))
         ComObjects.Release(CType(pMap, Object))
