@@ -91,7 +91,7 @@ Public Class PolylinesToPolygonsWizard
         If Me.chkForce.Checked = True Then
             closefeat = True
             ' The tolerance is read only when closing is forced; otherwise Tol keeps its default
-            ' of 0. Check_WizardPage2 blocks Finish while the forced tolerance box is empty.
+            ' of 0. Check_WizardPage2 blocks Finish while the forced tolerance box is not a number.
             Tol = Convert.ToDouble(Me.txtTolerance.Text)
         Else
             closefeat = False
@@ -136,6 +136,7 @@ Public Class PolylinesToPolygonsWizard
         ShoW.Left = Me.Left
         ShoW.Top = Me.Top
         Dim drr As DialogResult = ShoW.ShowDialog()
+        ShoW.Dispose()
 
 
         Me.Close()
@@ -205,7 +206,8 @@ Public Class PolylinesToPolygonsWizard
             Me.Wizard1.CurrentPage.FinishEnabled = False : Exit Sub
         End If
         If Me.chkForce.Checked = True Then
-            If txtTolerance.Text = String.Empty Then
+            Dim tolValue As Double
+            If Not Double.TryParse(txtTolerance.Text, tolValue) Then
                 Me.Wizard1.CurrentPage.FinishEnabled = False : Exit Sub
             End If
         End If
