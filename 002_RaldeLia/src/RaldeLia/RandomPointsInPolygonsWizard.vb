@@ -146,10 +146,8 @@ Public Class RandomPointsInPolygonsWizard
             sNumField = GetString(179962)
         End If
 
-        ' An empty or non-numeric maximum falls back to 500, the same as the designer default.
-        If IsNumeric(Me.txtMax.Text) = True Then
-            lMaxOBJECTID = Convert.ToInt32(Me.txtMax.Text)
-        Else
+        ' An empty, non-numeric or out-of-range maximum falls back to 500, the same as the designer default.
+        If IsNumeric(Me.txtMax.Text) = False OrElse Integer.TryParse(Me.txtMax.Text, lMaxOBJECTID) = False Then
             lMaxOBJECTID = 500
         End If
 
@@ -192,6 +190,7 @@ Public Class RandomPointsInPolygonsWizard
         pfrmInfo.Top = Me.Top
 
         Dim resInfo As DialogResult = pfrmInfo.ShowDialog()
+        pfrmInfo.Dispose()
 
         ' The wizard closes only after the modal report is dismissed.
         Me.Close()
@@ -293,7 +292,7 @@ Public Class RandomPointsInPolygonsWizard
     ''' <summary>
     ''' Finish is enabled only when a layer is selected and the count source is valid. In attribute
     ''' mode the field name must be non-blank and exist in the layer's class. In fixed mode the text
-    ''' must be numeric and above zero, so "0", "-5" or "abc" all disable it. The maximum is not
+    ''' must be a whole number above zero, so "0", "-5", "2.5" or "abc" all disable it. The maximum is not
     ''' checked here.
     ''' </summary>
     Private Sub CheckPage2()
@@ -329,7 +328,7 @@ Public Class RandomPointsInPolygonsWizard
                 Exit Sub
             End If
         Else
-            If IsNumeric(Me.txtNumPoints.Text) = True Then
+            If Integer.TryParse(Me.txtNumPoints.Text, Nothing) = True Then
                 dMaxPoints = CDbl(Me.txtNumPoints.Text)
 
                 If dMaxPoints <= 0 Then
