@@ -206,6 +206,7 @@ Public Class BuildConvexHullWizard
 
         Dim myReply As DialogResult
         myReply = myFrm.ShowDialog()
+        myFrm.Dispose()
 
         Me.Close()
 
@@ -293,7 +294,7 @@ Public Class BuildConvexHullWizard
 
 
     ''' <summary>
-    ''' Finish is enabled only when a layer is selected and txtTolerance is not empty. The box
+    ''' Finish is enabled only when a layer is selected and txtTolerance holds a number. The box
     ''' starts as "0", so a layer choice alone is enough.
     ''' </summary>
     Private Sub checkBufferConditions()
@@ -303,7 +304,7 @@ Public Class BuildConvexHullWizard
             Exit Sub
         End If
 
-        If Me.txtTolerance.Text = String.Empty Then
+        If Not IsNumeric(Me.txtTolerance.Text) Then
             Me.Wizard1.CurrentPage.FinishEnabled = False
             Exit Sub
         End If
