@@ -96,6 +96,7 @@ End Sub
                 Wizard1.labDescription.Text = SLang.NSName(110463) & arClasRes.fullName & SLang.NSName(110498)
                 Wizard1.labDescription.ForeColor = System.Drawing.Color.Red
                 Me.txtResult.Text = ""
+                enabledisable()
                 Exit Sub
             End If
         End If
@@ -149,6 +150,7 @@ End Sub
         MsgLog.Left = Me.Left
         MsgLog.Top = Me.Top
         MsgLog.ShowDialog()
+        MsgLog.Dispose()
         Me.Close()
         ComReleaser(pMx)
         ComReleaser(myMap)
