@@ -210,6 +210,7 @@ Partial Public Class CalibrateRoutesWizard
                 .Left = Me.Left
                 .Top = Me.Top
                 .ShowDialog()
+                .Dispose()
             End With
 
             Me.Close()
