@@ -92,6 +92,7 @@ Public NotInheritable Class ETGWRegister
                 'Open Commercial Key
                 Dim sForm As New VelriVanRegisterForm() 'Commercial key
                 sForm.ShowDialog()
+                sForm.Dispose()
             End If
         Catch Ex As Exception
         End Try
