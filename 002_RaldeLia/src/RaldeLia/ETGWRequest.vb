@@ -105,6 +105,7 @@ Public NotInheritable Class ETGWRequest
             Else
                 Dim sForm As New VelriVanRequestForm() ' Request key form 
                 Dim f As DialogResult = sForm.ShowDialog()
+                sForm.Dispose()
 
             End If
 
