@@ -188,6 +188,7 @@ Public Class CreateCenterlinesWizard
         form.Left = Me.Left
         form.Top = Me.Top
         Dim coUsrReply As DialogResult = form.ShowDialog()
+        form.Dispose()
 
         Me.Close()
 
