@@ -145,6 +145,7 @@ Public Class DensifyWizard
         ' ShowDialog blocks until the report closes; only then is the wizard closed and the COM
         ' references released.
         frmF.ShowDialog()
+        frmF.Dispose()
 
         Me.Close()
 
@@ -170,6 +171,7 @@ Public Class DensifyWizard
         Dim pSelectionSet As ISelectionSet = pFeatureSelection.SelectionSet
         ' The selection-only option is available only when the layer has selected features.
         chkSel.Enabled = (pSelectionSet.Count > 0)
+        If Not chkSel.Enabled Then chkSel.Checked = False
 
         ' Output controls stay hidden until an input layer is chosen.
         labS1.Visible = True
@@ -240,13 +242,14 @@ Public Class DensifyWizard
 
     Private Sub ValidateData()
 
-        ' A zero interval disables Finish, while for the deviation only emptiness is checked, so
-        ' zero is accepted.
-        If txtTolerance.Text = String.Empty OrElse CDbl(txtTolerance.Text) = 0 Then
+        ' A zero interval or text that is no number disables Finish, while for the deviation only
+        ' text that is no number does, so zero is accepted.
+        Dim value As Double
+        If Not Double.TryParse(txtTolerance.Text, value) OrElse value = 0 Then
             Wizard1.CurrentPage.FinishEnabled = False
             Exit Sub
         End If
-        If txtDeviation.Text = String.Empty Then
+        If Not Double.TryParse(txtDeviation.Text, value) Then
             Wizard1.CurrentPage.FinishEnabled = False
             Exit Sub
         End If
