@@ -206,6 +206,7 @@ Public Class ExportNodesWizard
         pfrmLogDialog.Top = Me.Top
 
         pfrmLogDialog.ShowDialog()
+        pfrmLogDialog.Dispose()
 
         Me.Close()
 
