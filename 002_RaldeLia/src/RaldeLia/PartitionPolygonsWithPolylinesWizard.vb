@@ -127,6 +127,7 @@ Public Class PartitionPolygonsWithPolylinesWizard
         rep11.Top = Me.Top
         ' ShowDialog blocks, so the wizard closes only after the result form is dismissed.
         Call rep11.ShowDialog()
+        rep11.Dispose()
         Call Me.Close()
         objRelease = pMxDoc
         Call ToolsModule.ET_ReleaseComObject(objRelease)
