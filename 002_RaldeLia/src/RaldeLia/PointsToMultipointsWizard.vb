@@ -158,6 +158,7 @@ Public Class PointsToMultipointsWizard
         GPinfo.Left = Me.Left
         GPinfo.Top = Me.Top
         GPinfo.ShowDialog()
+        GPinfo.Dispose()
         Me.Close()
 
         ' Released only after the run and the report, because pMap is passed into the run.
