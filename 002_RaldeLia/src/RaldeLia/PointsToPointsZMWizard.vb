@@ -171,6 +171,7 @@ Public Class PointsToPointsZMWizard
         frmF.Left = Me.Left
         frmF.Top = Me.Top
         frmF.ShowDialog()
+        frmF.Dispose()
 
         ' The result dialog is modal, so the form closes only after the user dismisses it.
         Me.Close()
