@@ -170,6 +170,7 @@ Public Class PointsToPolygonsWizard
         frmRes.Left = Me.Left
         frmRes.Top = Me.Top
         frmRes.ShowDialog()
+        frmRes.Dispose()
 
         ' ShowDialog blocks, so the wizard closes only after the results window is dismissed. The
         ' COM references are released after that.
