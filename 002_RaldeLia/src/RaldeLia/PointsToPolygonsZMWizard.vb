@@ -185,6 +185,7 @@ Public Class PointsToPolygonsZMWizard
         ' ShowDialog blocks until the result form closes; only then does the wizard close and the
         ' map objects get released.
         OuterProgress.ShowDialog()
+        OuterProgress.Dispose()
         Me.Close()
         ReleaseComObject(pMxDoc)
         ReleaseComObject(lhSourceMap)
