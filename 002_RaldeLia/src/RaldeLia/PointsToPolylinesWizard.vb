@@ -164,6 +164,7 @@ Public Class PointsToPolylinesWizard
         Dim dlgRes As DialogResult
         ' ShowDialog blocks, so the wizard closes only after the result window is dismissed.
         dlgRes = f1.ShowDialog()
+        f1.Dispose()
 
         Me.Close()
 
