@@ -170,6 +170,7 @@ Public Class PointsToPolylinesZMWizard
         vvv.Left = Me.Left
         vvv.Top = Me.Top
         vvv.ShowDialog()
+        vvv.Dispose()
 
         Me.Close()
 
