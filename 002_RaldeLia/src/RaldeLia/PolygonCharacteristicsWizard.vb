@@ -150,6 +150,7 @@ Public Class PolygonCharacteristicsWizard
         showResults.Left = Me.Left
         showResults.Top = Me.Top
         Dim BB As DialogResult = showResults.ShowDialog
+        showResults.Dispose()
         ' pMxDoc and pMap are released only after the report is dismissed and the wizard is
         ' closed.
         Me.Close()
