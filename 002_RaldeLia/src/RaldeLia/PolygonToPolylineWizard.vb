@@ -137,6 +137,7 @@ Public Class PolygonToPolylineWizard
         FrMsg.Left = Me.Left
         FrMsg.Top = Me.Top
         Dim r As DialogResult = FrMsg.ShowDialog()
+        FrMsg.Dispose()
         '-----------------------------------------------------------------
         Me.Close()
 
