@@ -157,6 +157,7 @@ Public Class PolylinesToPointsWizard
         Dim rep As System.Windows.Forms.DialogResult
         ' The dialog blocks, so the wizard closes only after the user dismisses the result.
         rep = ResultForm.ShowDialog()
+        ResultForm.Dispose()
         Me.Close()
         ' Released only after the form has closed and the run has finished with the map.
         RaldeLia.Module.Module.ReleaseCOMObject(pDoc)
