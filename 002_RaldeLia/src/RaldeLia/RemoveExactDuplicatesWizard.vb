@@ -188,6 +188,7 @@ Public Class RemoveExactDuplicatesWizard
         dlgProgress.Left = Me.Left
         dlgProgress.Top = Me.Top
         dlgResult = dlgProgress.ShowDialog()
+        dlgProgress.Dispose()
         Me.Close()
 
         ' free pMxDocument and pMap
