@@ -224,6 +224,7 @@ Public Class RenodeWizard
             ' ShowDialog blocks until the result window closes. Only then is the wizard closed and
             ' the COM references released.
             Dim answer = F.ShowDialog()
+            F.Dispose()
 
             Me.Close()
             toolsAO.finalReleaseCOMObject(mxDoc)
