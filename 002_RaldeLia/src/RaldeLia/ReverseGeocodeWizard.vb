@@ -200,6 +200,7 @@ Public Class ReverseGeocodeWizard
         sms.Left = Me.Left
         sms.Top = Me.Top
         sms.ShowDialog()
+        sms.Dispose()
         Me.Close()
         ' These COM references are released after the form closes. They must not be touched after
         ' this point.
