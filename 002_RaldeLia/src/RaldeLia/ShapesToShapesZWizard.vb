@@ -163,6 +163,7 @@ Public Class ShapesToShapesZWizard
         frm.Left = Me.Left
         frm.Top = Me.Top
         frm.ShowDialog()
+        frm.Dispose()
 
         Me.Close()
 
