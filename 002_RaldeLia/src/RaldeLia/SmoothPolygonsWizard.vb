@@ -238,6 +238,7 @@ Public Class SmoothPolygonsWizard
         endForm.Top = Me.Top
         '
         Dim dsw As DialogResult = endForm.ShowDialog()
+        endForm.Dispose()
         '-------------------------------------------------------------
 
         Me.Close()
