@@ -195,6 +195,7 @@ Public Class SnapPolygonsWizard
         frm.Left = Me.Left
         frm.Top = Me.Top
         frm.ShowDialog()
+        frm.Dispose()
 
         ' The dialog closes only after the notification is dismissed. COM references are released
         ' after the close.
