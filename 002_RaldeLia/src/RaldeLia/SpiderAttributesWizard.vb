@@ -183,6 +183,7 @@ Public Class SpiderAttributesWizard
         Dim ds As DialogResult
         ' The wizard closes only after the user dismisses the modal result dialog.
         ds = fiWizard5.ShowDialog()
+        fiWizard5.Dispose()
         Me.Close()
 
 
