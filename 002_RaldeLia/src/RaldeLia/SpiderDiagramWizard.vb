@@ -146,6 +146,7 @@ Public Class SpiderDiagramWizard
         pViewForm.Left = Me.Left
         pViewForm.Top = Me.Top
         pResultbuffer = pViewForm.ShowDialog()
+        pViewForm.Dispose()
         Me.Close()
 
         releaseObject(CObj(pMxDoc))
