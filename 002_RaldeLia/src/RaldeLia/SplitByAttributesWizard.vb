@@ -116,6 +116,7 @@ Public Class SplitByAttributesWizard
         res.Left = Me.Left
         res.Top = Me.Top
         Dim dr As DialogResult = CType(res.ShowDialog, DialogResult)
+        res.Dispose()
         Me.Close()
 
         ' The document and map are released only after the result window is closed.
