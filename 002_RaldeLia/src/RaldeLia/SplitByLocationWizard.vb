@@ -188,6 +188,7 @@ Public Class SplitByLocationWizard
         fin.Left = Me.Left
         fin.Top = Me.Top
         Dim fin_result As DialogResult = fin.ShowDialog
+        fin.Dispose()
         Me.Close()
 
         GeoUtils.ReleaseObject(pMxDoc)
