@@ -160,6 +160,7 @@ Public Class StationPointsWizard
         obj.Left = Me.Left
         obj.Top = Me.Top
         obj.ShowDialog()
+        obj.Dispose()
         Me.Close()
 
         'release p objects
