@@ -172,6 +172,7 @@ Public Class ThinPointsWizard
         form.Top = Me.Top
 
         Dim res As DialogResult = form.ShowDialog
+        form.Dispose()
 
         ' The wizard closes only after the results dialog is dismissed, and the COM references are
         ' released after that.
