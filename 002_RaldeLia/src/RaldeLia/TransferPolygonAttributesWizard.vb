@@ -205,6 +205,7 @@ Public Class TransferPolygonAttributesWizard
         ' The summary opens modally at the wizard's position. The wizard closes only after the
         ' summary is dismissed.
         Dim res As DialogResult = myForm.ShowDialog
+        myForm.Dispose()
         Me.Close()
 
         ' The map objects are released last, after the forms are done with them.
