@@ -161,6 +161,7 @@ Public Class TriangulatePolygonsWizard
         Dim dlgres As DialogResult
         ' The result window is modal, so the wizard closes only after it is dismissed.
         dlgres = frmT.ShowDialog()
+        frmT.Dispose()
 
         Me.Close()
 
