@@ -166,6 +166,7 @@ Public Class UngenerateWizard
         formRep.Top = Me.Top
         ' ShowDialog blocks, so this form closes only after the report is dismissed.
         RTAnswer = formRep.ShowDialog() 'SHOW REPORT FORM
+        formRep.Dispose()
         'UNLOAD
         Me.Close()
         ReleaseObject(pMxDoc)
