@@ -228,6 +228,7 @@ Public Class ZMToPlainWizard
         aerform.Left = Me.Left
         aerform.Top = Me.Top
         aerform.ShowDialog()
+        aerform.Dispose()
         Me.Close()
 
         ' The map document and focus map references are released once the run and report are
