@@ -171,6 +171,7 @@ Public Class PerpendicularsWizard
         Formulario.Top = Me.Top
         Dim dr As DialogResult
         dr = Formulario.ShowDialog()
+        Formulario.Dispose()
 
         Me.Close()
 
@@ -291,12 +292,12 @@ Public Class PerpendicularsWizard
             Me.txtTolerance.Visible = True
             Me.labTolerance.Visible = True
             Me.lblUnits.Visible = True
-            ' Any exception in this block ends the handler silently, leaving the size fields
-            ' hidden and Finish unchanged.
+            ' Any exception in this block is shown in a message, leaving the size fields hidden
+            ' and Finish unchanged.
             Wizard1_OnFinishButtonEnabled_2()
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "")
         End Try
 
     End Sub
