@@ -235,6 +235,7 @@ NameExist:
         InfoForm.Top = Me.Top
 
         Dim ret As DialogResult = InfoForm.ShowDialog()
+        InfoForm.Dispose()
 
         Me.Close()
 
@@ -405,7 +406,7 @@ NameExist:
     End Sub
 
     ''' <summary>
-    ''' Finish requires a chosen layer and a nonzero value in every checked distance box.
+    ''' Finish requires a chosen layer and a nonzero number in every checked distance box.
     ''' </summary>
     Private Sub Check_Finish()
         Dim tmpIndex As Integer
@@ -417,7 +418,7 @@ NameExist:
         End If
 
         If Me.chkDensify.Checked = True Then
-            If Me.txtDensify.Text = String.Empty Then
+            If Not IsNumeric(Me.txtDensify.Text) Then
                 Me.Wizard1.CurrentPage.FinishEnabled = False
                 Exit Sub
             ElseIf Me.txtDensify.Text = 0.0 Then
@@ -427,7 +428,7 @@ NameExist:
         End If
 
         If Me.chkGeneralize.Checked = True Then
-            If Me.txtGeneralize.Text = String.Empty Then
+            If Not IsNumeric(Me.txtGeneralize.Text) Then
                 Me.Wizard1.CurrentPage.FinishEnabled = False
                 Exit Sub
             ElseIf Me.txtGeneralize.Text = 0.0 Then
