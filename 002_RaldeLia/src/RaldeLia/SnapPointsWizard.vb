@@ -184,6 +184,7 @@ Public Class SnapPointsWizard
         frmRes.Left = Me.Left
         frmRes.Top = Me.Top
         frmRes.ShowDialog()
+        frmRes.Dispose()
 
         Me.Close()
 
@@ -281,7 +282,7 @@ Public Class SnapPointsWizard
         txtTolerance_TextChanged()
     End Sub
     Private Sub txtTolerance_TextChanged()
-        If Me.txtTolerance.Text = String.Empty Then
+        If Not IsNumeric(Me.txtTolerance.Text) Then
             Me.Wizard1.CurrentPage.FinishEnabled = False
             Exit Sub
         End If
