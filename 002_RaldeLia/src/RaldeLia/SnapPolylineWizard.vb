@@ -238,6 +238,7 @@ afterif:
 
         Dim Response As System.Windows.Forms.DialogResult
         Response = Frm.ShowDialog
+        Frm.Dispose()
 
         ' Closes after the message dialog returns, whether or not the snap succeeded.
         Me.Close()
@@ -333,12 +334,12 @@ afterif:
     End Sub
 
     ''' <summary>
-    ''' A blank or zero tolerance keeps Finish disabled. Otherwise the page help text and normal
-    ''' colour come back.
+    ''' A blank, non-numeric or zero tolerance keeps Finish disabled. Otherwise the page help text
+    ''' and normal colour come back.
     ''' </summary>
     Private Sub UpdateWizardText2()
 
-        If Me.txtTolerance.Text = System.String.Empty Then
+        If Not IsNumeric(Me.txtTolerance.Text) Then
             Wizard1.CurrentPage.FinishEnabled = False
             Exit Sub
         End If
