@@ -229,6 +229,7 @@ Public Class SplitPolylineBasicWizard
         frm.Left = Me.Left
         frm.Top = Me.Top
         Dim Result1 As DialogResult = frm.ShowDialog
+        frm.Dispose()
 
         Me.Close()
 
@@ -348,7 +349,7 @@ Public Class SplitPolylineBasicWizard
             Me.Wizard1.labDescription.Text = Me.Wizard1.CurrentPage.HelpText
             Me.Wizard1.labDescription.ForeColor = System.Drawing.SystemColors.ControlText
         ElseIf Me.txtLength.Visible = True Then
-            If Me.txtLength.Text = String.Empty Then Me.Wizard1.CurrentPage.NextEnabled = False : Exit Sub
+            If Not IsNumeric(Me.txtLength.Text) Then Me.Wizard1.CurrentPage.NextEnabled = False : Exit Sub
             If CDbl(Me.txtLength.Text) = 0 Then Me.Wizard1.CurrentPage.NextEnabled = False : Exit Sub
             Me.Wizard1.labDescription.Text = Me.Wizard1.CurrentPage.HelpText
             Me.Wizard1.labDescription.ForeColor = System.Drawing.SystemColors.ControlText
