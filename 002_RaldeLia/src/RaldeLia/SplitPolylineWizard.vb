@@ -240,6 +240,7 @@ Namespace RaldeLia
             test.Top = Me.Top
             Dim dResult As DialogResult
             dResult = test.ShowDialog()
+            test.Dispose()
 
             ' The wizard closes only after the results dialog is dismissed. The COM references are
             ' released after that.
@@ -424,7 +425,7 @@ Namespace RaldeLia
 
             'Error: No search radius specified
             If Me.txtTolerance.Visible = True Then
-                If Me.txtTolerance.Text = String.Empty Then
+                If Not IsNumeric(Me.txtTolerance.Text) Then
                     Me.Wizard1.CurrentPage.NextEnabled = False
                     Exit Sub
                 End If
