@@ -169,6 +169,7 @@ Public Class StationLinesWizard
         oMsgForm.Left = Me.Left
         oMsgForm.Top = Me.Top
         Dim dlgres As DialogResult = oMsgForm.ShowDialog()
+        oMsgForm.Dispose()
         'close the wizard
         Me.Close()
         'liberar memoria
@@ -244,7 +245,7 @@ Public Class StationLinesWizard
     ''' Directed, because the other styles ignore it.
     ''' </summary>
     Private Sub VerifFields()
-        If txtStationDist.Text = String.Empty Then
+        If Not IsNumeric(txtStationDist.Text) Then
             Wizard1.CurrentPage.FinishEnabled = False
             Exit Sub
         End If
@@ -253,7 +254,7 @@ Public Class StationLinesWizard
             Exit Sub
         End If
         If opLen0.Checked Then
-            If txtLen.Text = String.Empty Then
+            If Not IsNumeric(txtLen.Text) Then
                 Wizard1.CurrentPage.FinishEnabled = False
                 Exit Sub
             End If
