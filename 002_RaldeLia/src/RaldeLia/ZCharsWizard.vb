@@ -172,6 +172,7 @@ Public Class ZCharsWizard
         ' The result form is modal and placed at the wizard's top-left corner. The wizard closes
         ' only after the result form is dismissed.
         Dim RetVal As DialogResult = DSout.ShowDialog()
+        DSout.Dispose()
         Me.Close()
         ' The COM references are released after the form closes, because nothing below uses them.
         TorvaRiaWolf.cESRIgp.ReleaseCOMObject(thisDocument)
@@ -279,16 +280,15 @@ Public Class ZCharsWizard
 
     End Sub
     ''' <summary>
-    ''' Finish is enabled only when a layer is selected, both tolerances are non-empty and non-zero,
-    ''' the no-data value is not negative, and, for a new class, an output has been picked. CInt
-    ''' throws on non-numeric text, so the KeyPress filters must keep these boxes numeric.
+    ''' Finish is enabled only when a layer is selected, both tolerances are numbers and non-zero,
+    ''' the no-data value is a number not negative, and, for a new class, an output has been picked.
     ''' </summary>
     Private Sub etat_form()
         If cmbLay.SelectedIndex < 0 Then
             Wizard1.CurrentPage.FinishEnabled = False
             Exit Sub
         Else
-            If txtLin.Text = String.Empty Then
+            If Not IsNumeric(txtLin.Text) Then
                 Wizard1.CurrentPage.FinishEnabled = False
                 Exit Sub
             Else
@@ -296,7 +296,7 @@ Public Class ZCharsWizard
                     Wizard1.CurrentPage.FinishEnabled = False
                     Exit Sub
                 Else
-                    If txtAng.Text = String.Empty Then
+                    If Not IsNumeric(txtAng.Text) Then
                         Wizard1.CurrentPage.FinishEnabled = False
                         Exit Sub
                     Else
@@ -304,7 +304,7 @@ Public Class ZCharsWizard
                             Wizard1.CurrentPage.FinishEnabled = False
                             Exit Sub
                         Else
-                            If txtNodata.Text = String.Empty Then
+                            If Not IsNumeric(txtNodata.Text) Then
                                 Wizard1.CurrentPage.FinishEnabled = False
                                 Exit Sub
                             Else
