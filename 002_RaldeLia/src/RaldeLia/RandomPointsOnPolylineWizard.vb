@@ -134,8 +134,8 @@ Public Class RandomPointsOnPolylineWizard
             ClassType = "NUMERIC"
         End If
 
-        ' Empty or non-numeric text falls back to 500, the same value the form starts with.
-        If IsNumeric(txtMax.Text) Then
+        ' Empty, non-numeric or out-of-range text falls back to 500, the same value the form starts with.
+        If Integer.TryParse(txtMax.Text, Nothing) Then
             MaxAllowedShift = Convert.ToInt32(txtMax.Text)
         Else
             MaxAllowedShift = 500
@@ -175,6 +175,7 @@ Public Class RandomPointsOnPolylineWizard
 
         Dim response As Windows.Forms.DialogResult
         response = ShowDetails.ShowDialog()
+        ShowDetails.Dispose()
 
         ' The wizard closes only after the modal summary is dismissed. The document and map are
         ' released after that.
@@ -274,7 +275,8 @@ Public Class RandomPointsOnPolylineWizard
 
     ''' <summary>
     ''' Finish is enabled only when a layer is chosen and either the chosen field exists in its
-    ''' feature class, or the fixed count is a number above 0. For example, "0" or "-3" disables it.
+    ''' feature class, or the fixed count is a whole number above 0. For example, "0", "-3" or "2.5"
+    ''' disables it.
     ''' Passing every check also resets the description colour from the red error text.
     ''' </summary>
     Private Sub SnorlaTroGUI()
@@ -308,7 +310,7 @@ Public Class RandomPointsOnPolylineWizard
                     Exit Sub
                 End If
             Else
-                If IsNumeric(txtNumPoints.Text) = True Then
+                If Integer.TryParse(txtNumPoints.Text, Nothing) = True Then
                     MapNumberToProcess = CDbl(txtNumPoints.Text)
                     If MapNumberToProcess <= 0 Then
                         Wizard1.CurrentPage.FinishEnabled = False
