@@ -201,7 +201,7 @@ Public Class LORBEVANAdvancedMerge
         gpMessages = New ESRI.ArcGIS.Geodatabase.GPMessages
         Try
             ' The parameter definitions are built once and kept in paramArray for later
-            ' validations. Execute replaces them with the run values.
+            ' validations.
             If [paramArray] Is Nothing Then [paramArray] = Me.ParameterInfo
             gpMessages = CType(gpUtils.InternalValidate([paramArray], paramvalues, updateValues, True, envMgr), ESRI.ArcGIS.Geodatabase.IGPMessages)
             ' Index x follows the ParameterInfo order: 0 first layer, 1 second layer, 2 output, 3
@@ -408,7 +408,7 @@ hell1:
             m_core = New ETGW_100_92.ETGW_Core
 
             ' Execute reads every parameter by position from the run values.
-            [paramArray] = paramvalues
+            Dim [paramArray] As ESRI.ArcGIS.esriSystem.IArray = paramvalues
 
             Dim outTable As ESRI.ArcGIS.Geodatabase.IFeatureClass
             Dim FClass1 As ESRI.ArcGIS.Geodatabase.IFeatureClass = Nothing
