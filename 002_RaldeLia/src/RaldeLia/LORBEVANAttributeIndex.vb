@@ -302,7 +302,7 @@ Public Class LORBEVANAttributeIndex
             ' A new core object is created for each run.
             ETGW = New etgw_100_92.ETGW_CoreClass
 
-            _paraValues = paramvalues
+            Dim _paraValues As IArray = paramvalues
 
             Dim pGPparam As IGPParameter = _paraValues.Element(0)
 
