@@ -124,7 +124,7 @@ Public Class LORBEVANBatchDropZM
     Public Sub Execute(ByVal paramvalues As IArray, ByVal trackcancel As ITrackCancel, ByVal envMgr As IGPEnvironmentManager, ByVal message As IGPMessages) Implements IGPFunction.Execute
         Try
             Me.ET = New etgw_100_92.ETGW_CoreClass
-            pParams = paramvalues
+            Dim pParams As IArray = paramvalues
             ' Layers that are empty or do not exist leave their slot Nothing, as in the batch erase.
             Dim pLayers As IGPValueTable = pGPUtilities.UnpackGPValue(pParams.Element(0))
             Dim InFeat(pLayers.RecordCount) As IFeatureClass
