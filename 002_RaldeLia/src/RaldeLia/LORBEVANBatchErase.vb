@@ -47,8 +47,7 @@ Public Class LORBEVANBatchErase
     ''' </summary>
     Dim IETGPValue As IGPValue
     ''' <summary>
-    ''' Filled by Validate from ParameterInfo on first use. Execute overwrites it with the run's
-    ''' values, so later Validate calls read those instead.
+    ''' Filled by Validate from ParameterInfo on first use.
     ''' </summary>
     Dim pParams As IArray
     Dim pGPUtilities As GPUtilities = New GPUtilities
@@ -296,7 +295,7 @@ Public Class LORBEVANBatchErase
         EraseFeat = Nothing
         Try
             Me.ET = New etgw_100_92.ETGW_CoreClass
-            pParams = paramvalues
+            Dim pParams As IArray = paramvalues
 
             Dim pParameter As IGPParameter = pParams.Element(0)
             Me.IETGPValue = pParameter.Value
