@@ -262,9 +262,8 @@ Public Class LORBEVANBuildTIN
             ' build the tin
             m_core = New ETGW_Core
 
-            ' Execute stores the runtime values here, so a later Validate on this instance reuses
-            ' this array instead of building the parameter definitions again.
-            m_paramInfo = paramvalues
+            ' A local: the field of this name keeps the definitions that Validate caches.
+            Dim m_paramInfo As IArray = paramvalues
             paramvalue = m_paramInfo.Element(0)
             m_value = paramvalue.Value
             ' Values coming from variables, such as in models, must be unpacked before they can be
