@@ -461,7 +461,7 @@ Public Class LORBEVANCalculate : Implements IGPFunction
          ' reused.
          m_ETGeowizCore = New etgw_100_92.ETGW_Core
 
-         m_paramvalues = paramvalues
+         Dim m_paramvalues As IArray = paramvalues
 
          ' Get the input feature class
          Dim param As IGPParameter = m_paramvalues.Element(0)
