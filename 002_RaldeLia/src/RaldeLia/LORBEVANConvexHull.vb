@@ -254,7 +254,7 @@ Namespace RaldeLia
             Dim geoProcessor As IGeoProcessorSettings
             Try
                 m_ETGW = New etgw_100_92.ETGW_CoreClass
-                m_pArgArray = paramvalues
+                Dim m_pArgArray As IArray = paramvalues
 
                 pGPParam = m_pArgArray.Element(0)
                 m_pGPValue = pGPParam.Value
