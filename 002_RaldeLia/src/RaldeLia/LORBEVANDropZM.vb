@@ -302,6 +302,9 @@ Namespace RaldeLia
                 End If
             Catch
                 message.AddError(2, ChrW(20462) & ChrW(25913) & ChrW(31354) & ChrW(38388) & ChrW(23646) & ChrW(24615) & ChrW(36816) & ChrW(34892) & ChrW(38169) & ChrW(35823) & ": " & Err.Description)
+            Finally
+                ' The run's values are dropped, so the next Validate builds the definitions again.
+                Me.m_pParameters = Nothing
             End Try
         End Sub
 
