@@ -313,9 +313,8 @@ Public Class LORBEVANExportNodes
             m_pCore = New etgw_100_92.ETGW_Core
 
 
-            ' This replaces the cached parameter info with the values array, and Validate reuses
-            ' whatever m_pParamInfo holds while it is set.
-            m_pParamInfo = paramvalues
+            ' A local: the field of this name keeps the definitions that Validate caches.
+            Dim m_pParamInfo As IArray = paramvalues
 
             Dim pParam As IGPParameter = m_pParamInfo.Element(0)
             m_pValue = pParam.Value
