@@ -397,7 +397,7 @@ Public Class LORBEVANCleanDangle
             ' first.
             m_ETGWCore = New etgw_100_92.ETGW_Core
 
-            pParameterArray = paramvalues
+            Dim pParameterArray As IArray = paramvalues
             pGPParam = pParameterArray.Element(0)
             pParameter0Value = pGPParam.Value
 
@@ -427,6 +427,7 @@ Public Class LORBEVANCleanDangle
                     pGPUtilities.Delete(pParameter0Value)
                 Else
                     message.AddError(2, psOutputDatasetName + car(68634))
+                    Exit Sub
                 End If
             End If
 
