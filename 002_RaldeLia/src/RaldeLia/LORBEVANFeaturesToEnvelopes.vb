@@ -272,7 +272,7 @@ Namespace RaldeLia
 
             Try
                 m_etgw_core = New ETGW_Core
-                m_paramvalues = paramvalues
+                Dim m_paramvalues As IArray = paramvalues
 
                 _IGPParameter = m_paramvalues.Element(0)
                 m_value = _IGPParameter.Value
@@ -304,6 +304,7 @@ Namespace RaldeLia
                         m_gputils.Delete(m_value)
                     Else
                         message.AddError(2, _sOutFC & StringTable.GetString(68634))
+                        Exit Sub
                     End If
                 End If
 

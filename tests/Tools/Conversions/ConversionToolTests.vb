@@ -166,6 +166,18 @@ Public Class ConversionToolTests
     End Sub
 
     <Fact>
+    Public Sub FeaturesToEnvelopes_ReportsAnErrorAndLeavesAnExistingOutputWithoutOverwrite()
+        Dim input = MakeShapefile("tracks", Factory.CreateLineString({Pt(0, 0), Pt(4, 3)}))
+        Dim existing = MakeShapefile("boxes", Factory.CreatePoint(Pt(9, 9)))
+        Dim before = File.ReadAllBytes(existing)
+
+        Dim result = RunTool(New RaldeLia.LORBEVANFeaturesToEnvelopes, input, existing)
+
+        Assert.Equal(1, Errors(result.Executed))
+        Assert.Equal(before, File.ReadAllBytes(existing))
+    End Sub
+
+    <Fact>
     Public Sub FeaturesToConvexPolygons_WritesEachFeaturesConvexHull()
         Dim polygons = {Factory.CreatePolygon({Pt(0, 0), Pt(10, 0), Pt(10, 10), Pt(9, 10), Pt(9, 1), Pt(0, 1), Pt(0, 0)}), Factory.CreatePolygon({Pt(20, 0), Pt(30, 0), Pt(25, 2), Pt(25, 8), Pt(20, 0)})}
         Dim written = Output(New RaldeLia.LORBEVANFeaturesToConvexPolygons, MakeShapefile("shapes", polygons), OutPath("hulls"))
