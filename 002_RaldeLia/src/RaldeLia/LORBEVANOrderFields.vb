@@ -163,9 +163,7 @@ Namespace RaldeLia
             Dim message As IGPMessages = New GPMessagesClass
             'If not initialized, set member variable value to all parameters
             Try
-                ' The parameter definitions are built once and reused on later calls. Execute
-                ' replaces this array with its runtime values, so any Validate call after that
-                ' reads those values as definitions.
+                ' The parameter definitions are built once and reused on later calls.
                 If (m_paramarray Is Nothing) Then m_paramarray = Me.IGPFunction_ParameterInfo
                 ' The framework checks come first; the loop below reads one message per parameter
                 ' by index and only adds to or replaces them.
@@ -337,7 +335,7 @@ Namespace RaldeLia
                 m_ETGW = New etgw_100_92.ETGW_CoreClass()
 
                 ' Get the parameters and put them in appropriate variables
-                m_paramarray = paramvalues
+                Dim m_paramarray As ESRI.ArcGIS.esriSystem.IArray = paramvalues
 
                 ' Retrieve Layer_Dataset parameter
                 Dim parameter As IGPParameter = m_paramarray.Element(0)
@@ -369,13 +367,14 @@ Namespace RaldeLia
                 Dim gp As IGeoProcessorSettings = CType(envMgr, IGeoProcessorSettings)
 
                 ' An existing output is deleted only when Overwrite Output is on; otherwise an
-                ' error is added.
+                ' error is added and the tool stops.
                 If m_GPUtilities.Exists(m_value) Then
                     If gp.OverwriteOutput Then
                         message.AddWarning(outputFeatures & ET.LanguageFile.GetString(68571))
                         m_GPUtilities.Delete(m_value)
                     Else
                         message.AddError(2, outputFeatures & ET.LanguageFile.GetString(68634))
+                        Exit Sub
                     End If
                 End If
 
