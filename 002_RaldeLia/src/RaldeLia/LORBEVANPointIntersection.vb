@@ -320,9 +320,9 @@ Public Class LORBEVANPointIntersection
         Try
             'Get the Parameters
             pETGW_Core = New ETGW_Core
-            ' From here on, Me.parameters holds this run's values, not the definitions built by
-            ' ParameterInfo.
-            parameters = paramvalues
+            ' From here on, the local parameters holds this run's values; Me.parameters keeps the
+            ' definitions built by ParameterInfo.
+            Dim parameters As IArray = paramvalues
 
             '-------------------------------------------------------------------------------------
             'in feature
