@@ -343,7 +343,7 @@ Public Class LORBEVANPolygonCoordinates
         Dim featureClass As IFeatureClass = Nothing
         Try
             pCYVOVOCore = New CYVOVO_Core
-            pGPParameterInfoArray = paramvalues
+            Dim pGPParameterInfoArray As IArray = paramvalues
 
             Dim pParam As IGPParameter = pGPParameterInfoArray.Element(0)
             pInputfc = pParam.Value
