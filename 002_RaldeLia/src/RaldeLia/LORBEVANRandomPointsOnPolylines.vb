@@ -377,9 +377,8 @@ HandleOutput:
         Try
             ' get the input values now
             core = New etgw_100_92.ETGW_Core
-            ' From here on, pArr holds the runtime values instead of the parameter info. A later
-            ' Validate on the same instance skips rebuilding it, because pArr is no longer
-            ' Nothing.
+            ' From here on, pArr holds the runtime values instead of the parameter info. Execute
+            ' clears it when it finishes, so a later Validate builds the parameter info again.
             pArr = paramvalues
             pParam = paramvalues.Element(0)
             m_pGPValue = pParam.Value
@@ -406,6 +405,7 @@ HandleOutput:
                     pUtil.Delete(m_pGPValue)
                 Else
                     message.AddError(2, filename + ET_Language.english_language_array(7976))
+                    Exit Sub
                 End If
             End If
 
@@ -452,6 +452,8 @@ HandleOutput:
 
         Catch ex As Exception
             message.AddError(2, ET_Language.english_language_array(7586) + Err.Description)
+        Finally
+            pArr = Nothing
         End Try
 
 
