@@ -347,6 +347,7 @@ Public Class LORBEVANSnapPolylines
 					m_gputils.Delete(m_value)
 				Else
 					message.AddError(2, myOutputFC & ET_ArcMapMod.en_us_nf(68634))
+					Exit Sub
 				End If
 			End If
 
@@ -390,6 +391,8 @@ Public Class LORBEVANSnapPolylines
 			End If
 		Catch
 			message.AddError(2, ET_ArcMapMod.en_us_nf(94252) & Err.Description)
+		Finally
+			m_paramarray = Nothing
 		End Try
 	End Sub
 #End Region
