@@ -29,7 +29,7 @@ Public Class LORBEVANSpatialIndex
     Dim pGPValue As IGPValue
     ''' <summary>
     ''' Parameter definitions, built on first Validate from ParameterInfo, then replaced by the
-    ''' runtime values in Execute.
+    ''' runtime values in Execute, which clears it when it finishes.
     ''' </summary>
     Private mv_GPParameters As IArray
 
@@ -208,6 +208,8 @@ Public Class LORBEVANSpatialIndex
             ' Exceptions are logged as a code 2 error and not rethrown, so the failure shows only
             ' in the messages.
             message.AddError(2, ET.Solution_Term.mc_GP_SI_ExecuteError & Err.Description)
+        Finally
+            mv_GPParameters = Nothing
         End Try
     End Sub
 
