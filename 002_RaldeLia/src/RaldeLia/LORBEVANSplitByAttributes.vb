@@ -313,6 +313,8 @@ Public Class LORBEVANSplitByAttributes
             ' Any exception ends the run with a single error message instead of propagating to the
             ' caller.
             message.AddError(2, "Can not process Split Layer by Attribute" & Err.Description)
+        Finally
+            Me.paramvalues = Nothing
         End Try
 
     End Sub
