@@ -138,6 +138,7 @@ Partial Public Class InterpolateContoursWizard
         aDialog.Left = Me.Left
         aDialog.Top = Me.Top
         Dim dr As DialogResult = aDialog.ShowDialog
+        aDialog.Dispose()
         ' The wizard closes only after the result dialog is dismissed.
         Me.Close()
 
@@ -226,14 +227,15 @@ Partial Public Class InterpolateContoursWizard
             Exit Sub
         End If
 
-        If Me.txtBase.Text = String.Empty Or Me.txtInterval.Text = String.Empty Then
+        Dim nBase, nInterval As Double
+        If Not Double.TryParse(Me.txtBase.Text, nBase) Or Not Double.TryParse(Me.txtInterval.Text, nInterval) Then
             Wizard1.CurrentPage.FinishEnabled = False
             Exit Sub
         End If
 
         ' A zero interval keeps Finish off. txtInterval starts as "0", so the user must enter a
         ' value before finishing.
-        If Convert.ToDouble(Me.txtInterval.Text) = 0 Then
+        If nInterval = 0 Then
             Wizard1.CurrentPage.FinishEnabled = False
             Exit Sub
         End If
