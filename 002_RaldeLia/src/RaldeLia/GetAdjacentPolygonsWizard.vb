@@ -152,6 +152,7 @@ Partial Public Class GetAdjacentPolygonsWizard
         frm.Left = Me.Left
         frm.Top = Me.Top
         frm.ShowDialog()
+        frm.Dispose()
         Me.Close()
 
         'release all objects 
