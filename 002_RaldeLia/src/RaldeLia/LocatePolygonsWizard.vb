@@ -155,6 +155,7 @@ Public Class LocatePolygonsWizard
         RndF.Top = Me.Top
         ' ShowDialog blocks, so the wizard closes only after the report is dismissed.
         Dim iRes As DialogResult = RndF.ShowDialog()
+        RndF.Dispose()
         Me.Close()
         ' This decrements the COM wrapper count for the document and map. Neither may be used
         ' after these lines.
