@@ -126,6 +126,7 @@ Public Class InterpolateZforPointsWizard
         Dim dr As Windows.Forms.DialogResult
         ' ShowDialog blocks, so the wizard closes only after the user dismisses the result window.
         dr = resultFrom.ShowDialog()
+        resultFrom.Dispose()
         Me.Close()
         ' Releases the document and map COM references taken above. This runs after the
         ' interpolation call, which used aMap.
