@@ -205,6 +205,7 @@ Public Class LocatePointsWizard
             pDlg.Top = Me.Top
 
             Dim lResp As System.Windows.Forms.DialogResult = pDlg.ShowDialog()
+            pDlg.Dispose()
             ' The wizard closes after the result dialog whatever the outcome.
             Me.Close()
             'Liberar la memoria
