@@ -76,7 +76,7 @@ Partial Class CleanPolygonWizard
         Me.WizardPage1.Controls.Add(Me.cmbLay)
         Me.WizardPage1.Controls.Add(Me.labS1)
         Me.WizardPage1.Controls.Add(Me.labS0)
-        Me.WizardPage1.FinishEnabled = True
+        Me.WizardPage1.FinishEnabled = False
         Me.WizardPage1.HelpText = "Επιλέξτε ένα layer πολυγώνων του οποίου οι γεωμετρίες δε φαίνονται να είναι έγκυρε" & _
             "ς σύμφωνα με την εφαρμογή ET GeoWizards."
         Me.WizardPage1.Location = New System.Drawing.Point(0, 50)
