@@ -74,7 +74,7 @@ Partial Class CleanPolylineWizard
         Me.WizardPage1.Controls.Add(Me.cmbLay)
         Me.WizardPage1.Controls.Add(Me.labS1)
         Me.WizardPage1.Controls.Add(Me.labS0)
-        Me.WizardPage1.FinishEnabled = True
+        Me.WizardPage1.FinishEnabled = False
         Me.WizardPage1.HelpText = "Please, select the layer to be cleaned, give the output shape name and click ""Fin" & _
             "ish"" button."
         Me.WizardPage1.Location = New System.Drawing.Point(0, 50)
