@@ -91,7 +91,7 @@ Partial Class CreateRoutesWizard
         Me.WizardPage1.Controls.Add(Me.cmbLay)
         Me.WizardPage1.Controls.Add(Me.labS1)
         Me.WizardPage1.Controls.Add(Me.labS0)
-        Me.WizardPage1.FinishEnabled = True
+        Me.WizardPage1.FinishEnabled = False
         Me.WizardPage1.HelpText = "It includes on this dialog: text fields, check box, option buttons, listboxes,com" & _
             "boboxs, and the use of a stardard windows dialog."
         Me.WizardPage1.Location = New System.Drawing.Point(0, 50)
