@@ -60,7 +60,7 @@ Partial Class FeaturesTo3DWizard
         Me.WizardPage1.Controls.Add(Me.cmbLay)
         Me.WizardPage1.Controls.Add(Me.labS2)
         Me.WizardPage1.Controls.Add(Me.labS0)
-        Me.WizardPage1.FinishEnabled = True
+        Me.WizardPage1.FinishEnabled = False
         Me.WizardPage1.HelpText = "Wählen Sie die Ebenen aus in denen die Objekte gespeichert sind"
         Me.WizardPage1.Location = New System.Drawing.Point(0, 50)
         Me.WizardPage1.Name = "WizardPage1"
