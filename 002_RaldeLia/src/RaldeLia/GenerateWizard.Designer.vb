@@ -90,7 +90,7 @@ Partial Class GenerateWizard
         Me.WizardPage1.Controls.Add(Me.txtResult)
         Me.WizardPage1.Controls.Add(Me.labS1)
         Me.WizardPage1.Controls.Add(Me.labS0)
-        Me.WizardPage1.FinishEnabled = True
+        Me.WizardPage1.FinishEnabled = False
         Me.WizardPage1.HelpText = "Set the input parameters. Input name and position column."
         Me.WizardPage1.Location = New System.Drawing.Point(0, 50)
         Me.WizardPage1.Name = "WizardPage1"
