@@ -60,7 +60,7 @@ Partial Class PartitionPolygonsWithPolylinesWizard
         Me.WizardPage1.Controls.Add(Me.cmbLay)
         Me.WizardPage1.Controls.Add(Me.labS2)
         Me.WizardPage1.Controls.Add(Me.labS0)
-        Me.WizardPage1.FinishEnabled = True
+        Me.WizardPage1.FinishEnabled = False
         Me.WizardPage1.HelpText = "Partitions polygons of layer 2 with polyline layer. The result will be written to " & _
             "layer 2."
         Me.WizardPage1.Location = New System.Drawing.Point(0, 50)
