@@ -97,7 +97,7 @@ Partial Class PointGridWizard
         Me.WizardPage1.Controls.Add(Me.cmbLay)
         Me.WizardPage1.Controls.Add(Me.labS1)
         Me.WizardPage1.Controls.Add(Me.labS0)
-        Me.WizardPage1.FinishEnabled = True
+        Me.WizardPage1.FinishEnabled = False
         Me.WizardPage1.HelpText = "Make a decision about the Point Grid settings in this dialog and click finish to" & _
             " operate."
         Me.WizardPage1.Location = New System.Drawing.Point(0, 50)
