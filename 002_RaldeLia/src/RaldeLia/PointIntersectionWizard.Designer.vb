@@ -66,7 +66,7 @@ Partial Class PointIntersectionWizard
         Me.WizardPage1.Controls.Add(Me.cmbLay)
         Me.WizardPage1.Controls.Add(Me.labS2)
         Me.WizardPage1.Controls.Add(Me.labS0)
-        Me.WizardPage1.FinishEnabled = True
+        Me.WizardPage1.FinishEnabled = False
         Me.WizardPage1.HelpText = "Select what feature layers to intersect to generate a new layer containing points" & _
             " that are common to the input layers."
         Me.WizardPage1.Location = New System.Drawing.Point(0, 50)
