@@ -85,7 +85,7 @@ Partial Class Points2PiesWizard
         Me.WizardPage1.Controls.Add(Me.labS1)
         Me.WizardPage1.Controls.Add(Me.labS0)
         Me.WizardPage1.Controls.Add(Me.cmdResultShape)
-        Me.WizardPage1.FinishEnabled = True
+        Me.WizardPage1.FinishEnabled = False
         Me.WizardPage1.HelpText = "If both X and Y coordinates are in two different field of type Double or Single p" & _
             "lease uncheck the 'Use X Y coordinates' option and choose corresponding fields u" & _
             "sing the controls below."
