@@ -68,7 +68,7 @@ Partial Class PointsToPolylinesWizard
         Me.WizardPage1.Controls.Add(Me.cmbLay)
         Me.WizardPage1.Controls.Add(Me.labS1)
         Me.WizardPage1.Controls.Add(Me.labS0)
-        Me.WizardPage1.FinishEnabled = True
+        Me.WizardPage1.FinishEnabled = False
         Me.WizardPage1.HelpText = "Convert points into polylines." & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "Can be unchecked if t" & _
             "he output layer already exists."
         Me.WizardPage1.Location = New System.Drawing.Point(0, 50)
