@@ -75,7 +75,7 @@ Partial Class PolygonToPolylineAdvancedWizard
         Me.WizardPage1.Controls.Add(Me.cmbLay)
         Me.WizardPage1.Controls.Add(Me.labS1)
         Me.WizardPage1.Controls.Add(Me.labS0)
-        Me.WizardPage1.FinishEnabled = True
+        Me.WizardPage1.FinishEnabled = False
         Me.WizardPage1.HelpText = "Please fill in all parameters on this page and click Next to continue to the nex" & _
             "t page of this wizard." & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "Or click Finish to let VelriVan take the defaul" & _
             "t values."
