@@ -56,7 +56,7 @@ Partial Class RenodeWizard
         Me.WizardPage1.Controls.Add(Me.cmbLay)
         Me.WizardPage1.Controls.Add(Me.labS1)
         Me.WizardPage1.Controls.Add(Me.labS0)
-        Me.WizardPage1.FinishEnabled = True
+        Me.WizardPage1.FinishEnabled = False
         Me.WizardPage1.HelpText = "Use this page to specify the source and target feature layers."
         Me.WizardPage1.Location = New System.Drawing.Point(0, 50)
         Me.WizardPage1.Name = "WizardPage1"
