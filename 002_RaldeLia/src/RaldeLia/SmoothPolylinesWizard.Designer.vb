@@ -84,7 +84,7 @@ Partial Class SmoothPolylinesWizard
         Me.WizardPage1.Controls.Add(Me.cmbLay)
         Me.WizardPage1.Controls.Add(Me.labS1)
         Me.WizardPage1.Controls.Add(Me.labS0)
-        Me.WizardPage1.FinishEnabled = True
+        Me.WizardPage1.FinishEnabled = False
         Me.WizardPage1.HelpText = "This Wizard creates a new polyline layer with smooth polylines based on an input " & _
             "polyline layer. "
         Me.WizardPage1.Location = New System.Drawing.Point(0, 50)
