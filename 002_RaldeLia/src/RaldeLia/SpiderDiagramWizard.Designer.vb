@@ -71,7 +71,7 @@ Partial Class SpiderDiagramWizard
         Me.WizardPage1.Controls.Add(Me.cmbLay)
         Me.WizardPage1.Controls.Add(Me.labS1)
         Me.WizardPage1.Controls.Add(Me.labS0)
-        Me.WizardPage1.FinishEnabled = True
+        Me.WizardPage1.FinishEnabled = False
         Me.WizardPage1.HelpText = "Choose on the list the polygon or point layers used to perform the Spider Diagram" & _
             "."
         Me.WizardPage1.Location = New System.Drawing.Point(0, 50)
