@@ -74,7 +74,7 @@ Partial Class TriangulatePolygonsWizard
         Me.WizardPage1.Controls.Add(Me.cmbLay)
         Me.WizardPage1.Controls.Add(Me.labS1)
         Me.WizardPage1.Controls.Add(Me.labS0)
-        Me.WizardPage1.FinishEnabled = True
+        Me.WizardPage1.FinishEnabled = False
         Me.WizardPage1.HelpText = "Select one polygon layer and the output feature class or shapefile."
         Me.WizardPage1.Location = New System.Drawing.Point(0, 50)
         Me.WizardPage1.Name = "WizardPage1"
