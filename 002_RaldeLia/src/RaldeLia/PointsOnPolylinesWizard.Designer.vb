@@ -73,7 +73,7 @@ Partial Class PointsOnPolylinesWizard
         Me.WizardPage1.Controls.Add(Me.cmbLay)
         Me.WizardPage1.Controls.Add(Me.labS1)
         Me.WizardPage1.Controls.Add(Me.labS0)
-        Me.WizardPage1.FinishEnabled = True
+        Me.WizardPage1.FinishEnabled = False
         Me.WizardPage1.HelpText = ""
         Me.WizardPage1.Location = New System.Drawing.Point(0, 50)
         Me.WizardPage1.Name = "WizardPage1"

@@ -246,9 +246,9 @@ Public Class PointsOnPolylinesWizard
     End Sub
     Private Sub DefaultStationDistValue()
         If Me.txtStationDist.Text = String.Empty Then
-            Me.Wizard1.CurrentPage.FinishEnabled = False
+            Me.WizardPage2.FinishEnabled = False
         ElseIf Not IsNumeric(Me.txtStationDist.Text) Then
-            Me.Wizard1.CurrentPage.FinishEnabled = False
+            Me.WizardPage2.FinishEnabled = False
         Else
             ' Station distance is kept within 0 to 1: below 0 becomes "0", above 1 becomes
             ' scrNumberDef, so "0.5" stays and "1.5" is replaced. An empty box disables Finish
@@ -258,7 +258,7 @@ Public Class PointsOnPolylinesWizard
             ElseIf CDbl(Me.txtStationDist.Text) > 1 Then
                 Me.txtStationDist.Text = modCommandLine1.scrNumberDef
             End If
-            Me.Wizard1.CurrentPage.FinishEnabled = True
+            Me.WizardPage2.FinishEnabled = True
         End If
     End Sub
 
