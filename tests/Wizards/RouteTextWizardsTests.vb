@@ -166,6 +166,19 @@ Public Class RouteTextWizardsTests
         Next
     End Sub
 
+    ' The second page keeps Finish off until a field to dissolve by is chosen.
+    <Fact>
+    Public Sub DissolveEvents_NoFieldChosen_KeepsFinishOff()
+        Using wiz = Open(Of DissolveEventsWizard)(m_launcher.bndLinref)
+            wiz.cmbLay.SelectedItem = "events"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), Shp("dissolved"))
+            wiz.Wizard1.btnNext.PerformClick()
+            Assert.False(wiz.Wizard1.CurrentPage.FinishEnabled)
+            wiz.cmbIdField.SelectedItem = "TYPE"
+            Assert.True(wiz.Wizard1.CurrentPage.FinishEnabled)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub OverlayEvents_FromTheLauncher_WritesTheTableOfWhereBothTablesHaveEvents()
         Dim output = Shp("overlay")
@@ -221,6 +234,23 @@ Public Class RouteTextWizardsTests
         End Using
         Assert.Equal({20.0, 5.0}, Shapefile.ReadAllGeometries(output).Select(Function(g) g.Length))
         Assert.Equal("generated", CType(ESRI.ArcGIS.Framework.AppRef.Running.Document, ESRI.ArcGIS.ArcMapUI.IMxDocument).FocusMap.Layer(0).Name)
+    End Sub
+
+    ' With the attributes box checked, Finish writes the table's columns as fields of the shapes.
+    <Fact>
+    Public Sub Generate_WithAttributes_WritesTheColumnsAsFields()
+        Dim source = Path.Combine(m_folder, "table.txt")
+        File.WriteAllLines(source, {"ID;X;Y;NAME", "1;0;0;north", "2;5;5;south"})
+        Dim output = Shp("joined")
+        Using wiz = Open(Of GenerateWizard)(m_launcher.bndInout)
+            AnsweringOpen(Sub() wiz.cmdSource.PerformClick(), source)
+            wiz.cmbType.SelectedIndex = 0
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), output)
+            wiz.Wizard1.btnNext.PerformClick()
+            GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(wiz.chkAtt, {EventArgs.Empty})
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Assert.Equal({"north", "south"}, Shapefile.ReadAllFeatures(output).Select(Function(f) CStr(f.Attributes("NAME"))))
     End Sub
 
     <Fact>
