@@ -109,15 +109,11 @@ Public Class AdvancedMergeWizard
         ' CDbl uses the current culture; text it cannot read as a number leaves the wizard open
         ' with its checks redone. The value set when the input layer was picked is replaced here by
         ' whatever the box holds now.
-        Try
-            fuzzyFactor = CDbl(txtFuzzy.Text)
-        Catch ex As InvalidCastException
+        If Not IsNumeric(txtFuzzy.Text) Then
             DisplayFields()
             Exit Sub
-        Catch ex As OverflowException
-            DisplayFields()
-            Exit Sub
-        End Try
+        End If
+        fuzzyFactor = CDbl(txtFuzzy.Text)
         Dim gpOperator As Short
 
         ' The four options share GroupBox1, so only one is checked, and opLow starts checked.

@@ -131,8 +131,8 @@ Public Class PointsOnPolylinesWizard
             myToleranceValue = CDbl(0)
         End If
 
-        ' No empty check is needed here only because DefaultStationDistValue disables Finish while
-        ' this box is empty.
+        ' No check is needed here only because DefaultStationDistValue disables Finish while this
+        ' box holds no number.
         myStationValueDist = CDbl(Me.txtStationDist.Text)
 
         ' opSide0 is checked by default, so "Both" applies unless the user picks a side.
@@ -245,14 +245,12 @@ Public Class PointsOnPolylinesWizard
         End If
     End Sub
     Private Sub DefaultStationDistValue()
-        If Me.txtStationDist.Text = String.Empty Then
-            Me.WizardPage2.FinishEnabled = False
-        ElseIf Not IsNumeric(Me.txtStationDist.Text) Then
+        If Not IsNumeric(Me.txtStationDist.Text) Then
             Me.WizardPage2.FinishEnabled = False
         Else
             ' Station distance is kept within 0 to 1: below 0 becomes "0", above 1 becomes
-            ' scrNumberDef, so "0.5" stays and "1.5" is replaced. An empty box disables Finish
-            ' instead.
+            ' scrNumberDef, so "0.5" stays and "1.5" is replaced. A box that holds no number
+            ' disables Finish instead.
             If CDbl(Me.txtStationDist.Text) < 0 Then
                 Me.txtStationDist.Text = "0"
             ElseIf CDbl(Me.txtStationDist.Text) > 1 Then

@@ -147,7 +147,7 @@ Public Class RandomPointsInPolygonsWizard
         End If
 
         ' An empty, non-numeric or out-of-range maximum falls back to 500, the same as the designer default.
-        If IsNumeric(Me.txtMax.Text) = False OrElse Integer.TryParse(Me.txtMax.Text, lMaxOBJECTID) = False Then
+        If Integer.TryParse(Me.txtMax.Text, lMaxOBJECTID) = False Then
             lMaxOBJECTID = 500
         End If
 
