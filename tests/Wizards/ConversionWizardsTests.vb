@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports NetTopologySuite.Geometries
 Imports NetTopologySuite.IO.Esri
 Imports Nts = NetTopologySuite.Features
@@ -27,10 +26,6 @@ Public Class ConversionWizardsTests
     ' A question or the report is answered with Yes or OK.
     Protected Overrides Sub Answering(ByVal press As Action, Optional ByVal saveAs As String = "")
         AnsweringYesOrOK(press, saveAs)
-    End Sub
-
-    Private Shared Sub UserClick(ByVal box As CheckBox)
-        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(box, {EventArgs.Empty})
     End Sub
 
     Private Function Input(ByVal name As String) As Geometry()

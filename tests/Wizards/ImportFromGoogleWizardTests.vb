@@ -64,22 +64,18 @@ Public Class ImportFromGoogleWizardTests
         Dim kml = Path.Combine(m_folder, "places.kml")
         File.WriteAllText(kml, "<kml xmlns=""http://www.opengis.net/kml/2.2""><Document><name>Places</name>" &
             "<Placemark><name>Hut</name><Point><coordinates>7.25,46.5,2000.5</coordinates></Point></Placemark></Document></kml>")
-        m_launcher.bndInout.PerformClick()
-        Dim row = m_launcher.dgvWizards.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(0).Value) = "ImportFromGoogleWizard")
-        m_launcher.dgvWizards.CurrentCell = row.Cells(0)
-        m_launcher.btnGo.PerformClick()
         Dim culture = Threading.Thread.CurrentThread.CurrentCulture
-        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
-        Try
-            Using wiz = Application.OpenForms.OfType(Of ImportFromGoogleWizard)().Single()
+        Using wiz = Open(Of ImportFromGoogleWizard)(m_launcher.bndInout)
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+            Try
                 Answering(Sub() wiz.cmdInput.PerformClick(), kml)
                 Environment.CurrentDirectory = m_folder
                 Answering(Sub() wiz.cmdResultShape.PerformClick())
                 Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
-            End Using
-        Finally
-            Threading.Thread.CurrentThread.CurrentCulture = culture
-        End Try
+            Finally
+                Threading.Thread.CurrentThread.CurrentCulture = culture
+            End Try
+        End Using
         Dim hut = Shapefile.ReadAllFeatures(Path.Combine(m_folder, "Places.shp")).Single().Geometry.Coordinate
         Assert.Equal({7.25, 46.5, 2000.5}, {hut.X, hut.Y, hut.Z})
     End Sub

@@ -247,7 +247,7 @@ Public Class RouteTextWizardsTests
             wiz.cmbType.SelectedIndex = 0
             Answering(Sub() wiz.cmdResultShape.PerformClick(), output)
             wiz.Wizard1.btnNext.PerformClick()
-            GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(wiz.chkAtt, {EventArgs.Empty})
+            UserClick(wiz.chkAtt)
             Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
         End Using
         Assert.Equal({"north", "south"}, Shapefile.ReadAllFeatures(output).Select(Function(f) CStr(f.Attributes("NAME"))))

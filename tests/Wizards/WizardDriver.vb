@@ -52,6 +52,11 @@ Friend Module WizardDriver
         Next
     End Sub
 
+    ' A user's click on the box: its Click event, which ticks or unticks it.
+    Sub UserClick(ByVal box As CheckBox)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(box, {EventArgs.Empty})
+    End Sub
+
     Function AllControls(ByVal c As Control) As IEnumerable(Of Control)
         Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(AllControls(x)))
     End Function
