@@ -309,7 +309,7 @@ Public Class ReverseGeocodeWizard
                 Select Case sender Is opTyp2
                     Case True
                         lbl1.Text = "Zip5:"
-                        lbl2.Text = "Street:"
+                        lbl2.Text = "City:"
                         lbl1.Visible = True
                         lbl2.Visible = True
                         lbl3.Visible = False
