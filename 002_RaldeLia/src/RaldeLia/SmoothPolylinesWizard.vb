@@ -267,6 +267,7 @@ NameExist:
         If pSelSet.Count > 0 Then
             chkSel.Enabled = True
         Else
+            chkSel.Checked = False
             chkSel.Enabled = False
         End If
 
