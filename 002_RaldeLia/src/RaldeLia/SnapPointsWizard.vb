@@ -212,6 +212,7 @@ Public Class SnapPointsWizard
         ' The "only selected rows" option is offered only when the point layer currently has a
         ' selection.
         Me.chkSel.Enabled = pSelectionSet.Count > 0
+        If Not Me.chkSel.Enabled Then Me.chkSel.Checked = False
 
         Me.lblUnits.Text = textoUnits
         ' Target layer and output controls stay hidden until a point layer has been chosen.
