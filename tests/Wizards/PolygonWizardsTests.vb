@@ -189,6 +189,40 @@ Public Class PolygonWizardsTests
         Assert.Equal({997000.0, 1000000.0, 1003000.0}, Areas(Output("snapped")))
     End Sub
 
+    ' Selected only, ticked for plots (a polygon selected), is unticked when the source becomes parcels
+    ' (none selected): all the parcels are snapped, as above.
+    <Fact>
+    Public Sub SnapPolygons_SourceChangedToALayerWithoutSelection_SnapsAllItsPolygons()
+        Dim map = m_host.Application.MxDocument.FocusMap
+        CType(Enumerable.Range(0, map.LayerCount).Select(Function(i) map.Layer(i)).Single(Function(l) l.Name = "plots"), ESRI.ArcGIS.Carto.IFeatureSelection).SelectionSet.Add(0)
+        Using wiz = Open(Of SnapPolygonsWizard)(m_launcher.bndPolygons)
+            wiz.cmbLay.SelectedItem = "plots"
+            wiz.cmbLay1.SelectedItem = "edge"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), Output("snapped"))
+            wiz.Wizard1.btnNext.PerformClick()
+            UserClick(wiz.chkSel)
+            wiz.Wizard1.btnBack.PerformClick()
+            wiz.cmbLay.SelectedItem = "parcels"
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.txtTolerance.Text = "5"
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Assert.Equal({997000.0, 1000000.0, 1003000.0}, Areas(Output("snapped")))
+    End Sub
+
+    ' A lone decimal separator in the tolerance is no number: Finish stays off.
+    <Fact>
+    Public Sub SnapPolygons_ToleranceNotANumber_KeepsFinishOff()
+        Using wiz = Open(Of SnapPolygonsWizard)(m_launcher.bndPolygons)
+            wiz.cmbLay.SelectedItem = "parcels"
+            wiz.cmbLay1.SelectedItem = "edge"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), Output("snapped"))
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.txtTolerance.Text = "."
+            Assert.False(wiz.Wizard1.CurrentPage.FinishEnabled)
+        End Using
+    End Sub
+
     ' Each square cut into two triangles of 500000, with its ZONE in the field of the role given, Name.
     <Fact>
     Public Sub TriangulatePolygons_FromTheLauncher_CutsEachPolygonIntoTriangles()

@@ -215,6 +215,7 @@ Public Class SnapPolygonsWizard
         cmdResultShape.Visible = True
         txtResult.Visible = True
         labS2.Visible = True
+        cmbLay1_SelectedIndexChanged(sender, e)
         UpdateFinish()
     End Sub
 
@@ -236,12 +237,13 @@ Public Class SnapPolygonsWizard
         strFeat = WTools.getSpatRefInfo(pSpatRef)
 
         ' chkSel is enabled only if the layer named in cmbLay has selected features. The check
-        ' runs when cmbLay1 changes, not when cmbLay changes.
+        ' runs when either cmbLay or cmbLay1 changes.
         pFeatSelection = pFeatLayer
         pSelectionSet = pFeatSelection.SelectionSet
 
         'Test whether layer has or has no selected features
         chkSel.Enabled = (pSelectionSet.Count > 0)
+        If Not chkSel.Enabled Then chkSel.Checked = False
 
         lblUnits.Text = strFeat
         UpdateFinish()
@@ -301,8 +303,9 @@ Public Class SnapPolygonsWizard
 
 
     Private Sub UpdateFinish_CheckResult()
-        'If the tolerance is still empty do not enable Finish button
-        If Me.txtTolerance.Text = String.Empty Then
+        'If the tolerance is still empty or no number do not enable Finish button
+        Dim snapTolerance As Double
+        If Not Double.TryParse(Me.txtTolerance.Text, snapTolerance) Then
             Wizard1.CurrentPage.FinishEnabled = False
             Exit Sub
         End If
