@@ -268,6 +268,7 @@ afterif:
         selection = CType(m_FeatureLayer, ESRI.ArcGIS.Carto.IFeatureSelection).SelectionSet
         ' Selected features only is available only when the source layer has a selection.
         Me.chkSel.Enabled = (selection.Count > 0)
+        If Not Me.chkSel.Enabled Then Me.chkSel.Checked = False
 
         Me.lblUnits.Text = spatrefname
         labS1.Visible = True
@@ -344,7 +345,8 @@ afterif:
             Exit Sub
         End If
 
-        If CDbl(Me.txtTolerance.Text) = 0 Then
+        Dim dblTol As Double
+        If Not Double.TryParse(Me.txtTolerance.Text, dblTol) OrElse dblTol = 0 Then
             Wizard1.CurrentPage.FinishEnabled = False
             Exit Sub
         End If
