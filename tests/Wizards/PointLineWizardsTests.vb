@@ -224,6 +224,19 @@ Public Class PointLineWizardsTests
         Assert.Equal(New Coordinate(15, 5), lines(2).Coordinates(0))
     End Sub
 
+    ' A lone decimal separator in the distance is no number: Finish stays off.
+    <Fact>
+    Public Sub SpiderDiagram_DistanceNotANumber_KeepsFinishOff()
+        Using wiz = Open(Of SpiderDiagramWizard)(m_launcher.bndPoints)
+            wiz.cmbLay.SelectedItem = "zones"
+            wiz.cmbLay1.SelectedItem = "wells"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), Output("spider"))
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.txtDistance.Text = "."
+            Assert.False(wiz.Wizard1.CurrentPage.FinishEnabled)
+        End Using
+    End Sub
+
     ' The river along y 5 is cut where the post lies within 0.1 of it, at x 5.
     <Fact>
     Public Sub SplitPolyline_CutsTheLinesAtThePointsNearThem()

@@ -289,9 +289,10 @@ Public Class SpiderDiagramWizard
     End Sub
 
     Private Sub setPage2FinishEnabled()
-        ' Finish depends only on the distance being non-empty; any red message is cleared once it
+        ' Finish depends only on the distance being a number; any red message is cleared once it
         ' is.
-        If Me.txtDistance.Text = String.Empty Then
+        Dim distance As Double
+        If Not Double.TryParse(Me.txtDistance.Text, distance) Then
             Me.Wizard1.CurrentPage.FinishEnabled = False
             Exit Sub
         Else
