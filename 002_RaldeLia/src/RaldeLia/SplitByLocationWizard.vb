@@ -204,9 +204,13 @@ Public Class SplitByLocationWizard
         ' The prefix defaults to the input layer name.
         Me.txtPrefix.Text = Me.cmbLay.Text
 
-        ' Fills the field list from the input layer. Choosing a split layer later replaces it,
-        ' since setlstFields clears the list first.
-        setlstFields(Me.cmbLay.Text)
+        ' Fills the field list from the split layer if one is chosen, else from the input layer.
+        ' Choosing a split layer later replaces it, since setlstFields clears the list first.
+        If cmbLay1.SelectedIndex >= 0 Then
+            setlstFields(Me.cmbLay1.Text)
+        Else
+            setlstFields(Me.cmbLay.Text)
+        End If
 
         SetFinishEnabled()
     End Sub
