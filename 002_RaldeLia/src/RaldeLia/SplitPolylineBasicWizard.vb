@@ -155,7 +155,7 @@ Public Class SplitPolylineBasicWizard
         Dim pArrFromFields = CreateObject(Global.My.Resources.ResMsg.scriptArray)
         Dim pArrToFields = CreateObject(Global.My.Resources.ResMsg.scriptArray)
 
-        For i = 1 To Me.pFlexGrid.RowCount - 1
+        For i = 0 To Me.pFlexGrid.RowCount - 1
             Dim VariableBase As System.String = Me.pFlexGrid.Rows(i).Cells(0).Value.ToString
             Dim ValorDA As System.String = Me.pFlexGrid.Rows(i).Cells(1).Value.ToString
             ' Rows with an empty option cell are skipped. Rows still showing "Unassigned" are
@@ -168,7 +168,7 @@ Public Class SplitPolylineBasicWizard
                     ' paired field.
                     Select Case Me.pFlexGrid.ColumnCount
                         Case 3
-                            Dim VariablePolyline As System.String = Me.pFlexGrid.Rows(i).Cells(2).Value.ToString
+                            Dim VariablePolyline As System.String = Convert.ToString(Me.pFlexGrid.Rows(i).Cells(2).Value)
 
                             Select Case Len(VariablePolyline)
                                 Case 0
@@ -263,6 +263,7 @@ Public Class SplitPolylineBasicWizard
         ' The selected-only option is offered only when the layer has selected features. Its
         ' checked state is passed on as bDelete.
         Me.chkSel.Enabled = pSelectionSet.Count > 0
+        If Not Me.chkSel.Enabled Then Me.chkSel.Checked = False
         Me.lblUnits.Text = _sTypeSpatialRef
 
         Me.cmdResultShape.Visible = True
@@ -433,7 +434,7 @@ Public Class SplitPolylineBasicWizard
         Column = e.ColumnIndex
         Row = e.RowIndex
 
-        Dim primerLoad As String = pFlexGrid.Item(Column, Row).Value.ToString()
+        Dim primerLoad As String = Convert.ToString(pFlexGrid.Item(Column, Row).Value)
 
         lstOptions.Visible = False
         lstFields.Visible = False
