@@ -226,6 +226,25 @@ Public Class MeasureWizardsTests
         Assert.All(ticks, Sub(f) Assert.Equal(f.Geometry.Coordinates(0).X, f.Geometry.Coordinates(1).X, 6))
     End Sub
 
+    ' Vertical takes no length: a lone separator in the length box is left unread, and each tick
+    ' reaches the station distance, 10, to either side.
+    <Fact>
+    Public Sub StationLines_VerticalWithALoneSeparatorAsTheLength_DrawsTheTicksOfTheStationDistance()
+        Dim output = Path.Combine(m_folder, "ticks.shp")
+        Using wiz = Open(Of StationLinesWizard)(m_launcher.bndPolylines)
+            wiz.cmbLay.SelectedItem = "roads"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), output)
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.opLen2.PerformClick()
+            wiz.txtStationDist.Text = "10"
+            wiz.txtLen.Text = "."
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Dim ticks = Shapefile.ReadAllFeatures(output)
+        Assert.Equal({0.0, 10.0, 20.0, 30.0}, ticks.Select(Function(f) CDbl(f.Attributes("STATION"))))
+        Assert.All(ticks, Sub(f) Assert.Equal(20.0, f.Geometry.Length, 6))
+    End Sub
+
     ' A point every 12 along the line from its start, and one at its end.
     <Fact>
     Public Sub StationPoints_FromTheLauncher_PlacesAPointEveryIntervalAndAtTheEnd()

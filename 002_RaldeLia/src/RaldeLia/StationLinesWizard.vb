@@ -100,7 +100,7 @@ Public Class StationLinesWizard
             End If
         End If
         Dim dStationSize As Double
-        If txtLen.Text <> String.Empty Then
+        If IsNumeric(txtLen.Text) Then
             dStationSize = txtLen.Text
         Else
             dStationSize = 0
