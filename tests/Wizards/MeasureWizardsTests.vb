@@ -261,6 +261,19 @@ Public Class MeasureWizardsTests
         Assert.Equal({0.0, 12.0, 24.0, 30.0}, stations.Select(Function(f) f.Geometry.Coordinate.X))
     End Sub
 
+    ' A lone separator is no distance: Finish stays off.
+    <Fact>
+    Public Sub StationPoints_ALoneSeparatorAsTheDistance_KeepsFinishOff()
+        Dim output = Path.Combine(m_folder, "stations.shp")
+        Using wiz = Open(Of StationPointsWizard)(m_launcher.bndPolylines)
+            wiz.cmbLay.SelectedItem = "roads"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), output)
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.txtDistance.Text = "."
+            Assert.False(wiz.Wizard1.CurrentPage.FinishEnabled)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub FeatureDistance_FromTheLauncher_PairsTheLayersPointsWithinTheDistance()
         Dim output = Path.Combine(m_folder, "near.shp")

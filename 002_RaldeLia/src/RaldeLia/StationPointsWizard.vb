@@ -104,6 +104,14 @@ Public Class StationPointsWizard
         Dim strMsgError As String
         Dim inLineClass As String = resultFormProp.fullName
 
+        ' The distance is read with the current culture's number format; text that is no number
+        ' (Finish on the first page) leaves the wizard open before the replaced output is deleted.
+        If Not Double.TryParse(Me.txtDistance.Text, toleDist) Then
+            Me.Wizard1.labDescription.ForeColor = Color.Red
+            Me.txtDistance.Focus()
+            Exit Sub
+        End If
+
         ' An existing output class marked for replacement is deleted before the run. If the delete
         ' fails, the run stops with the output name shown in red.
         If resultFormProp.classReplace Then
@@ -115,9 +123,6 @@ Public Class StationPointsWizard
             End If
         End If
 
-        ' Finish is enabled only for non-empty text. The text is parsed with the current culture's
-        ' number format.
-        toleDist = System.Convert.ToDouble(Me.txtDistance.Text)
         strMsgError = String.Empty
 
         labelMessage = Miscellaneous.VelriVanI18N(1321)
@@ -297,7 +302,8 @@ Public Class StationPointsWizard
     End Sub
     'ENABLE FINISH WHEN A DISTANCE IS GIVEN
     Private Sub ChangeFinishState()
-        If txtDistance.Text = String.Empty Then
+        Dim distance As Double
+        If Not Double.TryParse(txtDistance.Text, distance) Then
             Me.Wizard1.CurrentPage.FinishEnabled = False
             Exit Sub
         End If
