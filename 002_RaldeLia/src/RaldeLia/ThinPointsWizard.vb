@@ -218,8 +218,9 @@ Public Class ThinPointsWizard
                     MsgBox(ENV_IsEmpty)
                 End If
             End With
-        Catch
-
+        Catch ex As Exception
+            Me.Wizard1.CurrentPage.NextEnabled = False
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, warn)
         End Try
 
     End Sub
