@@ -19,6 +19,7 @@ Public Class frmCYVOVOCommand
         If Not (frmCYVOVO Is Nothing) And Not frmCYVOVO.Disposing Then
             result = frmCYVOVO.ShowDialog()
         End If
+        frmCYVOVO.Dispose()
 
     End Sub
     Private Sub cmdETGWQType(ByVal sender As System.Object, _
@@ -43,6 +44,7 @@ Public Class frmCYVOVOCommand
             If Not (frmCYVOVO Is Nothing) And Not frmCYVOVO.Disposing Then
                 result2 = frmCYVOVO.ShowDialog()
             End If
+            frmCYVOVO.Dispose()
         Catch eew As Exception
             Dim result As MsgBoxResult
             result = MsgBox(Err.Description & "did you forget to start edit session ?")
