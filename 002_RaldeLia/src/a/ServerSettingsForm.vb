@@ -6,7 +6,7 @@ Partial Friend Class ServerSettingsForm
 
 	Private geometricwizard As etgw_100_92.WGTEGeneralFR
 
-	Public Declare Function SetForegroundWindow Lib "user32" (ByVal hwnd As Long) As Long
+	Public Declare Function SetForegroundWindow Lib "user32" (ByVal hwnd As IntPtr) As Integer
 
 	<System.Diagnostics.DebuggerNonUserCode()> Public Sub New()
 		MyBase.New()
