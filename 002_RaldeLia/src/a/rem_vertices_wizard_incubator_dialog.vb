@@ -6,7 +6,7 @@ Partial Class rem_vertices_wizard_incubator_dialog
     ''' <summary>
     ''' Win32 import from user32 that asks to bring a window to the front.
     ''' </summary>
-    Public Declare Ansi Function SetForegroundWindow Lib "user32" (ByVal hwnd As Long) As Long
+    Public Declare Ansi Function SetForegroundWindow Lib "user32" (ByVal hwnd As IntPtr) As Integer
 
     Public Sub New()
         InitializeComponent()
