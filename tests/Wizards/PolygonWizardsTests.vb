@@ -174,6 +174,21 @@ Public Class PolygonWizardsTests
         Assert.Contains(ring, Function(c) Math.Abs(c.X - 250 / 3) < 0.000001 AndAlso Math.Abs(c.Y - 25 / 3) < 0.000001)
     End Sub
 
+    ' A lone decimal separator in the ticked densify box reads as no offset, as an empty box does:
+    ' the same closed B-spline of 21 vertices.
+    <Fact>
+    Public Sub SmoothPolygons_ALoneSeparatorAsTheDensifyOffset_SmoothsWithoutIt()
+        Using wiz = Open(Of SmoothPolygonsWizard)(m_launcher.bndPolygons)
+            wiz.cmbLay.SelectedItem = "strip"
+            Answering(Sub() wiz.cmdResultShape.PerformClick(), Output("smooth"))
+            wiz.Wizard1.btnNext.PerformClick()
+            wiz.chkDensify.Checked = True
+            wiz.txtDensify.Text = "."
+            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+        End Using
+        Assert.Equal(21, Shapefile.ReadAllGeometries(Output("smooth")).Single().NumPoints)
+    End Sub
+
     ' The parcels' vertices within 5 of the line x = 1003 move onto it: the first parcel grows by 3 x
     ' 1000, the second loses as much.
     <Fact>

@@ -190,7 +190,7 @@ Public Class SmoothPolygonsWizard
             If txtDensify.Text = String.Empty Then
                 aDensifyMaxOffset = 0
             Else
-                aDensifyMaxOffset = Convert.ToDouble(txtDensify.Text)
+                Double.TryParse(txtDensify.Text, aDensifyMaxOffset)
             End If
         Else
             aDensifyMaxOffset = 0
@@ -200,7 +200,7 @@ Public Class SmoothPolygonsWizard
             If txtGeneralize.Text = String.Empty Then
                 aGeneralizeMaxOffset = 0
             Else
-                aGeneralizeMaxOffset = Convert.ToDouble(txtGeneralize.Text)
+                Double.TryParse(txtGeneralize.Text, aGeneralizeMaxOffset)
             End If
         Else
             aGeneralizeMaxOffset = 0
