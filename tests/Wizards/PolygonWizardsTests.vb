@@ -115,7 +115,7 @@ Public Class PolygonWizardsTests
     ' longer stretch (1000 against 500), the second.
     <Fact>
     Public Sub EliminatePolygons_FromTheLauncher_SelectsTheSliverAndJoinsItToItsLongestNeighbour()
-        Dim layer = CType(Enumerable.Range(0, m_host.Application.MxDocument.FocusMap.LayerCount).Select(Function(i) m_host.Application.MxDocument.FocusMap.Layer(i)).Single(Function(l) l.Name = "plots"), ESRI.ArcGIS.Carto.IFeatureSelection)
+        Dim layer = CType(MapLayers.Find("plots"), ESRI.ArcGIS.Carto.IFeatureSelection)
         Using wiz = Open(Of EliminatePolygonsWizard)(m_launcher.bndPolygons)
             wiz.cmbLay.SelectedItem = "plots"
             Answering(Sub() wiz.cmdResultShape.PerformClick(), Output("merged"))
@@ -208,8 +208,7 @@ Public Class PolygonWizardsTests
     ' (none selected): all the parcels are snapped, as above.
     <Fact>
     Public Sub SnapPolygons_SourceChangedToALayerWithoutSelection_SnapsAllItsPolygons()
-        Dim map = m_host.Application.MxDocument.FocusMap
-        CType(Enumerable.Range(0, map.LayerCount).Select(Function(i) map.Layer(i)).Single(Function(l) l.Name = "plots"), ESRI.ArcGIS.Carto.IFeatureSelection).SelectionSet.Add(0)
+        CType(MapLayers.Find("plots"), ESRI.ArcGIS.Carto.IFeatureSelection).SelectionSet.Add(0)
         Using wiz = Open(Of SnapPolygonsWizard)(m_launcher.bndPolygons)
             wiz.cmbLay.SelectedItem = "plots"
             wiz.cmbLay1.SelectedItem = "edge"
@@ -356,8 +355,7 @@ Public Class PolygonWizardsTests
     <Fact>
     Public Sub EliminatePolygons_SelectionMode_TakesTheLayersOwnSelection()
         Dim map = m_host.Application.MxDocument.FocusMap
-        Dim layerOf = Function(name As String) CType(Enumerable.Range(0, map.LayerCount).Select(Function(i) map.Layer(i)).Single(Function(l) l.Name = name), ESRI.ArcGIS.Carto.IFeatureLayer)
-        CType(layerOf("parcels"), ESRI.ArcGIS.Carto.IFeatureSelection).SelectionSet.Add(0)
+        CType(MapLayers.Find("parcels"), ESRI.ArcGIS.Carto.IFeatureSelection).SelectionSet.Add(0)
         Using wiz = Open(Of EliminatePolygonsWizard)(m_launcher.bndPolygons)
             wiz.cmbLay.SelectedItem = "plots"
             Answering(Sub() wiz.cmdResultShape.PerformClick(), Output("kept"))
@@ -366,7 +364,7 @@ Public Class PolygonWizardsTests
             Assert.Equal("0", wiz.labSelected.Text)
             map.ClearSelection()
             Dim sliver = Shapefile.ReadAllFeatures(Output("plots")).ToList().FindIndex(Function(f) CInt(f.Attributes("ID")) = 3)
-            CType(layerOf("plots"), ESRI.ArcGIS.Carto.IFeatureSelection).SelectionSet.Add(sliver)
+            CType(MapLayers.Find("plots"), ESRI.ArcGIS.Carto.IFeatureSelection).SelectionSet.Add(sliver)
             wiz.opAttribute.PerformClick()
             Assert.Equal("1", wiz.labSelected.Text)
             wiz.Wizard1.btnNext.PerformClick()
