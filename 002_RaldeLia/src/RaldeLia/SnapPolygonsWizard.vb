@@ -216,7 +216,6 @@ Public Class SnapPolygonsWizard
         txtResult.Visible = True
         labS2.Visible = True
         cmbLay1_SelectedIndexChanged(sender, e)
-        UpdateFinish()
     End Sub
 
     Private Sub cmbLay1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbLay1.SelectedIndexChanged
