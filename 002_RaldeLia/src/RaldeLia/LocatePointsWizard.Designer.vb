@@ -69,11 +69,11 @@ Partial Class LocatePointsWizard
         '
         Me.Wizard1.Controls.Add(Me.WizardPage1)
         Me.Wizard1.Controls.Add(Me.WizardPage2)
-        Me.Wizard1.HelpTitle = a.an.afq(160313)
+        Me.Wizard1.HelpTitle = ResourceText.GetText(160313)
         Me.Wizard1.Location = New System.Drawing.Point(12, 12)
         Me.Wizard1.MaximumSize = New System.Drawing.Size(460, 290)
         Me.Wizard1.MinimumSize = New System.Drawing.Size(460, 290)
-        Me.Wizard1.Name = a.an.afq(108301)
+        Me.Wizard1.Name = ResourceText.GetText(108301)
         Me.Wizard1.Pages.Add(Me.WizardPage1)
         Me.Wizard1.Pages.Add(Me.WizardPage2)
         Me.Wizard1.Size = New System.Drawing.Size(460, 290)
@@ -91,9 +91,9 @@ Partial Class LocatePointsWizard
         Me.WizardPage1.Controls.Add(Me.labS1)
         Me.WizardPage1.Controls.Add(Me.labS0)
         Me.WizardPage1.FinishEnabled = False
-        Me.WizardPage1.HelpText = a.an.afq(22624)
+        Me.WizardPage1.HelpText = ResourceText.GetText(22624)
         Me.WizardPage1.Location = New System.Drawing.Point(0, 50)
-        Me.WizardPage1.Name = a.an.afq(108316)
+        Me.WizardPage1.Name = ResourceText.GetText(108316)
         Me.WizardPage1.NextEnabled = False
         Me.WizardPage1.Size = New System.Drawing.Size(285, 200)
         Me.WizardPage1.TabIndex = 21
@@ -103,10 +103,10 @@ Partial Class LocatePointsWizard
         '
         Me.cmbIdField.BackColor = System.Drawing.SystemColors.Window
         Me.cmbIdField.Cursor = System.Windows.Forms.Cursors.Default
-        Me.cmbIdField.Font = New System.Drawing.Font(a.an.afq(50485), 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.cmbIdField.Font = New System.Drawing.Font(ResourceText.GetText(50485), 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.cmbIdField.ForeColor = System.Drawing.SystemColors.WindowText
         Me.cmbIdField.Location = New System.Drawing.Point(15, 106)
-        Me.cmbIdField.Name = a.an.afq(155503)
+        Me.cmbIdField.Name = ResourceText.GetText(155503)
         Me.cmbIdField.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.cmbIdField.Size = New System.Drawing.Size(254, 22)
         Me.cmbIdField.TabIndex = 23
@@ -116,25 +116,25 @@ Partial Class LocatePointsWizard
         '
         Me.labS2.BackColor = System.Drawing.SystemColors.Control
         Me.labS2.Cursor = System.Windows.Forms.Cursors.Default
-        Me.labS2.Font = New System.Drawing.Font(a.an.afq(50485), 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.labS2.Font = New System.Drawing.Font(ResourceText.GetText(50485), 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.labS2.ForeColor = System.Drawing.SystemColors.ControlText
         Me.labS2.Location = New System.Drawing.Point(6, 85)
-        Me.labS2.Name = a.an.afq(110071)
+        Me.labS2.Name = ResourceText.GetText(110071)
         Me.labS2.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.labS2.Size = New System.Drawing.Size(159, 18)
         Me.labS2.TabIndex = 22
-        Me.labS2.Text = a.an.afq(155524)
+        Me.labS2.Text = ResourceText.GetText(155524)
         Me.labS2.Visible = False
         '
         'cmdResultShape
         '
         Me.cmdResultShape.BackColor = System.Drawing.SystemColors.Control
         Me.cmdResultShape.Cursor = System.Windows.Forms.Cursors.Default
-        Me.cmdResultShape.Font = New System.Drawing.Font(a.an.afq(50485), 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.cmdResultShape.Font = New System.Drawing.Font(ResourceText.GetText(50485), 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.cmdResultShape.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.cmdResultShape.Image = CType(resources.GetObject(a.an.afq(53774)), System.Drawing.Image)
+        Me.cmdResultShape.Image = CType(resources.GetObject(ResourceText.GetText(53774)), System.Drawing.Image)
         Me.cmdResultShape.Location = New System.Drawing.Point(244, 167)
-        Me.cmdResultShape.Name = a.an.afq(53815)
+        Me.cmdResultShape.Name = ResourceText.GetText(53815)
         Me.cmdResultShape.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.cmdResultShape.Size = New System.Drawing.Size(25, 21)
         Me.cmdResultShape.TabIndex = 19
@@ -148,11 +148,11 @@ Partial Class LocatePointsWizard
         Me.txtResult.BackColor = System.Drawing.SystemColors.Window
         Me.txtResult.Cursor = System.Windows.Forms.Cursors.IBeam
         Me.txtResult.Enabled = False
-        Me.txtResult.Font = New System.Drawing.Font(a.an.afq(50485), 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txtResult.Font = New System.Drawing.Font(ResourceText.GetText(50485), 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtResult.ForeColor = System.Drawing.SystemColors.WindowText
         Me.txtResult.Location = New System.Drawing.Point(15, 168)
         Me.txtResult.MaxLength = 0
-        Me.txtResult.Name = a.an.afq(53844)
+        Me.txtResult.Name = ResourceText.GetText(53844)
         Me.txtResult.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.txtResult.Size = New System.Drawing.Size(223, 20)
         Me.txtResult.TabIndex = 18
@@ -163,10 +163,10 @@ Partial Class LocatePointsWizard
         Me.cmbLay.BackColor = System.Drawing.SystemColors.Window
         Me.cmbLay.Cursor = System.Windows.Forms.Cursors.Default
         Me.cmbLay.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.cmbLay.Font = New System.Drawing.Font(a.an.afq(50485), 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.cmbLay.Font = New System.Drawing.Font(ResourceText.GetText(50485), 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.cmbLay.ForeColor = System.Drawing.SystemColors.WindowText
         Me.cmbLay.Location = New System.Drawing.Point(15, 44)
-        Me.cmbLay.Name = a.an.afq(108354)
+        Me.cmbLay.Name = ResourceText.GetText(108354)
         Me.cmbLay.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.cmbLay.Size = New System.Drawing.Size(254, 22)
         Me.cmbLay.TabIndex = 17
@@ -175,28 +175,28 @@ Partial Class LocatePointsWizard
         '
         Me.labS1.BackColor = System.Drawing.SystemColors.Control
         Me.labS1.Cursor = System.Windows.Forms.Cursors.Default
-        Me.labS1.Font = New System.Drawing.Font(a.an.afq(50485), 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.labS1.Font = New System.Drawing.Font(ResourceText.GetText(50485), 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.labS1.ForeColor = System.Drawing.SystemColors.ControlText
         Me.labS1.Location = New System.Drawing.Point(6, 147)
-        Me.labS1.Name = a.an.afq(108367)
+        Me.labS1.Name = ResourceText.GetText(108367)
         Me.labS1.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.labS1.Size = New System.Drawing.Size(266, 17)
         Me.labS1.TabIndex = 16
-        Me.labS1.Text = a.an.afq(160342)
+        Me.labS1.Text = ResourceText.GetText(160342)
         Me.labS1.Visible = False
         '
         'labS0
         '
         Me.labS0.BackColor = System.Drawing.SystemColors.Control
         Me.labS0.Cursor = System.Windows.Forms.Cursors.Default
-        Me.labS0.Font = New System.Drawing.Font(a.an.afq(50485), 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.labS0.Font = New System.Drawing.Font(ResourceText.GetText(50485), 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.labS0.ForeColor = System.Drawing.SystemColors.ControlText
         Me.labS0.Location = New System.Drawing.Point(6, 24)
-        Me.labS0.Name = a.an.afq(108441)
+        Me.labS0.Name = ResourceText.GetText(108441)
         Me.labS0.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.labS0.Size = New System.Drawing.Size(221, 17)
         Me.labS0.TabIndex = 15
-        Me.labS0.Text = a.an.afq(160403)
+        Me.labS0.Text = ResourceText.GetText(160403)
         '
         'WizardPage2
         '
@@ -206,9 +206,9 @@ Partial Class LocatePointsWizard
         Me.WizardPage2.Controls.Add(Me.cmbLay1)
         Me.WizardPage2.Controls.Add(Me.Label1)
         Me.WizardPage2.FinishEnabled = True
-        Me.WizardPage2.HelpText = a.an.afq(22624)
+        Me.WizardPage2.HelpText = ResourceText.GetText(22624)
         Me.WizardPage2.Location = New System.Drawing.Point(0, 50)
-        Me.WizardPage2.Name = a.an.afq(108515)
+        Me.WizardPage2.Name = ResourceText.GetText(108515)
         Me.WizardPage2.NextEnabled = False
         Me.WizardPage2.Size = New System.Drawing.Size(285, 200)
         Me.WizardPage2.TabIndex = 23
@@ -220,30 +220,30 @@ Partial Class LocatePointsWizard
         Me.GroupBox3.Controls.Add(Me.op1)
         Me.GroupBox3.Controls.Add(Me.op0)
         Me.GroupBox3.Location = New System.Drawing.Point(2, 109)
-        Me.GroupBox3.Name = a.an.afq(155591)
+        Me.GroupBox3.Name = ResourceText.GetText(155591)
         Me.GroupBox3.Size = New System.Drawing.Size(277, 85)
         Me.GroupBox3.TabIndex = 34
         Me.GroupBox3.TabStop = False
-        Me.GroupBox3.Text = a.an.afq(159325)
+        Me.GroupBox3.Text = ResourceText.GetText(159325)
         '
         'op2
         '
         Me.op2.AutoSize = True
         Me.op2.Location = New System.Drawing.Point(37, 62)
-        Me.op2.Name = a.an.afq(112535)
+        Me.op2.Name = ResourceText.GetText(112535)
         Me.op2.Size = New System.Drawing.Size(78, 17)
         Me.op2.TabIndex = 27
-        Me.op2.Text = a.an.afq(159384)
+        Me.op2.Text = ResourceText.GetText(159384)
         Me.op2.UseVisualStyleBackColor = True
         '
         'op1
         '
         Me.op1.AutoSize = True
         Me.op1.Location = New System.Drawing.Point(37, 42)
-        Me.op1.Name = a.an.afq(112557)
+        Me.op1.Name = ResourceText.GetText(112557)
         Me.op1.Size = New System.Drawing.Size(105, 17)
         Me.op1.TabIndex = 26
-        Me.op1.Text = a.an.afq(159405)
+        Me.op1.Text = ResourceText.GetText(159405)
         Me.op1.UseVisualStyleBackColor = True
         '
         'op0
@@ -251,11 +251,11 @@ Partial Class LocatePointsWizard
         Me.op0.AutoSize = True
         Me.op0.Checked = True
         Me.op0.Location = New System.Drawing.Point(37, 19)
-        Me.op0.Name = a.an.afq(155742)
+        Me.op0.Name = ResourceText.GetText(155742)
         Me.op0.Size = New System.Drawing.Size(82, 17)
         Me.op0.TabIndex = 25
         Me.op0.TabStop = True
-        Me.op0.Text = a.an.afq(159438)
+        Me.op0.Text = ResourceText.GetText(159438)
         Me.op0.UseVisualStyleBackColor = True
         '
         'fraTol
@@ -263,25 +263,25 @@ Partial Class LocatePointsWizard
         Me.fraTol.Controls.Add(Me.labUnits)
         Me.fraTol.Controls.Add(Me.txtDistance)
         Me.fraTol.Location = New System.Drawing.Point(2, 54)
-        Me.fraTol.Name = a.an.afq(155780)
+        Me.fraTol.Name = ResourceText.GetText(155780)
         Me.fraTol.Size = New System.Drawing.Size(277, 49)
         Me.fraTol.TabIndex = 32
         Me.fraTol.TabStop = False
-        Me.fraTol.Text = a.an.afq(155793)
+        Me.fraTol.Text = ResourceText.GetText(155793)
         '
         'labUnits
         '
         Me.labUnits.AutoSize = True
         Me.labUnits.Location = New System.Drawing.Point(163, 21)
-        Me.labUnits.Name = a.an.afq(126737)
+        Me.labUnits.Name = ResourceText.GetText(126737)
         Me.labUnits.Size = New System.Drawing.Size(33, 13)
         Me.labUnits.TabIndex = 30
-        Me.labUnits.Text = a.an.afq(49872)
+        Me.labUnits.Text = ResourceText.GetText(49872)
         '
         'txtDistance
         '
         Me.txtDistance.Location = New System.Drawing.Point(7, 18)
-        Me.txtDistance.Name = a.an.afq(137756)
+        Me.txtDistance.Name = ResourceText.GetText(137756)
         Me.txtDistance.Size = New System.Drawing.Size(150, 20)
         Me.txtDistance.TabIndex = 29
         '
@@ -290,10 +290,10 @@ Partial Class LocatePointsWizard
         Me.cmbLay1.BackColor = System.Drawing.SystemColors.Window
         Me.cmbLay1.Cursor = System.Windows.Forms.Cursors.Default
         Me.cmbLay1.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.cmbLay1.Font = New System.Drawing.Font(a.an.afq(50485), 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.cmbLay1.Font = New System.Drawing.Font(ResourceText.GetText(50485), 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.cmbLay1.ForeColor = System.Drawing.SystemColors.WindowText
         Me.cmbLay1.Location = New System.Drawing.Point(9, 26)
-        Me.cmbLay1.Name = a.an.afq(108339)
+        Me.cmbLay1.Name = ResourceText.GetText(108339)
         Me.cmbLay1.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.cmbLay1.Size = New System.Drawing.Size(263, 22)
         Me.cmbLay1.TabIndex = 27
@@ -302,14 +302,14 @@ Partial Class LocatePointsWizard
         '
         Me.Label1.BackColor = System.Drawing.SystemColors.Control
         Me.Label1.Cursor = System.Windows.Forms.Cursors.Default
-        Me.Label1.Font = New System.Drawing.Font(a.an.afq(50485), 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label1.Font = New System.Drawing.Font(ResourceText.GetText(50485), 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Label1.ForeColor = System.Drawing.SystemColors.ControlText
         Me.Label1.Location = New System.Drawing.Point(7, 12)
-        Me.Label1.Name = a.an.afq(52901)
+        Me.Label1.Name = ResourceText.GetText(52901)
         Me.Label1.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.Label1.Size = New System.Drawing.Size(110, 17)
         Me.Label1.TabIndex = 26
-        Me.Label1.Text = a.an.afq(155963)
+        Me.Label1.Text = ResourceText.GetText(155963)
         '
         'LocatePointsWizard
         '
@@ -319,8 +319,8 @@ Partial Class LocatePointsWizard
         Me.Controls.Add(Me.Wizard1)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.KeyPreview = True
-        Me.Name = a.an.afq(160446)
-        Me.Text = a.an.afq(160483)
+        Me.Name = ResourceText.GetText(160446)
+        Me.Text = ResourceText.GetText(160483)
         Me.Wizard1.ResumeLayout(False)
         Me.WizardPage1.ResumeLayout(False)
         Me.WizardPage1.PerformLayout()

@@ -18,19 +18,19 @@ Public Class LocatePointsWizard
 
         Dim Cont As New Collection
         Dim Lays0 As Collection
-        Cont = a.j.ct(a.an.afq(7680))
+        Cont = a.j.ct(ResourceText.GetText(7680))
 
         Lays0 = Cont
 
         ' A missing collection and an empty one both abort with the same message.
         If Lays0 Is Nothing Then
-            Dim r As MsgBoxResult = MsgBox(a.an.afq(109534), MsgBoxStyle.OkOnly, a.an.afq(109593))
+            Dim r As MsgBoxResult = MsgBox(ResourceText.GetText(109534), MsgBoxStyle.OkOnly, ResourceText.GetText(109593))
             Me.Close()
             Exit Sub
         End If
 
         If Lays0.Count = 0 Then
-            MsgBox(a.an.afq(109534), MsgBoxStyle.OkOnly, a.an.afq(109593))
+            MsgBox(ResourceText.GetText(109534), MsgBoxStyle.OkOnly, ResourceText.GetText(109593))
             Me.Close()
             Exit Sub
         End If
@@ -43,7 +43,7 @@ Public Class LocatePointsWizard
         'Instanciar objetos
         LinearRef = New etgw_100_92.ETLinearRefClass
         ' Mensaje de  los nuevos controles
-        WizardPage1.HelpText = a.an.afq(160571)
+        WizardPage1.HelpText = ResourceText.GetText(160571)
         ' Page 2 reuses page 1's help text, replacing the designer value.
         WizardPage2.HelpText = WizardPage1.HelpText
     End Sub
@@ -55,17 +55,17 @@ Public Class LocatePointsWizard
         ' KeyPreview lets the form see F1 before any control does. It opens the same help as the
         ' help button.
         If KeyCode = System.Windows.Forms.Keys.F1 Then
-            a.ao.agc(Me.Handle.ToInt32, a.an.afq(160524))
+            a.ao.agc(Me.Handle.ToInt32, ResourceText.GetText(160524))
         End If
     End Sub
 
     Private Sub Wizard1_HelpClick() Handles Wizard1.HelpClick
-        a.ao.agc(Me.Handle.ToInt32, a.an.afq(160524))
+        a.ao.agc(Me.Handle.ToInt32, ResourceText.GetText(160524))
     End Sub
 
     Private Sub Wizard1_CancelClick() Handles Wizard1.CancelClick
         ' Only Yes closes. No leaves the wizard as it was.
-        Dim r As MsgBoxResult = MsgBox(a.an.afq(109046), MsgBoxStyle.YesNo + MsgBoxStyle.Question, a.an.afq(109131))
+        Dim r As MsgBoxResult = MsgBox(ResourceText.GetText(109046), MsgBoxStyle.YesNo + MsgBoxStyle.Question, ResourceText.GetText(109131))
 
         Select Case r
             Case MsgBoxResult.Yes
@@ -128,8 +128,8 @@ Public Class LocatePointsWizard
             ' When replacement is off and this check fails, nothing runs. The message is shown in
             ' red and txtResult is cleared, so the user has to choose the output again.
             If a.i.cl(outLayer.locationPath, outLayer.baseName, outLayer.locationCategory) = False Then
-                Me.Wizard1.labDescription.Text = a.an.afq(110463) & outLayer.fullName & _
-                a.an.afq(110498)
+                Me.Wizard1.labDescription.Text = ResourceText.GetText(110463) & outLayer.fullName & _
+                ResourceText.GetText(110498)
                 Me.Wizard1.labDescription.ForeColor = System.Drawing.Color.Red
                 txtResult.Text = ""
                 Exit Sub
@@ -142,11 +142,11 @@ Public Class LocatePointsWizard
         If op2.Checked = True Then
             ' op0 is checked in the designer and falls to the Else branch, so one value is always
             ' set.
-            poper = a.an.afq(159620)
+            poper = ResourceText.GetText(159620)
         ElseIf op1.Checked = True Then
-            poper = a.an.afq(159633)
+            poper = ResourceText.GetText(159633)
         Else
-            poper = a.an.afq(49872)
+            poper = ResourceText.GetText(49872)
         End If
         '*****
 
@@ -162,8 +162,8 @@ Public Class LocatePointsWizard
             CurrentDocument = p_app.Document
             tmess = String.Empty
             pmap = CurrentDocument.FocusMap
-            pBasename = a.an.afq(109163)
-            pSec = a.an.afq(109206)
+            pBasename = ResourceText.GetText(109163)
+            pSec = ResourceText.GetText(109206)
             'Nombre del log de resultados
             a.k.dd(pSec, lTitle, True)
 
@@ -177,25 +177,25 @@ Public Class LocatePointsWizard
             pDlg.Text = lTitle
 
             If lResults = True Then
-                pDlg.gde.Text = a.an.afq(53674)
+                pDlg.gde.Text = ResourceText.GetText(53674)
 
                 ' Success and failure differ only in the first log entry. Both close with the same
                 ' entry, written with False.
-                pSec = a.an.afq(109219)
+                pSec = ResourceText.GetText(109219)
                 a.k.dd(pSec, lTitle, True)
-                pSec = a.an.afq(109238)
+                pSec = ResourceText.GetText(109238)
                 a.k.dd(pSec, "", False)
             Else
                 ' If the run fails without filling tmess, a fixed message is shown instead of an
                 ' empty dialog.
                 If tmess = String.Empty Then
-                    pDlg.gde.Text = a.an.afq(109329)
+                    pDlg.gde.Text = ResourceText.GetText(109329)
                 Else
                     pDlg.gde.Text = tmess
                 End If
-                pSec = a.an.afq(109519)
+                pSec = ResourceText.GetText(109519)
                 a.k.dd(pSec, lTitle, True)
-                pSec = a.an.afq(109238)
+                pSec = ResourceText.GetText(109238)
                 a.k.dd(pSec, "", False)
             End If
 
@@ -240,7 +240,7 @@ Public Class LocatePointsWizard
         ' again.
         cmbLay1.Items.Clear()
         cmbLay1.Text = String.Empty
-        Cont = a.j.cs(a.an.afq(15813))
+        Cont = a.j.cs(ResourceText.GetText(15813))
 
         For i = 1 To Cont.Count
             cmbLay1.Items.Add(Cont(i))
@@ -261,11 +261,11 @@ Public Class LocatePointsWizard
         i = Me.cmbLay.SelectedIndex
         ' The output can't be chosen before an input layer.
         If i < 0 Then
-            Dim lResp As MsgBoxResult = MsgBox(a.an.afq(110688), MsgBoxStyle.OkOnly, a.an.afq(214))
+            Dim lResp As MsgBoxResult = MsgBox(ResourceText.GetText(110688), MsgBoxStyle.OkOnly, ResourceText.GetText(214))
             Exit Sub
         End If
 
-        If a.i.cn(a.an.afq(159644), outLayer, Me) = True Then
+        If a.i.cn(ResourceText.GetText(159644), outLayer, Me) = True Then
             Me.txtResult.Text = outLayer.fullName
         Else
             ' A cleared txtResult keeps Next disabled.

@@ -5,11 +5,11 @@ Namespace RaldeLia
     ''' </summary>
     Public Module DialogRuns
         Public Sub Ended(ByVal dialog As Form, ByVal result As Boolean, ByVal message As String)
-            a.k.dd(a.an.afq(If(result, 109219, 109519)), dialog.Text, True)
-            a.k.dd(a.an.afq(109238), "", False)
+            a.k.dd(ResourceText.GetText(If(result, 109219, 109519)), dialog.Text, True)
+            a.k.dd(ResourceText.GetText(109238), "", False)
             Using report As New a.t
                 report.Text = dialog.Text
-                report.gde.Text = If(result, a.an.afq(53674), If(message = String.Empty, a.an.afq(109329), message))
+                report.gde.Text = If(result, ResourceText.GetText(53674), If(message = String.Empty, ResourceText.GetText(109329), message))
                 report.StartPosition = FormStartPosition.Manual
                 report.Location = dialog.Location
                 report.ShowDialog()

@@ -1255,11 +1255,6 @@ Namespace VelriVan
         Public Shared ReadOnly MyStringsIDs As Func(Of Object, String) = AddressOf Global.RaldeLia.ResourceText.GetText
     End Class
 End Namespace
-Namespace a
-    Partial Public NotInheritable Class an
-        Public Shared ReadOnly afq As Func(Of Object, String) = AddressOf Global.RaldeLia.ResourceText.GetText
-    End Class
-End Namespace
 
 ' LORBEVANPerpendicularsToPolylines reads its texts from tables: a table's keys and GetString of a key.
 Partial Public NotInheritable Class ET_Languages
