@@ -165,7 +165,7 @@ Public Class LocatePointsWizard
             pBasename = ResourceText.GetText(109163)
             pSec = ResourceText.GetText(109206)
             'Nombre del log de resultados
-            a.k.dd(pSec, lTitle, True)
+            ETGWLog.WriteToLog(pSec, lTitle, True)
 
             ' Layers are passed by their combo text, not as feature classes. tmess is read after
             ' the call, so the failure branch can show its text.
@@ -182,9 +182,9 @@ Public Class LocatePointsWizard
                 ' Success and failure differ only in the first log entry. Both close with the same
                 ' entry, written with False.
                 pSec = ResourceText.GetText(109219)
-                a.k.dd(pSec, lTitle, True)
+                ETGWLog.WriteToLog(pSec, lTitle, True)
                 pSec = ResourceText.GetText(109238)
-                a.k.dd(pSec, "", False)
+                ETGWLog.WriteToLog(pSec, "", False)
             Else
                 ' If the run fails without filling tmess, a fixed message is shown instead of an
                 ' empty dialog.
@@ -194,9 +194,9 @@ Public Class LocatePointsWizard
                     pDlg.gde.Text = tmess
                 End If
                 pSec = ResourceText.GetText(109519)
-                a.k.dd(pSec, lTitle, True)
+                ETGWLog.WriteToLog(pSec, lTitle, True)
                 pSec = ResourceText.GetText(109238)
-                a.k.dd(pSec, "", False)
+                ETGWLog.WriteToLog(pSec, "", False)
             End If
 
             ' Manual position lets the result dialog open at the wizard's top-left corner.

@@ -5,8 +5,8 @@ Namespace RaldeLia
     ''' </summary>
     Public Module DialogRuns
         Public Sub Ended(ByVal dialog As Form, ByVal result As Boolean, ByVal message As String)
-            a.k.dd(ResourceText.GetText(If(result, 109219, 109519)), dialog.Text, True)
-            a.k.dd(ResourceText.GetText(109238), "", False)
+            ETGWLog.WriteToLog(ResourceText.GetText(If(result, 109219, 109519)), dialog.Text, True)
+            ETGWLog.WriteToLog(ResourceText.GetText(109238), "", False)
             Using report As New a.t
                 report.Text = dialog.Text
                 report.gde.Text = If(result, ResourceText.GetText(53674), If(message = String.Empty, ResourceText.GetText(109329), message))

@@ -175,11 +175,6 @@ Namespace VelriVan
         Public Shared ReadOnly MyCreateFileLogGeoWizards As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
     End Class
 End Namespace
-Namespace a
-    Partial Public NotInheritable Class k
-        Public Shared ReadOnly dd As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
-    End Class
-End Namespace
 
 Namespace RaldeLia
     ' AggregatePolygonsWizard writes its log as ET.LogFile: a line of text and title, and the end of

@@ -133,7 +133,7 @@ Friend Class af
         Dim pMap As ESRI.ArcGIS.Carto.IMap = RaldeLia.MapLayers.FocusMap()
         Dim sMessage As String = String.Empty
         Dim bResult As Boolean
-        k.dd(RaldeLia.ResourceText.GetText(109206), Me.Text, True)
+        RaldeLia.ETGWLog.WriteToLog(RaldeLia.ResourceText.GetText(109206), Me.Text, True)
         If m_sFun = mc6.sGBufferName Then
             bResult = m_pEmptyGeoWiz.ET_BufferRun(cmbLay1.Text, m_sOperator_Shape.fullName, CDbl(txtPar1.Text), pMap, sMessage)
         Else

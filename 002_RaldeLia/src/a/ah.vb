@@ -112,7 +112,7 @@ Friend Class ah
         abt = CType(RaldeLia.MapLayers.Find(cmbLay.Text).FeatureClass, IGeoDataset).Extent
         If chkChange.Checked Then abt = New EnvelopeClass With {.XMin = CDbl(txtXmin.Text), .XMax = CDbl(txtXmax.Text), .YMin = CDbl(txtYmin.Text), .YMax = CDbl(txtYmax.Text)}
         Dim sMessage As String = String.Empty
-        k.dd(RaldeLia.ResourceText.GetText(109206), Me.Text, True)
+        RaldeLia.ETGWLog.WriteToLog(RaldeLia.ResourceText.GetText(109206), Me.Text, True)
         Dim bResult = abu.ET_VectorGrid(abt, abq.fullName, abr, If(abs, abr), If(opPolygon.Checked, "POLYGON", "LINE"), CDbl(txtX.Text), CDbl(txtY.Text), sMessage, pMap)
         RaldeLia.DialogRuns.Ended(Me, bResult, sMessage)
     End Sub
