@@ -55,12 +55,12 @@ Public Class LocatePointsWizard
         ' KeyPreview lets the form see F1 before any control does. It opens the same help as the
         ' help button.
         If KeyCode = System.Windows.Forms.Keys.F1 Then
-            a.ao.agc(Me.Handle.ToInt32, ResourceText.GetText(160524))
+            ETGWAppSc.NewHelp(Me.Handle.ToInt32, ResourceText.GetText(160524))
         End If
     End Sub
 
     Private Sub Wizard1_HelpClick() Handles Wizard1.HelpClick
-        a.ao.agc(Me.Handle.ToInt32, ResourceText.GetText(160524))
+        ETGWAppSc.NewHelp(Me.Handle.ToInt32, ResourceText.GetText(160524))
     End Sub
 
     Private Sub Wizard1_CancelClick() Handles Wizard1.CancelClick

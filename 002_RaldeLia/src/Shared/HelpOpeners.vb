@@ -147,11 +147,6 @@ Namespace VelriVan
         Public Shared ReadOnly ShowHelp As Action(Of Object, Object) = Sub(hWnd, topic) Global.RaldeLia.ETGWAppSc.NewHelp(hWnd, topic)
     End Class
 End Namespace
-Namespace a
-    Partial Public NotInheritable Class ao
-        Public Shared ReadOnly agc As Action(Of Object, Object) = Sub(hWnd, topic) Global.RaldeLia.ETGWAppSc.NewHelp(hWnd, topic)
-    End Class
-End Namespace
 
 Namespace RaldeLia
     ' PolylinesToPolygonsWizard opens its help as Help.ShowHelp(hWnd, topic), the name of a WinForms class.
