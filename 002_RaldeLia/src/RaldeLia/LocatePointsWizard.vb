@@ -210,8 +210,8 @@ Public Class LocatePointsWizard
             Me.Close()
             'Liberar la memoria
             '*****
-            a.aj.aeq(CurrentDocument)
-            a.aj.aeq(pmap)
+            ComObjects.Release(CurrentDocument)
+            ComObjects.Release(pmap)
         End If
 
     End Sub

@@ -104,11 +104,6 @@ Namespace RaldeLia
         End Class
     End Class
 End Namespace
-Namespace a
-    Partial Public NotInheritable Class aj
-        Public Shared ReadOnly aeq As Action(Of Object) = AddressOf Global.RaldeLia.ComObjects.Release
-    End Class
-End Namespace
 
 Namespace RaldeLia
     ' BuildTINWizard releases with ComReleaser(object), a name that DissolveEventsWizard's container

@@ -44,8 +44,8 @@ Friend Class ac
         WizardPage1.HelpText = "Sélectionner le nom et le type du résultat"
         ' Both pages show the same help text.
         WizardPage2.HelpText = WizardPage1.HelpText
-        aj.aeq(pDoc)
-        aj.aeq(pMap)
+        RaldeLia.ComObjects.Release(pDoc)
+        RaldeLia.ComObjects.Release(pMap)
 
         ' Handlers are attached last, so none of the setup above runs them.
         AddHandler Me.KeyDown, AddressOf ba_KeyDown
