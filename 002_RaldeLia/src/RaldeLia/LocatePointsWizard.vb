@@ -345,8 +345,8 @@ Public Class LocatePointsWizard
 
     Private Sub KeyPressEventHandler(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles txtDistance.KeyPress
         Dim txtObj As System.Windows.Forms.TextBox = eventSender
-        ' Handled = True drops the key, so a.aj.aej decides which characters reach txtDistance.
-        eventArgs.Handled = a.aj.aej(txtObj, eventArgs.KeyChar, False)
+        ' Handled = True drops the key, so KeyFilter.Reject decides which characters reach txtDistance.
+        eventArgs.Handled = KeyFilter.Reject(txtObj, eventArgs.KeyChar, False)
     End Sub
     Private Sub txtDistance_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtDistance.TextChanged
         ChangeOptions()

@@ -127,8 +127,3 @@ Namespace RaldeLia
         End Class
     End Class
 End Namespace
-Namespace a
-    Partial Public NotInheritable Class aj
-        Public Shared ReadOnly aej As Func(Of Object, Object, Object, Boolean) = Function(box, key, negative) Global.RaldeLia.KeyFilter.Reject(box, key, CBool(negative))
-    End Class
-End Namespace
