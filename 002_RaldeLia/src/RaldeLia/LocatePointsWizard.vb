@@ -18,7 +18,7 @@ Public Class LocatePointsWizard
 
         Dim Cont As New Collection
         Dim Lays0 As Collection
-        Cont = a.j.ct(ResourceText.GetText(7680))
+        Cont = PointLayerNames(ResourceText.GetText(7680))
 
         Lays0 = Cont
 
@@ -100,11 +100,11 @@ Public Class LocatePointsWizard
         Dim CurrentDocument As ESRI.ArcGIS.ArcMapUI.IMxDocument
         'shape de puntos de entrada
         '*****
-        InFeatureClass = a.j.cu(cmbLay.Text).FeatureClass
+        InFeatureClass = MapLayers.Find(cmbLay.Text).FeatureClass
         '*****
         'shape de rutas de entrada
         '*****
-        outFeatureClass = a.j.cu(cmbLay1.Text).FeatureClass
+        outFeatureClass = MapLayers.Find(cmbLay1.Text).FeatureClass
         '*****
 
         'Nombre de programa
@@ -225,13 +225,13 @@ Public Class LocatePointsWizard
         Dim pPrj As ESRI.ArcGIS.Geometry.ISpatialReference
         Dim i As Integer
         Dim Cont As Collection
-        pFeatLyr = a.j.cu(cmbLay.Text)
+        pFeatLyr = MapLayers.Find(cmbLay.Text)
         pFeatCls = pFeatLyr.FeatureClass
         pGeoDs = pFeatCls
 
         pPrj = pGeoDs.SpatialReference
         ' labUnits shows text taken from the input layer's spatial reference.
-        labUnits.Text = a.aj.aed(pPrj)
+        labUnits.Text = MapLayers.UnitName(pPrj)
 
         prj = pPrj
 
@@ -240,7 +240,7 @@ Public Class LocatePointsWizard
         ' again.
         cmbLay1.Items.Clear()
         cmbLay1.Text = String.Empty
-        Cont = a.j.cs(ResourceText.GetText(15813))
+        Cont = LayerNames(ResourceText.GetText(15813))
 
         For i = 1 To Cont.Count
             cmbLay1.Items.Add(Cont(i))
@@ -324,7 +324,7 @@ Public Class LocatePointsWizard
         Dim pField As ESRI.ArcGIS.Geodatabase.IField = Nothing
         Dim i As Integer
 
-        pFeatLyr = a.j.cu(aLayer)
+        pFeatLyr = MapLayers.Find(aLayer)
         pFeatCls = pFeatLyr.FeatureClass
         pFields = pFeatCls.Fields
         Select Case nType

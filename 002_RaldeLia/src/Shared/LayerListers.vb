@@ -320,16 +320,6 @@ Namespace VelriVan
         Public Shared ReadOnly MyGetLayerName As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(ESRI.ArcGIS.Geometry.esriGeometryType.esriGeometryPolygon)
     End Class
 End Namespace
-Namespace a
-    Partial Public NotInheritable Class aj
-        Public Shared ReadOnly aed As Func(Of Object, String) = AddressOf Global.RaldeLia.MapLayers.UnitName
-    End Class
-    Partial Public NotInheritable Class j
-        Public Shared ReadOnly cs As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names("")
-        Public Shared ReadOnly ct As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(ESRI.ArcGIS.Geometry.esriGeometryType.esriGeometryPoint)
-        Public Shared ReadOnly cu As Func(Of Object, ESRI.ArcGIS.Carto.IFeatureLayer) = AddressOf Global.RaldeLia.MapLayers.Find
-    End Class
-End Namespace
 
 Namespace RaldeLia
     ' RenodeWizard's filter key GENERAL is a name that the container General takes in the namespace.
@@ -340,5 +330,12 @@ Namespace RaldeLia
     ' MultipointToPointWizard lists its layers as List(filter), the name of a generic type.
     Partial Class MultipointToPointWizard
         Private Shared ReadOnly List As Func(Of Object, Collection) = AddressOf Global.RaldeLia.MapLayers.Names
+    End Class
+
+    ' LocatePointsWizard lists its layers by a filter, a hidden string, that its lists do not read:
+    ' PointLayerNames gives the point layers, LayerNames all the feature layers.
+    Partial Class LocatePointsWizard
+        Private Shared ReadOnly PointLayerNames As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(ESRI.ArcGIS.Geometry.esriGeometryType.esriGeometryPoint)
+        Private Shared ReadOnly LayerNames As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names("")
     End Class
 End Namespace

@@ -35,7 +35,7 @@ Friend Class af
         Dim pLayers As New Collection
 
         Dim sWS_Type As String = "deprecate_this_12345721935"
-        pLayers = j.cs(sWS_Type)
+        pLayers = RaldeLia.MapLayers.Names(sWS_Type)
 
         ' Nothing and an empty collection both end setup here, so no text below gets set.
         If (pLayers Is Nothing) Then

@@ -32,7 +32,7 @@ Friend Class ah
         'Add the maps tolayer combobox
         Dim lnm As Integer
         Dim collLay As New Collection
-        collLay = j.cs("APPLICABLE")
+        collLay = RaldeLia.MapLayers.Names("APPLICABLE")
         ' Nothing and an empty collection both warn and leave early; the rest of the constructor
         ' then never runs, so no handlers are attached and abu stays Nothing.
         If collLay Is Nothing Then
