@@ -5,7 +5,7 @@ Public Class LocatePointsWizard
 
     'Objeto para hacer localizacion lineal
     Dim LinearRef As etgw_100_92.ETLinearRef
-    Private outLayer As a.i.ar
+    Private outLayer As OutputDataset
     ' Nombre de capa de salida
 
     ''*****
@@ -82,7 +82,7 @@ Public Class LocatePointsWizard
     End Sub
 
     Private Sub Wizard1_FinishClick() Handles Wizard1.FinishClick
-        Dim p_app As ESRI.ArcGIS.Framework.IApplication = a.i.cc
+        Dim p_app As ESRI.ArcGIS.Framework.IApplication = m_application
         Dim InFeatureClass As ESRI.ArcGIS.Geodatabase.IFeatureClass
         Dim outFeatureClass As ESRI.ArcGIS.Geodatabase.IFeatureClass
         Dim pDistance As Double
@@ -127,7 +127,7 @@ Public Class LocatePointsWizard
         If outLayer.classReplace = False Then
             ' When replacement is off and this check fails, nothing runs. The message is shown in
             ' red and txtResult is cleared, so the user has to choose the output again.
-            If a.i.cl(outLayer.locationPath, outLayer.baseName, outLayer.locationCategory) = False Then
+            If OutputDataset.Exists(outLayer.locationPath, outLayer.baseName, outLayer.locationCategory) Then
                 Me.Wizard1.labDescription.Text = ResourceText.GetText(110463) & outLayer.fullName & _
                 ResourceText.GetText(110498)
                 Me.Wizard1.labDescription.ForeColor = System.Drawing.Color.Red
@@ -265,7 +265,7 @@ Public Class LocatePointsWizard
             Exit Sub
         End If
 
-        If a.i.cn(ResourceText.GetText(159644), outLayer, Me) = True Then
+        If OutputDataset.Choose(ResourceText.GetText(159644), outLayer, Me) = True Then
             Me.txtResult.Text = outLayer.fullName
         Else
             ' A cleared txtResult keeps Next disabled.

@@ -27,12 +27,6 @@ Namespace a
     Partial Public NotInheritable Class i
         Public NotInheritable Class LayerTools
         End Class
-        ''' <summary>The host's application, as ETGWCommand.OnCreate set it.</summary>
-        Public Shared ReadOnly Property cc As Object
-            Get
-                Return Global.RaldeLia.m_application
-            End Get
-        End Property
     End Class
 
     ''' <summary>The function names that af is opened with: a buffer, or an elimination.</summary>

@@ -514,15 +514,6 @@ Namespace VelriVan
         Public Class clsPathInfo : Inherits Global.RaldeLia.OutputDataset : End Class
     End Class
 End Namespace
-Namespace a
-    Partial Public NotInheritable Class i
-        Public Class ar : Inherits Global.RaldeLia.OutputDataset : End Class
-        Public Shared ReadOnly cl As Func(Of Object, Object, Object, Boolean) = Function(path, name, category) Not Global.RaldeLia.OutputDataset.Exists(path, name, category)
-        Public Shared Function cn(Of T As {Global.RaldeLia.OutputDataset, New})(ByVal title As Object, ByRef record As T, ByVal owner As Object) As Boolean
-            Return Global.RaldeLia.OutputDataset.Choose(CStr(title), record, owner)
-        End Function
-    End Class
-End Namespace
 
 Namespace RaldeLia
     ' PointsToPointsZMWizard names its save dialog GetFileName, a name the clean tools read as a path's file name.

@@ -8,7 +8,7 @@ Imports ESRI.ArcGIS.esriSystem
 
 Namespace a
 Friend Class ac
-    Dim pFLib As i.ar
+    Dim pFLib As RaldeLia.OutputDataset
     Dim pFWORK As etgw_100_92.WGTEGeneralFR
     Dim mSpatial As ESRI.ArcGIS.Geometry.ISpatialReference
     Dim mNumReg As Integer
@@ -26,7 +26,7 @@ Friend Class ac
         cmbType.Items.Add("Raster Catalog")
         Dim iRaster As Integer = cmbType.Items.Add("Raster déjà  existant")
 
-        Dim pApp As ESRI.ArcGIS.Framework.IApplication = i.cc
+        Dim pApp As ESRI.ArcGIS.Framework.IApplication = RaldeLia.m_application
         Dim pDoc As IMxDocument
         Dim pMap As IMap
         pDoc = pApp.Document

@@ -17,7 +17,7 @@ Friend Class af
 #Region "Control Definition"
     ' operator shape
     Private m_sFun As String
-    Private m_sOperator_Shape As i.ar
+    Private m_sOperator_Shape As RaldeLia.OutputDataset
 
 #End Region
 
@@ -148,7 +148,7 @@ Friend Class af
     End Sub
 
     Private Sub cmdResultShape_Click(ByVal sender As Object, ByVal e As EventArgs)
-        If i.cn("", m_sOperator_Shape, Me) Then txtResult.Text = m_sOperator_Shape.fullName
+        If RaldeLia.OutputDataset.Choose("", m_sOperator_Shape, Me) Then txtResult.Text = m_sOperator_Shape.fullName
         af_Check(sender, e)
     End Sub
 

@@ -14,7 +14,7 @@ Namespace a
 Friend Class ah
 
 #Region "Core"
-    Private abq As i.ar
+    Private abq As RaldeLia.OutputDataset
     Private abr As ESRI.ArcGIS.Geometry.ISpatialReference
     Private abs As ESRI.ArcGIS.Geometry.ISpatialReference
     Private abt As ESRI.ArcGIS.Geometry.IEnvelope
@@ -132,7 +132,7 @@ Friend Class ah
     End Sub
 
     Private Sub acc(ByVal sender As Object, ByVal e As EventArgs)
-        If i.cn("", abq, Me) Then txtResult.Text = abq.fullName
+        If RaldeLia.OutputDataset.Choose("", abq, Me) Then txtResult.Text = abq.fullName
         acd()
     End Sub
 
