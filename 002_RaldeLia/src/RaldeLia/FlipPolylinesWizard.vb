@@ -130,17 +130,17 @@ Public Class FlipPolylinesWizard
         ' Nothing means either no line needed flipping or the flip failed, and pstr3 tells the two
         ' apart.
         If Not (pFlippedFC Is Nothing) Then
-            pFrmTbl.gde.Text = "Flipping segments complete." + vbNewLine
+            pFrmTbl.Box.Text = "Flipping segments complete." + vbNewLine
 
             WriteLogLine("Flip Layer =" & vbTab, pagetitle, True)
             WriteLogLine(String.Empty, "", False)
             FC_AddFCToMap(pFlippedFC, pMap)
         Else
             If pstr3 = String.Empty Then
-                pFrmTbl.gde.Text = "There are no segments to flip." + vbNewLine
+                pFrmTbl.Box.Text = "There are no segments to flip." + vbNewLine
                 WriteLogLine("NO LINES NEED TO BE FLIPPED" & vbTab, pagetitle, True)
             Else
-                pFrmTbl.gde.Text = pstr3
+                pFrmTbl.Box.Text = pstr3
                 WriteLogLine(pstr3 & vbTab, pagetitle, True)
             End If
             WriteLogLine(String.Empty, "", False)

@@ -88,7 +88,7 @@ Public Class LocatePointsWizard
         Dim pDistance As Double
         Dim poper As String
         Dim pmap As ESRI.ArcGIS.Carto.IMap
-        Dim pDlg As a.t
+        Dim pDlg As WizardReport
 
         Dim pOutName As String
 
@@ -173,11 +173,11 @@ Public Class LocatePointsWizard
             (InLocateLyr, RouteLyr, sPointIdField, pOutName, _
             pBasename, pDistance, poper, pmap, tmess)
 
-            pDlg = New a.t
+            pDlg = New WizardReport
             pDlg.Text = lTitle
 
             If lResults = True Then
-                pDlg.gde.Text = ResourceText.GetText(53674)
+                pDlg.Box.Text = ResourceText.GetText(53674)
 
                 ' Success and failure differ only in the first log entry. Both close with the same
                 ' entry, written with False.
@@ -189,9 +189,9 @@ Public Class LocatePointsWizard
                 ' If the run fails without filling tmess, a fixed message is shown instead of an
                 ' empty dialog.
                 If tmess = String.Empty Then
-                    pDlg.gde.Text = ResourceText.GetText(109329)
+                    pDlg.Box.Text = ResourceText.GetText(109329)
                 Else
-                    pDlg.gde.Text = tmess
+                    pDlg.Box.Text = tmess
                 End If
                 pSec = ResourceText.GetText(109519)
                 ETGWLog.WriteToLog(pSec, lTitle, True)

@@ -130,16 +130,16 @@ Public Class MergeLayersWizard
         frmStat = New FrmStats
         frmStat.Text = sWizardName
         If hr = False Then
-            frmStat.gde.Text = car(53674)
+            frmStat.Box.Text = car(53674)
             hr = ET_Layer_Shape_Class(car(109219), sWizardName, True)
             ET_Layer_Shape_Class(car(109238), "", False)
         Else
             ' A successful run that leaves sAsgFC empty still shows a fixed message instead of a
             ' blank summary.
             If sAsgFC = String.Empty Then
-                frmStat.gde.Text = car(109329)
+                frmStat.Box.Text = car(109329)
             Else
-                frmStat.gde.Text = sAsgFC
+                frmStat.Box.Text = sAsgFC
             End If
             hr = ET_Layer_Shape_Class(car(109519), sWizardName, True)
             hr = ET_Layer_Shape_Class(car(109238), "", False)

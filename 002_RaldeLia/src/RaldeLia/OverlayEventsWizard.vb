@@ -146,7 +146,7 @@ Public Class OverlayEventsWizard
         Dim pFRM As New ETGWResultForm
         pFRM.Text = sCaption
         If b = True Then
-            pFRM.gde.Text = "Output results successfully!"
+            pFRM.Box.Text = "Output results successfully!"
             'Write information into register
             sCaption = "SucceedTable"
             ET.SetStringToRegedit(sTitle, sCaption, True)
@@ -154,9 +154,9 @@ Public Class OverlayEventsWizard
             ET.SetStringToRegedit(sTitle, sCaption, False)
         Else
             If _sJion = String.Empty Then
-                pFRM.gde.Text = "Output events failed"
+                pFRM.Box.Text = "Output events failed"
             Else
-                pFRM.gde.Text = _sJion
+                pFRM.Box.Text = _sJion
             End If
 
             'Write information into registor

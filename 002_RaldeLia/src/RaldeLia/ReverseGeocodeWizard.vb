@@ -182,14 +182,14 @@ Public Class ReverseGeocodeWizard
         Dim sms As New messageSelected
         sms.Text = strMsgTitle
         If resu = True Then
-            sms.gde.Text = cabWarning
+            sms.Box.Text = cabWarning
             Dim nLib As Boolean = NomErrLoO(msgNoFields, strMsgTitle, True)
             Dim res2 = NomErrLoO(msgNoFieldsSelected, "", False)
         Else
             If output = String.Empty Then
-                sms.gde.Text = msgNoFileCreated
+                sms.Box.Text = msgNoFileCreated
             Else
-                sms.gde.Text = output
+                sms.Box.Text = output
             End If
             Dim res5 = NomErrLoO(infoTitle, strMsgTitle, True)
             Dim res4 = NomErrLoO(msgNoFieldsSelected, "", False)

@@ -7,9 +7,9 @@ Namespace RaldeLia
         Public Sub Ended(ByVal dialog As Form, ByVal result As Boolean, ByVal message As String)
             ETGWLog.WriteToLog(ResourceText.GetText(If(result, 109219, 109519)), dialog.Text, True)
             ETGWLog.WriteToLog(ResourceText.GetText(109238), "", False)
-            Using report As New a.t
+            Using report As New WizardReport
                 report.Text = dialog.Text
-                report.gde.Text = If(result, ResourceText.GetText(53674), If(message = String.Empty, ResourceText.GetText(109329), message))
+                report.Box.Text = If(result, ResourceText.GetText(53674), If(message = String.Empty, ResourceText.GetText(109329), message))
                 report.StartPosition = FormStartPosition.Manual
                 report.Location = dialog.Location
                 report.ShowDialog()

@@ -1,5 +1,5 @@
 ' The report dialogs the wizards show when they end: each is RaldeLia.WizardReport with its text box
-' under the name the wizard uses.
+' under the name the wizard uses (its own name, Box, where the wizard uses that).
 Public Class aerrform : Inherits Global.RaldeLia.WizardReport
     Public ReadOnly Property TextBox1 As TextBox = Box
 End Class
@@ -24,9 +24,7 @@ End Class
 Public Class ETErrorHandler : Inherits Global.RaldeLia.WizardReport
     Public ReadOnly Property lblError As TextBox = Box
 End Class
-Public Class ETGWResultForm : Inherits Global.RaldeLia.WizardReport
-    Public ReadOnly Property gde As TextBox = Box
-End Class
+Public Class ETGWResultForm : Inherits Global.RaldeLia.WizardReport : End Class
 Public Class ETReport : Inherits Global.RaldeLia.WizardReport
     Public ReadOnly Property tbResults As TextBox = Box
 End Class
@@ -118,11 +116,8 @@ End Class
 Public Class frmShowLog : Inherits Global.RaldeLia.WizardReport
     Public ReadOnly Property txtLog As TextBox = Box
 End Class
-Public Class FrmStats : Inherits Global.RaldeLia.WizardReport
-    Public ReadOnly Property gde As TextBox = Box
-End Class
+Public Class FrmStats : Inherits Global.RaldeLia.WizardReport : End Class
 Public Class frmTable : Inherits Global.RaldeLia.WizardReport
-    Public ReadOnly Property gde As TextBox = Box
     Public ReadOnly Property labTitle As TextBox = Box
 End Class
 Public Class Inf3 : Inherits Global.RaldeLia.WizardReport
@@ -137,9 +132,7 @@ End Class
 Public Class MessageForm3 : Inherits Global.RaldeLia.WizardReport
     Public ReadOnly Property labDescription As TextBox = Box
 End Class
-Public Class messageSelected : Inherits Global.RaldeLia.WizardReport
-    Public ReadOnly Property gde As TextBox = Box
-End Class
+Public Class messageSelected : Inherits Global.RaldeLia.WizardReport : End Class
 Public Class MetadataResults : Inherits Global.RaldeLia.WizardReport
     Public ReadOnly Property labResult As TextBox = Box
 End Class
@@ -299,10 +292,5 @@ Namespace VelriVan
     End Class
     Public Class Results : Inherits Global.RaldeLia.WizardReport
         Public ReadOnly Property Label2 As TextBox = Box
-    End Class
-End Namespace
-Namespace a
-    Public Class t : Inherits Global.RaldeLia.WizardReport
-        Public ReadOnly Property gde As TextBox = Box
     End Class
 End Namespace
