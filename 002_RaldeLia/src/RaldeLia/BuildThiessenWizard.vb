@@ -87,7 +87,7 @@ Public Class BuildThiessenWizard
         Dim bVal As Boolean, bVal1 As Boolean, ReturnBoolean As Boolean
         Dim dToler As Double
         Dim sError As String
-        Dim cpm As RaldeLia.Tools.ResultForm
+        Dim lResultForm As RaldeLia.Tools.ResultForm
         Dim lApp As ESRI.ArcGIS.Framework.IApplication
         Dim lMxD As ESRI.ArcGIS.ArcMapUI.IMxDocument
         Dim lMap As ESRI.ArcGIS.Carto.IMap
@@ -132,11 +132,11 @@ Public Class BuildThiessenWizard
                                                 bVal, dToler, bVal1, lOutputName, lMap, sError)
 
         '================================ Go to Form =======================================================================
-        cpm = New RaldeLia.Tools.ResultForm
-        cpm.Text = lTitle
+        lResultForm = New RaldeLia.Tools.ResultForm
+        lResultForm.Text = lTitle
 
         If ReturnBoolean = True Then
-            cpm.rtb.Text = RaldeLia.Tools.Texts.GetText(53674)
+            lResultForm.rtb.Text = RaldeLia.Tools.Texts.GetText(53674)
             Call Tools.AppRegistry.SaveValue(RaldeLia.Tools.Texts.GetText(109219), lTitle, True)  'status ok
 
             'temporary script to reset to false the initial value
@@ -146,24 +146,24 @@ Public Class BuildThiessenWizard
             ' An empty error string from ET_MeshRun means a generic failure text is shown instead
             ' of the error.
             If sError = String.Empty Then
-                cpm.rtb.Text = RaldeLia.Tools.Texts.GetText(109329)
+                lResultForm.rtb.Text = RaldeLia.Tools.Texts.GetText(109329)
             Else
-                cpm.rtb.Text = sError
+                lResultForm.rtb.Text = sError
             End If
             Call Tools.AppRegistry.SaveValue(RaldeLia.Tools.Texts.GetText(109519), lTitle, True) 'failure
             Call Tools.AppRegistry.SaveValue(RaldeLia.Tools.Texts.GetText(109238), "", False)
         End If
 
 
-        cpm.StartPosition = FormStartPosition.Manual
-        cpm.Left = Me.Left
-        cpm.Top = Me.Top
+        lResultForm.StartPosition = FormStartPosition.Manual
+        lResultForm.Left = Me.Left
+        lResultForm.Top = Me.Top
 
         Dim lDialogReturn As System.Windows.Forms.DialogResult
         ' ShowDialog blocks, so the wizard closes only after the result form is dismissed. The map
         ' objects are released after that.
-        lDialogReturn = cpm.ShowDialog()
-        cpm.Dispose()
+        lDialogReturn = lResultForm.ShowDialog()
+        lResultForm.Dispose()
         Me.Close()
 
         RaldeLia.Tools.Utilities.ReleaseObject(lMxD)

@@ -179,28 +179,28 @@ Public Class ReverseGeocodeWizard
                                                geocodeLayer1, _
                                                fullName, _
                                                res, tolerance, eleCol, valores, search, pMap, output)
-        Dim sms As New messageSelected
-        sms.Text = strMsgTitle
+        Dim summary As New messageSelected
+        summary.Text = strMsgTitle
         If resu = True Then
-            sms.Box.Text = cabWarning
+            summary.Box.Text = cabWarning
             Dim nLib As Boolean = NomErrLoO(msgNoFields, strMsgTitle, True)
             Dim res2 = NomErrLoO(msgNoFieldsSelected, "", False)
         Else
             If output = String.Empty Then
-                sms.Box.Text = msgNoFileCreated
+                summary.Box.Text = msgNoFileCreated
             Else
-                sms.Box.Text = output
+                summary.Box.Text = output
             End If
             Dim res5 = NomErrLoO(infoTitle, strMsgTitle, True)
             Dim res4 = NomErrLoO(msgNoFieldsSelected, "", False)
         End If
 
         ' The summary opens at the wizard's top-left corner.
-        sms.StartPosition = FormStartPosition.Manual
-        sms.Left = Me.Left
-        sms.Top = Me.Top
-        sms.ShowDialog()
-        sms.Dispose()
+        summary.StartPosition = FormStartPosition.Manual
+        summary.Left = Me.Left
+        summary.Top = Me.Top
+        summary.ShowDialog()
+        summary.Dispose()
         Me.Close()
         ' These COM references are released after the form closes. They must not be touched after
         ' this point.

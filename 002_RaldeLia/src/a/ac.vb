@@ -48,7 +48,7 @@ Friend Class ac
         RaldeLia.ComObjects.Release(pMap)
 
         ' Handlers are attached last, so none of the setup above runs them.
-        AddHandler Me.KeyDown, AddressOf ba_KeyDown
+        AddHandler Me.KeyDown, AddressOf Form_KeyDown
         AddHandler Wizard1.FinishClick, AddressOf Wizard1_Finish
         AddHandler Wizard1.OnMoveNext, AddressOf Wizard1_OnMoveNext
         AddHandler Wizard1.CancelClick, AddressOf Wizard1_CancelClick
@@ -63,7 +63,7 @@ Friend Class ac
         AddHandler chkAtt.CheckedChanged, AddressOf chkAtt_CheckedChanged
     End Sub
 
-    Private Sub ba_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
+    Private Sub Form_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
         If e.KeyCode = Keys.F1 Then HdlHelp()
     End Sub
 
