@@ -24,9 +24,7 @@ End Namespace
 Namespace a
     Public NotInheritable Class GeneralUtilities
     End Class
-    Partial Public NotInheritable Class i
-        Public NotInheritable Class LayerTools
-        End Class
+    Public NotInheritable Class LayerTools
     End Class
 
     ''' <summary>The function names that af is opened with: a buffer, or an elimination.</summary>

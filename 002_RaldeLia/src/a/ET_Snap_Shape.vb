@@ -1,7 +1,7 @@
 Namespace a
 Partial Class ET_Snap_Shape
 
-    Private pLayerTools As i.LayerTools
+    Private pLayerTools As LayerTools
     Private pGeneral As etgw_100_92.WGTEGeneralFR
     Private m_SourceIndex As Integer
     Private m_TargetIndex As Integer
