@@ -28,7 +28,7 @@ Namespace a
     End Class
 
     ''' <summary>The function names that af is opened with: a buffer, or an elimination.</summary>
-    Public NotInheritable Class mc6
+    Public NotInheritable Class BufferOrElimination
         Public Const sGBufferName As String = "Buffer"
         Public Const sGEliminationName As String = "Elimination"
     End Class

@@ -62,7 +62,7 @@ Friend Class af
 
         ' Only these two names are handled; any other name keeps the designer texts and
         ' visibility.
-        If (m_sFun = mc6.sGBufferName) Then
+        If (m_sFun = BufferOrElimination.sGBufferName) Then
             labFrom.Text = "Oggetto Area da bufferizzare"
             labTo.Visible = False
             ' Buffering needs one layer, so the target input and its label stay hidden.
@@ -76,9 +76,9 @@ Friend Class af
 
             Me.Text = "Bufferizzazione di un'area"
 
-            Me.Wizard1.HelpTitle = mc6.sGBufferName
+            Me.Wizard1.HelpTitle = BufferOrElimination.sGBufferName
             Me.WizardPage1.HelpText = "In questo passaggio, vengono settati i parametri richiesti dalla funzione di bufferizzazione"
-        ElseIf (m_sFun = mc6.sGEliminationName) Then
+        ElseIf (m_sFun = BufferOrElimination.sGEliminationName) Then
             labFrom.Text = "Oggetto Poligonale da assorbire nei poligoni oggetto"
             txtPar4.Visible = True
             labTo.Visible = True
@@ -91,7 +91,7 @@ Friend Class af
 
             Me.Text = "Assorbimento di un'area"
 
-            Me.Wizard1.HelpTitle = mc6.sGEliminationName
+            Me.Wizard1.HelpTitle = BufferOrElimination.sGEliminationName
             Me.WizardPage1.HelpText = "In questo passaggio, seleziona lo shapefile da" & ControlChars.NewLine & "assorbire nei poligoni oggetto e setta un valore per il parametro" & ControlChars.NewLine & "soglia (si tratta di un'area, in unita' mappa al quadrato)"
         End If
 
@@ -134,7 +134,7 @@ Friend Class af
         Dim sMessage As String = String.Empty
         Dim bResult As Boolean
         RaldeLia.ETGWLog.WriteToLog(RaldeLia.ResourceText.GetText(109206), Me.Text, True)
-        If m_sFun = mc6.sGBufferName Then
+        If m_sFun = BufferOrElimination.sGBufferName Then
             bResult = m_pEmptyGeoWiz.ET_BufferRun(cmbLay1.Text, m_sOperator_Shape.fullName, CDbl(txtPar1.Text), pMap, sMessage)
         Else
             bResult = m_pEmptyGeoWiz.ET_EliminationRun(cmbLay.Text, cmbLay1.Text, m_sOperator_Shape.fullName, CDbl(txtPar1.Text), pMap, sMessage)
@@ -144,7 +144,7 @@ Friend Class af
 
     ''' <summary>The buffer's layer on the second page starts as the one chosen on the first.</summary>
     Private Sub af_MoveNext(ByVal page As NorlaTro.WizardPage)
-        If page Is WizardPage2 AndAlso m_sFun = mc6.sGBufferName AndAlso cmbLay1.SelectedIndex < 0 Then cmbLay1.SelectedIndex = cmbLay.SelectedIndex
+        If page Is WizardPage2 AndAlso m_sFun = BufferOrElimination.sGBufferName AndAlso cmbLay1.SelectedIndex < 0 Then cmbLay1.SelectedIndex = cmbLay.SelectedIndex
     End Sub
 
     Private Sub cmdResultShape_Click(ByVal sender As Object, ByVal e As EventArgs)
