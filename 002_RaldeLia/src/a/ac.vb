@@ -8,7 +8,7 @@ Imports ESRI.ArcGIS.esriSystem
 
 Namespace a
 Friend Class ac
-    Dim pFLib As i.ar
+    Dim pFLib As RaldeLia.OutputDataset
     Dim pFWORK As etgw_100_92.WGTEGeneralFR
     Dim mSpatial As ESRI.ArcGIS.Geometry.ISpatialReference
     Dim mNumReg As Integer
@@ -26,7 +26,7 @@ Friend Class ac
         cmbType.Items.Add("Raster Catalog")
         Dim iRaster As Integer = cmbType.Items.Add("Raster déjà  existant")
 
-        Dim pApp As ESRI.ArcGIS.Framework.IApplication = i.cc
+        Dim pApp As ESRI.ArcGIS.Framework.IApplication = RaldeLia.m_application
         Dim pDoc As IMxDocument
         Dim pMap As IMap
         pDoc = pApp.Document
@@ -44,11 +44,11 @@ Friend Class ac
         WizardPage1.HelpText = "Sélectionner le nom et le type du résultat"
         ' Both pages show the same help text.
         WizardPage2.HelpText = WizardPage1.HelpText
-        aj.aeq(pDoc)
-        aj.aeq(pMap)
+        RaldeLia.ComObjects.Release(pDoc)
+        RaldeLia.ComObjects.Release(pMap)
 
         ' Handlers are attached last, so none of the setup above runs them.
-        AddHandler Me.KeyDown, AddressOf ba_KeyDown
+        AddHandler Me.KeyDown, AddressOf Form_KeyDown
         AddHandler Wizard1.FinishClick, AddressOf Wizard1_Finish
         AddHandler Wizard1.OnMoveNext, AddressOf Wizard1_OnMoveNext
         AddHandler Wizard1.CancelClick, AddressOf Wizard1_CancelClick
@@ -63,7 +63,7 @@ Friend Class ac
         AddHandler chkAtt.CheckedChanged, AddressOf chkAtt_CheckedChanged
     End Sub
 
-    Private Sub ba_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
+    Private Sub Form_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
         If e.KeyCode = Keys.F1 Then HdlHelp()
     End Sub
 

@@ -17,7 +17,7 @@ Friend Class af
 #Region "Control Definition"
     ' operator shape
     Private m_sFun As String
-    Private m_sOperator_Shape As i.ar
+    Private m_sOperator_Shape As RaldeLia.OutputDataset
 
 #End Region
 
@@ -35,7 +35,7 @@ Friend Class af
         Dim pLayers As New Collection
 
         Dim sWS_Type As String = "deprecate_this_12345721935"
-        pLayers = j.cs(sWS_Type)
+        pLayers = RaldeLia.MapLayers.Names(sWS_Type)
 
         ' Nothing and an empty collection both end setup here, so no text below gets set.
         If (pLayers Is Nothing) Then
@@ -62,7 +62,7 @@ Friend Class af
 
         ' Only these two names are handled; any other name keeps the designer texts and
         ' visibility.
-        If (m_sFun = mc6.sGBufferName) Then
+        If (m_sFun = BufferOrElimination.sGBufferName) Then
             labFrom.Text = "Oggetto Area da bufferizzare"
             labTo.Visible = False
             ' Buffering needs one layer, so the target input and its label stay hidden.
@@ -76,9 +76,9 @@ Friend Class af
 
             Me.Text = "Bufferizzazione di un'area"
 
-            Me.Wizard1.HelpTitle = mc6.sGBufferName
+            Me.Wizard1.HelpTitle = BufferOrElimination.sGBufferName
             Me.WizardPage1.HelpText = "In questo passaggio, vengono settati i parametri richiesti dalla funzione di bufferizzazione"
-        ElseIf (m_sFun = mc6.sGEliminationName) Then
+        ElseIf (m_sFun = BufferOrElimination.sGEliminationName) Then
             labFrom.Text = "Oggetto Poligonale da assorbire nei poligoni oggetto"
             txtPar4.Visible = True
             labTo.Visible = True
@@ -91,7 +91,7 @@ Friend Class af
 
             Me.Text = "Assorbimento di un'area"
 
-            Me.Wizard1.HelpTitle = mc6.sGEliminationName
+            Me.Wizard1.HelpTitle = BufferOrElimination.sGEliminationName
             Me.WizardPage1.HelpText = "In questo passaggio, seleziona lo shapefile da" & ControlChars.NewLine & "assorbire nei poligoni oggetto e setta un valore per il parametro" & ControlChars.NewLine & "soglia (si tratta di un'area, in unita' mappa al quadrato)"
         End If
 
@@ -133,8 +133,8 @@ Friend Class af
         Dim pMap As ESRI.ArcGIS.Carto.IMap = RaldeLia.MapLayers.FocusMap()
         Dim sMessage As String = String.Empty
         Dim bResult As Boolean
-        k.dd(an.afq(109206), Me.Text, True)
-        If m_sFun = mc6.sGBufferName Then
+        RaldeLia.ETGWLog.WriteToLog(RaldeLia.ResourceText.GetText(109206), Me.Text, True)
+        If m_sFun = BufferOrElimination.sGBufferName Then
             bResult = m_pEmptyGeoWiz.ET_BufferRun(cmbLay1.Text, m_sOperator_Shape.fullName, CDbl(txtPar1.Text), pMap, sMessage)
         Else
             bResult = m_pEmptyGeoWiz.ET_EliminationRun(cmbLay.Text, cmbLay1.Text, m_sOperator_Shape.fullName, CDbl(txtPar1.Text), pMap, sMessage)
@@ -144,11 +144,11 @@ Friend Class af
 
     ''' <summary>The buffer's layer on the second page starts as the one chosen on the first.</summary>
     Private Sub af_MoveNext(ByVal page As NorlaTro.WizardPage)
-        If page Is WizardPage2 AndAlso m_sFun = mc6.sGBufferName AndAlso cmbLay1.SelectedIndex < 0 Then cmbLay1.SelectedIndex = cmbLay.SelectedIndex
+        If page Is WizardPage2 AndAlso m_sFun = BufferOrElimination.sGBufferName AndAlso cmbLay1.SelectedIndex < 0 Then cmbLay1.SelectedIndex = cmbLay.SelectedIndex
     End Sub
 
     Private Sub cmdResultShape_Click(ByVal sender As Object, ByVal e As EventArgs)
-        If i.cn("", m_sOperator_Shape, Me) Then txtResult.Text = m_sOperator_Shape.fullName
+        If RaldeLia.OutputDataset.Choose("", m_sOperator_Shape, Me) Then txtResult.Text = m_sOperator_Shape.fullName
         af_Check(sender, e)
     End Sub
 
