@@ -156,7 +156,7 @@ Namespace etgw_100_92
 
         ''' <summary>
         ''' Absorbs the polygons of layerName whose area is under threshold into the polygons of
-        ''' targetName (the elimination of the dialog a.af): the layer's other polygons left out
+        ''' targetName (the elimination of the dialog a.BufferOrEliminationWizard): the layer's other polygons left out
         ''' (ETGW_Core.EliminatePolygons, "Delete"), the rest put after the target's polygons with the
         ''' target's fields (ETGW_Core.Merge), then each joined to the target's polygon with which it
         ''' shares the longest stretch (ETGW_Core.EliminatePolygons); one that touches none stays as it

@@ -2,7 +2,7 @@ Imports NetTopologySuite.IO.Esri
 Imports Tests.WizardTests.WizardDriver
 
 Namespace DialogTests
-' The launcher's dialogs that run an operation of the core, a.af (a buffer or an elimination, by its
+' The launcher's dialogs that run an operation of the core, a.BufferOrEliminationWizard (a buffer or an elimination, by its
 ' function name) and a.ah (a vector grid), opened with Go in the host started on shapefiles and run
 ' to Finish as a user would.
 Public Class AfAhDialogTests
@@ -28,7 +28,7 @@ Public Class AfAhDialogTests
     ' (314.159) within 0.05%. Next stays off until a layer and an output, then a distance ("abc" is none), are given.
     <Fact>
     Public Sub Buffer_WritesACircleAroundEachPoint_AndAddsItToTheMap()
-        Using wiz = Open(Of a.af)(m_launcher.bndGeoproc, "a.af(" & a.mc6.sGBufferName & ")")
+        Using wiz = Open(Of a.BufferOrEliminationWizard)(m_launcher.bndGeoproc, "a.BufferOrEliminationWizard(" & a.mc6.sGBufferName & ")")
             Assert.False(wiz.Wizard1.btnNext.Enabled)
             Choose(wiz.cmbLay, "wells", wiz.cmdResultShape, Output("circles"))
             wiz.Wizard1.btnNext.PerformClick()
@@ -51,7 +51,7 @@ Public Class AfAhDialogTests
     ' 120 and 110; the rectangle of 200 is not taken.
     <Fact>
     Public Sub Elimination_AbsorbsTheFirstLayersSmallPolygonsIntoTheSecondLayers()
-        Using wiz = Open(Of a.af)(m_launcher.bndPolygons, "a.af(" & a.mc6.sGEliminationName & ")")
+        Using wiz = Open(Of a.BufferOrEliminationWizard)(m_launcher.bndPolygons, "a.BufferOrEliminationWizard(" & a.mc6.sGEliminationName & ")")
             Choose(wiz.cmbLay, "bits", wiz.cmdResultShape, Output("absorbed"))
             wiz.Wizard1.btnNext.PerformClick()
             wiz.txtPar1.Text = "50"
@@ -68,7 +68,7 @@ Public Class AfAhDialogTests
     <Fact>
     Public Sub BufferAndGrid_F1OpensTheHelp_CancelCloses()
         Dim f1 = Function(list As Control) HostTests.HostTests.HelpViewerOpened(Sub() LauncherTests.DialogLauncherTests.PressKey(list, Keys.F1))
-        Using buffer = Open(Of a.af)(m_launcher.bndGeoproc, "a.af(" & a.mc6.sGBufferName & ")"), grid = Open(Of a.ah)(m_launcher.bndMisc, "a.ah")
+        Using buffer = Open(Of a.BufferOrEliminationWizard)(m_launcher.bndGeoproc, "a.BufferOrEliminationWizard(" & a.mc6.sGBufferName & ")"), grid = Open(Of a.ah)(m_launcher.bndMisc, "a.ah")
             Assert.EndsWith(Path.Combine("help", "VelriVan.chm"), f1(buffer.cmbLay))
             Assert.EndsWith(Path.Combine("help", "VelriVan.chm"), f1(grid.cmbLay))
             buffer.Wizard1.btnCancel.PerformClick()

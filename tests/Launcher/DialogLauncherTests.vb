@@ -29,13 +29,13 @@ Public Class DialogLauncherTests
 
     <Fact>
     Public Sub BufferAndElimination_OpenUnderTheirFunctionNames_WithTheLayersInBothLists_AndRefuseNext()
-        Using buffer = Opened(Of a.af)(m_launcher.bndGeoproc, "a.af(" & a.mc6.sGBufferName & ")")
+        Using buffer = Opened(Of a.BufferOrEliminationWizard)(m_launcher.bndGeoproc, "a.BufferOrEliminationWizard(" & a.mc6.sGBufferName & ")")
             Assert.Equal(Parcels, buffer.cmbLay.Items.Cast(Of Object)().ToArray())
             Assert.Equal(Parcels, buffer.cmbLay1.Items.Cast(Of Object)().ToArray())
             Assert.False(buffer.Wizard1.btnNext.Enabled)
             Assert.Equal(a.mc6.sGBufferName, buffer.Wizard1.HelpTitle)
         End Using
-        Using elimination = Opened(Of a.af)(m_launcher.bndPolygons, "a.af(" & a.mc6.sGEliminationName & ")")
+        Using elimination = Opened(Of a.BufferOrEliminationWizard)(m_launcher.bndPolygons, "a.BufferOrEliminationWizard(" & a.mc6.sGEliminationName & ")")
             Assert.False(elimination.Wizard1.btnNext.Enabled)
             Assert.Equal(a.mc6.sGEliminationName, elimination.Wizard1.HelpTitle)
         End Using

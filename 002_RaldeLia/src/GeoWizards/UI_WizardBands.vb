@@ -15,13 +15,13 @@ Partial Friend Class UI_Wizard
     Private ReadOnly m_CategoryWizards As String() = {
         "CleanPoint ConnectPoints DispersePoints LocatePoints MeasurePoints PointAngleAndPosition PointDistance SnapPoints SpiderAttributes SpiderDiagram ThinPoints BuildThiessen",
         "CleanDangle CleanPolyline CleanPseudo Densify ExportNodes FlipPolylines Generalize Perpendiculars PointIntersection PointsOnPolylines RandomPointsOnPolyline Renode SmoothPolylines SnapPolyline SplitPolyline SplitPolylineBasic StationLines StationPoints a.rem_crosses",
-        "AggregatePolygons CleanGaps CleanPolygon CreateCenterlines DissolvePolygons EliminatePolygons FillPolygonHoles GeneralizePolygons GetAdjacentPolygons LocatePolygons PartitionPolygonsWithPolylines PolygonCharacteristics RandomPointsInPolygons SmoothPolygons SnapPolygons TransferPolygonAttributes TriangulatePolygons a.af(" & a.mc6.sGEliminationName & ")",
+        "AggregatePolygons CleanGaps CleanPolygon CreateCenterlines DissolvePolygons EliminatePolygons FillPolygonHoles GeneralizePolygons GetAdjacentPolygons LocatePolygons PartitionPolygonsWithPolylines PolygonCharacteristics RandomPointsInPolygons SmoothPolygons SnapPolygons TransferPolygonAttributes TriangulatePolygons a.BufferOrEliminationWizard(" & a.mc6.sGEliminationName & ")",
         "BuildPolygons FeaturesToEHPolygons MultipointToPoint Points2LinesDirDist Points2Pies PointsToMultipoints PointsToPolygons PointsToPolylines PointsToRectangles PolygonToPolyline PolygonToPolylineAdvanced PolygonsToPoints PolylinesToPoints PolylinesToPolygons a.rem_oph_oph_TRIPLE_polygon_POINTS_wizard",
         "BuildConvexHull CogoInverse FeatureDistance RemoveExactDuplicates ET_GeoWizards.FrmTransformation a.ET_Snap_Shape a.ET_Snap_Tol a.Form8 VelriVan.frmWizard GeoWizard.Create_Coding_Frequency_Table",
         "ExportToGoogle Generate ImportFromGoogle Ungenerate",
         "CalibrateRoutes CreateRoutes DissolveEvents OverlayEvents",
         "PointGrid ReverseGeocode a.ac a.ah",
-        "AdvancedMerge ClipErase MergeLayers SplitByAttributes SplitByLocation a.af(" & a.mc6.sGBufferName & ") VelriVan.FieldMapper",
+        "AdvancedMerge ClipErase MergeLayers SplitByAttributes SplitByLocation a.BufferOrEliminationWizard(" & a.mc6.sGBufferName & ") VelriVan.FieldMapper",
         "AnalizeTIN BuildTIN CalculateSurfaceArea CleanContours ESRITINToPolygonZ FeaturesTo3D InterpolateContours InterpolateZforPoints PointsToPointsZM PointsToPolygonsZM PointsToPolylinesZM ShapesToShapesZ ZChars ZMToPlain a.REM_CONTOUR_POLYGON_ISLANDS_WIZARD_info"}
 
     ''' <summary>

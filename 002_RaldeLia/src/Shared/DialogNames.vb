@@ -35,7 +35,7 @@ Namespace a
         End Property
     End Class
 
-    ''' <summary>The function names that af is opened with: a buffer, or an elimination.</summary>
+    ''' <summary>The function names that BufferOrEliminationWizard is opened with: a buffer, or an elimination.</summary>
     Public NotInheritable Class mc6
         Public Const sGBufferName As String = "Buffer"
         Public Const sGEliminationName As String = "Elimination"

@@ -1,6 +1,6 @@
 Namespace a
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Partial Class af
+Partial Class BufferOrEliminationWizard
     Inherits System.Windows.Forms.Form
 
     'Form overrides dispose to clean up the component list.

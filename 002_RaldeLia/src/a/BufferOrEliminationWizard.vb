@@ -11,7 +11,7 @@ Namespace a
 ''' Wizard dialog whose labels, options and help texts depend on the function name passed to the
 ''' constructor.
 ''' </summary>
-Friend Class af
+Friend Class BufferOrEliminationWizard
     Inherits System.Windows.Forms.Form
 
 #Region "Control Definition"
