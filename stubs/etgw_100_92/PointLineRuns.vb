@@ -1,6 +1,6 @@
 ' Working replacement for the core component etgw_100_92: the runs of WGTEGeneralFR that the point and
 ' polyline wizards call (ET_CleanPointRun, ET_DissolvePolylinesRun, ET_FlipBasedOnPoint, ET_PointGrid,
-' ET_VectorGrid (the vector grid of the dialog a.ah),
+' ET_VectorGrid (the vector grid of the dialog a.VectorGridWizard),
 ' ET_PointIntersectionRun, ET_Points2LinesDirDistRun, ET_PointsToCircularPieSegmentsRun,
 ' ET_PointsToRectanglesRun, ET_SpiderAttributesRun, ET_SpiderDiagramRun, ET_SplitPolyline,
 ' ET_SplitPolylineVertex): each finds its layers by name in the map it is given (InputFor,

@@ -3,7 +3,7 @@ Imports Tests.WizardTests.WizardDriver
 
 Namespace DialogTests
 ' The launcher's dialogs that run an operation of the core, a.BufferOrEliminationWizard (a buffer or an elimination, by its
-' function name) and a.ah (a vector grid), opened with Go in the host started on shapefiles and run
+' function name) and a.VectorGridWizard (a vector grid), opened with Go in the host started on shapefiles and run
 ' to Finish as a user would.
 Public Class AfAhDialogTests
     Inherits WizardTests.WizardFixture
@@ -68,7 +68,7 @@ Public Class AfAhDialogTests
     <Fact>
     Public Sub BufferAndGrid_F1OpensTheHelp_CancelCloses()
         Dim f1 = Function(list As Control) HostTests.HostTests.HelpViewerOpened(Sub() LauncherTests.DialogLauncherTests.PressKey(list, Keys.F1))
-        Using buffer = Open(Of a.BufferOrEliminationWizard)(m_launcher.bndGeoproc, "a.BufferOrEliminationWizard(" & a.mc6.sGBufferName & ")"), grid = Open(Of a.ah)(m_launcher.bndMisc, "a.ah")
+        Using buffer = Open(Of a.BufferOrEliminationWizard)(m_launcher.bndGeoproc, "a.BufferOrEliminationWizard(" & a.mc6.sGBufferName & ")"), grid = Open(Of a.VectorGridWizard)(m_launcher.bndMisc, "a.VectorGridWizard")
             Assert.EndsWith(Path.Combine("help", "VelriVan.chm"), f1(buffer.cmbLay))
             Assert.EndsWith(Path.Combine("help", "VelriVan.chm"), f1(grid.cmbLay))
             buffer.Wizard1.btnCancel.PerformClick()
@@ -80,7 +80,7 @@ Public Class AfAhDialogTests
     ' The extent typed, 1..9 x 0..4, in cells of 2 by 2: 4 columns by 2 rows of squares of area 4.
     <Fact>
     Public Sub Grid_TakesAChangedExtentOnlyInOrder_AndWritesItsCells()
-        Using wiz = Open(Of a.ah)(m_launcher.bndMisc, "a.ah")
+        Using wiz = Open(Of a.VectorGridWizard)(m_launcher.bndMisc, "a.VectorGridWizard")
             Assert.False(wiz.Wizard1.btnNext.Enabled)
             Choose(wiz.cmbLay, "parcels", wiz.cmdResultShape, Output("grid"))
             wiz.Wizard1.btnNext.PerformClick()

@@ -1,6 +1,6 @@
 Namespace RaldeLia
     ''' <summary>
-    ''' The end of the run of a smaller dialog (a.BufferOrEliminationWizard, a.ah), as the wizards end theirs: the log's lines of
+    ''' The end of the run of a smaller dialog (a.BufferOrEliminationWizard, a.VectorGridWizard), as the wizards end theirs: the log's lines of
     ''' the outcome, the report (the run's reason when it failed) placed on the dialog, then the dialog closed.
     ''' </summary>
     Public Module DialogRuns

@@ -1,5 +1,5 @@
 ' Stand-in for the host's ESRI.ArcGIS.Geometry.IEnvelope, a rectangle of a map (kept by the extent
-' field of the a.ah dialog): its width and height; its bounds, also set one by one; Union widens it to hold another; Project keeps its
+' field of the a.VectorGridWizard dialog): its width and height; its bounds, also set one by one; Union widens it to hold another; Project keeps its
 ' coordinates, as the stand-in has no projection engine (a map's layers share one coordinate system).
 Namespace ESRI.ArcGIS.Geometry
     Public Interface IEnvelope

@@ -11,7 +11,7 @@ Namespace a
 ''' Wizard form that collects the layer, output file, output type, extent and cell size settings for
 ''' a generalization run.
 ''' </summary>
-Friend Class ah
+Friend Class VectorGridWizard
 
 #Region "Core"
     Private abq As i.ar
