@@ -74,7 +74,7 @@ Public Class DialogLauncherTests
     <Fact>
     Public Sub GatheringDialogs_RefuseNextWithNothingChosen_AndCloseWithTheirFinishAndCancel()
         Dim snapCodingAndMapper = {(m_launcher.bndBasic, "a.ET_Snap_Shape"), (m_launcher.bndBasic, "a.ET_Snap_Tol"), (m_launcher.bndBasic, "GeoWizard.Create_Coding_Frequency_Table"), (m_launcher.bndGeoproc, "VelriVan.FieldMapper")}
-        For Each place In snapCodingAndMapper.Concat({(m_launcher.bndMisc, "a.ac"), (m_launcher.bndBasic, "a.Form8"), (m_launcher.bndBasic, "VelriVan.frmWizard")})
+        For Each place In snapCodingAndMapper.Concat({(m_launcher.bndMisc, "a.NewDatasetWizard"), (m_launcher.bndBasic, "a.Form8"), (m_launcher.bndBasic, "VelriVan.frmWizard")})
             Dim dialog = Gathering(place.Item1, place.Item2)
             Assert.False(WizardOf(dialog).btnNext.Enabled)
             Dim list = WizardTests.AllControls(dialog).OfType(Of ComboBox)().First()
@@ -235,7 +235,7 @@ Public Class DialogLauncherTests
     Public Sub NewDatasetWizard_TakesTheMapsSpatialReference_AndPicksFieldTypesInItsGrid()
         File.WriteAllText(Path.Combine(m_folder, "parcels.prj"), "PROJCS[""Grid 32"",GEOGCS[""GCS"",DATUM[""D"",SPHEROID[""S"",6378137,298.257]],PRIMEM[""Greenwich"",0],UNIT[""Degree"",0.0174532925199433]],PROJECTION[""Transverse_Mercator""],UNIT[""Meter"",1]]")
         DialogTests.DialogTests.Started(Path.Combine(m_folder, "parcels.shp"))
-        Using wiz = Opened(Of a.ac)(m_launcher.bndMisc, "a.ac")
+        Using wiz = Opened(Of a.NewDatasetWizard)(m_launcher.bndMisc, "a.NewDatasetWizard")
             Assert.Equal("Grid 32", wiz.labSRef.Text)
             Assert.Equal(3, wiz.cmbType.Items.Count)
             wiz.cmbType.SelectedIndex = 1

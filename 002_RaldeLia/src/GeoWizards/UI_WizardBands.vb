@@ -20,7 +20,7 @@ Partial Friend Class UI_Wizard
         "BuildConvexHull CogoInverse FeatureDistance RemoveExactDuplicates ET_GeoWizards.FrmTransformation a.ET_Snap_Shape a.ET_Snap_Tol a.Form8 VelriVan.frmWizard GeoWizard.Create_Coding_Frequency_Table",
         "ExportToGoogle Generate ImportFromGoogle Ungenerate",
         "CalibrateRoutes CreateRoutes DissolveEvents OverlayEvents",
-        "PointGrid ReverseGeocode a.ac a.VectorGridWizard",
+        "PointGrid ReverseGeocode a.NewDatasetWizard a.VectorGridWizard",
         "AdvancedMerge ClipErase MergeLayers SplitByAttributes SplitByLocation a.BufferOrEliminationWizard(" & a.mc6.sGBufferName & ") VelriVan.FieldMapper",
         "AnalizeTIN BuildTIN CalculateSurfaceArea CleanContours ESRITINToPolygonZ FeaturesTo3D InterpolateContours InterpolateZforPoints PointsToPointsZM PointsToPolygonsZM PointsToPolylinesZM ShapesToShapesZ ZChars ZMToPlain a.REM_CONTOUR_POLYGON_ISLANDS_WIZARD_info"}
 

@@ -7,7 +7,7 @@ Imports ESRI.ArcGIS.Carto
 Imports ESRI.ArcGIS.esriSystem
 
 Namespace a
-Friend Class ac
+Friend Class NewDatasetWizard
     Dim pFLib As i.ar
     Dim pFWORK As etgw_100_92.WGTEGeneralFR
     Dim mSpatial As ESRI.ArcGIS.Geometry.ISpatialReference
