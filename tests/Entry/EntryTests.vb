@@ -40,7 +40,7 @@ Public Class EntryTests
         Try
             WriteToLog("Process started: ", "Wizard", True)
             WriteToLog("----------", "", False)
-            Using viewer As New a.REM_POLYGON_WIZARDS_LOG
+            Using viewer As New a.frmViewLog
                 viewer.Show()
                 Assert.EndsWith("Process started: Wizard" & Environment.NewLine & "----------" & Environment.NewLine, viewer.logTB.Text)
                 viewer.cmdClear.PerformClick()

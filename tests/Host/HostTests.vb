@@ -180,7 +180,7 @@ Public Class HostTests
         Environment.SetEnvironmentVariable("XDG_DATA_HOME", data)
         Try
             WriteToLog("Process ended: ", "Densify", False)
-            Dim viewer = Assert.IsType(Of a.REM_POLYGON_WIZARDS_LOG)(PressAndClose(AddressOf viewlog.OnClick, GetType(a.REM_POLYGON_WIZARDS_LOG)))
+            Dim viewer = Assert.IsType(Of a.frmViewLog)(PressAndClose(AddressOf viewlog.OnClick, GetType(a.frmViewLog)))
             Assert.Equal("Process ended: Densify" & Environment.NewLine, viewer.logTB.Text)
         Finally
             Environment.SetEnvironmentVariable("XDG_DATA_HOME", before)

@@ -106,7 +106,7 @@ Public NotInheritable Class ETGWViewlog
     Public Overrides Sub OnClick()
 
         ' A new form is built on every click, so nothing carries over between openings.
-        Dim viewLogForm As New a.REM_POLYGON_WIZARDS_LOG
+        Dim viewLogForm As New a.frmViewLog
         If Not viewLogForm Is Nothing And Not viewLogForm.IsDisposed Then
             ' ShowDialog is modal and blocks here until the log dialog closes.
             Dim result As DialogResult = viewLogForm.ShowDialog

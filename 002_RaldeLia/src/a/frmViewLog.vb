@@ -1,5 +1,5 @@
 Namespace a
-Partial Class REM_POLYGON_WIZARDS_LOG
+Partial Class frmViewLog
 
     ''' <summary>
     ''' Creates logTB and the buttons; touch no control before this call.
@@ -11,7 +11,7 @@ Partial Class REM_POLYGON_WIZARDS_LOG
     ''' <summary>
     ''' Shows what the wizards wrote to the log file.
     ''' </summary>
-    Private Sub REM_POLYGON_WIZARDS_LOG_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
+    Private Sub frmViewLog_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
         If IO.File.Exists(RaldeLia.ETLog10File) Then logTB.Text = IO.File.ReadAllText(RaldeLia.ETLog10File)
     End Sub
 

@@ -1,6 +1,6 @@
 Namespace a
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Partial Class REM_POLYGON_WIZARDS_LOG
+Partial Class frmViewLog
     Inherits System.Windows.Forms.Form
 
     'Form overrides dispose to clean up the component list.
