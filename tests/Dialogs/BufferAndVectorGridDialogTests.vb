@@ -5,7 +5,7 @@ Namespace DialogTests
 ' The launcher's dialogs that run an operation of the core, a.BufferOrEliminationWizard (a buffer or an elimination, by its
 ' function name) and a.VectorGridWizard (a vector grid), opened with Go in the host started on shapefiles and run
 ' to Finish as a user would.
-Public Class AfAhDialogTests
+Public Class BufferAndVectorGridDialogTests
     Inherits WizardTests.WizardFixture
 
     ' wells: the points (0, 0) and (100, 0); parcels: the squares 0..10 and 20..30 (y 0..10); bits: the
