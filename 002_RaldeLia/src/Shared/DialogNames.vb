@@ -27,7 +27,7 @@ Namespace a
     Public NotInheritable Class LayerTools
     End Class
 
-    ''' <summary>The function names that af is opened with: a buffer, or an elimination.</summary>
+    ''' <summary>The function names that BufferOrEliminationWizard is opened with: a buffer, or an elimination.</summary>
     Public NotInheritable Class BufferOrElimination
         Public Const sGBufferName As String = "Buffer"
         Public Const sGEliminationName As String = "Elimination"

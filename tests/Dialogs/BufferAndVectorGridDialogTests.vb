@@ -2,10 +2,10 @@ Imports NetTopologySuite.IO.Esri
 Imports Tests.WizardTests.WizardDriver
 
 Namespace DialogTests
-' The launcher's dialogs that run an operation of the core, a.af (a buffer or an elimination, by its
-' function name) and a.ah (a vector grid), opened with Go in the host started on shapefiles and run
+' The launcher's dialogs that run an operation of the core, a.BufferOrEliminationWizard (a buffer or an elimination, by its
+' function name) and a.VectorGridWizard (a vector grid), opened with Go in the host started on shapefiles and run
 ' to Finish as a user would.
-Public Class AfAhDialogTests
+Public Class BufferAndVectorGridDialogTests
     Inherits WizardTests.WizardFixture
 
     ' wells: the points (0, 0) and (100, 0); parcels: the squares 0..10 and 20..30 (y 0..10); bits: the
@@ -28,7 +28,7 @@ Public Class AfAhDialogTests
     ' (314.159) within 0.05%. Next stays off until a layer and an output, then a distance ("abc" is none), are given.
     <Fact>
     Public Sub Buffer_WritesACircleAroundEachPoint_AndAddsItToTheMap()
-        Using wiz = Open(Of a.af)(m_launcher.bndGeoproc, "a.af(" & a.BufferOrElimination.sGBufferName & ")")
+        Using wiz = Open(Of a.BufferOrEliminationWizard)(m_launcher.bndGeoproc, "a.BufferOrEliminationWizard(" & a.BufferOrElimination.sGBufferName & ")")
             Assert.False(wiz.Wizard1.btnNext.Enabled)
             Choose(wiz.cmbLay, "wells", wiz.cmdResultShape, Output("circles"))
             wiz.Wizard1.btnNext.PerformClick()
@@ -51,7 +51,7 @@ Public Class AfAhDialogTests
     ' 120 and 110; the rectangle of 200 is not taken.
     <Fact>
     Public Sub Elimination_AbsorbsTheFirstLayersSmallPolygonsIntoTheSecondLayers()
-        Using wiz = Open(Of a.af)(m_launcher.bndPolygons, "a.af(" & a.BufferOrElimination.sGEliminationName & ")")
+        Using wiz = Open(Of a.BufferOrEliminationWizard)(m_launcher.bndPolygons, "a.BufferOrEliminationWizard(" & a.BufferOrElimination.sGEliminationName & ")")
             Choose(wiz.cmbLay, "bits", wiz.cmdResultShape, Output("absorbed"))
             wiz.Wizard1.btnNext.PerformClick()
             wiz.txtPar1.Text = "50"
@@ -68,7 +68,7 @@ Public Class AfAhDialogTests
     <Fact>
     Public Sub BufferAndGrid_F1OpensTheHelp_CancelCloses()
         Dim f1 = Function(list As Control) HostTests.HostTests.HelpViewerOpened(Sub() LauncherTests.DialogLauncherTests.PressKey(list, Keys.F1))
-        Using buffer = Open(Of a.af)(m_launcher.bndGeoproc, "a.af(" & a.BufferOrElimination.sGBufferName & ")"), grid = Open(Of a.ah)(m_launcher.bndMisc, "a.ah")
+        Using buffer = Open(Of a.BufferOrEliminationWizard)(m_launcher.bndGeoproc, "a.BufferOrEliminationWizard(" & a.BufferOrElimination.sGBufferName & ")"), grid = Open(Of a.VectorGridWizard)(m_launcher.bndMisc, "a.VectorGridWizard")
             Assert.EndsWith(Path.Combine("help", "VelriVan.chm"), f1(buffer.cmbLay))
             Assert.EndsWith(Path.Combine("help", "VelriVan.chm"), f1(grid.cmbLay))
             buffer.Wizard1.btnCancel.PerformClick()
@@ -80,7 +80,7 @@ Public Class AfAhDialogTests
     ' The extent typed, 1..9 x 0..4, in cells of 2 by 2: 4 columns by 2 rows of squares of area 4.
     <Fact>
     Public Sub Grid_TakesAChangedExtentOnlyInOrder_AndWritesItsCells()
-        Using wiz = Open(Of a.ah)(m_launcher.bndMisc, "a.ah")
+        Using wiz = Open(Of a.VectorGridWizard)(m_launcher.bndMisc, "a.VectorGridWizard")
             Assert.False(wiz.Wizard1.btnNext.Enabled)
             Choose(wiz.cmbLay, "parcels", wiz.cmdResultShape, Output("grid"))
             wiz.Wizard1.btnNext.PerformClick()
