@@ -99,28 +99,28 @@ Friend Class BufferOrEliminationWizard
         Me.WizardPage2.HelpText = Me.WizardPage1.HelpText
         Me.WizardPage3.HelpText = Me.WizardPage1.HelpText
 
-        AddHandler Me.KeyDown, AddressOf af_KeyDown
-        AddHandler Wizard1.HelpClick, AddressOf af_Help
-        AddHandler Wizard1.CancelClick, AddressOf af_Cancel
-        AddHandler Wizard1.FinishClick, AddressOf af_Finish
-        AddHandler Wizard1.OnMoveNext, AddressOf af_MoveNext
+        AddHandler Me.KeyDown, AddressOf Form_KeyDown
+        AddHandler Wizard1.HelpClick, AddressOf Wizard1_HelpClick
+        AddHandler Wizard1.CancelClick, AddressOf Wizard1_CancelClick
+        AddHandler Wizard1.FinishClick, AddressOf Wizard1_FinishClick
+        AddHandler Wizard1.OnMoveNext, AddressOf Wizard1_OnMoveNext
         AddHandler cmdResultShape.Click, AddressOf cmdResultShape_Click
-        AddHandler cmbLay.SelectedIndexChanged, AddressOf af_Check
-        AddHandler cmbLay1.SelectedIndexChanged, AddressOf af_Check
-        AddHandler txtPar1.TextChanged, AddressOf af_Check
+        AddHandler cmbLay.SelectedIndexChanged, AddressOf CheckPages
+        AddHandler cmbLay1.SelectedIndexChanged, AddressOf CheckPages
+        AddHandler txtPar1.TextChanged, AddressOf CheckPages
         AddHandler txtPar1.KeyPress, AddressOf txtPar1_KeyPress
-        af_Check(Nothing, EventArgs.Empty)
+        CheckPages(Nothing, EventArgs.Empty)
     End Sub
 
-    Private Sub af_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
-        If e.KeyCode = Keys.F1 Then af_Help()
+    Private Sub Form_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
+        If e.KeyCode = Keys.F1 Then Wizard1_HelpClick()
     End Sub
 
-    Private Sub af_Help()
+    Private Sub Wizard1_HelpClick()
         ShowHelpTopic(Me.Handle.ToInt32, "")
     End Sub
 
-    Private Sub af_Cancel()
+    Private Sub Wizard1_CancelClick()
         Me.Close()
     End Sub
 
@@ -129,7 +129,7 @@ Friend Class BufferOrEliminationWizard
     ''' the first page's layer's polygons under the threshold (an area) absorbed into the second
     ''' page's layer's polygons; the run adds the output to the map. Logs and reports the outcome.
     ''' </summary>
-    Private Sub af_Finish()
+    Private Sub Wizard1_FinishClick()
         Dim pMap As ESRI.ArcGIS.Carto.IMap = RaldeLia.MapLayers.FocusMap()
         Dim sMessage As String = String.Empty
         Dim bResult As Boolean
@@ -143,17 +143,17 @@ Friend Class BufferOrEliminationWizard
     End Sub
 
     ''' <summary>The buffer's layer on the second page starts as the one chosen on the first.</summary>
-    Private Sub af_MoveNext(ByVal page As NorlaTro.WizardPage)
+    Private Sub Wizard1_OnMoveNext(ByVal page As NorlaTro.WizardPage)
         If page Is WizardPage2 AndAlso m_sFun = BufferOrElimination.sGBufferName AndAlso cmbLay1.SelectedIndex < 0 Then cmbLay1.SelectedIndex = cmbLay.SelectedIndex
     End Sub
 
     Private Sub cmdResultShape_Click(ByVal sender As Object, ByVal e As EventArgs)
         If RaldeLia.OutputDataset.Choose("", m_sOperator_Shape, Me) Then txtResult.Text = m_sOperator_Shape.fullName
-        af_Check(sender, e)
+        CheckPages(sender, e)
     End Sub
 
     ''' <summary>Next needs a layer and an output, then the second layer and a distance or threshold above zero.</summary>
-    Private Sub af_Check(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub CheckPages(ByVal sender As Object, ByVal e As EventArgs)
         WizardPage1.NextEnabled = cmbLay.SelectedIndex >= 0 AndAlso txtResult.Text <> ""
         WizardPage2.NextEnabled = cmbLay1.SelectedIndex >= 0 AndAlso IsNumeric(txtPar1.Text) AndAlso CDbl(txtPar1.Text) > 0
     End Sub

@@ -9,7 +9,7 @@ Imports System
 Namespace a
 ''' <summary>
 ''' Wizard form that collects the layer, output file, output type, extent and cell size settings for
-''' a generalization run.
+''' a vector grid run.
 ''' </summary>
 Friend Class VectorGridWizard
 
