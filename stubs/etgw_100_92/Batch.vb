@@ -155,18 +155,17 @@ Namespace etgw_100_92
                             If corners.Any(Function(c) Double.IsNaN(c.Z)) Then Throw New InvalidOperationException("a vertex has no Z value")
                             Dim level = zMin + Math.Max(0, Math.Ceiling((corners.Min(Function(c) c.Z) - zMin) / interval)) * interval
                             While level <= corners.Max(Function(c) c.Z)
-                                Dim at = level
                                 Dim cuts As New List(Of Nts.Coordinate)
                                 For e = 0 To 2
                                     Dim a = corners(e), b = corners((e + 1) Mod 3)
-                                    If (a.Z >= at) <> (b.Z >= at) Then
-                                        Dim t = (at - a.Z) / (b.Z - a.Z)
-                                        cuts.Add(New Nts.CoordinateZ(a.X + t * (b.X - a.X), a.Y + t * (b.Y - a.Y), at))
+                                    If (a.Z >= level) <> (b.Z >= level) Then
+                                        Dim t = (level - a.Z) / (b.Z - a.Z)
+                                        cuts.Add(New Nts.CoordinateZ(a.X + t * (b.X - a.X), a.Y + t * (b.Y - a.Y), level))
                                     End If
                                 Next
                                 If cuts.Count = 2 AndAlso Not cuts(0).Equals2D(cuts(1)) Then
-                                    If Not pieces.ContainsKey(at) Then pieces(at) = New LineMerger
-                                    pieces(at).Add(ConvFactory.CreateLineString(cuts.ToArray()))
+                                    If Not pieces.ContainsKey(level) Then pieces(level) = New LineMerger
+                                    pieces(level).Add(ConvFactory.CreateLineString(cuts.ToArray()))
                                 End If
                                 level += interval
                             End While

@@ -227,8 +227,7 @@ Namespace etgw_100_92
             Next
             Dim rows As New List(Of RouteEvent)
             For Each route In base.Select(Function(e) e.Route).Concat(overlay.Select(Function(e) e.Route)).Distinct()
-                Dim r = route
-                Dim b = base.Where(Function(e) e.Route = r).ToList(), o = overlay.Where(Function(e) e.Route = r).ToList()
+                Dim b = base.Where(Function(e) e.Route = route).ToList(), o = overlay.Where(Function(e) e.Route = route).ToList()
                 Dim cuts = b.Concat(o).SelectMany(Function(e) {e.FromM, e.ToM}).Distinct().OrderBy(Function(m) m).ToList()
                 Dim pieces = cuts.Zip(cuts.Skip(1), Function(lo, hi) Tuple.Create(lo, hi)).Concat(b.Concat(o).Where(Function(e) e.FromM = e.ToM).Select(Function(e) Tuple.Create(e.FromM, e.ToM)).Distinct()).OrderBy(Function(p) p.Item1).ThenBy(Function(p) p.Item2)
                 For Each piece In pieces
@@ -240,7 +239,7 @@ Namespace etgw_100_92
                     If bs.Count = 0 AndAlso os.Count = 0 Then Continue For
                     For Each be In If(bs.Count = 0, New List(Of RouteEvent) From {Nothing}, bs)
                         For Each oe In If(os.Count = 0, New List(Of RouteEvent) From {Nothing}, os)
-                            Dim row As New RouteEvent With {.Route = r, .FromM = lo, .ToM = hi}
+                            Dim row As New RouteEvent With {.Route = route, .FromM = lo, .ToM = hi}
                             For Each c In columns
                                 Dim source = If(c.Item2.StartsWith("B"), be, oe)
                                 row.Values(c.Item1) = If(source Is Nothing, Nothing, source.Values(c.Item2.Substring(1)))
@@ -740,11 +739,10 @@ Namespace etgw_100_92
             Dim result As New List(Of Nts.LineString)
             Dim m = 0.0
             While pieces.Count > 0
-                Dim here = at
-                Dim nextPiece = pieces.OrderBy(Function(p) Math.Min(p.Item2.StartPoint.Coordinate.Distance(here), p.Item2.EndPoint.Coordinate.Distance(here))).First()
+                Dim nextPiece = pieces.OrderBy(Function(p) Math.Min(p.Item2.StartPoint.Coordinate.Distance(at), p.Item2.EndPoint.Coordinate.Distance(at))).First()
                 pieces.Remove(nextPiece)
                 Dim line = nextPiece.Item2
-                If line.EndPoint.Coordinate.Distance(here) < line.StartPoint.Coordinate.Distance(here) Then line = DirectCast(line.Reverse(), Nts.LineString)
+                If line.EndPoint.Coordinate.Distance(at) < line.StartPoint.Coordinate.Distance(at) Then line = DirectCast(line.Reverse(), Nts.LineString)
                 Dim length = stretch(nextPiece.Item1, line)
                 result.Add(Measured(line, m, m + length))
                 m += length

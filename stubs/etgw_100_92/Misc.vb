@@ -307,8 +307,7 @@ Namespace etgw_100_92
                 Dim guidePoints = FeaturesOf(guides)
                 Dim links As New Dictionary(Of IFeature, IFeature)
                 For Each feature In FeaturesOf(survey)
-                    Dim f = feature
-                    Dim match = guidePoints.Where(Function(g) Not searchTable OrElse String.Equals(CStr(If(g.Value(gi), "")), CStr(If(f.Value(si), "")))).OrderBy(Function(g) ShapeOf(g).Distance(ShapeOf(f))).FirstOrDefault()
+                    Dim match = guidePoints.Where(Function(g) Not searchTable OrElse String.Equals(CStr(If(g.Value(gi), "")), CStr(If(feature.Value(si), "")))).OrderBy(Function(g) ShapeOf(g).Distance(ShapeOf(feature))).FirstOrDefault()
                     If match IsNot Nothing Then links.Add(feature, match)
                 Next
                 Return SpiderLines(survey, outPath, links, searchRadius, Function(g) OidOf(guides, g), "GUIDE_ID", createLinks)

@@ -73,9 +73,8 @@ Namespace etgw_100_92
                 End If
                 Dim def = ShapeDef(input)
                 For Each value In FeaturesOf(input).Select(Function(f) ValueText(f.Value(index))).Distinct().ToList()
-                    Dim v = value
-                    WriteReshaped(input, OutputIn(workspace, If(prefix, fieldName & delimiter) & v), input.ShapeType, def.HasZ, def.HasM, Nothing,
-                        Function(f) If(ValueText(f.Value(index)) = v, {ShapeOf(f)}, New Nts.Geometry() {}))
+                    WriteReshaped(input, OutputIn(workspace, If(prefix, fieldName & delimiter) & value), input.ShapeType, def.HasZ, def.HasM, Nothing,
+                        Function(f) If(ValueText(f.Value(index)) = value, {ShapeOf(f)}, New Nts.Geometry() {}))
                 Next
                 Return True
             Catch ex As Exception

@@ -223,8 +223,7 @@ Namespace etgw_100_92
                 Dim key = Function(fc As IFeatureClass, f As IFeature, field As String) Convert.ToString(f.Value(fc.FindField(field)), Globalization.CultureInfo.InvariantCulture)
                 For Each attractor In FeaturesOf(attractors)
                     Dim target = If(middlePoint, ShapeOf(attractor).InteriorPoint, ShapeOf(attractor))
-                    Dim a = attractor
-                    Dim reach = polygons.Where(Function(p) key(centres, p, centreField) = key(attractors, a, attractorField)).
+                    Dim reach = polygons.Where(Function(p) key(centres, p, centreField) = key(attractors, attractor, attractorField)).
                         Select(Function(p) New With {.Polygon = p, .Length = ShapeOf(p).Centroid.Distance(target)}).
                         Where(Function(l) tolerance <= 0 OrElse l.Length <= tolerance).OrderBy(Function(l) l.Length).ToList()
                     For Each link In If(closestOnly, reach.Take(1), reach)

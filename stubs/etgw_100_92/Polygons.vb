@@ -45,8 +45,7 @@ Namespace etgw_100_92
                     Dim closed = If(gap > 0, union.Buffer(gap / 2).Buffer(-gap / 2).Union(union), union)
                     If tolerance > 0 Then closed = DouglasPeuckerSimplifier.Simplify(closed, tolerance)
                     For Each part In PartsOf(closed)
-                        Dim p = part
-                        output.Add(sources.First(Function(s) s.Value.Intersects(p)).Key, p)
+                        output.Add(sources.First(Function(s) s.Value.Intersects(part)).Key, part)
                     Next
                 End Sub)
         End Function
@@ -147,12 +146,11 @@ Namespace etgw_100_92
                     Dim snapped = all.Select(Function(f) If(tolerance > 0, DouglasPeuckerSimplifier.Simplify(ShapeOf(f), tolerance), ShapeOf(f))).ToList()
                     Dim arcs = UnaryUnionOp.Union(snapped.Select(Function(s) s.Boundary).ToList())
                     For Each arc In JoinedLines(Enumerable.Range(0, arcs.NumGeometries).Select(Function(i) arcs.GetGeometryN(i)))
-                        Dim a = arc
-                        Dim mid = a.Factory.CreatePoint(MidPoint(a))
+                        Dim mid = arc.Factory.CreatePoint(MidPoint(arc))
                         Dim owners = Enumerable.Range(0, all.Count).Where(Function(i) snapped(i).Boundary.Distance(mid) <= Math.Max(tolerance, 0.000000001)).ToList()
                         If owners.Count = 0 Then Continue For
                         If fieldIndex >= 0 AndAlso owners.Count > 1 AndAlso Object.Equals(all(owners(0)).Value(fieldIndex), all(owners(1)).Value(fieldIndex)) Then Continue For
-                        output.Add(all(owners(0)), a, all(owners(0)).Value(oid))
+                        output.Add(all(owners(0)), arc, all(owners(0)).Value(oid))
                     Next
                 End Sub, extra:=origFid)
             If result IsNot Nothing AndAlso withSelected AndAlso Not String.IsNullOrEmpty(selectedPath) Then
