@@ -271,7 +271,7 @@ Namespace etgw_100_92
                 Case "B-String" : degree = secondParameter
                 Case "Bezier"
                     degree = Short.MaxValue
-                    perSpan = CShort(pointsPerSpan * secondParameter)
+                    perSpan = pointsPerSpan * secondParameter
             End Select
             Dim core As New ETGW_CoreClass
             Return Chained(map, layerName, outPath, message,

@@ -86,7 +86,7 @@ Namespace etgw_100_92
                     Dim builder As New VoronoiDiagramBuilder()
                     builder.SetSites(outline)
                     Dim cells = builder.GetDiagram(shape.Factory)
-                    Dim edges = UnaryUnionOp.Union(Enumerable.Range(0, cells.NumGeometries).Select(Function(i) CType(cells.GetGeometryN(i).Boundary, Nts.Geometry)).ToList())
+                    Dim edges = UnaryUnionOp.Union(Enumerable.Range(0, cells.NumGeometries).Select(Function(i) cells.GetGeometryN(i).Boundary).ToList())
                     Dim inside = Enumerable.Range(0, edges.NumGeometries).Select(Function(i) edges.GetGeometryN(i)).Where(Function(e) shape.Contains(e) AndAlso Not e.Intersects(shape.Boundary)).ToList()
                     Dim branches = JoinedLines(inside).Where(Function(l) l.Length >= minDistance).ToList()
                     branches = JoinedLines(branches)
