@@ -16,7 +16,7 @@ Namespace ESRI.ArcGIS.Geometry
         Private Const Wgs84 As String = "GEOGCS[""GCS_WGS_1984"",DATUM[""D_WGS_1984"",SPHEROID[""WGS_1984"",6378137.0,298.257223563]],PRIMEM[""Greenwich"",0.0],UNIT[""Degree"",0.0174532925199433]]"
 
         Public Function CreateGeographicCoordinateSystem(ByVal code As Integer) As IGeographicCoordinateSystem Implements ISpatialReferenceFactory.CreateGeographicCoordinateSystem
-            If code <> 4326 Then Throw New ArgumentException("Unknown geographic coordinate system " & code)
+            If code <> esriSRGeoCSType.esriSRGeoCS_WGS1984 Then Throw New ArgumentException("Unknown geographic coordinate system " & code)
             Return CType(SpatialReference.FromWkt(Wgs84), IGeographicCoordinateSystem)
         End Function
     End Class
