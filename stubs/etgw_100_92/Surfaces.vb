@@ -178,7 +178,7 @@ Namespace etgw_100_92
                     Function(f)
                         Dim shape = ShapeOf(f)
                         Dim lines = Enumerable.Range(0, shape.NumGeometries).SelectMany(Function(i) PartLines(shape.GetGeometryN(i))).ToArray()
-                        Return {CType(ConvFactory.CreateMultiLineString(lines), Nts.Geometry)}
+                        Return {ConvFactory.CreateMultiLineString(lines)}
                     End Function)
             Catch ex As Exception
                 errorText = ex.Message
