@@ -48,18 +48,18 @@ Public Class SplitByAttributesWizard
                 ETHelper.OpenHelpIndex(Handle.ToInt32, TX.getWStringTk(129))
 		End Select
 	End Sub
-    Private Sub hBtn_HelpClick() Handles Wizard1.HelpClick
+    Private Sub Wizard1_HelpClick() Handles Wizard1.HelpClick
         ETHelper.OpenHelpIndex(Handle.ToInt32, TX.getWStringTk(129))
     End Sub
-    Private Sub hBtn_CancelClick() Handles Wizard1.CancelClick
+    Private Sub Wizard1_CancelClick() Handles Wizard1.CancelClick
         Dim msgreturn As MsgBoxResult = MsgBox(TX.getWStringTk(115), MsgBoxStyle.YesNo + MsgBoxStyle.Question, TX.getWStringTk(116))
         If msgreturn = MsgBoxResult.Yes Then
             Me.Close()
         End If
     End Sub
-    Private Sub hBtn_OnMoveNext(ByVal e As NorlaTro.WizardPage) Handles Wizard1.OnMoveNext
+    Private Sub Wizard1_OnMoveNext(ByVal e As NorlaTro.WizardPage) Handles Wizard1.OnMoveNext
     End Sub
-    Private Sub hBtn_FinishClick() Handles Wizard1.FinishClick
+    Private Sub Wizard1_FinishClick() Handles Wizard1.FinishClick
         Dim retVal As Boolean
         Dim res As TResult
         Dim app As ESRI.ArcGIS.Framework.IApplication = CType(g_MyClass.g_AppHk, ESRI.ArcGIS.Framework.IApplication)
@@ -115,7 +115,7 @@ Public Class SplitByAttributesWizard
         res.StartPosition = FormStartPosition.Manual
         res.Left = Me.Left
         res.Top = Me.Top
-        Dim dr As DialogResult = CType(res.ShowDialog, DialogResult)
+        Dim dr As DialogResult = res.ShowDialog
         res.Dispose()
         Me.Close()
 
