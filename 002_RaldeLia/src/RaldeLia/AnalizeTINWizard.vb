@@ -80,11 +80,10 @@ Partial Public Class AnalizeTINWizard
     End Sub
 
     Private Sub Form_Help() Handles Wizard1.HelpClick
-        Dim handleValue As Integer = Me.Handle.ToInt32
-        Call ShowWizardHelp(handleValue, nameTagMenuWizardHelp & "179")
+        Call ShowWizardHelp(Me.Handle.ToInt32, nameTagMenuWizardHelp & "179")
     End Sub
 
-    Private Sub gp_CancelClick() Handles Wizard1.CancelClick
+    Private Sub Wizard1_CancelClick() Handles Wizard1.CancelClick
         Dim answerBoxCancel As MsgBoxResult = MsgBox((translate(58263)), MsgBoxStyle.YesNo Or MsgBoxStyle.Question, (translate(58277)))
         Select Case answerBoxCancel
             Case MsgBoxResult.Yes
@@ -96,13 +95,13 @@ Partial Public Class AnalizeTINWizard
     ''' setFinishEnabled writes to Wizard1.CurrentPage, so checkbox or text changes made while page
     ''' 1 was current did not reach page 2. Finish is recomputed here when page 2 is entered.
     ''' </summary>
-    Private Sub gp_OnMoveNext(ByVal LOc As NorlaTro.WizardPage) Handles Wizard1.OnMoveNext
-        If LOc Is WizardPage2 Then
+    Private Sub Wizard1_OnMoveNext(ByVal page As NorlaTro.WizardPage) Handles Wizard1.OnMoveNext
+        If page Is WizardPage2 Then
             setFinishEnabled()
         End If
     End Sub
 
-    Private Sub gp_FinishClick() Handles Wizard1.FinishClick
+    Private Sub Wizard1_FinishClick() Handles Wizard1.FinishClick
         Dim outVal As Boolean
         Dim Pchk1, Pchk2, Pchk3, Pchk4, Pchk5 As Boolean
         Dim Pvalue, Pvalue2 As Double
