@@ -16,17 +16,17 @@ Public Class FeaturesTo3DWizard
 
         ' Fügen Sie beliebige Initialisierungen nach dem InitializeComponent()-Aufruf hinzu.
         Dim col2 As New Collection
-        col2 = ptfh.getAllMapLayers(ptfh.featureLayerList)
+        col2 = MapLayers.Names("polyline polygon")
         ' With no line or polygon layers the constructor exits here, so the point list stays empty
         ' and m_Flash3DFunctions is never created.
         If col2 Is Nothing Then
             Dim mbr As MsgBoxResult
-            mbr = MsgBox(ptfh.retFlashRes(211619), MsgBoxStyle.OkOnly, ptfh.retFlashRes(109593))
+            mbr = MsgBox(ResourceText.GetText(211619), MsgBoxStyle.OkOnly, ResourceText.GetText(109593))
             Me.Close()
             Exit Sub
         ElseIf col2.Count = 0 Then
             Dim mbr As MsgBoxResult
-            mbr = MsgBox(ptfh.retFlashRes(211619), MsgBoxStyle.OkOnly, ptfh.retFlashRes(109593))
+            mbr = MsgBox(ResourceText.GetText(211619), MsgBoxStyle.OkOnly, ResourceText.GetText(109593))
             Me.Close()
             Exit Sub
         Else
@@ -39,15 +39,15 @@ Public Class FeaturesTo3DWizard
 
         Dim col3 As Collection
 
-        col3 = ptfh.getAllLayerPoints(ptfh.featureLayerList)
+        col3 = MapLayers.Names(ESRI.ArcGIS.Geometry.esriGeometryType.esriGeometryPoint)
 
         If col3 Is Nothing Then
             Dim mbr As MsgBoxResult
-            mbr = MsgBox(ptfh.retFlashRes(211694), MsgBoxStyle.OkOnly, ptfh.retFlashRes(109593))
+            mbr = MsgBox(ResourceText.GetText(211694), MsgBoxStyle.OkOnly, ResourceText.GetText(109593))
             Me.Close()
             Exit Sub
         ElseIf col3.Count = 0 Then
-            MsgBox(ptfh.retFlashRes(211694), MsgBoxStyle.OkOnly, ptfh.retFlashRes(109593))
+            MsgBox(ResourceText.GetText(211694), MsgBoxStyle.OkOnly, ResourceText.GetText(109593))
             Me.Close()
             Exit Sub
         Else
@@ -60,7 +60,7 @@ Public Class FeaturesTo3DWizard
         ' Created only after both layer lists are filled, because FinishClick relies on it.
         m_Flash3DFunctions = New WGTEGeneralFRClass()
 
-        Me.WizardPage1.HelpText = ptfh.retFlashRes(211769)
+        Me.WizardPage1.HelpText = ResourceText.GetText(211769)
 
     End Sub
 
@@ -73,14 +73,14 @@ Public Class FeaturesTo3DWizard
         Select Case KeyCode
             Case System.Windows.Forms.Keys.F1
 
-                Call ptfh.displayHTMLHelpFile(Me.Handle.ToInt32, ptfh.retFlashRes(211586))
+                Call ETGWAppSc.NewHelp(Me.Handle.ToInt32, ResourceText.GetText(211586))
 
         End Select
     End Sub
 
     Private Sub Wizard1_HelpClick() Handles Wizard1.HelpClick
 
-        Call ptfh.displayHTMLHelpFile(Me.Handle.ToInt32, ptfh.retFlashRes(211586))
+        Call ETGWAppSc.NewHelp(Me.Handle.ToInt32, ResourceText.GetText(211586))
 
     End Sub
 
@@ -89,10 +89,10 @@ Public Class FeaturesTo3DWizard
         Dim Button_Pressed As MsgBoxResult
 
         '"Do you really want to exit?"
-        Button_Pressed = MsgBox(ptfh.retFlashRes(109046), _
+        Button_Pressed = MsgBox(ResourceText.GetText(109046), _
                                 MsgBoxStyle.YesNo + _
                                 MsgBoxStyle.Question, _
-                                ptfh.retFlashRes(109131))
+                                ResourceText.GetText(109131))
 
 
         Select Case Button_Pressed
@@ -141,9 +141,9 @@ Public Class FeaturesTo3DWizard
                        m_flashZ.locationCategory) = False Then
 
 
-                Wizard1.labDescription.Text = ptfh.retFlashRes(110463) & _
+                Wizard1.labDescription.Text = ResourceText.GetText(110463) & _
                                                    m_flashZ.fullName & _
-                                                   ptfh.retFlashRes(110498)
+                                                   ResourceText.GetText(110498)
 
                 Wizard1.labDescription.ForeColor = Color.Red
                 Me.txtResult.Text = ""
@@ -153,12 +153,12 @@ Public Class FeaturesTo3DWizard
         End If
 
         Dim OFeatLay As String
-        OFeatLay = ptfh.getMapLayerPos(LayerName)
+        OFeatLay = MapLayers.Position(LayerName)
 
         newLayer = String.Empty
-        fehler = ptfh.retFlashRes(109163)
+        fehler = ResourceText.GetText(109163)
         Dim form As String
-        form = ptfh.retFlashRes(109206)
+        form = ResourceText.GetText(109206)
         ' The start entry is written before the run, so a crash still leaves a trace in the log.
         _OK = LogTools.WriteLogEntry(form, formname, True)
 
@@ -169,21 +169,21 @@ Public Class FeaturesTo3DWizard
         Dim _frmMsg As New frmMessage
         _frmMsg.Text = formname
         If _OK = True Then
-            _frmMsg.txtMessage.Text = ptfh.retFlashRes(53674)
-            _OK = LogTools.WriteLogEntry(ptfh.retFlashRes(109219), formname, True)
+            _frmMsg.txtMessage.Text = ResourceText.GetText(53674)
+            _OK = LogTools.WriteLogEntry(ResourceText.GetText(109219), formname, True)
 
-            _OK = LogTools.WriteLogEntry(ptfh.retFlashRes(109238), "", False)
+            _OK = LogTools.WriteLogEntry(ResourceText.GetText(109238), "", False)
         Else
             ' An empty newLayer after a failure falls back to the generic failure text.
             If newLayer = String.Empty Then
-                _frmMsg.txtMessage.Text = ptfh.retFlashRes(109329)
+                _frmMsg.txtMessage.Text = ResourceText.GetText(109329)
             Else
                 _frmMsg.txtMessage.Text = newLayer
             End If
 
-            _OK = LogTools.WriteLogEntry(ptfh.retFlashRes(109519), formname, True)
+            _OK = LogTools.WriteLogEntry(ResourceText.GetText(109519), formname, True)
 
-            LogTools.WriteLogEntry(ptfh.retFlashRes(109238), "", False)
+            LogTools.WriteLogEntry(ResourceText.GetText(109238), "", False)
         End If
 
         ' Places the message box at the wizard's top-left corner.
@@ -207,13 +207,13 @@ Public Class FeaturesTo3DWizard
     Private Sub cmdResultShape_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdResultShape.Click
         ' An output class can only be chosen after a line/polygon layer has been picked.
         If cmbLay.SelectedIndex < 0 Then
-            MsgBox(ptfh.retFlashRes(110688), MsgBoxStyle.OkOnly, "Info")
+            MsgBox(ResourceText.GetText(110688), MsgBoxStyle.OkOnly, "Info")
             Exit Sub
         End If
 
         ' If selection is cancelled or fails, txtResult is cleared, so setbtnEnabled keeps Finish
         ' disabled.
-        If OutputTools.SelectOutputClass(ptfh.retFlashRes(110739), m_flashZ, Me) = True Then
+        If OutputTools.SelectOutputClass(ResourceText.GetText(110739), m_flashZ, Me) = True Then
             txtResult.Text = m_flashZ.fullName
         Else
             txtResult.Text = String.Empty

@@ -39,7 +39,7 @@ Public Class TriangulatePolygonsWizard
         'Add polygon layer in source in layer list.
         Dim hk As Integer
         Dim pHFCs As New Collection
-        pHFCs = pUT.GetLayers("Polygon")
+        pHFCs = MapLayers.Names("Polygon")
 
         ' A missing collection and an empty one both stop construction before the combo is filled
         ' and pGC is created.
@@ -98,7 +98,7 @@ Public Class TriangulatePolygonsWizard
         ' When ClassReplace is set and the output already exists, the run stops here and shows the
         ' message in red on the wizard. txtResult is cleared so the user has to pick the output
         ' again.
-        If p_DatasetName.ClassReplace And clWF.CheckFileExist2(p_DatasetName.LocationPath, p_DatasetName.BaseName, p_DatasetName.LocationCategory) Then
+        If p_DatasetName.ClassReplace And MapLayers.IsOpen(p_DatasetName.LocationPath, p_DatasetName.BaseName) Then
             Me.Wizard1.labDescription.Text = "It is not possible to replace the file (" & p_DatasetName.FullName & _
             ") because it is not included in the Cache " & _
             "because it is open in this session of ArcGIS. "
@@ -188,7 +188,7 @@ Public Class TriangulatePolygonsWizard
         End If
 
         ' When the check fails the output text is cleared, which keeps Next disabled.
-        If clWF.CheckPoly3DClass("esriGeometryPolygon", p_DatasetName, Me) = True Then
+        If OutputDataset.Choose("esriGeometryPolygon", p_DatasetName, Me) = True Then
             Me.txtResult.Text = p_DatasetName.FullName
         Else
             Me.txtResult.Text = String.Empty
@@ -216,7 +216,7 @@ Public Class TriangulatePolygonsWizard
             Exit Sub
         End If
 
-        pFLayer = pUT.GetLayer(cmbLay.Text)
+        pFLayer = MapLayers.Find(cmbLay.Text)
 
         pFClass = pFLayer.FeatureClass
         pFields = pFClass.Fields
@@ -292,7 +292,7 @@ Public Class TriangulatePolygonsWizard
 
                         Dim sFieldName As String = pFlexGrid(0, pFlexRow).Value.ToString
                         Dim sLayerName As String = cmbLay.Text
-                        Dim sFieldType As String = pUT.GetFieldType(sLayerName, sFieldName)
+                        Dim sFieldType As String = FieldTypes.GetFieldType(sLayerName, sFieldName)
                         ' The list is a child of the form, not of the grid. Its position is
                         ' therefore the sum of the wizard, page, grid and cell offsets.
                         Dim Left As Integer = Me.Wizard1.Left + Me.WizardPage2.Left + Me.pFlexGrid.Left + gRect.Left

@@ -102,9 +102,6 @@ Partial Public NotInheritable Class modUtilities
     Public Shared ReadOnly HtmlHelp As Action(Of Object, Object) = Sub(hWnd, topic) Global.RaldeLia.ETGWAppSc.NewHelp(hWnd, topic)
     Public Shared ReadOnly ShowChmHelp As Action(Of Object, Object) = Sub(hWnd, topic) Global.RaldeLia.ETGWAppSc.NewHelp(hWnd, topic)
 End Class
-Partial Public NotInheritable Class ptfh
-    Public Shared ReadOnly displayHTMLHelpFile As Action(Of Object, Object) = Sub(hWnd, topic) Global.RaldeLia.ETGWAppSc.NewHelp(hWnd, topic)
-End Class
 Partial Public NotInheritable Class TorvaRiaWolf
     Partial Public NotInheritable Class WolfHelp
         Public Shared ReadOnly showHelpFile As Action(Of Object, Object) = Sub(hWnd, topic) Global.RaldeLia.ETGWAppSc.NewHelp(hWnd, topic)

@@ -247,15 +247,6 @@ Partial Public NotInheritable Class modUtilities
     Public Shared ReadOnly GetFeatureLayer As Func(Of Object, ESRI.ArcGIS.Carto.IFeatureLayer) = AddressOf Global.RaldeLia.MapLayers.Find
     Public Shared ReadOnly GetLayersFromMap As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(filter)
 End Class
-Partial Public NotInheritable Class ptfh
-    Public Shared ReadOnly getAllLayerPoints As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(ESRI.ArcGIS.Geometry.esriGeometryType.esriGeometryPoint)
-    Public Shared ReadOnly getAllMapLayers As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names("polyline polygon")
-    Public Shared ReadOnly getMapLayerPos As Func(Of Object, Integer) = AddressOf Global.RaldeLia.MapLayers.Position
-End Class
-Partial Public NotInheritable Class pUT
-    Public Shared ReadOnly GetLayer As Func(Of Object, ESRI.ArcGIS.Carto.IFeatureLayer) = AddressOf Global.RaldeLia.MapLayers.Find
-    Public Shared ReadOnly GetLayers As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(filter)
-End Class
 Partial Public NotInheritable Class SystemFunctions
     Public Shared ReadOnly GetUnitNameXY As Func(Of Object, String) = AddressOf Global.RaldeLia.MapLayers.UnitName
 End Class

@@ -311,11 +311,6 @@ Partial Public NotInheritable Class ClsMain
     Public Class udtFeatureClass : Inherits Global.RaldeLia.OutputDataset : End Class
     Public Shared ReadOnly verifyClassName As Func(Of Object, Object, Object, Boolean) = Function(path, name, category) Global.RaldeLia.OutputDataset.Delete(path, name, category)
 End Class
-Partial Public NotInheritable Class clWF
-    Public Shared Function CheckPoly3DClass(Of T As {Global.RaldeLia.OutputDataset, New})(ByVal title As Object, ByRef record As T, ByVal owner As Object) As Boolean
-        Return Global.RaldeLia.OutputDataset.Choose(CStr(title), record, owner)
-    End Function
-End Class
 Partial Public NotInheritable Class ELTools
     Public Shared ReadOnly CheckExistenceGeoDataset As Func(Of Object, Object, Object, Boolean) = Function(path, name, category) Global.RaldeLia.OutputDataset.Exists(path, name, category)
     Public Class ClassInfo : Inherits Global.RaldeLia.OutputDataset : End Class

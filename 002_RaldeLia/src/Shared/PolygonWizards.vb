@@ -146,9 +146,3 @@ Partial Public NotInheritable Class Utilities
         End Get
     End Property
 End Class
-Partial Public NotInheritable Class clWF
-    Public Shared ReadOnly CheckFileExist2 As Func(Of Object, Object, Object, Boolean) = Function(path, name, category) Global.RaldeLia.MapLayers.IsOpen(path, name)
-End Class
-Partial Public NotInheritable Class pUT
-    Public Shared ReadOnly GetFieldType As Func(Of Object, Object, String) = AddressOf Global.RaldeLia.FieldTypes.GetFieldType
-End Class

@@ -865,10 +865,6 @@ Partial Public NotInheritable Class pLanguage
     Public Shared ReadOnly getTranslation11 As Func(Of Object, String) = AddressOf Global.RaldeLia.ResourceText.GetText
     Public Shared ReadOnly getTranslationNoAutoSize As Func(Of Object, String) = AddressOf Global.RaldeLia.ResourceText.GetText
 End Class
-Partial Public NotInheritable Class ptfh
-    Public Const featureLayerList As String = "featureLayerList"
-    Public Shared ReadOnly retFlashRes As Func(Of Object, String) = AddressOf Global.RaldeLia.ResourceText.GetText
-End Class
 Partial Public NotInheritable Class PublicFunctions
     Public Shared ReadOnly GetResourceString As Func(Of Object, String) = AddressOf Global.RaldeLia.ResourceText.GetText
 End Class
