@@ -37,18 +37,18 @@ Public Class TransferPolygonAttributesWizard
         Dim i As Integer
         Dim pLayer As Collection
         pLayer = New Collection
-        pLayer = GetPolygonLayers(AddSpaces(7513))
+        pLayer = GetPolygonLayers(ResourceText.GetText(7513))
 
         ' GetPolygonLayers may return Nothing or an empty collection. Both end with the same
         ' message and close the wizard.
         If pLayer Is Nothing Then
-            MsgBox(AddSpaces(109534), MsgBoxStyle.OkOnly, AddSpaces(109593))
+            MsgBox(ResourceText.GetText(109534), MsgBoxStyle.OkOnly, ResourceText.GetText(109593))
             Me.Close()
             Exit Sub
         Else
 
             If pLayer.Count = 0 Then
-                MsgBox(AddSpaces(109534), MsgBoxStyle.OkOnly, AddSpaces(109593))
+                MsgBox(ResourceText.GetText(109534), MsgBoxStyle.OkOnly, ResourceText.GetText(109593))
                 Me.Close()
                 Exit Sub
             Else
@@ -62,7 +62,7 @@ Public Class TransferPolygonAttributesWizard
         End If
         pWGTEGeneralFR = New etgw_100_92.WGTEGeneralFR
         ' All three pages share page 1's help text.
-        Me.WizardPage1.HelpText = AddSpaces(140995)
+        Me.WizardPage1.HelpText = ResourceText.GetText(140995)
         Me.WizardPage2.HelpText = Me.WizardPage1.HelpText
         Me.WizardPage3.HelpText = Me.WizardPage1.HelpText
     End Sub
@@ -70,12 +70,12 @@ Public Class TransferPolygonAttributesWizard
     Private Sub TransferPolygonAttributesWizard_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         Select Case e.KeyCode
             Case Windows.Forms.Keys.F1
-                ShowHelpTopic(Me.Handle.ToInt32, AddSpaces(140936))
+                ShowHelpTopic(Me.Handle.ToInt32, ResourceText.GetText(140936))
         End Select
     End Sub
 
     Private Sub CallHelp() Handles Wizard1.HelpClick
-        ShowHelpTopic(Me.Handle.ToInt32, AddSpaces(140936))
+        ShowHelpTopic(Me.Handle.ToInt32, ResourceText.GetText(140936))
     End Sub
     ''' <summary>
     ''' No leaves the wizard open with its current choices.
@@ -83,7 +83,7 @@ Public Class TransferPolygonAttributesWizard
     Private Sub Wizard1_CancelClick() Handles Wizard1.CancelClick
 
         Dim result As MsgBoxResult
-        result = MsgBox(AddSpaces(109046), MsgBoxStyle.YesNo + MsgBoxStyle.Question, AddSpaces(109131))
+        result = MsgBox(ResourceText.GetText(109046), MsgBoxStyle.YesNo + MsgBoxStyle.Question, ResourceText.GetText(109131))
 
         Select Case result
             Case MsgBoxResult.Yes
@@ -113,10 +113,10 @@ Public Class TransferPolygonAttributesWizard
                     ' Each row's default rule depends on the field's type in the layer chosen in
                     ' cmbLay1.
                     Dim tyData As String = GetFieldType(cmbLay1.Text, fieldName)
-                    If tyData = AddSpaces(49500) Then
-                        .Rows(i).Cells(1).Value = AddSpaces(85282)
-                    ElseIf tyData = AddSpaces(49493) Then
-                        .Rows(i).Cells(1).Value = AddSpaces(85260)
+                    If tyData = ResourceText.GetText(49500) Then
+                        .Rows(i).Cells(1).Value = ResourceText.GetText(85282)
+                    ElseIf tyData = ResourceText.GetText(49493) Then
+                        .Rows(i).Cells(1).Value = ResourceText.GetText(85260)
                     Else
                         .Rows(i).Cells(1).Value = tyData
                     End If
@@ -143,7 +143,7 @@ Public Class TransferPolygonAttributesWizard
         ' the reason shows in red, txtResult is emptied and the wizard stays open.
         If pTargetFeatureClass.classReplace Then
             If TestAppendData(pTargetFeatureClass.locationPath, pTargetFeatureClass.baseName, pTargetFeatureClass.locationCategory) = False Then
-                Wizard1.labDescription.Text = AddSpaces(110463) & pTargetFeatureClass.fullName & AddSpaces(110498)
+                Wizard1.labDescription.Text = ResourceText.GetText(110463) & pTargetFeatureClass.fullName & ResourceText.GetText(110498)
                 Wizard1.labDescription.ForeColor = Color.Red
                 txtResult.Text = ""
                 Exit Sub
@@ -159,7 +159,7 @@ Public Class TransferPolygonAttributesWizard
         Next
         Dim matchFields As Object
         ' matchFields is late-bound, so Add is resolved at run time.
-        matchFields = CreateObject(AddSpaces(77370))
+        matchFields = CreateObject(ResourceText.GetText(77370))
 
         For i = 0 To pFlexGrid.RowCount - 1
             ' Cells 0 and 1 of every row were filled on entering page 3. An empty cell would fail
@@ -175,29 +175,29 @@ Public Class TransferPolygonAttributesWizard
         ' args starts empty, so the check after the run can fall back to a default message when no
         ' text comes back.
         Dim args As String = String.Empty
-        Dim fieldSelection As String = AddSpaces(109163)
+        Dim fieldSelection As String = ResourceText.GetText(109163)
 
-        RaldeLia.gen_Module.getProperty(AddSpaces(109206), tittle, True)
+        ETGWLog.WriteToLog(ResourceText.GetText(109206), tittle, True)
 
         Dim result As Boolean = pWGTEGeneralFR.ET_TransferAttributesRun(outPutFeatureClass, targetFeatureClass, targetPathName, matchFields, fieldSelection, pMap, args)
         Dim myForm As New RaldeLia.FSummary
         myForm.Text = tittle
         If result = True Then
 
-            myForm.GDE.Text = AddSpaces(53674)
-            RaldeLia.gen_Module.getProperty(AddSpaces(109219), tittle, True)
+            myForm.Box.Text = ResourceText.GetText(53674)
+            ETGWLog.WriteToLog(ResourceText.GetText(109219), tittle, True)
 
-            RaldeLia.gen_Module.getProperty(AddSpaces(109238), "", False)
+            ETGWLog.WriteToLog(ResourceText.GetText(109238), "", False)
         Else
             If args = String.Empty Then
-                myForm.GDE.Text = AddSpaces(109329)
+                myForm.Box.Text = ResourceText.GetText(109329)
             Else
-                myForm.GDE.Text = args
+                myForm.Box.Text = args
             End If
 
-            RaldeLia.gen_Module.getProperty(AddSpaces(109519), tittle, True)
+            ETGWLog.WriteToLog(ResourceText.GetText(109519), tittle, True)
 
-            RaldeLia.gen_Module.getProperty(AddSpaces(109238), "", False)
+            ETGWLog.WriteToLog(ResourceText.GetText(109238), "", False)
         End If
         myForm.StartPosition = FormStartPosition.Manual
         myForm.Left = Me.Left
@@ -228,7 +228,7 @@ Public Class TransferPolygonAttributesWizard
         ' picked for both roles. Clearing it also drops any earlier source choice.
         Me.cmbLay1.Items.Clear()
         Me.cmbLay1.Text = String.Empty
-        pLayer = GetPolygonLayers(AddSpaces(7513))
+        pLayer = GetPolygonLayers(ResourceText.GetText(7513))
         For i = 1 To pLayer.Count
             If Me.cmbLay.Text = CStr(pLayer.Item(i)) Then
             Else
@@ -242,12 +242,12 @@ Public Class TransferPolygonAttributesWizard
     Private Sub cmdResultShape_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdResultShape.Click
         ' An output can only be chosen after a layer is picked in cmbLay.
         If cmbLay.SelectedIndex < 0 Then
-            Call MsgBox(AddSpaces(110688), MsgBoxStyle.OkOnly, AddSpaces(214))
+            Call MsgBox(ResourceText.GetText(110688), MsgBoxStyle.OkOnly, ResourceText.GetText(214))
         Else
 
             ' getFileO fills pTargetFeatureClass. When it returns False, txtResult is emptied,
             ' which keeps Next disabled.
-            If getFileO(AddSpaces(110739), pTargetFeatureClass, Me) Then
+            If getFileO(ResourceText.GetText(110739), pTargetFeatureClass, Me) Then
                 Me.txtResult.Text = pTargetFeatureClass.fullName
             Else
                 Me.txtResult.Text = String.Empty
@@ -276,7 +276,7 @@ Public Class TransferPolygonAttributesWizard
                    Field.Type <> esriFieldType.esriFieldTypeOID And _
                    Field.Type <> esriFieldType.esriFieldTypeDate Then
 
-                    If Field.Name <> AddSpaces(69028) Then
+                    If Field.Name <> ResourceText.GetText(69028) Then
 
                         Me.lst1.Items.Add(Field.Name)
                     End If
@@ -428,18 +428,18 @@ Public Class TransferPolygonAttributesWizard
                         Dim H As Integer
                         Dim tyList() As String
                         ReDim tyList(0)
-                        tyList(0) = AddSpaces(85282)
+                        tyList(0) = ResourceText.GetText(85282)
 
                         Dim tyListF() As String
                         ReDim tyListF(2)
-                        tyListF(0) = AddSpaces(85260)
-                        tyListF(1) = AddSpaces(85271)
-                        tyListF(2) = AddSpaces(85282)
+                        tyListF(0) = ResourceText.GetText(85260)
+                        tyListF(1) = ResourceText.GetText(85271)
+                        tyListF(2) = ResourceText.GetText(85282)
                         ' The three-option list serves one field type and the single-option list
                         ' the other. For any other type, DataSource keeps its previous value.
-                        If selApli = AddSpaces(49493) Then
+                        If selApli = ResourceText.GetText(49493) Then
                             lstOptions.DataSource = tyListF
-                        ElseIf selApli = AddSpaces(49500) Then
+                        ElseIf selApli = ResourceText.GetText(49500) Then
                             lstOptions.DataSource = tyList
                         End If
                         ' Each option takes 15 px, capped at 80 once there are more than five
@@ -455,7 +455,7 @@ Public Class TransferPolygonAttributesWizard
                         lstOptions.SelectedItem = cellValue
                         ' Only the three-option type opens the list. The other type keeps its
                         ' single value in the cell.
-                        If selApli = AddSpaces(49493) Then
+                        If selApli = ResourceText.GetText(49493) Then
                             lstOptions.Visible = True
                         End If
                 End Select

@@ -150,9 +150,6 @@ Namespace RaldeLia
     Partial Public NotInheritable Class ET
         Public Shared ReadOnly SetStringToRegedit As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
     End Class
-    Partial Public NotInheritable Class gen_Module
-        Public Shared ReadOnly getProperty As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
-    End Class
     Partial Public NotInheritable Class modGeneralFunctions
         Public Shared ReadOnly SetDialogsToInvisible As Func(Of Object, Object, Boolean) = Function(text, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, "", stamp)
     End Class

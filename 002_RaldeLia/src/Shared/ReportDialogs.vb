@@ -265,7 +265,6 @@ Partial Public NotInheritable Class Wizard20100Forms
 End Class
 Namespace RaldeLia
     Public Class FSummary : Inherits Global.RaldeLia.WizardReport
-        Public ReadOnly Property GDE As TextBox = Box
     End Class
     Public Class GPinfo : Inherits Global.RaldeLia.WizardReport
         Public ReadOnly Property txtInfo As TextBox = Box

@@ -1,7 +1,6 @@
 ' The names under which the files fetch their hidden strings, each a delegate to the one lookup
 ' (RaldeLia.ResourceText.GetText): a text by number or key, "" when the project ships none.
 Partial Public Module StringLookups
-    Public ReadOnly AddSpaces As Func(Of Object, String) = AddressOf Global.RaldeLia.ResourceText.GetText
     Public ReadOnly Property appPath As String = Global.RaldeLia.ResourceText.GetText("appPath")
     Public ReadOnly Property ASK_CLOSE_FORM As String = Global.RaldeLia.ResourceText.GetText("ASK_CLOSE_FORM")
     Public ReadOnly Property basedeletPriv As String = Global.RaldeLia.ResourceText.GetText("basedeletPriv")
