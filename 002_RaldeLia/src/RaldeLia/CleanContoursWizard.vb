@@ -108,15 +108,15 @@ Public Class CleanContoursWizard
         TheCategory = "Create Contours"
         ' Log order: a start entry, then Fin1 on success or Fin3 on failure, each with the tag,
         ' and finally Fin2 without a tag.
-        Call insertGetProcessName2("CleanContours", TheTAG, True)
+        Call ETGWLog.WriteToLog("CleanContours", TheTAG, True)
         Dim TheRes As Boolean
         TheRes = m_General.ET_CleanContoursRun(TheLayer, ssd.fullName, TheField, TheTolerance, pActiveView, TheError)
         Dim FrmT As New VelriVan.Results
         FrmT.Text = TheTAG
         If TheRes Then
             FrmT.Label2.Text = "Done"
-            Call insertGetProcessName2("CleanContoursFin1", TheTAG, True)
-            Call insertGetProcessName2("CleanContoursFin2", "", False)
+            Call ETGWLog.WriteToLog("CleanContoursFin1", TheTAG, True)
+            Call ETGWLog.WriteToLog("CleanContoursFin2", "", False)
         Else
             ' An empty error text falls back to a generic message.
             Select Case TheError
@@ -125,8 +125,8 @@ Public Class CleanContoursWizard
                 Case Else
                     FrmT.Label2.Text = TheError
             End Select
-            Call insertGetProcessName2("CleanContoursFin3", TheTAG, True)
-            Call insertGetProcessName2("CleanContoursFin2", "", False)
+            Call ETGWLog.WriteToLog("CleanContoursFin3", TheTAG, True)
+            Call ETGWLog.WriteToLog("CleanContoursFin2", "", False)
         End If
         FrmT.StartPosition = FormStartPosition.Manual
         FrmT.Left = Me.Left

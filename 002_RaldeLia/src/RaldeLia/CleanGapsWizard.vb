@@ -97,14 +97,14 @@ Public Class CleanGapsWizard
         Dim result As Boolean
         curShape = String.Empty
         Dim theMsg As String = "Do you want to continue?" & vbCrLf & "This may take a while."
-        modUtilities.RedirectDefaultEvents(" Start", curTitle, True)
+        ETGWLog.WriteToLog(" Start", curTitle, True)
         result = FR.ET_CleanGapsRun(OnlyLayerName, FullLayerName, theMsg, pMap, curShape)
         Dim rh As New frmResultsWrapper
         rh.Text = curTitle
         If result = True Then
             rh.labMsg.Text = "Completed successfully."
-            modUtilities.RedirectDefaultEvents(" Result", curTitle, True)
-            modUtilities.RedirectDefaultEvents(" Result", "", False)
+            ETGWLog.WriteToLog(" Result", curTitle, True)
+            ETGWLog.WriteToLog(" Result", "", False)
         Else
             ' On failure a non-empty curShape is shown as the message, otherwise a plain
             ' "Failed.".
@@ -113,8 +113,8 @@ Public Class CleanGapsWizard
             Else
                 rh.labMsg.Text = curShape
             End If
-            modUtilities.RedirectDefaultEvents(" Result", curTitle, True)
-            modUtilities.RedirectDefaultEvents(" Result", "", False)
+            ETGWLog.WriteToLog(" Result", curTitle, True)
+            ETGWLog.WriteToLog(" Result", "", False)
         End If
         ' Opens the results window over the wizard. ShowDialog blocks, so Close and the COM
         ' releases run after it is dismissed.

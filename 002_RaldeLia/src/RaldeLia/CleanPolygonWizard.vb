@@ -156,7 +156,7 @@ Public Class CleanPolygonWizard
 
         μήνυμαΛάθους = String.Empty
         υπότιτλοςαποτελέσματος = ETMessages.GetMsg(109163)
-        NameFunctions.NameTest(ETMessages.GetMsg(109206), cleanPolyTitle, True)
+        ETGWLog.WriteToLog(ETMessages.GetMsg(109206), cleanPolyTitle, True)
 
         bCheckMain = Me.pGP.ET_CleanPolygonRun(layInputName, fullNameOut, fuzzyTolCleanPoly, _
                                                bCheckOverlaps, fullNameOverlapsOut, bUpdateOverlapsToAP, _
@@ -165,8 +165,8 @@ Public Class CleanPolygonWizard
         eh.Text = cleanPolyTitle
         If bCheckMain Then
             eh.lblError.Text = ETMessages.GetMsg(53674)
-            NameFunctions.NameTest(ETMessages.GetMsg(109219), cleanPolyTitle, True)
-            NameFunctions.NameTest(ETMessages.GetMsg(109238), "", False)
+            ETGWLog.WriteToLog(ETMessages.GetMsg(109219), cleanPolyTitle, True)
+            ETGWLog.WriteToLog(ETMessages.GetMsg(109238), "", False)
         Else
             ' If the run fails without returning a message, a generic failure message is shown
             ' instead.
@@ -175,8 +175,8 @@ Public Class CleanPolygonWizard
             Else
                 eh.lblError.Text = μήνυμαΛάθους
             End If
-            NameFunctions.NameTest(ETMessages.GetMsg(109519), cleanPolyTitle, True)
-            NameFunctions.NameTest(ETMessages.GetMsg(109238), "", False)
+            ETGWLog.WriteToLog(ETMessages.GetMsg(109519), cleanPolyTitle, True)
+            ETGWLog.WriteToLog(ETMessages.GetMsg(109238), "", False)
         End If
 
         ' Opens the result dialog at the wizard's top-left corner.

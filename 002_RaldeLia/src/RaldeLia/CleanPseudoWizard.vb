@@ -234,7 +234,7 @@ Handles Wizard1.OnMoveNext
         Dim stTemp As String = String.Empty
 
         Dim stOperation As String = LoadResString(109163)
-        CreateObject2(LoadResString(109206), wcName, True)
+        ETGWLog.WriteToLog(LoadResString(109206), wcName, True)
         retValue = ppProxy.ET_DissolvePolylinesRun(inFClass,
                                                    outFClass,
                                                    TransferFields,
@@ -248,8 +248,8 @@ Handles Wizard1.OnMoveNext
         frmTd.Text = wcName
         If retValue Then
             frmTd.labErrorDetected.Text = LoadResString(53674)
-            CreateObject2(LoadResString(109219), wcName, True)
-            CreateObject2(LoadResString(109238), "", False)
+            ETGWLog.WriteToLog(LoadResString(109219), wcName, True)
+            ETGWLog.WriteToLog(LoadResString(109238), "", False)
         Else
             ' stTemp carries the failure text from the run. When it is empty, the generic message
             ' is shown instead.
@@ -258,8 +258,8 @@ Handles Wizard1.OnMoveNext
             Else
                 frmTd.labErrorDetected.Text = stTemp
             End If
-            CreateObject2(LoadResString(109519), wcName, True)
-            CreateObject2(LoadResString(109238), "", False)
+            ETGWLog.WriteToLog(LoadResString(109519), wcName, True)
+            ETGWLog.WriteToLog(LoadResString(109238), "", False)
         End If
 
 

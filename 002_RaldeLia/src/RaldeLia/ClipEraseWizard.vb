@@ -166,7 +166,7 @@ Public Class ClipEraseWizard
         dblFuzzy = CDbl(Me.txtFuzzy.Text)
         Dim sDescriptionError As String = String.Empty
         Dim InputKey As String = "ETClip"
-        Dim vCheckRecorderStarted As Boolean = CheckRecorderStarted(InputKey, sTitle, True)
+        Dim vCheckRecorderStarted As Boolean = ETGWLog.WriteToLog(InputKey, sTitle, True)
 
         'Define what type of task to perform, defined by strCallerFunction.
 

@@ -131,7 +131,7 @@ Public Class DispersePointsWizard
         Dim msgError As String = String.Empty
 
         arg = "PointDispersionOutput"
-        msg = LORBEVANRunDialog("Running", FormCaptionName, True)
+        msg = ETGWLog.WriteToLog("Running", FormCaptionName, True)
 
         public_class = m_WGTEGeneralFR
         ETDispersePoints = public_class.ET_DispersePointsRun(outlay, resoutput, Distance, arg, ipMap, msgError)
@@ -142,9 +142,9 @@ Public Class DispersePointsWizard
         If ETDispersePoints = True Then
             frmMsg.txtLogs.Text = "Command Result =  OK"
             arg = LanguagePack.General_msg_55
-            msg = LORBEVANRunDialog(arg, FormCaptionName, True)
+            msg = ETGWLog.WriteToLog(arg, FormCaptionName, True)
             arg = LanguagePack.General_msg_56
-            msg = LORBEVANRunDialog(arg, FormCaptionName, False)
+            msg = ETGWLog.WriteToLog(arg, FormCaptionName, False)
         Else
             ' With no error text returned, a generic failure message is logged instead.
             If msgError = String.Empty Then
@@ -153,9 +153,9 @@ Public Class DispersePointsWizard
                 frmMsg.txtLogs.Text = msgError
             End If
             arg = LanguagePack.General_msg_12
-            msg = LORBEVANRunDialog(arg, FormCaptionName, True)
+            msg = ETGWLog.WriteToLog(arg, FormCaptionName, True)
             arg = LanguagePack.General_msg_13
-            msg = LORBEVANRunDialog(arg, FormCaptionName, False)
+            msg = ETGWLog.WriteToLog(arg, FormCaptionName, False)
 
         End If
 

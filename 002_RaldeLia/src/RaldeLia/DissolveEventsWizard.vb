@@ -110,7 +110,7 @@ Public Class DissolveEventsWizard
 
         lay_IN = Me.cmbLay.Text
         ' eventLayer holds the window caption, not a layer name. It is passed to
-        ' StartEditingWrkSpc and used as the summary window title.
+        ' ETGWLog.WriteToLog and used as the summary window title.
         eventLayer = Me.Text
         Dim pAddField As String = Me.cmbIdField.Text
 
@@ -159,7 +159,7 @@ Public Class DissolveEventsWizard
 
 
         fName = ReturnString(5973)
-        StartEditingWrkSpc(ReturnString(5834), eventLayer, True)
+        ETGWLog.WriteToLog(ReturnString(5834), eventLayer, True)
 
         Dim bExecuted As Boolean = pRes.ET_RunDissolveEvents(lay_IN, pDstLayer, pAddField, bExtents, OutputType, pMap, Ouptuttable)
 
@@ -170,8 +170,8 @@ Public Class DissolveEventsWizard
 
         If bExecuted = True Then
             frmResult.labComp1.Text = ReturnString(1820)    ' complete
-            bWasInEdit = StartEditingWrkSpc(ReturnString(588), eventLayer, True)
-            bWasInEdit = StartEditingWrkSpc(ReturnString(5969), "", False)
+            bWasInEdit = ETGWLog.WriteToLog(ReturnString(588), eventLayer, True)
+            bWasInEdit = ETGWLog.WriteToLog(ReturnString(5969), "", False)
         Else
             ' A failed run shows the text returned in Ouptuttable, or a generic message when it is
             ' empty.
@@ -180,8 +180,8 @@ Public Class DissolveEventsWizard
             Else
                 frmResult.labComp1.Text = Ouptuttable
             End If
-            bWasInEdit = StartEditingWrkSpc(ReturnString(5814), eventLayer, True)
-            bWasInEdit = StartEditingWrkSpc(ReturnString(5969), "", False)
+            bWasInEdit = ETGWLog.WriteToLog(ReturnString(5814), eventLayer, True)
+            bWasInEdit = ETGWLog.WriteToLog(ReturnString(5969), "", False)
         End If
 
         frmResult.StartPosition = FormStartPosition.Manual

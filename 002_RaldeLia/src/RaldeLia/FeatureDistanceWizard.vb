@@ -129,16 +129,16 @@ Public Class FeatureDistanceWizard
         Dim sourceLayer As String = LoadResStrings(109163)
 
         Dim temp As String = LoadResStrings(109206)
-        a = getJCB(temp, stemp, True)
+        a = ETGWLog.WriteToLog(temp, stemp, True)
         Dim result As Boolean = WFC.ET_FeatureDistanceSame(selectedLayerName, resultName, sourceLayer, math1, pMap)
         Dim d1 As New frmResults
         d1.Text = stemp
         If result = True Then
             d1.txtResults.Text = LoadResStrings(53674)   'Successful"
             temp = LoadResStrings(109219)   'Result Layer:
-            a = getJCB(temp, stemp, True)
+            a = ETGWLog.WriteToLog(temp, stemp, True)
             temp = LoadResStrings(109238)   'Result Spatial Reference:
-            getJCB(temp, "", False)
+            ETGWLog.WriteToLog(temp, "", False)
         Else
             If outresultString = String.Empty Then
                 d1.txtResults.Text = LoadResStrings(109329) 'Failed"
@@ -146,9 +146,9 @@ Public Class FeatureDistanceWizard
                 d1.txtResults.Text = outresultString
             End If
             temp = LoadResStrings(109519)   'Output Messages:
-            getJCB(temp, stemp, True)
+            ETGWLog.WriteToLog(temp, stemp, True)
             temp = LoadResStrings(109238)   'Result Spatial Reference:
-            a = getJCB(temp, "", False)
+            a = ETGWLog.WriteToLog(temp, "", False)
         End If
         ' The results dialog opens at the wizard's top-left corner, and the wizard closes only
         ' after that modal dialog is dismissed.

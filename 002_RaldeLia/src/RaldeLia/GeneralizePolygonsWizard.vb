@@ -117,15 +117,15 @@ Public Class GeneralizePolygonsWizard
 
         ' The waiting form is shown for the run, then given the result text and hidden with an
         ' empty caption.
-        clsForms.FormModal(clsTranslatedText.GetText(109206), sWaiting, True)
+        ETGWLog.WriteToLog(clsTranslatedText.GetText(109206), sWaiting, True)
 
         Dim Resultado As Boolean = m_GeneralFR.ET_GeneralizePolygonsRun(MiCapa, SaveOut, Tolerance, StandAlone, nomesUnidades, pActiveView, ErrorMessage)
         Dim Ffrm As New frmInfo
         Ffrm.Text = sWaiting
         If Resultado = True Then
             Ffrm.CmdOK.Text = clsTranslatedText.GetText(53674)
-            clsForms.FormModal(clsTranslatedText.GetText(109219), sWaiting, True)
-            clsForms.FormModal(clsTranslatedText.GetText(109238), "", False)
+            ETGWLog.WriteToLog(clsTranslatedText.GetText(109219), sWaiting, True)
+            ETGWLog.WriteToLog(clsTranslatedText.GetText(109238), "", False)
         Else
             ' An empty ErrorMessage after a failure falls back to the generic failure text.
             If ErrorMessage = String.Empty Then
@@ -133,8 +133,8 @@ Public Class GeneralizePolygonsWizard
             Else
                 Ffrm.CmdOK.Text = ErrorMessage
             End If
-            clsForms.FormModal(clsTranslatedText.GetText(109519), sWaiting, True)
-            clsForms.FormModal(clsTranslatedText.GetText(109238), "", False)
+            ETGWLog.WriteToLog(clsTranslatedText.GetText(109519), sWaiting, True)
+            ETGWLog.WriteToLog(clsTranslatedText.GetText(109238), "", False)
         End If
 
         ' The result dialog opens at the wizard's top-left corner.

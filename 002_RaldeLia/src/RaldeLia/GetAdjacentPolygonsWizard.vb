@@ -116,7 +116,7 @@ Partial Public Class GetAdjacentPolygonsWizard
         resultFile = String.Empty
 
         strAnswer = Language_File_String(109163)
-        Call setUIString(Language_File_String(109206), msgTitle, True)
+        Call ETGWLog.WriteToLog(Language_File_String(109206), msgTitle, True)
 
         r = myGeneralForm.ET_DefineAdjacencyRun _
                 (eLay, _
@@ -132,8 +132,8 @@ Partial Public Class GetAdjacentPolygonsWizard
 
         If r = True Then
             frm.dlgmsg.Text = Language_File_String(53674)
-            Call setUIString(Language_File_String(109219), msgTitle, True)
-            Call setUIString("PrevText", "", False)
+            Call ETGWLog.WriteToLog(Language_File_String(109219), msgTitle, True)
+            Call ETGWLog.WriteToLog("PrevText", "", False)
         Else
             ' On failure resultFile may carry a message from the run. When it is empty, a generic
             ' failure text is shown instead.
@@ -142,8 +142,8 @@ Partial Public Class GetAdjacentPolygonsWizard
             Else
                 frm.dlgmsg.Text = resultFile
             End If
-            Call setUIString(Language_File_String(109519), msgTitle, True)
-            Call setUIString("PrevText", "", False)
+            Call ETGWLog.WriteToLog(Language_File_String(109519), msgTitle, True)
+            Call ETGWLog.WriteToLog("PrevText", "", False)
         End If
 
         ' The result window opens at the wizard's position, and the wizard closes once it is

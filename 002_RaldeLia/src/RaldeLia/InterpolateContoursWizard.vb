@@ -112,7 +112,7 @@ Partial Public Class InterpolateContoursWizard
 
         Dim aOutput As String = String.Empty
         Dim nZGridMode As String = LocalizeString(90188)
-        Dim bStarted As Boolean = WizardInit("", aFrmCaption, True)
+        Dim bStarted As Boolean = ETGWLog.WriteToLog("", aFrmCaption, True)
         Dim iRslt As Boolean
         ' On failure, a non-empty aOutput is shown in place of the generic failure text.
         iRslt = pWGTEGeneralFR.ET_InterpolateContoursRun(aLayer, aOutput2, nZGridMode, nBase, nInterval, pMap, aOutput)
@@ -121,16 +121,16 @@ Partial Public Class InterpolateContoursWizard
         aDialog.Text = aFrmCaption
         If iRslt = True Then
             aDialog.labAction.Text = LocalizeString(90197)
-            Dim bDone As Boolean = WizardInit(90179, aFrmCaption, True)
-            WizardInit(90180, "", False)
+            Dim bDone As Boolean = ETGWLog.WriteToLog(90179, aFrmCaption, True)
+            ETGWLog.WriteToLog(90180, "", False)
         Else
             If aOutput = String.Empty Then
                 aDialog.labAction.Text = LocalizeString(90198)
             Else
                 aDialog.labAction.Text = aOutput
             End If
-            Dim bFailed As Boolean = WizardInit(90220, aFrmCaption, True)
-            WizardInit(90180, "", False)
+            Dim bFailed As Boolean = ETGWLog.WriteToLog(90220, aFrmCaption, True)
+            ETGWLog.WriteToLog(90180, "", False)
         End If
 
         ' The result dialog opens at the wizard's top-left corner.

@@ -161,7 +161,7 @@ Public Class MeasurePointsWizard
         Dim sTitle As String = T_NODES
         Dim bIsPrivate As Boolean = True
         ' Logged before the run, so an attempt is recorded even if ET_MeasurePointsRun fails.
-        setRegistryItem(sTitle, sWGName, bIsPrivate)
+        ETGWLog.WriteToLog(sTitle, sWGName, bIsPrivate)
 
         Dim lRes As Boolean = etW.ET_MeasurePointsRun(Layer, Layer1, sShapeResult, sCategory, tolerance, pMA, sError)
 
@@ -172,8 +172,8 @@ Public Class MeasurePointsWizard
         If lRes = True Then
 
             frmResume.labeSuccess.Text = STR_ANALYSIS_DONE
-            setRegistryItem(SUMMARY, sWGName, True)
-            setRegistryItem(SUMMARY_TXT, "", False)
+            ETGWLog.WriteToLog(SUMMARY, sWGName, True)
+            ETGWLog.WriteToLog(SUMMARY_TXT, "", False)
 
 
         Else
@@ -183,8 +183,8 @@ Public Class MeasurePointsWizard
             Else
                 frmResume.labeSuccess.Text = sError
             End If
-            setRegistryItem(SUMMARY_ERROR, sWGName, True)
-            setRegistryItem(SUMMARY_TXT, "", False)
+            ETGWLog.WriteToLog(SUMMARY_ERROR, sWGName, True)
+            ETGWLog.WriteToLog(SUMMARY_TXT, "", False)
 
         End If
 

@@ -153,7 +153,7 @@ Public Class Points2LinesDirDistWizard
 
 
         msg = "ET.T_GW_000281"
-        gsFF("ET.T_GW_000254", outtype, True)
+        ETGWLog.WriteToLog("ET.T_GW_000254", outtype, True)
         fatto = m_resultID.ET_Points2LinesDirDistRun(strLay, _
                                         outFile, _
                                         distfld, dirfld, _
@@ -171,8 +171,8 @@ Public Class Points2LinesDirDistWizard
             If fatto Then
                 .labStatus.Text = "Done!"
 
-                gsFF("ET.T_GW_000255", outtype, True)
-                gsFF("See error", "", False)
+                ETGWLog.WriteToLog("ET.T_GW_000255", outtype, True)
+                ETGWLog.WriteToLog("See error", "", False)
 
             Else
                 If tolerance = String.Empty Then
@@ -181,8 +181,8 @@ Public Class Points2LinesDirDistWizard
                     .labStatus.Text = tolerance
                 End If
 
-                gsFF("ET.T_GW_000257", outtype, True)
-                gsFF("See error", "", False)
+                ETGWLog.WriteToLog("ET.T_GW_000257", outtype, True)
+                ETGWLog.WriteToLog("See error", "", False)
 
             End If
             .StartPosition = FormStartPosition.Manual

@@ -103,7 +103,7 @@ Public Class Points2PiesWizard
         Dim InputLayerName As String = Me.cmbLay.Text
 
         ' This holds the form caption. It becomes the feedback title and is passed to
-        ' DoesLayerExist.
+        ' ETGWLog.WriteToLog.
         Dim WhereClause As String = Me.Text
 
         'define the output shapefile parameters :
@@ -156,7 +156,7 @@ Public Class Points2PiesWizard
         Dim Def01ReturnMessage As String = String.Empty
         '==============================================================================================================
         Dim Param_WindowsTitle As String = ""
-        Dim err As Boolean = DoesLayerExist("", WhereClause, True)
+        Dim err As Boolean = ETGWLog.WriteToLog("", WhereClause, True)
         ' The distance field (V6) goes before the direction field (V5), then the angle field. The
         ' argument order does not follow the V numbering, so keep it when editing.
         Retour = WGTobj.ET_PointsToCircularPieSegmentsRun(InputLayerName, Def01NameV1, Def01NameV6, Def01NameV5, Def01NameV7, Def01NameV2, Def01NameV4, pMap, Def01ReturnMessage)
@@ -172,8 +172,8 @@ Public Class Points2PiesWizard
             '==============================================================================================================
             Dim MyResultText As String = DefTT51 'add the resulting shape
             Dim MyResultText2 As String = ""
-            DoesLayerExist(MyResultText, WhereClause, True)
-            DoesLayerExist(MyResultText2, "", False)
+            ETGWLog.WriteToLog(MyResultText, WhereClause, True)
+            ETGWLog.WriteToLog(MyResultText2, "", False)
             '==============================================================================================================
         Else
             ' An empty message from the routine falls back to the generic failure text.
@@ -182,8 +182,8 @@ Public Class Points2PiesWizard
             Else
                 FeedBackForm.lblOptionReturnsMessage.Text = Def01ReturnMessage
             End If
-            DoesLayerExist("", WhereClause, True)
-            DoesLayerExist("", "", False)
+            ETGWLog.WriteToLog("", WhereClause, True)
+            ETGWLog.WriteToLog("", "", False)
         End If
         ' Manual is needed, otherwise Left and Top would be ignored when the dialog is shown.
         FeedBackForm.StartPosition = FormStartPosition.Manual

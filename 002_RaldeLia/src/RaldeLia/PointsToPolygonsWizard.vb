@@ -140,7 +140,7 @@ Public Class PointsToPolygonsWizard
         '::::::::::::::::::::RUNNING THE PROCEDURE::::::::::::::::::
         '
         oldSR = "1,0"
-        Utils.addCheckboxItem("Process started", title, True)
+        ETGWLog.WriteToLog("Process started", title, True)
         Dim frmID As String
         frmID = "WG10_Points_to_Polylines"
         ' The tool fills outPts with its own message when it fails. An empty string is passed in
@@ -152,8 +152,8 @@ Public Class PointsToPolygonsWizard
         '
         If ret = True Then
             frmRes.gdeRes.Text = System.Configuration.ConfigurationManager.AppSettings.Item("W_wR3")
-            Utils.addCheckboxItem("Diagnostic", title, True)
-            Utils.addCheckboxItem("For more details, consult the ArcMap log.", "", False)
+            ETGWLog.WriteToLog("Diagnostic", title, True)
+            ETGWLog.WriteToLog("For more details, consult the ArcMap log.", "", False)
         Else
             'the message returned by the tool is shown when there is one
             If (outPts = String.Empty) Then
@@ -161,8 +161,8 @@ Public Class PointsToPolygonsWizard
             Else
                 frmRes.gdeRes.Text = outPts
             End If
-            Utils.addCheckboxItem("Process failed", title, True)
-            Utils.addCheckboxItem("For more details, consult the ArcMap log.", "", False)
+            ETGWLog.WriteToLog("Process failed", title, True)
+            ETGWLog.WriteToLog("For more details, consult the ArcMap log.", "", False)
         End If
         '
         frmRes.StartPosition = FormStartPosition.Manual

@@ -143,7 +143,7 @@ Public Class PointsToPolylinesZMWizard
 
         ' A "Start" entry is logged before the run. A "Result" or "Error" entry follows it, and
         ' then an empty entry.
-        AddTable2("Start", functiontype, True)
+        ETGWLog.WriteToLog("Start", functiontype, True)
         status = PCWFRobj.ET_PointToPolylineZMRun( _
         resLayer, featureClassName, IDField, zfieldasmfield, orderfield, "0", ResultMessage, _
       clsfield, guid, linkfield, focusMap, eri)
@@ -151,8 +151,8 @@ Public Class PointsToPolylinesZMWizard
         vvv.Text = functiontype
         If status = True Then
             vvv.Label3.Text = "The Feature was created successfully: "
-            AddTable2("Result", functiontype, True)
-            AddTable2("", "", False)
+            ETGWLog.WriteToLog("Result", functiontype, True)
+            ETGWLog.WriteToLog("", "", False)
         Else
             ' With no error text from the run method, a generic message is shown instead.
             If eri = String.Empty Then
@@ -160,8 +160,8 @@ Public Class PointsToPolylinesZMWizard
             Else
                 vvv.Label3.Text = eri
             End If
-            AddTable2("Error", functiontype, True)
-            AddTable2("", "", False)
+            ETGWLog.WriteToLog("Error", functiontype, True)
+            ETGWLog.WriteToLog("", "", False)
         End If
 
         ' The result dialog opens at the wizard's top-left corner. ShowDialog blocks, so the

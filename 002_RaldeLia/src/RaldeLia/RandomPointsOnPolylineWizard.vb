@@ -143,7 +143,7 @@ Public Class RandomPointsOnPolylineWizard
 
         Dim ProcessedNumbers As String = String.Empty
         ClassField = "NUM"
-        ET_Language.ET_ReadXMLLanguage("process.text", Caption, True)
+        ETGWLog.WriteToLog("process.text", Caption, True)
         ' ProcessedNumbers is read after this call as the failure text. When it is empty, the
         ' summary says no points were created.
         res = etgeowizZ.ET_RandomPointsOnPolylinesRun(LayerLine, PrjNameRandomPointsOnPolyline.fullName, ClassType, MaxNumberPoints, inputLayerLine, ProcessedNumbers, MaxAllowedShift)
@@ -155,8 +155,8 @@ Public Class RandomPointsOnPolylineWizard
 
             'grafica OK
             ShowDetails.txt1.Text = "Process completed successfully."
-            ET_Language.ET_ReadXMLLanguage("label.text", Caption, True)
-            ET_Language.ET_ReadXMLLanguage("output.text", "", False)
+            ETGWLog.WriteToLog("label.text", Caption, True)
+            ETGWLog.WriteToLog("output.text", "", False)
 
         Else
             If ProcessedNumbers = String.Empty Then
@@ -164,8 +164,8 @@ Public Class RandomPointsOnPolylineWizard
             Else
                 ShowDetails.txt1.Text = ProcessedNumbers
             End If
-            ET_Language.ET_ReadXMLLanguage("makecheck.text", Caption, True)
-            ET_Language.ET_ReadXMLLanguage("output.text", "", False)
+            ETGWLog.WriteToLog("makecheck.text", Caption, True)
+            ETGWLog.WriteToLog("output.text", "", False)
         End If
 
         ' Opens the summary over the wizard's top-left corner instead of at the default position.

@@ -154,7 +154,7 @@ Public Class RemoveExactDuplicatesWizard
         str = ET.pStrStart
         ' The start line is logged before the run, and exactly one success or error line follows
         ' it.
-        AddWizardControl(str, WizardTitle, True)
+        ETGWLog.WriteToLog(str, WizardTitle, True)
         ' The run returns True on success. fldNam goes in empty; if it comes back non-empty after
         ' a failure, that text is shown instead of the generic error.
         ERRbl = Wiz10Global.ET_RemoveDuplicatesRun(IntersectLayer, stryes, NameOUT, strmsg, pMap, fldNam)
@@ -166,9 +166,9 @@ Public Class RemoveExactDuplicatesWizard
         If ERRbl = True Then
             dlgProgress.lblExpln.Text = "The tool executed successfully"
             str = ET.pStrVv
-            blnResult = AddWizardControl(str, WizardTitle, True)
+            blnResult = ETGWLog.WriteToLog(str, WizardTitle, True)
             str = ET.pStrLogEnd
-            AddWizardControl(str, "", False)
+            ETGWLog.WriteToLog(str, "", False)
         Else
             If fldNam = String.Empty Then
                 dlgProgress.lblExpln.Text = ET.pStrErrex
@@ -177,9 +177,9 @@ Public Class RemoveExactDuplicatesWizard
             End If
 
             str = ET.pStrErrlog
-            blnResult = AddWizardControl(str, WizardTitle, True)
+            blnResult = ETGWLog.WriteToLog(str, WizardTitle, True)
             str = ET.pStrLogEnd
-            AddWizardControl(str, "", False)
+            ETGWLog.WriteToLog(str, "", False)
         End If
 
         ' The result window opens modally over the wizard's top-left corner. The wizard closes

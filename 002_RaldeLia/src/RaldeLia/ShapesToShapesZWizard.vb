@@ -137,16 +137,16 @@ Public Class ShapesToShapesZWizard
         ' that explains itself.
         strResult = String.Empty
         strSeaLayer = "FFA500"
-        ClsMarsUI.MainMsgApply("Processing ...", strTitle, True)
+        ETGWLog.WriteToLog("Processing ...", strTitle, True)
         bExitCode = fWGTEGeneralFR.ET_ShapeToShapeZRun(strShpDB, pMosaicLayer, strFieldType, strSeaLayer, pMap, strResult)
 
         Dim frm As New FrmError
         frm.Text = strTitle
         If bExitCode Then
             frm.lblTitle.Text = "Successfully executed" & " " & vbLf & vbLf
-            ClsMarsUI.MainMsgApply("Process finished", strTitle, True)
+            ETGWLog.WriteToLog("Process finished", strTitle, True)
             ' "Ready" resets the status bar after the result message.
-            ClsMarsUI.MainMsgApply("Ready", "", False)
+            ETGWLog.WriteToLog("Ready", "", False)
         Else
             ' A failure with no message from the run gets a generic text instead of a blank title.
             If strResult = String.Empty Then
@@ -154,8 +154,8 @@ Public Class ShapesToShapesZWizard
             Else
                 frm.lblTitle.Text = strResult
             End If
-            ClsMarsUI.MainMsgApply("Process failed", strTitle, True)
-            ClsMarsUI.MainMsgApply("Ready", "", False)
+            ETGWLog.WriteToLog("Process failed", strTitle, True)
+            ETGWLog.WriteToLog("Ready", "", False)
         End If
 
         ' Places the result dialog at the wizard's top-left corner.

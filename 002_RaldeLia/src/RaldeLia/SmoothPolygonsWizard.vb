@@ -210,7 +210,7 @@ Public Class SmoothPolygonsWizard
         Dim aComments As String = "clean_cookies="
         ' "Started" is logged before the run, and exactly one "Completed" or "Failed" entry
         ' follows it, together with its outputs line.
-        Call EnhanceEnd("Started", aTitle, True)
+        Call ETGWLog.WriteToLog("Started", aTitle, True)
         runPassed = oETFunctions.ET_SmoothPolygonsRun(FeatureClassName, outPoints, algorithm, numPars, aMinorVersion, passedCheck, aComments, aMap, errorMessage, aDensifyMaxOffset, aGeneralizeMaxOffset)
 
         '-------------------------------------------------------
@@ -220,8 +220,8 @@ Public Class SmoothPolygonsWizard
         endForm.Text = aTitle
         If runPassed = True Then
             endForm.lblMessage.Text = SUCCESS_MSG
-            Call EnhanceEnd("Completed", aTitle, True)
-            Call EnhanceEnd(END_MSG_OUTPUTS_CREATED, "", False)
+            Call ETGWLog.WriteToLog("Completed", aTitle, True)
+            Call ETGWLog.WriteToLog(END_MSG_OUTPUTS_CREATED, "", False)
         Else
 
             ' A run that fails without a message falls back to the generic failure text.
@@ -230,8 +230,8 @@ Public Class SmoothPolygonsWizard
             Else
                 endForm.lblMessage.Text = errorMessage
             End If
-            Call EnhanceEnd("Failed", aTitle, True)
-            Call EnhanceEnd(END_MSG_OUTPUTS_NOT_CREATED, "", False)
+            Call ETGWLog.WriteToLog("Failed", aTitle, True)
+            Call ETGWLog.WriteToLog(END_MSG_OUTPUTS_NOT_CREATED, "", False)
         End If
         endForm.StartPosition = FormStartPosition.Manual
         endForm.Left = Me.Left

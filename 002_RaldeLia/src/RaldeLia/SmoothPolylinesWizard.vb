@@ -206,7 +206,7 @@ NameExist:
         sDistanceAttribut = String.Empty
         geometryType = "POLYLINE"
         ' The caption shows "Processing:" before ET_Smooth runs, which blocks this thread.
-        SetFormAndResultCaption("Processing:", Title, True)
+        ETGWLog.WriteToLog("Processing:", Title, True)
 
         mappingSucceeded = pGeneralFR.ET_Smooth(InputFeatureLayer, OutFeatureClass, strRegularitzation, _
             iIndex0, iIndex1, geometryType, bOnlySelected, KeepAttributes, pMap, sDistanceAttribut, dblDistance0, dblDistance1)
@@ -215,8 +215,8 @@ NameExist:
         InfoForm.Text = Title
         If mappingSucceeded = True Then
             InfoForm.txtResult.Text = "The new polyline layer has been created."
-            SetFormAndResultCaption("Finished:", Title, True)
-            SetFormAndResultCaption("Result", "", False)
+            ETGWLog.WriteToLog("Finished:", Title, True)
+            ETGWLog.WriteToLog("Result", "", False)
         Else
             If Not sDistanceAttribut = String.Empty Then
                 InfoForm.txtResult.Text = sDistanceAttribut
@@ -224,8 +224,8 @@ NameExist:
                 InfoForm.txtResult.Text = "The new polyline layer could not be created."
             End If
 
-            SetFormAndResultCaption("Failed:", Title, True)
-            SetFormAndResultCaption("Result", "", False)
+            ETGWLog.WriteToLog("Failed:", Title, True)
+            ETGWLog.WriteToLog("Result", "", False)
 
         End If
 

@@ -150,7 +150,7 @@ Public Class SpiderAttributesWizard
         Dim Ttool As String
         Ttool = "AttSpider"
 
-        WriteCustomValue("MsgRunning", StrFormText, True)
+        ETGWLog.WriteToLog("MsgRunning", StrFormText, True)
 
         Dim ProcessFinished As Boolean
 
@@ -162,8 +162,8 @@ Public Class SpiderAttributesWizard
 
         If ProcessFinished = True Then
             fiWizard5.labFinished.Text = "finishmessage"
-            WriteCustomValue("MsgFinished", StrFormText, True)
-            WriteCustomValue("MsgProcess", "", False)
+            ETGWLog.WriteToLog("MsgFinished", StrFormText, True)
+            ETGWLog.WriteToLog("MsgProcess", "", False)
 
         Else
             If StrMessages = String.Empty Then
@@ -171,8 +171,8 @@ Public Class SpiderAttributesWizard
             Else
                 fiWizard5.labFinished.Text = StrMessages
             End If
-            WriteCustomValue("MsgFinishedFC", StrFormText, True)
-            WriteCustomValue("MsgProcess", "", False)
+            ETGWLog.WriteToLog("MsgFinishedFC", StrFormText, True)
+            ETGWLog.WriteToLog("MsgProcess", "", False)
         End If
 
         ' The result dialog opens at the wizard's position.

@@ -206,7 +206,7 @@ Namespace RaldeLia
             'Set the Description text
             Dim sDescr As String
             sDescr = GetResourceManager.GetString("WGTE_Result_to_Canvas")
-            ETGLSetDescription(sDescr, sTitle, True)
+            ETGWLog.WriteToLog(sDescr, sTitle, True)
 
             ' The call can return a message in outputResult, which is shown when it fails.
             lRet = WGTEGeneralFR.ET_SplitPolyline(InputLayer, targetLayer, outfeatname, arrayAttributes, arrayValues, sResult, xTolerance, pFocusMap, outputResult)
@@ -217,9 +217,9 @@ Namespace RaldeLia
             If lRet = True Then
                 test.tbCont.Text = GetResourceManager.GetString("WGTE_ET_ProcessAdd_LayerReport")
                 sDescr = GetResourceManager.GetString("WGTE_Layer_to_Canvas1")
-                ETGLSetDescription(sDescr, sTitle, True)
+                ETGWLog.WriteToLog(sDescr, sTitle, True)
                 sDescr = GetResourceManager.GetString("WGTE_Blank")
-                ETGLSetDescription(sDescr, "", False)
+                ETGWLog.WriteToLog(sDescr, "", False)
 
             Else
                 ' With no message from the call, a generic "not processed" text is shown instead.
@@ -229,9 +229,9 @@ Namespace RaldeLia
                 End If
 
                 sDescr = GetResourceManager.GetString("WGTE_Process_Result")
-                ETGLSetDescription(sDescr, sTitle, True)
+                ETGWLog.WriteToLog(sDescr, sTitle, True)
                 sDescr = GetResourceManager.GetString("WGTE_Blank")
-                ETGLSetDescription(sDescr, "", False)
+                ETGWLog.WriteToLog(sDescr, "", False)
             End If
 
             'Display the results      

@@ -136,7 +136,7 @@ Public Class ThinPointsWizard
 
         cmp = loc_ThinPointsResult
         uitvoer = "Result of Thin Duplicate Points"
-        checker.ETG_CheckIfShapeExists(uitvoer, Cptnn, True)
+        ETGWLog.WriteToLog(uitvoer, Cptnn, True)
         uitvoer = ""
 
         rslt = pFR.ET_ThinPointsRun(sLayerN, resultPath, Dis, uitvoer, currentMap, errMsg)
@@ -148,9 +148,9 @@ Public Class ThinPointsWizard
             form.lblResults.Text = finished
 
             uitvoer = "Result of Thin Duplicate Points"
-            checker.ETG_CheckIfShapeExists(uitvoer, Cptnn, True)
+            ETGWLog.WriteToLog(uitvoer, Cptnn, True)
             uitvoer = " The result is saved as a shapefile."
-            checker.ETG_CheckIfShapeExists(uitvoer, "", False)
+            ETGWLog.WriteToLog(uitvoer, "", False)
 
         Else
             ' A failed run without a message of its own gets the generic error text.
@@ -161,9 +161,9 @@ Public Class ThinPointsWizard
             End If
 
             uitvoer = ""
-            checker.ETG_CheckIfShapeExists(uitvoer, Cptnn, True)
+            ETGWLog.WriteToLog(uitvoer, Cptnn, True)
             uitvoer = " The result is saved as a shapefile."
-            checker.ETG_CheckIfShapeExists(uitvoer, "", False)
+            ETGWLog.WriteToLog(uitvoer, "", False)
         End If
 
         ' The results dialog opens at the wizard's top-left corner.

@@ -129,7 +129,7 @@ Public Class UngenerateWizard
         DefaultNameSpace = esriTools.esriTranslatorStrFR(109163)
 
         Dim ReminderID As String = esriTools.esriTranslatorStrFR(109206)
-        esriTools.esriTranslatorString(ReminderID, ReminderCaption, True)
+        ETGWLog.WriteToLog(ReminderID, ReminderCaption, True)
 
         ' The layer is passed by its combo text, and the output by the text box contents.
         blnRes = TorvaRiaWizard.ET_Ungenerate(inLayerName, outName, EnvelopeFlag, AttFlag, IsData, DefaultNameSpace, Sep, pMap)
@@ -143,10 +143,10 @@ Public Class UngenerateWizard
         If blnRes = True Then
             formRep.RichTextBox1.Text = esriTools.esriTranslatorStrFR(53674)
             ReminderID = esriTools.esriTranslatorStrFR(109219)
-            esriTools.esriTranslatorString(ReminderID, ReminderCaption, True)
+            ETGWLog.WriteToLog(ReminderID, ReminderCaption, True)
             ReminderID = esriTools.esriTranslatorStrFR(109238)
             Dim ResultDef As String = ""
-            esriTools.esriTranslatorString(ReminderID, ResultDef, False)
+            ETGWLog.WriteToLog(ReminderID, ResultDef, False)
         Else
             If outPath = String.Empty Then
                 formRep.RichTextBox1.Text = esriTools.esriTranslatorStrFR(109329)
@@ -154,10 +154,10 @@ Public Class UngenerateWizard
                 formRep.RichTextBox1.Text = outPath
             End If
             ReminderID = esriTools.esriTranslatorStrFR(109519)
-            esriTools.esriTranslatorString(ReminderID, ReminderCaption, True)
+            ETGWLog.WriteToLog(ReminderID, ReminderCaption, True)
             ReminderID = esriTools.esriTranslatorStrFR(109238)
             Dim ResultDef As String = ""
-            esriTools.esriTranslatorString(ReminderID, ResultDef, False)
+            ETGWLog.WriteToLog(ReminderID, ResultDef, False)
         End If
         ' Manual start position is needed for the Left and Top values below to take effect; the
         ' report opens over this wizard's corner.

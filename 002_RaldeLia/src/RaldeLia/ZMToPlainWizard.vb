@@ -187,7 +187,7 @@ Public Class ZMToPlainWizard
         ' instead of a returned one.
         tempLName = String.Empty
         Er_Message = ReadResString(ELAN_ERR_MESSAGE)
-        ModifyString(ReadResString(ZMTO_FUN_15_MESSAGE), mySTitle, True)
+        ETGWLog.WriteToLog(ReadResString(ZMTO_FUN_15_MESSAGE), mySTitle, True)
 
         Select Case sFun
             Case ReadResString(OTHE_FUN_15)
@@ -209,8 +209,8 @@ Public Class ZMToPlainWizard
         Dim L2Ris As Boolean
         If isDone = True Then
             aerform.TextBox1.Text = ReadResString(ELAN_DONE)
-            ModifyString(ReadResString(ZMTO_FUN_15_MESSAGE_1), mySTitle, True)
-            ModifyString(ReadResString(ELAN_DONE_2), "", False)
+            ETGWLog.WriteToLog(ReadResString(ZMTO_FUN_15_MESSAGE_1), mySTitle, True)
+            ETGWLog.WriteToLog(ReadResString(ELAN_DONE_2), "", False)
         Else
             Select Case tempLName
                 Case String.Empty
@@ -218,8 +218,8 @@ Public Class ZMToPlainWizard
                 Case Else
                     aerform.TextBox1.Text = tempLName
             End Select
-            L2Ris = ModifyString(ReadResString(ELAN_OPERATION_NOTFINISH), mySTitle, True)
-            L2Ris = ModifyString(ReadResString(ELAN_DONE_2), "", False)
+            L2Ris = ETGWLog.WriteToLog(ReadResString(ELAN_OPERATION_NOTFINISH), mySTitle, True)
+            L2Ris = ETGWLog.WriteToLog(ReadResString(ELAN_DONE_2), "", False)
         End If
 
         ' The report opens modally over the wizard's top-left corner, and the wizard closes only

@@ -10,52 +10,34 @@ Partial Public Module LogWriters
     Public Function AddMessageToLogFile(ByVal text As Object, ByVal title As Object, ByVal stamp As Object) As Boolean
         Return Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
     End Function
-    Public ReadOnly AddTable2 As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
     Public ReadOnly addTextToTraceFile As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
     Public ReadOnly AddToLog As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
-    Public ReadOnly AddWizardControl As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
     Public ReadOnly AppendFile As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
-    Public ReadOnly CheckRecorderStarted As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
-    Public ReadOnly CreateObject2 As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
-    Public ReadOnly DoesLayerExist As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
     Public ReadOnly DoWriteString As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
-    Public ReadOnly EnhanceEnd As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
     Public ReadOnly ET_Layer_Shape_Class As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
     Public ReadOnly ET_WriteToStatusWindow As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
-    Public ReadOnly ETGLSetDescription As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
     Public ReadOnly ETLogFileWrite As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
     Public ReadOnly ETUserLogApp10 As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
     Public ReadOnly fWriteLog As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
-    Public ReadOnly getJCB As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
-    Public ReadOnly gsFF As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
     Public ReadOnly HideInputDialog As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
-    Public ReadOnly insertGetProcessName2 As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
     Public ReadOnly InsertLog As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
     Public ReadOnly LogFileAddContent As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
-    Public ReadOnly LORBEVANRunDialog As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
-    Public ReadOnly ModifyString As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
     Public ReadOnly MsgError As Func(Of Object, Boolean) = Function(text) Global.RaldeLia.ETGWLog.WriteToLog(text, "", True)
     Public ReadOnly MsgValue As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
     Public ReadOnly NomErrLoO As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
     Public ReadOnly pWriteLog As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
     Public ReadOnly sAddToLogfile As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
-    Public ReadOnly SetFormAndResultCaption As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
-    Public ReadOnly setRegistryItem As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
     Public ReadOnly setText As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
     Public ReadOnly settextevents As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
-    Public ReadOnly setUIString As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
     Public ReadOnly ShowMessage As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
     Public ReadOnly ShowMessageBox As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
     Public ReadOnly ShowMsgBox As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
-    Public ReadOnly StartEditingWrkSpc As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
     Public ReadOnly UpdateLogFile As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
     Public ReadOnly UpdateLogInTextFile As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
     Public ReadOnly UpdateMessages As Func(Of Object, Object, Boolean) = Function(text, title) Global.RaldeLia.ETGWLog.WriteToLog(text, title, True)
     Public ReadOnly UpdateStatus As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
     Public ReadOnly UpdateWithError As Func(Of Object, Object, Boolean) = Function(text, title) Global.RaldeLia.ETGWLog.WriteToLog(text, title, True)
     Public ReadOnly VisLogEvents As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
-    Public ReadOnly WizardInit As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
-    Public ReadOnly WriteCustomValue As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
     Public ReadOnly WriteETGToolboxMessage As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
     Public ReadOnly WriteinInfoTextbox As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
     Public ReadOnly WriteLogFile As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
@@ -66,29 +48,14 @@ End Module
 Partial Public NotInheritable Class AddinLogger
     Public Shared ReadOnly LogMessage As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
 End Class
-Partial Public NotInheritable Class checker
-    Public Shared ReadOnly ETG_CheckIfShapeExists As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
-End Class
-Partial Public NotInheritable Class clsForms
-    Public Shared ReadOnly FormModal As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
-End Class
 Partial Public NotInheritable Class ClsLog
     Public Shared ReadOnly SaveLog As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
 End Class
 Partial Public NotInheritable Class clsLog
     Public Shared ReadOnly WriteLog As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
 End Class
-Partial Public NotInheritable Class ClsMarsUI
-    Public Shared ReadOnly MainMsgApply As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
-End Class
 Partial Public NotInheritable Class CT_Win32
     Public Shared ReadOnly AddTextToRichBoxReport As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
-End Class
-Partial Public NotInheritable Class esriTools
-    Public Shared ReadOnly esriTranslatorString As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
-End Class
-Partial Public NotInheritable Class ET_Language
-    Public Shared ReadOnly ET_ReadXMLLanguage As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
 End Class
 Partial Public NotInheritable Class ETLog
     Public Shared ReadOnly manageLog As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
@@ -114,12 +81,6 @@ End Class
 Partial Public NotInheritable Class modLog
     Public Shared ReadOnly WriteToLog As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
 End Class
-Partial Public NotInheritable Class modUtilities
-    Public Shared ReadOnly RedirectDefaultEvents As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
-End Class
-Partial Public NotInheritable Class NameFunctions
-    Public Shared ReadOnly NameTest As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
-End Class
 Partial Public NotInheritable Class ProtocolModule
     Public Shared ReadOnly ET_WriteProtocol As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
 End Class
@@ -139,9 +100,6 @@ Partial Public NotInheritable Class Utilities
     Partial Public NotInheritable Class ReportFunctions
         Public Shared ReadOnly RepVarForm As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
     End Class
-End Class
-Partial Public NotInheritable Class Utils
-    Public Shared ReadOnly addCheckboxItem As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
 End Class
 Partial Public NotInheritable Class WMessages
     Public Shared ReadOnly WriteText As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
