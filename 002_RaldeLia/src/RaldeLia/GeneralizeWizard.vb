@@ -47,7 +47,7 @@ Public Class GeneralizeWizard
 
 
         WizardPage1.HelpText = "Generalizes polygon and line features."
-        ' hnUseR copies the current page's help text into labDescription. Both pages share the
+        ' CheckFinish copies the current page's help text into labDescription. Both pages share the
         ' same text, so the message stays the same on either page.
         WizardPage2.HelpText = WizardPage1.HelpText
 
@@ -78,7 +78,7 @@ Public Class GeneralizeWizard
         If NewPage Is WizardPage2 Then
             ' FinishEnabled is set per page, so the tolerance is checked again once page 2 is
             ' current. Without this, Finish on page 2 would not follow text already typed.
-            hnUseR()
+            CheckFinish()
 
         End If
     End Sub
@@ -182,7 +182,7 @@ Public Class GeneralizeWizard
         txtResult.Visible = True
         cmdResultShape.Visible = True
 
-        hnChecK()
+        CheckNext()
     End Sub
     Private Sub cmdResultShape_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdResultShape.Click
 
@@ -195,21 +195,21 @@ Public Class GeneralizeWizard
 
         End If
         ' cGetSaveShape fills m_resultShape. A cancelled or failed save empties the output text,
-        ' and hnChecK then keeps Next off.
+        ' and CheckNext then keeps Next off.
         If cGetSaveShape("Save generalized shape as", m_resultShape, Me) Then
             txtResult.Text = m_resultShape.fullName
         Else
             txtResult.Text = String.Empty
         End If
 
-        hnChecK()
+        CheckNext()
 
     End Sub
 
     ''' <summary>
     ''' Next is enabled only when a layer is chosen and an output name is set.
     ''' </summary>
-    Private Sub hnChecK()
+    Private Sub CheckNext()
         'checks if there is input(layer or table) and output
 
         If cmbLay.SelectedIndex < 0 Then
@@ -235,10 +235,10 @@ Public Class GeneralizeWizard
 
     Private Sub txtTolerance_TextChanged(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles txtTolerance.TextChanged
 
-        hnUseR()
+        CheckFinish()
 
     End Sub
-    Private Sub hnUseR()
+    Private Sub CheckFinish()
 
         If txtTolerance.Text = String.Empty Then
             Wizard1.CurrentPage.FinishEnabled = False
