@@ -38,7 +38,7 @@ Public Class CalculateSurfaceAreaWizard
     ''' <summary>
     ''' The form sets KeyPreview, so F1 reaches here even when a child control has focus.
     ''' </summary>
-    Private Sub S0Form_KeyDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
+    Private Sub CalculateSurfaceAreaWizard_KeyDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         Dim KeyCode As System.Windows.Forms.Keys = eventArgs.KeyCode
         Select Case KeyCode
             Case System.Windows.Forms.Keys.F1

@@ -68,7 +68,7 @@ Public Class CreateRoutesWizard
     End Sub
 
 #Region "eventos Designer"
-    Private Sub tlsControl_KeyDown(ByVal eventSender As Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub CreateRoutesWizard_KeyDown(ByVal eventSender As Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         Select Case eventArgs.KeyCode
             Case System.Windows.Forms.Keys.F1
                 ' F1 reaches this handler because the form has KeyPreview set to True.

@@ -67,7 +67,7 @@ Public Class DissolvePolygonsWizard
     ''' <summary>
     ''' KeyPreview is set on the form, so F1 reaches this handler from any child control.
     ''' </summary>
-    Private Sub NScale_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub DissolvePolygonsWizard_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
 
         Select Case e.KeyCode
 
@@ -78,7 +78,7 @@ Public Class DissolvePolygonsWizard
 
     End Sub
 
-    Private Sub NScale_HelpClick() Handles Wizard1.HelpClick
+    Private Sub Wizard1_HelpClick() Handles Wizard1.HelpClick
         RaldeLia.modErrorHandler.ShowHTMLHelp(Me.Handle.ToInt32, LabelManager.getLanguageLable(189692))
     End Sub
 
