@@ -23,11 +23,11 @@ Partial Public Class FrmTransformation
 
     Private mLayer As LayerInfo
     Private mLayer1 As LayerInfo
-    Private mlREt As etgw_100_92.WGTEGeneralFR
+    Private m_GeneralFR As etgw_100_92.WGTEGeneralFR
 
     ''' <summary>
     ''' Fills cmbLay from the projections file. If the file yields nothing or an empty list, a
-    ''' message is shown and the form closes before mlREt is created.
+    ''' message is shown and the form closes before m_GeneralFR is created.
     ''' </summary>
     Public Sub New()
         Dim aColl As Collection
@@ -54,7 +54,7 @@ Partial Public Class FrmTransformation
             lIdx = Me.cmbLay.Items.Add(aColl(iDx))
         Next
 
-        mlREt = New etgw_100_92.WGTEGeneralFR
+        m_GeneralFR = New etgw_100_92.WGTEGeneralFR
         WizardPage1.HelpText = "Translating and scaling using two points (6 parameters)"
         WizardPage2.HelpText = WizardPage1.HelpText
 
@@ -114,10 +114,10 @@ Partial Public Class FrmTransformation
 
         ' The parameters are stored on aGeorefHandle first, because the transform call that
         ' follows reads them from the same handle.
-        Call mlREt.GWTInitHelmertparams(aGeorefHandle, params)
+        Call m_GeneralFR.GWTInitHelmertparams(aGeorefHandle, params)
 
         Try
-            Call mlREt.GWTTransformGRID(aGeorefHandle, prj1, prj2, 6)
+            Call m_GeneralFR.GWTTransformGRID(aGeorefHandle, prj1, prj2, 6)
         Catch e As System.Exception
             MsgBox(e.ToString)
             ' 16 + 1 + 256 is a critical icon, OK/Cancel buttons, and the second button as

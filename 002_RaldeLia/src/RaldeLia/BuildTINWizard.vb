@@ -205,9 +205,9 @@ End Sub
         End If
         Me.Wizard1.CurrentPage.FinishEnabled = True
     End Sub
-    Private Sub get_Fields(ByVal llaay As String)
-        Dim pFLayer1 As IFeatureLayer = GetLayer(llaay)
-        Dim pFIelq As ESRI.ArcGIS.Geodatabase.IField = Nothing
+    Private Sub get_Fields(ByVal layerName As String)
+        Dim pFLayer1 As IFeatureLayer = GetLayer(layerName)
+        Dim pField As ESRI.ArcGIS.Geodatabase.IField = Nothing
         Dim pFClass As IFeatureClass = pFLayer1.FeatureClass
         Dim pFields As IFields = pFClass.Fields
         ' Any error while reading fields is ignored, so the list keeps whatever fields were added
@@ -215,12 +215,12 @@ End Sub
         Try
             cmbZ.Items.Clear()
             For i As Integer = 0 To pFields.FieldCount - 1
-                pFIelq = pFields.Field(i)
+                pField = pFields.Field(i)
                 ' Only field types ordered before esriFieldTypeString in the enum are listed,
                 ' which are the numeric ones (small integer, integer, single, double), so text,
                 ' date and geometry fields never appear as heights.
-                If pFIelq.Type < ESRI.ArcGIS.Geodatabase.esriFieldType.esriFieldTypeString Then
-                    cmbZ.Items.Add(pFIelq.Name)
+                If pField.Type < ESRI.ArcGIS.Geodatabase.esriFieldType.esriFieldTypeString Then
+                    cmbZ.Items.Add(pField.Name)
                 End If
             Next
         Catch
@@ -228,7 +228,7 @@ End Sub
             Call ComReleaser(pFLayer1)
             Call ComReleaser(pFClass)
             Call ComReleaser(pFields)
-            Call ComReleaser(pFIelq)
+            Call ComReleaser(pField)
         End Try
     End Sub
 

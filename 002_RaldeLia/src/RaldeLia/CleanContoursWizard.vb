@@ -1,10 +1,10 @@
 Namespace RaldeLia
 Public Class CleanContoursWizard
     ''' <summary>
-    ''' ssd is filled only by getDataElement. Next needs txtResult to be non-empty, and txtResult is
-    ''' only set when getDataElement returned True, so ssd is filled by the time Finish runs.
+    ''' resultShape is filled only by getDataElement. Next needs txtResult to be non-empty, and txtResult is
+    ''' only set when getDataElement returned True, so resultShape is filled by the time Finish runs.
     ''' </summary>
-    Dim ssd As DataElementInfo
+    Dim resultShape As DataElementInfo
     Dim m_General As etgw_100_92.WGTEGeneralFR
 
     Public Sub New()
@@ -84,9 +84,9 @@ Public Class CleanContoursWizard
         TheTAG = Me.Text
         Dim TheLayer As String
         TheLayer = Me.cmbLay.Text
-        If ssd.classReplace Then
-            If Not isFCExist(ssd.locationPath, ssd.baseName, ssd.locationCategory) Then
-                Me.Wizard1.labDescription.Text = "Target feature class: " & ssd.fullName & " already exists. Please choose another name"
+        If resultShape.classReplace Then
+            If Not isFCExist(resultShape.locationPath, resultShape.baseName, resultShape.locationCategory) Then
+                Me.Wizard1.labDescription.Text = "Target feature class: " & resultShape.fullName & " already exists. Please choose another name"
                 Me.Wizard1.labDescription.ForeColor = Color.Red
                 ' Clearing txtResult means Next stays disabled until another target is picked
                 ' through cmdResultShape.
@@ -110,7 +110,7 @@ Public Class CleanContoursWizard
         ' and finally Fin2 without a tag.
         Call ETGWLog.WriteToLog("CleanContours", TheTAG, True)
         Dim TheRes As Boolean
-        TheRes = m_General.ET_CleanContoursRun(TheLayer, ssd.fullName, TheField, TheTolerance, pActiveView, TheError)
+        TheRes = m_General.ET_CleanContoursRun(TheLayer, resultShape.fullName, TheField, TheTolerance, pActiveView, TheError)
         Dim FrmT As New VelriVan.Results
         FrmT.Text = TheTAG
         If TheRes Then
@@ -169,9 +169,9 @@ Public Class CleanContoursWizard
             Exit Sub
         End If
         Dim TheReturn As Boolean
-        TheReturn = getDataElement("Clean contour line(s)", ssd, Me)
+        TheReturn = getDataElement("Clean contour line(s)", resultShape, Me)
         If TheReturn Then
-            txtResult.Text = ssd.fullName
+            txtResult.Text = resultShape.fullName
         Else
             txtResult.Text = String.Empty
         End If

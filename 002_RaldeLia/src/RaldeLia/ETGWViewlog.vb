@@ -66,7 +66,7 @@ Public NotInheritable Class ETGWViewlog
 #End Region
 
 #Region "Local Variables"
-    Private cmo As IApplication
+    Private m_pApp As IApplication
 #End Region
 
 #Region "COM Class Constructor"
@@ -89,7 +89,7 @@ Public NotInheritable Class ETGWViewlog
         If Not hook Is Nothing Then
 
             'get handle to ArcMap Application
-            cmo = CType(hook, IApplication)
+            m_pApp = CType(hook, IApplication)
             'get handle to MxApplication
             Dim pmxApp As IMxApplication = TryCast(hook, IMxApplication)
             ' Hosts whose hook is not an IMxApplication leave the command disabled, so it only

@@ -13,7 +13,7 @@ Public Class FillPolygonHolesWizard
 
     Private etFPHfr As WGTEGeneralFR
 
-    Dim uvttS1 As etShapefileStruct
+    Dim resultShape As etShapefileStruct
     Dim uvttS2 As etShapefileStruct
 
     Public Sub New()
@@ -101,18 +101,18 @@ Public Class FillPolygonHolesWizard
 
         Dim pApp As IApplication = CType(My.ArcMap.Application, IApplication)
         Dim pMxDoc As IMxDocument = CType(pApp.Document, IMxDocument)
-        Dim hkpMap As IMap = pMxDoc.FocusMap
+        Dim pMap As IMap = pMxDoc.FocusMap
         Dim wizCaption As String = Me.Text
         '''''''''''''''''''''''''''''''''''
         Dim dLayer1Name As String = cmbLay.Text
-        Dim dShapeName As String = uvttS1.fullName
+        Dim dShapeName As String = resultShape.fullName
         Dim retPath As String
 
         ' The user is asked before an existing output is replaced; declining stops here with a red
         ' message and nothing is run.
-        If uvttS1.classReplace Then
-            If Not etClassReplaceWarning(uvttS1.locationPath, uvttS1.baseName, uvttS1.locationCategory) Then
-                Me.Wizard1.labDescription.Text = My.Resources.EXCEPTION_File_or_directory & uvttS1.fullName & My.Resources.ET_ExceptionClassExist
+        If resultShape.classReplace Then
+            If Not etClassReplaceWarning(resultShape.locationPath, resultShape.baseName, resultShape.locationCategory) Then
+                Me.Wizard1.labDescription.Text = My.Resources.EXCEPTION_File_or_directory & resultShape.fullName & My.Resources.ET_ExceptionClassExist
                 Me.Wizard1.labDescription.ForeColor = Color.Red
                 Me.txtResult.Text = ""
                 Exit Sub
@@ -131,7 +131,7 @@ Public Class FillPolygonHolesWizard
         retPath = String.Empty
 
         retMsg = My.Resources.TooltipTool99
-        flag = etFPHfr.ET_FillHolesRun(dLayer1Name, dShapeName, rTol, retMsg, hkpMap, retPath)
+        flag = etFPHfr.ET_FillHolesRun(dLayer1Name, dShapeName, rTol, retMsg, pMap, retPath)
 
         etfrm = New frmEndResult
         etfrm.Text = wizCaption
@@ -162,7 +162,7 @@ Public Class FillPolygonHolesWizard
         ' released after that.
         Me.Close()
         releaseObject(pMxDoc)
-        releaseObject(hkpMap)
+        releaseObject(pMap)
     End Sub
 
     Private Sub cmbLay_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmbLay.SelectedIndexChanged
@@ -199,9 +199,9 @@ Public Class FillPolygonHolesWizard
             Exit Sub
         End If
 
-        ' uvttS1 is filled only here, and Finish reads its fullName and replace settings.
-        If etDataTypeWSelect(My.Resources.FillSingleHoleWizard_FileItem0, uvttS1, Me) Then
-            Me.txtResult.Text = uvttS1.fullName
+        ' resultShape is filled only here, and Finish reads its fullName and replace settings.
+        If etDataTypeWSelect(My.Resources.FillSingleHoleWizard_FileItem0, resultShape, Me) Then
+            Me.txtResult.Text = resultShape.fullName
         Else
             Me.txtResult.Text = String.Empty
         End If

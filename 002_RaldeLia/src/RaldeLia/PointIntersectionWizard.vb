@@ -33,10 +33,10 @@ Public Class PointIntersectionWizard
         InitializeComponent()
 
         Dim pPointLayerNames As Collection
-        Dim vPLombe As String
-        vPLombe = ListOfLayer_Point
+        Dim vLayerFilter As String
+        vLayerFilter = ListOfLayer_Point
 
-        pPointLayerNames = GetFeatureLayers(vPLombe)
+        pPointLayerNames = GetFeatureLayers(vLayerFilter)
 
         ' With no point layers, the constructor exits before wgteLib is created.
         If pPointLayerNames Is Nothing Then
@@ -199,7 +199,7 @@ Public Class PointIntersectionWizard
 
     Private Sub cmbLay_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbLay.SelectedIndexChanged
         Dim pLayerNames As Collection
-        Dim vPLombe As String
+        Dim vLayerFilter As String
         Dim vBaseLayer As String
         Dim pPtLayer As IFeatureLayer
         Dim pFeatCls As IFeatureClass
@@ -215,8 +215,8 @@ Public Class PointIntersectionWizard
         Me.cmbLay1.Items.Clear()
         Me.cmbLay1.Text = String.Empty
 
-        vPLombe = ListOfLayer_Point
-        pLayerNames = GetFeatureLayers(vPLombe)
+        vLayerFilter = ListOfLayer_Point
+        pLayerNames = GetFeatureLayers(vLayerFilter)
         If pLayerNames IsNot Nothing Then
             For i As Integer = 1 To pLayerNames.Count
                 ' Skips the base layer so it is not offered as its own intersect layer. The second

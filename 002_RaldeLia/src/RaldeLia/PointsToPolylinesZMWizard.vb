@@ -147,18 +147,18 @@ Public Class PointsToPolylinesZMWizard
         status = PCWFRobj.ET_PointToPolylineZMRun( _
         resLayer, featureClassName, IDField, zfieldasmfield, orderfield, "0", ResultMessage, _
       clsfield, guid, linkfield, focusMap, eri)
-        Dim vvv As New frmMessages
-        vvv.Text = functiontype
+        Dim frmMsg As New frmMessages
+        frmMsg.Text = functiontype
         If status = True Then
-            vvv.Label3.Text = "The Feature was created successfully: "
+            frmMsg.Label3.Text = "The Feature was created successfully: "
             ETGWLog.WriteToLog("Result", functiontype, True)
             ETGWLog.WriteToLog("", "", False)
         Else
             ' With no error text from the run method, a generic message is shown instead.
             If eri = String.Empty Then
-                vvv.Label3.Text = "An error has occurred"
+                frmMsg.Label3.Text = "An error has occurred"
             Else
-                vvv.Label3.Text = eri
+                frmMsg.Label3.Text = eri
             End If
             ETGWLog.WriteToLog("Error", functiontype, True)
             ETGWLog.WriteToLog("", "", False)
@@ -166,11 +166,11 @@ Public Class PointsToPolylinesZMWizard
 
         ' The result dialog opens at the wizard's top-left corner. ShowDialog blocks, so the
         ' wizard closes only after the user dismisses it.
-        vvv.StartPosition = FormStartPosition.Manual
-        vvv.Left = Me.Left
-        vvv.Top = Me.Top
-        vvv.ShowDialog()
-        vvv.Dispose()
+        frmMsg.StartPosition = FormStartPosition.Manual
+        frmMsg.Left = Me.Left
+        frmMsg.Top = Me.Top
+        frmMsg.ShowDialog()
+        frmMsg.Dispose()
 
         Me.Close()
 

@@ -33,8 +33,8 @@ Public Class PolygonCharacteristicsWizard
 
     Private Sub PolygonCharacteristicsWizard_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
 
-        Dim keyyy As Windows.Forms.Keys = e.KeyCode
-        Select Case keyyy
+        Dim keyCode As Windows.Forms.Keys = e.KeyCode
+        Select Case keyCode
             Case Keys.F1
                 '----------------ET_HELP_START--------------
                 'template build by external type

@@ -444,14 +444,14 @@ Public Class SplitPolylineBasicWizard
                 Me.lstOptions.Visible = False
                 Select Case Column
                     Case Is = 1
-                        Dim g1 As Rectangle = Me.pFlexGrid.GetCellDisplayRectangle(Column, Row, True)
+                        Dim cellRect As Rectangle = Me.pFlexGrid.GetCellDisplayRectangle(Column, Row, True)
                         Dim fieldDA As String = Me.pFlexGrid.Item(0, Row).Value.ToString
                         Dim valueDA As String = Me.cmbLay.Text
                         Dim typeField As String = BaseFunctions.GetField(valueDA, fieldDA)
                         ' The grid sits on WizardPage3, but WizardPage2 has the same location
                         ' (0,50), so the offset is the same.
-                        Dim posX As System.Int32 = Me.Wizard1.Left + Me.WizardPage2.Left + Me.pFlexGrid.Left + g1.Left
-                        Dim posY As System.Int32 = Me.Wizard1.Top + Me.WizardPage2.Top + Me.pFlexGrid.Top + g1.Top
+                        Dim posX As System.Int32 = Me.Wizard1.Left + Me.WizardPage2.Left + Me.pFlexGrid.Left + cellRect.Left
+                        Dim posY As System.Int32 = Me.Wizard1.Top + Me.WizardPage2.Top + Me.pFlexGrid.Top + cellRect.Top
 
                         Dim pw As System.Int32 = Me.pFlexGrid.Item(Column, Row).Size.Width
                         Dim ph As System.Int32 = 80
@@ -490,7 +490,7 @@ Public Class SplitPolylineBasicWizard
                         Me.lstOptions.SelectedItem = primerLoad
                         Me.lstOptions.Visible = True
                     Case Is = 2
-                        Dim g7 As Rectangle = Me.pFlexGrid.GetCellDisplayRectangle(Column, Row, True)
+                        Dim cellRect As Rectangle = Me.pFlexGrid.GetCellDisplayRectangle(Column, Row, True)
                         Dim FieldDA As String = Me.pFlexGrid.Rows(Row).Cells(0).Value.ToString
                         Dim t1 As String = Me.pFlexGrid.Rows(Row).Cells(1).Value.ToString
                         ' A pair can be chosen only for rows set to Length or Area. The candidates
@@ -507,8 +507,8 @@ Public Class SplitPolylineBasicWizard
                                     End If
                                 End If
                             Next
-                            Dim posX As System.Int32 = Me.Wizard1.Left + Me.WizardPage2.Left + Me.pFlexGrid.Left + g7.Left
-                            Dim posY As System.Int32 = Me.Wizard1.Top + Me.WizardPage2.Top + Me.pFlexGrid.Top + g7.Top
+                            Dim posX As System.Int32 = Me.Wizard1.Left + Me.WizardPage2.Left + Me.pFlexGrid.Left + cellRect.Left
+                            Dim posY As System.Int32 = Me.Wizard1.Top + Me.WizardPage2.Top + Me.pFlexGrid.Top + cellRect.Top
                             Dim pw As System.Int32 = Me.pFlexGrid.Item(Column, Row).Size.Width
                             Dim ph As System.Int32 = 80
                             Me.lstFields.Location = New Drawing.Point(posX, posY)

@@ -458,7 +458,7 @@ Namespace RaldeLia
                 pRowIndex = e.RowIndex
 
                 Dim sT As String
-                Dim trd As Drawing.Rectangle
+                Dim cellRect As Drawing.Rectangle
                 Dim iL, iT As Integer
                 Dim wd As Integer
                 Dim ht As Integer
@@ -473,7 +473,7 @@ Namespace RaldeLia
                     ' Column 1 opens the method list. Column 2 opens the partner-field list, but
                     ' only for paired methods.
                     If pColIndex = 1 Then 'if this entry is a transfer method entry
-                        trd = Me.pFlexGrid.GetCellDisplayRectangle(pColIndex, pRowIndex, True)
+                        cellRect = Me.pFlexGrid.GetCellDisplayRectangle(pColIndex, pRowIndex, True)
 
                         Dim lstVariable As String
                         lstVariable = Me.pFlexGrid.Item(0, pRowIndex).Value.ToString
@@ -487,8 +487,8 @@ Namespace RaldeLia
                         ' The lists sit on the form, not the grid, so the cell position adds the
                         ' offsets of the wizard, page and grid. Every page is at (0, 50), so
                         ' WizardPage2's offset matches that of WizardPage3, which holds the grid.
-                        iL = Me.Wizard1.Left + Me.WizardPage2.Left + Me.pFlexGrid.Left + trd.Left 'Left coordinate
-                        iT = Me.Wizard1.Top + Me.WizardPage2.Top + Me.pFlexGrid.Top + trd.Top 'Top coordinate                       
+                        iL = Me.Wizard1.Left + Me.WizardPage2.Left + Me.pFlexGrid.Left + cellRect.Left 'Left coordinate
+                        iT = Me.Wizard1.Top + Me.WizardPage2.Top + Me.pFlexGrid.Top + cellRect.Top 'Top coordinate                       
                         wd = Me.pFlexGrid.Item(pColIndex, pRowIndex).Size.Width
 
                         Dim lstStrings = New String() {GetResourceManager.GetString("WGTE_First_Value"), GetResourceManager.GetString("WGTE_Last_Value"), GetResourceManager.GetString("WGTE_Concatenate"), GetResourceManager.GetString("WGTE_Multiply")}
@@ -517,7 +517,7 @@ Namespace RaldeLia
                         Me.lstOptions.Visible = True
 
                     ElseIf pColIndex = 2 Then
-                        trd = Me.pFlexGrid.GetCellDisplayRectangle(pColIndex, pRowIndex, True)
+                        cellRect = Me.pFlexGrid.GetCellDisplayRectangle(pColIndex, pRowIndex, True)
                         Dim sf As String
                         sf = Me.pFlexGrid.Item(0, pRowIndex).Value.ToString
 
@@ -550,8 +550,8 @@ Namespace RaldeLia
                                 End If
                             Next
 
-                            iL = Me.Wizard1.Left + Me.WizardPage2.Left + Me.pFlexGrid.Left + trd.Left 'Left coordinate
-                            iT = Me.Wizard1.Top + Me.WizardPage2.Top + Me.pFlexGrid.Top + trd.Top 'Top coordinate
+                            iL = Me.Wizard1.Left + Me.WizardPage2.Left + Me.pFlexGrid.Left + cellRect.Left 'Left coordinate
+                            iT = Me.Wizard1.Top + Me.WizardPage2.Top + Me.pFlexGrid.Top + cellRect.Top 'Top coordinate
                             wd = Me.pFlexGrid.Item(pColIndex, pRowIndex).Size.Width
                             ht = 80
 

@@ -98,8 +98,8 @@ Public Class ThinPointsWizard
         Dim currentMap As IMap
         currentMap = mxDoc.FocusMap
 
-        Dim Cptnn As String
-        Cptnn = Me.Text
+        Dim caption As String
+        caption = Me.Text
 
         Dim sLayerN As String
         sLayerN = Me.cmbLay.Text
@@ -128,7 +128,7 @@ Public Class ThinPointsWizard
 
         ' The caption, layer and output path are read again after the replace check; from here the
         ' path comes from the text box, not from the file dialog result.
-        Cptnn = Me.Text
+        caption = Me.Text
         sLayerN = Me.cmbLay.Text
         resultPath = txtResult.Text
         Dis = System.Convert.ToDouble(txtTolerance.Text)
@@ -136,19 +136,19 @@ Public Class ThinPointsWizard
 
         cmp = loc_ThinPointsResult
         uitvoer = "Result of Thin Duplicate Points"
-        ETGWLog.WriteToLog(uitvoer, Cptnn, True)
+        ETGWLog.WriteToLog(uitvoer, caption, True)
         uitvoer = ""
 
         rslt = pFR.ET_ThinPointsRun(sLayerN, resultPath, Dis, uitvoer, currentMap, errMsg)
 
         ' notification of the end and handling the releases not needed anymore
         Dim form As New frmResults
-        form.Text = Cptnn
+        form.Text = caption
         If rslt = True Then
             form.lblResults.Text = finished
 
             uitvoer = "Result of Thin Duplicate Points"
-            ETGWLog.WriteToLog(uitvoer, Cptnn, True)
+            ETGWLog.WriteToLog(uitvoer, caption, True)
             uitvoer = " The result is saved as a shapefile."
             ETGWLog.WriteToLog(uitvoer, "", False)
 
@@ -161,7 +161,7 @@ Public Class ThinPointsWizard
             End If
 
             uitvoer = ""
-            ETGWLog.WriteToLog(uitvoer, Cptnn, True)
+            ETGWLog.WriteToLog(uitvoer, caption, True)
             uitvoer = " The result is saved as a shapefile."
             ETGWLog.WriteToLog(uitvoer, "", False)
         End If
