@@ -118,13 +118,13 @@ Public Class AdvancedMergeWizard
 
         ' The four options share GroupBox1, so only one is checked, and opLow starts checked.
         ' Erase maps to mgOperatorNoChange.
-        If CBool(opErase.Checked) = True Then
+        If opErase.Checked = True Then
             gpOperator = etgwGENERALfrOperatorEnum.mgOperatorNoChange
-        ElseIf CBool(opLow.Checked) = True Then
+        ElseIf opLow.Checked = True Then
             gpOperator = etgwGENERALfrOperatorEnum.mgOperatorLow
-        ElseIf CBool(opSame.Checked) = True Then
+        ElseIf opSame.Checked = True Then
             gpOperator = etgwGENERALfrOperatorEnum.mgOperatorSame
-        ElseIf CBool(opHigh.Checked) = True Then
+        ElseIf opHigh.Checked = True Then
             gpOperator = etgwGENERALfrOperatorEnum.mgOperatorHigh
         End If
 

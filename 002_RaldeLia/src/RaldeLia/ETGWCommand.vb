@@ -97,8 +97,7 @@ Public NotInheritable Class ETGWCommand
             Dim f_hwnd As Integer = m_mainForm.Handle.ToInt32
             ' The value returned is the host panel's handle, not the form's, so the panel is the
             ' window placed on the toolbar.
-            Dim h As Integer = m_mainForm.panCYVOVO.Handle.ToInt32
-            Return h
+            Return m_mainForm.panCYVOVO.Handle.ToInt32
         End Get
     End Property
 

@@ -142,8 +142,8 @@ Public Class PointDistanceWizard
 
         Dim strTitle As String = Me.Text
         Dim strPtLayer0, strPtLayer1 As String
-        strPtLayer0 = CType(cmbLay.Text, String)
-        strPtLayer1 = CType(cmbLay1.Text, String)
+        strPtLayer0 = cmbLay.Text
+        strPtLayer1 = cmbLay1.Text
         ' Parsed with the current culture. The default value was written with a localized format
         ' string, so both sides must agree on the decimal separator.
         Dim dblToleranz As Double = Convert.ToDouble(txtTolerance.Text)
