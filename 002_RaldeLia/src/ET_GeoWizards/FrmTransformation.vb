@@ -120,9 +120,8 @@ Partial Public Class FrmTransformation
             Call m_GeneralFR.GWTTransformGRID(aGeorefHandle, prj1, prj2, 6)
         Catch e As System.Exception
             MsgBox(e.ToString)
-            ' 16 + 1 + 256 is a critical icon, OK/Cancel buttons, and the second button as
-            ' default. Exit Sub skips Me.Close, so the wizard stays open for another try.
-            lResult = MsgBox(StdMessage130, 16 + 1 + 0 + 256, StdTitle066)
+            ' Exit Sub skips Me.Close, so the wizard stays open for another try.
+            lResult = MsgBox(StdMessage130, MsgBoxStyle.Critical + MsgBoxStyle.OkCancel + MsgBoxStyle.DefaultButton2, StdTitle066)
             prgDialog.Close()
             Exit Sub
         End Try
@@ -155,12 +154,11 @@ Partial Public Class FrmTransformation
 
             Case 1
                 If Me.cmbLay1.Text = "" Then
-                    ' 48 shows the exclamation icon.
-                    MsgBox("Projection name must be present!", 48 + 0 + 0, StdTitle069)
+                    MsgBox("Projection name must be present!", MsgBoxStyle.Exclamation, StdTitle069)
                     Exit Sub
                 End If
                 If Me.txtResult.Text = "" Then
-                    MsgBox("Input projection system name must be present!", 48 + 0 + 0, StdTitle069)
+                    MsgBox("Input projection system name must be present!", MsgBoxStyle.Exclamation, StdTitle069)
                     Exit Sub
                 End If
 

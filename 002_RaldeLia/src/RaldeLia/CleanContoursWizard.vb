@@ -240,10 +240,10 @@ Public Class CleanContoursWizard
         lstFields.Items.Clear()
         For i = 0 To (fld2.FieldCount - 1)
             Fld = fld2.Field(i)
-            ' Only fields whose type value is below 4 are listed. In the esriFieldType enumeration
-            ' these are small integer, integer, single and double, so the sub-divider field is
-            ' always numeric.
-            If Fld.Type < 4 Then
+            ' Only fields whose type comes before esriFieldTypeString are listed. In the esriFieldType
+            ' enumeration these are small integer, integer, single and double, so the sub-divider
+            ' field is always numeric.
+            If Fld.Type < ESRI.ArcGIS.Geodatabase.esriFieldType.esriFieldTypeString Then
                 lstFields.Items.Add(Fld.Name)
             End If
         Next

@@ -83,8 +83,7 @@ Public Class CleanDangleWizard
 #Region "CancelWizard"
     Private Sub Wizard1_CancelClick() Handles Wizard1.CancelClick
         Dim res As MsgBoxResult = MsgBox(g_pStrings.GetString("_BoxMsg_279P"), CType(MsgBoxStyle.Question + MsgBoxStyle.YesNo, MsgBoxStyle), g_res.ReturnString("21408"))
-        ' 6 is MsgBoxResult.Yes.
-        If res = 6 Then
+        If res = MsgBoxResult.Yes Then
             Me.Close()
         End If
     End Sub

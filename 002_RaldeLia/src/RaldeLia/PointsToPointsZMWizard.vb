@@ -201,7 +201,7 @@ Public Class PointsToPointsZMWizard
                 ByVal e As System.EventArgs) Handles cmdResultShape.Click
         Dim indx As Integer = cmbLay.SelectedIndex
         If indx < 0 Then
-            Dim resp As MsgBoxResult = MsgBox("Please choose a layer to assign this process to !", 0, "Error...")
+            Dim resp As MsgBoxResult = MsgBox("Please choose a layer to assign this process to !", MsgBoxStyle.OkOnly, "Error...")
             Exit Sub
         End If
 

@@ -69,10 +69,9 @@ Public Class StationPointsWizard
 #Region "Eventos para los botones"
     'EVENTO PARA EL BOTON CANCEL
     Private Sub Wizard1_CancelClick() Handles Wizard1.CancelClick
-        Dim ret As MsgBoxResult = MsgBox(Miscellaneous.VelriVanI18N(885), 36, Miscellaneous.VelriVanI18N(956))
-        ' The style 36 is Yes/No buttons (4) plus the question icon (32), and 6 is the Yes result,
-        ' so the form closes only on Yes.
-        If ret = 6 Then
+        Dim ret As MsgBoxResult = MsgBox(Miscellaneous.VelriVanI18N(885), MsgBoxStyle.YesNo + MsgBoxStyle.Question, Miscellaneous.VelriVanI18N(956))
+        ' The form closes only on Yes.
+        If ret = MsgBoxResult.Yes Then
             Me.Close()
         End If
     End Sub
