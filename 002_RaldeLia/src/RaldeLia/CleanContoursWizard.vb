@@ -1,10 +1,10 @@
 Namespace RaldeLia
 Public Class CleanContoursWizard
     ''' <summary>
-    ''' ssd is filled only by getDataElement. Next needs txtResult to be non-empty, and txtResult is
-    ''' only set when getDataElement returned True, so ssd is filled by the time Finish runs.
+    ''' resultShape is filled only by getDataElement. Next needs txtResult to be non-empty, and txtResult is
+    ''' only set when getDataElement returned True, so resultShape is filled by the time Finish runs.
     ''' </summary>
-    Dim ssd As DataElementInfo
+    Dim resultShape As DataElementInfo
     Dim m_General As etgw_100_92.WGTEGeneralFR
 
     Public Sub New()
@@ -84,9 +84,9 @@ Public Class CleanContoursWizard
         TheTAG = Me.Text
         Dim TheLayer As String
         TheLayer = Me.cmbLay.Text
-        If ssd.classReplace Then
-            If Not isFCExist(ssd.locationPath, ssd.baseName, ssd.locationCategory) Then
-                Me.Wizard1.labDescription.Text = "Target feature class: " & ssd.fullName & " already exists. Please choose another name"
+        If resultShape.classReplace Then
+            If Not isFCExist(resultShape.locationPath, resultShape.baseName, resultShape.locationCategory) Then
+                Me.Wizard1.labDescription.Text = "Target feature class: " & resultShape.fullName & " already exists. Please choose another name"
                 Me.Wizard1.labDescription.ForeColor = Color.Red
                 ' Clearing txtResult means Next stays disabled until another target is picked
                 ' through cmdResultShape.
@@ -108,15 +108,15 @@ Public Class CleanContoursWizard
         TheCategory = "Create Contours"
         ' Log order: a start entry, then Fin1 on success or Fin3 on failure, each with the tag,
         ' and finally Fin2 without a tag.
-        Call insertGetProcessName2("CleanContours", TheTAG, True)
+        Call ETGWLog.WriteToLog("CleanContours", TheTAG, True)
         Dim TheRes As Boolean
-        TheRes = m_General.ET_CleanContoursRun(TheLayer, ssd.fullName, TheField, TheTolerance, pActiveView, TheError)
+        TheRes = m_General.ET_CleanContoursRun(TheLayer, resultShape.fullName, TheField, TheTolerance, pActiveView, TheError)
         Dim FrmT As New VelriVan.Results
         FrmT.Text = TheTAG
         If TheRes Then
             FrmT.Label2.Text = "Done"
-            Call insertGetProcessName2("CleanContoursFin1", TheTAG, True)
-            Call insertGetProcessName2("CleanContoursFin2", "", False)
+            Call ETGWLog.WriteToLog("CleanContoursFin1", TheTAG, True)
+            Call ETGWLog.WriteToLog("CleanContoursFin2", "", False)
         Else
             ' An empty error text falls back to a generic message.
             Select Case TheError
@@ -125,8 +125,8 @@ Public Class CleanContoursWizard
                 Case Else
                     FrmT.Label2.Text = TheError
             End Select
-            Call insertGetProcessName2("CleanContoursFin3", TheTAG, True)
-            Call insertGetProcessName2("CleanContoursFin2", "", False)
+            Call ETGWLog.WriteToLog("CleanContoursFin3", TheTAG, True)
+            Call ETGWLog.WriteToLog("CleanContoursFin2", "", False)
         End If
         FrmT.StartPosition = FormStartPosition.Manual
         FrmT.Left = Me.Left
@@ -169,9 +169,9 @@ Public Class CleanContoursWizard
             Exit Sub
         End If
         Dim TheReturn As Boolean
-        TheReturn = getDataElement("Clean contour line(s)", ssd, Me)
+        TheReturn = getDataElement("Clean contour line(s)", resultShape, Me)
         If TheReturn Then
-            txtResult.Text = ssd.fullName
+            txtResult.Text = resultShape.fullName
         Else
             txtResult.Text = String.Empty
         End If
@@ -240,10 +240,10 @@ Public Class CleanContoursWizard
         lstFields.Items.Clear()
         For i = 0 To (fld2.FieldCount - 1)
             Fld = fld2.Field(i)
-            ' Only fields whose type value is below 4 are listed. In the esriFieldType enumeration
-            ' these are small integer, integer, single and double, so the sub-divider field is
-            ' always numeric.
-            If Fld.Type < 4 Then
+            ' Only fields whose type comes before esriFieldTypeString are listed. In the esriFieldType
+            ' enumeration these are small integer, integer, single and double, so the sub-divider
+            ' field is always numeric.
+            If Fld.Type < ESRI.ArcGIS.Geodatabase.esriFieldType.esriFieldTypeString Then
                 lstFields.Items.Add(Fld.Name)
             End If
         Next

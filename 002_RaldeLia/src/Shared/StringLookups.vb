@@ -1,7 +1,6 @@
 ' The names under which the files fetch their hidden strings, each a delegate to the one lookup
 ' (RaldeLia.ResourceText.GetText): a text by number or key, "" when the project ships none.
 Partial Public Module StringLookups
-    Public ReadOnly AddSpaces As Func(Of Object, String) = AddressOf Global.RaldeLia.ResourceText.GetText
     Public ReadOnly Property appPath As String = Global.RaldeLia.ResourceText.GetText("appPath")
     Public ReadOnly Property ASK_CLOSE_FORM As String = Global.RaldeLia.ResourceText.GetText("ASK_CLOSE_FORM")
     Public ReadOnly Property basedeletPriv As String = Global.RaldeLia.ResourceText.GetText("basedeletPriv")
@@ -864,10 +863,6 @@ End Class
 Partial Public NotInheritable Class pLanguage
     Public Shared ReadOnly getTranslation11 As Func(Of Object, String) = AddressOf Global.RaldeLia.ResourceText.GetText
     Public Shared ReadOnly getTranslationNoAutoSize As Func(Of Object, String) = AddressOf Global.RaldeLia.ResourceText.GetText
-End Class
-Partial Public NotInheritable Class ptfh
-    Public Const featureLayerList As String = "featureLayerList"
-    Public Shared ReadOnly retFlashRes As Func(Of Object, String) = AddressOf Global.RaldeLia.ResourceText.GetText
 End Class
 Partial Public NotInheritable Class PublicFunctions
     Public Shared ReadOnly GetResourceString As Func(Of Object, String) = AddressOf Global.RaldeLia.ResourceText.GetText
