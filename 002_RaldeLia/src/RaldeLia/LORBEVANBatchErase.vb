@@ -243,7 +243,7 @@ Public Class LORBEVANBatchErase
                             ' The text is rewritten and set back only when the layer exists and
                             ' the text contains this marker.
                             If (aValue.Contains(sk(41678 + 0))) Then
-                                aValue = ETW.cb(aValue)
+                                aValue = RemoveQuotes(aValue)
                                 Dim vae As IGPMessage = IETGPValue.SetAsText(aValue)
                             End If
 
@@ -254,7 +254,7 @@ Public Class LORBEVANBatchErase
                         Dim m_strWorkspace As String = IETGPValue.GetAsText()
 
                         If (m_strWorkspace.Contains(sk(41678 + 0))) Then
-                            m_strWorkspace = ETW.cb(m_strWorkspace)
+                            m_strWorkspace = RemoveQuotes(m_strWorkspace)
                         End If
 
                         ' When the framework reports code 725 for the workspace, a method named by

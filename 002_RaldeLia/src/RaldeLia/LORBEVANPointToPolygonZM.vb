@@ -28,7 +28,7 @@ Public Class LORBEVANPointToPolygonZM
 
     Private ReadOnly Property FullName() As ESRI.ArcGIS.esriSystem.IName Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.FullName
         Get
-            Return ET_GeoWizards.bi(29)
+            Return GPFunctionNames.CreateFunctionName(29)
         End Get
     End Property
 
@@ -40,7 +40,7 @@ Public Class LORBEVANPointToPolygonZM
 
     Private ReadOnly Property HelpFile() As String Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.HelpFile
         Get
-            Return gav.Info.DirectoryPath & ETSetting.c46447
+            Return My.Application.Info.DirectoryPath & ETSetting.c46447
         End Get
     End Property
 
@@ -255,7 +255,7 @@ Public Class LORBEVANPointToPolygonZM
                             If m_gpUtilities.Exists(m_value) Then
                                 Dim strCal As String = m_value.GetAsText
                                 If strCal.Contains(ETSetting.c41678) Then
-                                    strCal = ET.cb(strCal)
+                                    strCal = RemoveQuotes(strCal)
                                     Dim pOk = m_value.SetAsText(strCal)
                                 End If
                                 ' When the input doesn't exist, this branch does nothing more and
@@ -264,8 +264,8 @@ Public Class LORBEVANPointToPolygonZM
                             End If
                         Case 1
                             Dim strOut As String = m_value.GetAsText
-                            If strOut.Contains(ETSetting.c41678) Then strOut = ET.cb(strOut)
-                            Dim strDrive As String = ET.bz(strOut)
+                            If strOut.Contains(ETSetting.c41678) Then strOut = RemoveQuotes(strOut)
+                            Dim strDrive As String = DatasetPaths.GeodatabaseOf(strOut)
                             If strDrive = String.Empty Then Exit Select
                             Dim pGpInFeatureClass As IGPValue = m_gpUtilities.UnpackGPValue(paramvalues.Element(0))
                             Dim pDETable As IDETable = m_gpUtilities.DecodeDETable(pGpInFeatureClass)
@@ -283,14 +283,14 @@ Public Class LORBEVANPointToPolygonZM
                             Dim pNewFields As IFields = Nothing
                             Dim pFields As IFields
 
-                            ' Only the two results of ET.bz checked here are accepted. Anything
+                            ' Only the two results of DatasetPaths.GeodatabaseOf checked here are accepted. Anything
                             ' else marks the output with an error and stops the remaining checks.
                             If strDrive = ETSetting.c41110 Then
                                 pFields = pFldEClone
-                                pNewFields = ET.bj(pFields)
+                                pNewFields = DatasetPaths.ShapefileFields(pFields)
                             ElseIf strDrive = ETSetting.c41129 Then
                                 pFields = pFldEClone
-                                pNewFields = ET.bu(pFields)
+                                pNewFields = DatasetPaths.GeodatabaseFields(pFields)
                             Else
                                 pGpMessages.ReplaceError(i, 2, pGpParameter.DisplayName & ETSetting.c68409)
                                 Exit For

@@ -18,12 +18,6 @@ Namespace RaldeLia
         End Function
     End Class
 
-    Partial Public NotInheritable Class ETW
-        Public Shared Function cb(ByVal path As String) As String
-            Return RemoveQuotes(path)
-        End Function
-    End Class
-
     Friend Module BatchToolNames
         ' LORBEVANMergeMulti
         Public Function GPFunction(ByVal index As Integer) As IGPName
@@ -58,13 +52,6 @@ Namespace RaldeLia
         Public Function Add_User_ArcSDE_ESRI_2009(ByVal fields As IFieldsEdit) As IFields
             Return DatasetPaths.ShapefileFields(fields)
         End Function
-
-        ' LORBEVANPointToPolygonZM
-        Public ReadOnly Property gav() As My.MyApplication
-            Get
-                Return My.Application
-            End Get
-        End Property
 
         ' LORBEVANPointToPolylineZM
         Public Function ET_SteuerungsString(ByVal path As String) As String
@@ -170,22 +157,6 @@ Namespace RaldeLia
         End Function
     End Class
 
-    ' LORBEVANPointToPolygonZM
-    Partial Public NotInheritable Class ET
-        Public Shared Function cb(ByVal path As String) As String
-            Return RemoveQuotes(path)
-        End Function
-        Public Shared Function bz(ByVal path As String) As String
-            Return DatasetPaths.GeodatabaseOf(path)
-        End Function
-        Public Shared Function bj(ByVal fields As IFields) As IFields
-            Return DatasetPaths.ShapefileFields(fields)
-        End Function
-        Public Shared Function bu(ByVal fields As IFields) As IFields
-            Return DatasetPaths.GeodatabaseFields(fields)
-        End Function
-    End Class
-
     ' LORBEVANEsriTINToPolygonZ
     Partial Friend NotInheritable Class ET_String
         Public Shared Function CleanString(ByVal text As String) As String
@@ -208,15 +179,6 @@ Namespace RaldeLia
             Return DatasetPaths.ShapefileFields(fields)
         End Function
     End Class
-End Namespace
-
-' LORBEVANPointToPolygonZM
-Namespace ET_GeoWizards
-    Friend Module BatchToolNames
-        Public Function bi(ByVal index As Integer) As IGPName
-            Return Global.RaldeLia.GPFunctionNames.CreateFunctionName(index)
-        End Function
-    End Module
 End Namespace
 
 ' LORBEVANMergeMulti
