@@ -7,7 +7,6 @@ Imports ESRI.ArcGIS.DataSourcesFile
 Imports ESRI.ArcGIS.Geoprocessing
 Imports ESRI.ArcGIS.Geometry
 Imports etgw_100_92
-Imports ush = velriVan.etGW_Start
 
 Namespace RaldeLia
 ''' <summary>
@@ -68,8 +67,8 @@ Public Class LORBEVANPointIntersection
 
     Public ReadOnly Property HelpFile() As String Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.HelpFile
         Get
-            ' The help file is looked up relative to the directory path reported by ush.gav.Info.
-            Return ush.gav.Info.DirectoryPath & "\help\VelriVan.chm"
+            ' The help file is looked up relative to the directory path reported by My.Application.Info.
+            Return My.Application.Info.DirectoryPath & "\help\VelriVan.chm"
         End Get
     End Property
 

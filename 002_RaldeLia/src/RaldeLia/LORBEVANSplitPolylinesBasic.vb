@@ -26,7 +26,7 @@ Public Class LORBEVANSplitPolylinesBasic
     Private ReadOnly Property FullName() As ESRI.ArcGIS.esriSystem.IName Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.FullName
         Get
             Dim iCount As Integer = 94
-            Return st0620.st10620(iCount)
+            Return GPFunctionNames.CreateFunctionName(iCount)
         End Get
     End Property
     Private ReadOnly Property HelpContext() As Integer Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.HelpContext

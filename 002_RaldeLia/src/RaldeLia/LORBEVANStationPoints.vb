@@ -39,7 +39,7 @@ Public Class LORBEVANStationPoints
 
     Public ReadOnly Property FullName() As ESRI.ArcGIS.esriSystem.IName Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.FullName
         Get
-            Return CType(velriVan.etg.GetName(57), IName)
+            Return CType(GPFunctionNames.CreateFunctionName(57), IName)
         End Get
     End Property
     Public ReadOnly Property HelpContext() As Integer Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.HelpContext

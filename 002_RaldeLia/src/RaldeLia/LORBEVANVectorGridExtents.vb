@@ -39,7 +39,7 @@ Public Class LORBEVANVectorGridExtents
     ReadOnly Property FullName() As IName Implements IGPFunction.FullName
         Get
             Dim zi As Integer = 64
-            Return mdl.GetName(zi)
+            Return GPFunctionNames.CreateFunctionName(zi)
         End Get
     End Property
     ReadOnly Property HelpContext() As Integer Implements IGPFunction.HelpContext

@@ -123,12 +123,6 @@ Namespace RaldeLia
         End Function
     End Class
 
-    Friend NotInheritable Class st0620
-        Public Shared Function st10620(ByVal index As Integer) As IGPName
-            Return GPFunctionNames.CreateFunctionName(index)
-        End Function
-    End Class
-
     Friend NotInheritable Class GPDataHelper
         Public Shared Function CleanPath(ByVal path As String) As String
             Return DatasetPaths.DatasetName(path)

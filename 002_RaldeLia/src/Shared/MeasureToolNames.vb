@@ -281,15 +281,6 @@ Partial Public NotInheritable Class ETHelper
     End Function
 End Class
 
-' LORBEVANStationPoints
-Namespace VelriVan
-    Friend NotInheritable Class etg
-        Public Shared Function GetName(ByVal index As Integer) As IGPName
-            Return Global.RaldeLia.GPFunctionNames.CreateFunctionName(index)
-        End Function
-    End Class
-End Namespace
-
 ' LORBEVANPointsAlongPolylines
 Namespace NorlaTro
     Friend NotInheritable Class EtStrings

@@ -202,14 +202,6 @@ Namespace VelriVan
         End Function
     End Class
 
-    Friend NotInheritable Class etGW_Start
-        Public Shared ReadOnly Property gav() As Global.My.MyApplication
-            Get
-                Return Global.My.Application
-            End Get
-        End Property
-    End Class
-
     Partial Public NotInheritable Class ET
         ''' <summary>The text without its single quotes.</summary>
         Public Shared Function getTextStringParts(ByVal text As String) As String

@@ -44,12 +44,6 @@ Namespace RaldeLia
     End Class
 
     ' LORBEVANVectorGridExtents
-    Friend NotInheritable Class mdl
-        Public Shared Function GetName(ByVal index As Integer) As IGPName
-            Return GPFunctionNames.CreateFunctionName(index)
-        End Function
-    End Class
-
     Partial Friend Module SurfaceToolNames
         Public Function getInMem(ByVal path As String) As String
             Return DatasetPaths.DatasetName(path)
