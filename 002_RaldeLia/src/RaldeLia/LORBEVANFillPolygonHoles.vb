@@ -140,16 +140,16 @@ Public Class LORBEVANFillPolygonHoles
                     ' A missing input gets no custom handling and keeps only the standard message.
                     If Not pGPUtil.Exists(source2) Then Continue For
                     Dim sourceTABLE As String = source2.GetAsText
-                    ' A value containing a pipe is rewritten through te.ReturnLayerName and set
+                    ' A value containing a pipe is rewritten through DatasetPaths.DatasetName and set
                     ' back on the input.
                     If sourceTABLE.Contains("|") Then
-                        sourceTABLE = te.ReturnLayerName(sourceTABLE)
+                        sourceTABLE = DatasetPaths.DatasetName(sourceTABLE)
                         Dim pGPMSG As IGPMessage = source2.SetAsText(sourceTABLE)
                     End If
                 ElseIf i = 1 Then
                     Dim sourceTABLE As String = source2.GetAsText
-                    If sourceTABLE.Contains("|") Then sourceTABLE = te.ReturnLayerName(sourceTABLE)
-                    Dim pParentFolder As String = te.ReturnParentDir(sourceTABLE)
+                    If sourceTABLE.Contains("|") Then sourceTABLE = DatasetPaths.DatasetName(sourceTABLE)
+                    Dim pParentFolder As String = DatasetPaths.WorkspaceKind(sourceTABLE)
                     ' With no parent kind yet, the output schema step is skipped.
                     If pParentFolder = String.Empty Then Continue For
                     Dim pGpParam As IGPParameter = paramvalues.Element(0)
@@ -170,10 +170,10 @@ Public Class LORBEVANFillPolygonHoles
                     ' output and ends the loop.
                     If pParentFolder = "FileSystem" Then
                         tmpFC = FieldsEdited
-                        pFields = te.RemoveOutputFields(tmpFC)
+                        pFields = DatasetPaths.ShapefileFields(tmpFC)
                     ElseIf pParentFolder = "SdeWorkspaceFactory" Then
                         tmpFC = FieldsEdited
-                        pFields = te.RemoveOutputFieldsfromGDB(tmpFC)
+                        pFields = DatasetPaths.GeodatabaseFields(tmpFC)
                     Else
                         pMessages.ReplaceError(i, 2, pParam.DisplayName & " The output geodatabase must be a file geodatabase or personal geodatabase.")
                         Exit For

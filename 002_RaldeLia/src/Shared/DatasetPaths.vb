@@ -160,21 +160,6 @@ Namespace RaldeLia
         End Class
     End Class
 
-    Partial Public NotInheritable Class te
-        Public Shared Function ReturnLayerName(ByVal path As String) As String
-            Return DatasetPaths.DatasetName(path)
-        End Function
-        Public Shared Function ReturnParentDir(ByVal path As String) As String
-            Return DatasetPaths.WorkspaceKind(path)
-        End Function
-        Public Shared Function RemoveOutputFields(ByVal fields As IFields) As IFields
-            Return DatasetPaths.ShapefileFields(fields)
-        End Function
-        Public Shared Function RemoveOutputFieldsfromGDB(ByVal fields As IFields) As IFields
-            Return DatasetPaths.GeodatabaseFields(fields)
-        End Function
-    End Class
-
     ' The hidden string that LORBEVANFeaturesToCircles reads as fc.RM_GPRepair_Geometry_2014.
     Partial Public NotInheritable Class fc
         Public Shared ReadOnly Property RM_GPRepair_Geometry_2014 As String = ResourceText.GetText("RM_GPRepair_Geometry_2014")
