@@ -27,7 +27,7 @@ Public Class LORBEVANFeaturesToCircles
 
     Private ReadOnly Property IGPFunction_DisplayName() As String Implements IGPFunction.DisplayName
         Get
-            IGPFunction_DisplayName = fc.RM_GPRepair_Geometry_2014
+            IGPFunction_DisplayName = ResourceText.GetText("RM_GPRepair_Geometry_2014")
         End Get
     End Property
 

@@ -159,9 +159,4 @@ Namespace RaldeLia
             End Function
         End Class
     End Class
-
-    ' The hidden string that LORBEVANFeaturesToCircles reads as fc.RM_GPRepair_Geometry_2014.
-    Partial Public NotInheritable Class fc
-        Public Shared ReadOnly Property RM_GPRepair_Geometry_2014 As String = ResourceText.GetText("RM_GPRepair_Geometry_2014")
-    End Class
 End Namespace
