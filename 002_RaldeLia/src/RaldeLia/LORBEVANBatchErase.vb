@@ -59,7 +59,7 @@ Public Class LORBEVANBatchErase
 
     Public ReadOnly Property DisplayName() As String Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.DisplayName
         Get
-            Return (sk(3959 + 17118))
+            Return (ResourceText.GetText(3959 + 17118))
         End Get
     End Property
 
@@ -77,20 +77,20 @@ Public Class LORBEVANBatchErase
 
     Public ReadOnly Property HelpFile() As String Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.HelpFile
         Get
-            Return My.Application.Info.DirectoryPath & (sk(46447 + 0))
+            Return My.Application.Info.DirectoryPath & (ResourceText.GetText(46447 + 0))
         End Get
     End Property
 
 
     Public ReadOnly Property MetadataFile() As String Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.MetadataFile
         Get
-            Return (sk(79508 + 0))
+            Return (ResourceText.GetText(79508 + 0))
         End Get
     End Property
 
     Public ReadOnly Property Name() As String Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.Name
         Get
-            Return (sk(3692 + 0))
+            Return (ResourceText.GetText(3692 + 0))
         End Get
     End Property
 
@@ -124,7 +124,7 @@ Public Class LORBEVANBatchErase
             Try
 
 
-                pUID.Value = (sk(67127 + 0))
+                pUID.Value = (ResourceText.GetText(67127 + 0))
 
                 Dim parameterArray As IArray
                 parameterArray = New ESRI.ArcGIS.esriSystem.Array
@@ -136,7 +136,7 @@ Public Class LORBEVANBatchErase
                 pDEFeatureClassType = New GPFeatureLayerType()
 
                 ' The third argument is the column width of the single table column.
-                pVTType.AddDataType(pDEFeatureClassType, (sk(67204 + 0)), 100, Nothing)
+                pVTType.AddDataType(pDEFeatureClassType, (ResourceText.GetText(67204 + 0)), 100, Nothing)
 
 
                 Dim pParam As IGPParameterEdit
@@ -147,9 +147,9 @@ Public Class LORBEVANBatchErase
                 pVT.AddDataType(pDEFeatureClassType)
                 pParam.Value = pVT
                 pParam.Direction = esriGPParameterDirection.esriGPParameterDirectionInput
-                pParam.DisplayName = (sk(67215 + 0))
+                pParam.DisplayName = (ResourceText.GetText(67215 + 0))
                 pParam.Enabled = True
-                pParam.Name = (sk(67242 + 0))
+                pParam.Name = (ResourceText.GetText(67242 + 0))
                 pParam.ParameterType = esriGPParameterType.esriGPParameterTypeRequired
                 pParam.ControlCLSID = pUID
                 parameterArray.Add(pParam)
@@ -165,9 +165,9 @@ Public Class LORBEVANBatchErase
                 pParam.Domain = pFCDomain
                 pParam.Value = New GPFeatureLayer()
                 pParam.Direction = esriGPParameterDirection.esriGPParameterDirectionInput
-                pParam.DisplayName = (sk(79547 + 0))
+                pParam.DisplayName = (ResourceText.GetText(79547 + 0))
                 pParam.Enabled = True
-                pParam.Name = (sk(79574 + 0))
+                pParam.Name = (ResourceText.GetText(79574 + 0))
                 pParam.ParameterType = esriGPParameterType.esriGPParameterTypeRequired
                 parameterArray.Add(pParam)
 
@@ -175,9 +175,9 @@ Public Class LORBEVANBatchErase
                 pParam.DataType = New DEWorkspaceType
                 pParam.Value = New DEWorkspace
                 pParam.Direction = esriGPParameterDirection.esriGPParameterDirectionInput
-                pParam.DisplayName = (sk(67269 + 0))
+                pParam.DisplayName = (ResourceText.GetText(67269 + 0))
                 pParam.Enabled = True
-                pParam.Name = (sk(67302 + 0))
+                pParam.Name = (ResourceText.GetText(67302 + 0))
                 pParam.ParameterType = esriGPParameterType.esriGPParameterTypeRequired
                 parameterArray.Add(pParam)
 
@@ -185,9 +185,9 @@ Public Class LORBEVANBatchErase
                 pParam.DataType = New GPStringType()
                 pParam.Value = New GPString()
                 pParam.Direction = esriGPParameterDirection.esriGPParameterDirectionInput
-                pParam.DisplayName = (sk(67329 + 0))
+                pParam.DisplayName = (ResourceText.GetText(67329 + 0))
                 pParam.Enabled = True
-                pParam.Name = (sk(67342 + 0))
+                pParam.Name = (ResourceText.GetText(67342 + 0))
                 pParam.ParameterType = esriGPParameterType.esriGPParameterTypeOptional
                 parameterArray.Add(pParam)
 
@@ -195,9 +195,9 @@ Public Class LORBEVANBatchErase
                 pParam.DataType = New GPDoubleType()
                 pParam.Value = New GPDouble()
                 pParam.Direction = esriGPParameterDirection.esriGPParameterDirectionInput
-                pParam.DisplayName = (sk(79446 + 0))
+                pParam.DisplayName = (ResourceText.GetText(79446 + 0))
                 pParam.Enabled = True
-                pParam.Name = (sk(79477 + 0))
+                pParam.Name = (ResourceText.GetText(79477 + 0))
                 pParam.ParameterType = esriGPParameterType.esriGPParameterTypeOptional
                 parameterArray.Add(pParam)
 
@@ -242,7 +242,7 @@ Public Class LORBEVANBatchErase
                             aValue = Me.IETGPValue.GetAsText()
                             ' The text is rewritten and set back only when the layer exists and
                             ' the text contains this marker.
-                            If (aValue.Contains(sk(41678 + 0))) Then
+                            If (aValue.Contains(ResourceText.GetText(41678 + 0))) Then
                                 aValue = RemoveQuotes(aValue)
                                 Dim vae As IGPMessage = IETGPValue.SetAsText(aValue)
                             End If
@@ -253,14 +253,14 @@ Public Class LORBEVANBatchErase
 
                         Dim m_strWorkspace As String = IETGPValue.GetAsText()
 
-                        If (m_strWorkspace.Contains(sk(41678 + 0))) Then
+                        If (m_strWorkspace.Contains(ResourceText.GetText(41678 + 0))) Then
                             m_strWorkspace = RemoveQuotes(m_strWorkspace)
                         End If
 
                         ' When the framework reports code 725 for the workspace, a method named by
                         ' the string is called late-bound on the message collection.
                         If AMessage.ErrorCode = 725 Then
-                            CallByName(iMsgs.Messages, (sk(79601 + 0)), CallType.Method)
+                            CallByName(iMsgs.Messages, (ResourceText.GetText(79601 + 0)), CallType.Method)
                         End If
                     Case 3
 
@@ -268,7 +268,7 @@ Public Class LORBEVANBatchErase
                         ' The text is compared to 0 by late-bound conversion. Non-numeric text
                         ' throws and is reported by the Catch below.
                         If IETGPValue.GetAsText() < 0 Then
-                            iMsgs.ReplaceError(i, 2, pParameter.DisplayName & (sk(72892 + 0)))
+                            iMsgs.ReplaceError(i, 2, pParameter.DisplayName & (ResourceText.GetText(72892 + 0)))
                         End If
 
                 End Select
@@ -277,7 +277,7 @@ Public Class LORBEVANBatchErase
             Return iMsgs
         Catch
             ' Any exception becomes a single error message instead of escaping to the framework.
-            iMsgs.AddError(2, (sk(67432 + 0)) & Err.Description & (sk(67439 + 0)))
+            iMsgs.AddError(2, (ResourceText.GetText(67432 + 0)) & Err.Description & (ResourceText.GetText(67439 + 0)))
             Return iMsgs
         End Try
     End Function
@@ -384,14 +384,14 @@ Public Class LORBEVANBatchErase
 
             If Not boolRes Then
                 ' A False result is reported as an error and ends the run without throwing.
-                message.AddError(2, (sk(79612 + 0)) + objErr)
+                message.AddError(2, (ResourceText.GetText(79612 + 0)) + objErr)
                 Exit Sub
             End If
 
         Catch
             ' Exceptions from any step, including parameter decoding, are turned into one error
             ' message.
-            message.AddError(2, (sk(79689 + 0)) & Err.Description)
+            message.AddError(2, (ResourceText.GetText(79689 + 0)) & Err.Description)
         End Try
     End Sub
 

@@ -235,7 +235,7 @@ Public Class LORBEVANCleanDangle
                                 If (pParamvalue2.Altered = False) Then
                                     Dim pOutputCoord As IGPValue
                                     pOutputCoord = pGPUtilities.UnpackGPValue(pParamvalue2)
-                                    msg = pOutputCoord.SetAsText(pg.ToString(car(79784)))
+                                    msg = pOutputCoord.SetAsText(pg.ToString(ResourceText.GetText(79784)))
                                     pGPUtilities.PackGPValue(pOutputCoord, pParamvalue2)
                                     pMessages = pGPUtilities.InternalValidate(pParameterArray, paramvalues, updateValues, True, envMgr)
                                 End If
@@ -285,7 +285,7 @@ Public Class LORBEVANCleanDangle
 
                                         parrayOutFields = PGDB_Define_Clean_GDB_Ouput(FieldsclassdupEdit)
                                     Case Else
-                                        pMessages.ReplaceError(i, 2, pParam.DisplayName + car(68409))
+                                        pMessages.ReplaceError(i, 2, pParam.DisplayName + ResourceText.GetText(68409))
                                         ' Any other workspace kind gets an error. Leaving the loop
                                         ' also skips parameters 2 to 5.
                                         Exit For
@@ -324,7 +324,7 @@ Public Class LORBEVANCleanDangle
                             Dim pDistance_string As Double = pParameter0Value.GetAsText
 
                             If pDistance_string < 0 Then
-                                pMessages.ReplaceError(i, 2, pParam.DisplayName + car(72892))
+                                pMessages.ReplaceError(i, 2, pParam.DisplayName + ResourceText.GetText(72892))
                                 Exit Select
                             End If
 
@@ -338,28 +338,28 @@ Public Class LORBEVANCleanDangle
                         Case 5
                             'IF PARAMETER VALUE IS ENTERED . NOT IN GEOGRAPHIC COORDINATES 
                             If pParameter0Value.GetAsText < 0 Then
-                                pMessages.ReplaceError(i, 2, pParam.DisplayName + car(72892))
+                                pMessages.ReplaceError(i, 2, pParam.DisplayName + ResourceText.GetText(72892))
                                 Exit Select
                             End If
 
                             If pParameter0Value.GetAsText = 0 Then
-                                pMessages.ReplaceWarning(i, car(79964))
+                                pMessages.ReplaceWarning(i, ResourceText.GetText(79964))
                                 Exit Select
                             End If
 
                             'VALIDATE TOLERANCE WITH RESPECT TO THE SPACIAL REFERENCES SYSTEM
                             If pParameter0Value.GetAsText > (pg * 100000) And pg <> 0 Then
-                                pMessages.ReplaceWarning(i, car(80091))
+                                pMessages.ReplaceWarning(i, ResourceText.GetText(80091))
                                 Exit Select
                             End If
 
                             If pParameter0Value.GetAsText < (pg / 100) And pg <> 0 Then
-                                pMessages.ReplaceWarning(i, car(80253))
+                                pMessages.ReplaceWarning(i, ResourceText.GetText(80253))
                                 Exit Select
                             End If
 
                             If pParameter0Value.GetAsText > (pg * 1000) And pg <> 0 Then
-                                pMessages.ReplaceWarning(i, car(80411))
+                                pMessages.ReplaceWarning(i, ResourceText.GetText(80411))
                                 Exit Select
                             End If
 
@@ -374,7 +374,7 @@ Public Class LORBEVANCleanDangle
         Catch
             ' Any exception during validation becomes a single error that includes
             ' Err.Description.
-            pMessages.AddError(2, car(67432) & Err.Description & car(67439))
+            pMessages.AddError(2, ResourceText.GetText(67432) & Err.Description & ResourceText.GetText(67439))
             Validate = pMessages
         End Try
 
@@ -423,10 +423,10 @@ Public Class LORBEVANCleanDangle
             ' the new one.
             If (pGPUtilities.Exists(pParameter0Value)) Then
                 If (pGPEnvironment.OverwriteOutput = True) Then
-                    message.AddWarning(psOutputDatasetName + car(68571))
+                    message.AddWarning(psOutputDatasetName + ResourceText.GetText(68571))
                     pGPUtilities.Delete(pParameter0Value)
                 Else
-                    message.AddError(2, psOutputDatasetName + car(68634))
+                    message.AddError(2, psOutputDatasetName + ResourceText.GetText(68634))
                     Exit Sub
                 End If
             End If
@@ -485,7 +485,7 @@ Public Class LORBEVANCleanDangle
             ' on failure and leaves its reason in psZ, which is added to the error.
             Dim pInputFeatureClass As IFeatureClass = m_ETGWCore.CleanDangles2(p_FeaturesClass, psOutputDatasetName, pDistance, pSearch_Distance, bExcludePipe, bFilterToxicDangles, psZ)
             If pInputFeatureClass Is Nothing Then
-                message.AddError(2, car(99859) & psZ)
+                message.AddError(2, ResourceText.GetText(99859) & psZ)
                 Exit Sub
             End If
 
@@ -493,7 +493,7 @@ Public Class LORBEVANCleanDangle
         Catch
             ' All failures in Execute, including bad parameter text, are reported as one error
             ' instead of being thrown to the geoprocessor.
-            message.AddError(2, car(99950) + Err.Description)
+            message.AddError(2, ResourceText.GetText(99950) + Err.Description)
         End Try
 
     End Sub

@@ -29,7 +29,7 @@ Public Class LORBEVANMergeMulti
 
     Public ReadOnly Property DisplayName As String Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.DisplayName
         Get
-            Return Ent3("aully1")
+            Return ResourceText.GetText("aully1")
         End Get
     End Property
 
@@ -49,19 +49,19 @@ Public Class LORBEVANMergeMulti
         Get
             ' The directory path and the suffix are joined with a plain +, so any separator has to
             ' be part of the suffix string.
-            Return My.Application.Info.DirectoryPath + Ent3("pass3")
+            Return My.Application.Info.DirectoryPath + ResourceText.GetText("pass3")
         End Get
     End Property
 
     Public ReadOnly Property MetadataFile As String Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.MetadataFile
         Get
-            Return Ent3("mulp1")
+            Return ResourceText.GetText("mulp1")
         End Get
     End Property
 
     Public ReadOnly Property Name As String Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.Name
         Get
-            Return Ent3("MUlP1")
+            Return ResourceText.GetText("MUlP1")
         End Get
     End Property
 
@@ -88,7 +88,7 @@ Public Class LORBEVANMergeMulti
         Get
             Dim uida As New ESRI.ArcGIS.esriSystem.UID
             Try
-                uida.Value = Ent3("mulp2")
+                uida.Value = ResourceText.GetText("mulp2")
                 Dim [ParamArray] As New ESRI.ArcGIS.esriSystem.Array
 
                 Dim Param0 As ESRI.ArcGIS.Geoprocessing.IGPParameterEdit
@@ -96,9 +96,9 @@ Public Class LORBEVANMergeMulti
                 Param0.DataType = New ESRI.ArcGIS.Geoprocessing.GPFeatureLayerType
                 Param0.Value = New ESRI.ArcGIS.Geoprocessing.GPFeatureLayer
                 Param0.Direction = ESRI.ArcGIS.Geoprocessing.esriGPParameterDirection.esriGPParameterDirectionInput
-                Param0.DisplayName = Ent3("EMT1")
+                Param0.DisplayName = ResourceText.GetText("EMT1")
                 Param0.Enabled = True
-                Param0.Name = Ent3("mulp3")
+                Param0.Name = ResourceText.GetText("mulp3")
                 Param0.ParameterType = ESRI.ArcGIS.Geoprocessing.esriGPParameterType.esriGPParameterTypeRequired
                 [ParamArray].Add(Param0)
 
@@ -110,7 +110,7 @@ Public Class LORBEVANMergeMulti
                 fFeatureLayerType = New ESRI.ArcGIS.Geoprocessing.GPFeatureLayerType
                 ' The value table has a single column of feature layers. Validate and Execute read
                 ' every row from column 0.
-                fcNameValueTabletype.AddDataType(fFeatureLayerType, Ent3("baty27"), 100, Nothing)
+                fcNameValueTabletype.AddDataType(fFeatureLayerType, ResourceText.GetText("baty27"), 100, Nothing)
                 Param1 = New ESRI.ArcGIS.Geoprocessing.GPParameter
                 Param1.DataType = fcNameValueTabletype
 
@@ -120,9 +120,9 @@ Public Class LORBEVANMergeMulti
                 Param1.Value = pValueTable
 
                 Param1.Direction = ESRI.ArcGIS.Geoprocessing.esriGPParameterDirection.esriGPParameterDirectionInput
-                Param1.DisplayName = Ent3("EMT2")
+                Param1.DisplayName = ResourceText.GetText("EMT2")
                 Param1.Enabled = True
-                Param1.Name = Ent3("mulp4")
+                Param1.Name = ResourceText.GetText("mulp4")
                 Param1.ParameterType = ESRI.ArcGIS.Geoprocessing.esriGPParameterType.esriGPParameterTypeRequired
                 ' uida selects the control used to edit this list.
                 Param1.ControlCLSID = uida
@@ -134,9 +134,9 @@ Public Class LORBEVANMergeMulti
                 Param2.Value = New ESRI.ArcGIS.Geodatabase.DEFeatureClass
                 ' 'This is the the output
                 Param2.Direction = ESRI.ArcGIS.Geoprocessing.esriGPParameterDirection.esriGPParameterDirectionOutput
-                Param2.DisplayName = Ent3("ulp7")
+                Param2.DisplayName = ResourceText.GetText("ulp7")
                 Param2.Enabled = True
-                Param2.Name = Ent3("mulp8")
+                Param2.Name = ResourceText.GetText("mulp8")
                 Param2.ParameterType = ESRI.ArcGIS.Geoprocessing.esriGPParameterType.esriGPParameterTypeRequired
                 [ParamArray].Add(Param2)
                 Return [ParamArray]
@@ -187,7 +187,7 @@ Public Class LORBEVANMergeMulti
                             ' Text containing this marker is decoded and written back into the
                             ' value, so the layer decoding below reads the decoded form. Exists
                             ' has already run on the text as entered.
-                            If tmps.Contains(Ent3("pass26")) = True Then 'indexplan
+                            If tmps.Contains(ResourceText.GetText("pass26")) = True Then 'indexplan
                                 tmps = ET_Extension.VelriVan.ET_BASE.Base.ET_Decode(tmps)
                                 pInVal.SetAsText(tmps)
                             End If
@@ -204,7 +204,7 @@ Public Class LORBEVANMergeMulti
                         For k = 0 To oTable.RecordCount - 1
                             Dim OneValue As IGPValue = oTable.GetValue(k, 0)
                             onom1 = OneValue.GetAsText
-                            If onom1.Contains(Ent3("pass26")) = True Then 'indexplan
+                            If onom1.Contains(ResourceText.GetText("pass26")) = True Then 'indexplan
                                 onom1 = ET_Extension.VelriVan.ET_BASE.Base.ET_Decode(onom1)
                                 OneValue.SetAsText(onom1)
 
@@ -216,12 +216,12 @@ Public Class LORBEVANMergeMulti
                                 ' Every listed layer must give the same ET_MinName as the first
                                 ' input. A mismatch replaces this parameter's message with an
                                 ' error that names the layer.
-                                If onom2 <> onom Then FCErrs.ReplaceError(i, 2, OneValue.GetAsText + Ent3("asssafe12"))
+                                If onom2 <> onom Then FCErrs.ReplaceError(i, 2, OneValue.GetAsText + ResourceText.GetText("asssafe12"))
                             End If
                         Next k
                     ElseIf i = 2 Then ' output path must contains a path to a workspace that exist
                         Dim onom11 As String = pInVal.GetAsText
-                        If onom11.Contains(Ent3("pass26")) = True Then 'indexplan
+                        If onom11.Contains(ResourceText.GetText("pass26")) = True Then 'indexplan
                             ' The decoded text is used only to find the location. The parameter
                             ' value keeps its original text.
                             onom11 = ET_Extension.VelriVan.ET_BASE.Base.ET_Decode(onom11)
@@ -253,12 +253,12 @@ Public Class LORBEVANMergeMulti
                         ' location marks the output as an error and ends the loop, and the output
                         ' value is not repacked.
                         Select Case PathName 'validate output path
-                            Case Ent3("FDBCMu4") ' FileGD
+                            Case ResourceText.GetText("FDBCMu4") ' FileGD
                                 pFields1 = ET_Gen.FLBGetFields(pFieldsEdit1)
-                            Case Ent3("shcmu5") 'ShapeFile
+                            Case ResourceText.GetText("shcmu5") 'ShapeFile
                                 pFields1 = ET_ADO.ADOGetFields(pFieldsEdit1)
                             Case Else
-                                FCErrs.ReplaceError(i, 2, pGPParameter.DisplayName + Ent3("asd12")) ' output is not a valid format for this function
+                                FCErrs.ReplaceError(i, 2, pGPParameter.DisplayName + ResourceText.GetText("asd12")) ' output is not a valid format for this function
                                 Exit For
                         End Select
                         If Not pFields1 Is Nothing Then
@@ -267,19 +267,19 @@ Public Class LORBEVANMergeMulti
                         Dim fieldindex As Long
                         ' Each of the two extra fields is added only when absent, so repeated
                         ' validation does not add it twice.
-                        fieldindex = pFieldsEdit1.FindField(Ent3("mulp24"))
+                        fieldindex = pFieldsEdit1.FindField(ResourceText.GetText("mulp24"))
                         If fieldindex = -1 Then
                             Dim pFieldEdit As IFieldEdit
                             pFieldEdit = New Field
-                            pFieldEdit.Name = Ent3("mulp24")
+                            pFieldEdit.Name = ResourceText.GetText("mulp24")
                             pFieldEdit.Type = esriFieldType.esriFieldTypeInteger
                             pFieldsEdit1.AddField(pFieldEdit)
                         End If
-                        fieldindex = pFieldsEdit1.FindField(Ent3("mulp10"))
+                        fieldindex = pFieldsEdit1.FindField(ResourceText.GetText("mulp10"))
                         If fieldindex = -1 Then
                             Dim pFieldEdit As IFieldEdit
                             pFieldEdit = New Field
-                            pFieldEdit.Name = Ent3("mulp10")
+                            pFieldEdit.Name = ResourceText.GetText("mulp10")
                             pFieldEdit.Type = esriFieldType.esriFieldTypeString
                             pFieldsEdit1.AddField(pFieldEdit)
                         End If
@@ -307,7 +307,7 @@ Public Class LORBEVANMergeMulti
         Catch
             ' Messages collected before the failure are kept, and the exception text is appended
             ' as one more error.
-            FCErrs.AddError(2, Ent3("asd53") + Err.Description + "')")
+            FCErrs.AddError(2, ResourceText.GetText("asd53") + Err.Description + "')")
             Return FCErrs
         End Try
     End Function
@@ -369,10 +369,10 @@ Public Class LORBEVANMergeMulti
             ' Otherwise an error is reported.
             If pGPUtilities.Exists(pInVal) Then
                 If geoprocessor.OverwriteOutput = True Then
-                    message.AddWarning(outName + Ent3("asd204"))
+                    message.AddWarning(outName + ResourceText.GetText("asd204"))
                     pGPUtilities.Delete(pInVal)
                 Else
-                    message.AddError(2, outName + Ent3("asd205"))
+                    message.AddError(2, outName + ResourceText.GetText("asd205"))
                     Exit Sub
                 End If
             End If
@@ -383,12 +383,12 @@ Public Class LORBEVANMergeMulti
             myOutWS = objETGW_Core.MergeMulti(myInWS, FCs, outName, ErrSt)
 
             If myOutWS Is Nothing Then
-                message.AddError(2, Ent3("asd202") + ErrSt)
+                message.AddError(2, ResourceText.GetText("asd202") + ErrSt)
                 Exit Sub
             End If
         Catch
             ' Any exception ends the run with a single error that holds its description.
-            message.AddError(2, Ent3("LORBEVANMergeMulti.Execute") + Err.Description)
+            message.AddError(2, ResourceText.GetText("LORBEVANMergeMulti.Execute") + Err.Description)
             Return
         End Try
     End Sub

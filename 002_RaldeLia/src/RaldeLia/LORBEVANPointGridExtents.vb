@@ -34,7 +34,7 @@ Public Class LORBEVANPointGridExtents: Implements IGPFunction
 #End Region
     Private ReadOnly Property IGPFunction_DisplayName() As String Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.DisplayName
         Get
-            Return eX(24381)
+            Return ResourceText.GetText(24381)
         End Get
     End Property
 
@@ -54,19 +54,19 @@ Public Class LORBEVANPointGridExtents: Implements IGPFunction
 
     Private ReadOnly Property IGPFunction_HelpFile() As String Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.HelpFile
         Get
-            Return Installer.Info.DirectoryPath & eX(46447)
+            Return Installer.Info.DirectoryPath & ResourceText.GetText(46447)
         End Get
     End Property
 
     Private ReadOnly Property IGPFunction_MetadataFile() As String Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.MetadataFile
         Get
-            Return eX(94297)
+            Return ResourceText.GetText(94297)
         End Get
     End Property
 
     Private ReadOnly Property IGPFunction_Name() As String Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.Name
         Get
-            Return eX(4096)
+            Return ResourceText.GetText(4096)
         End Get
     End Property
 
@@ -103,9 +103,9 @@ Public Class LORBEVANPointGridExtents: Implements IGPFunction
                     .DataType = New DEFeatureClassType
                     .Value = New DEFeatureClass
                     .Direction = esriGPParameterDirection.esriGPParameterDirectionOutput
-                    .DisplayName = eX(67611)
+                    .DisplayName = ResourceText.GetText(67611)
                     .Enabled = True
-                    .Name = eX(67652)
+                    .Name = ResourceText.GetText(67652)
                     .ParameterType = esriGPParameterType.esriGPParameterTypeRequired
                 End With
                 [paramArray].Add(OutExtensFeature)
@@ -116,9 +116,9 @@ Public Class LORBEVANPointGridExtents: Implements IGPFunction
                     .DataType = New GPSpatialReferenceType
                     .Value = New GPSpatialReference
                     .Direction = esriGPParameterDirection.esriGPParameterDirectionInput
-                    .DisplayName = eX(82394)
+                    .DisplayName = ResourceText.GetText(82394)
                     .Enabled = True
-                    .Name = eX(91983)
+                    .Name = ResourceText.GetText(91983)
                     .ParameterType = esriGPParameterType.esriGPParameterTypeOptional
                 End With
                 [paramArray].Add(OutputProjection)
@@ -129,18 +129,18 @@ Public Class LORBEVANPointGridExtents: Implements IGPFunction
                     .DataType = New GPStringType
                     .Value = New GPString
                     .Direction = esriGPParameterDirection.esriGPParameterDirectionInput
-                    .DisplayName = eX(92026)
+                    .DisplayName = ResourceText.GetText(92026)
                     .Enabled = True
-                    .Name = eX(92045)
+                    .Name = ResourceText.GetText(92045)
                     .ParameterType = esriGPParameterType.esriGPParameterTypeRequired
                 End With
                 '-- Output type
                 Dim OutputGeometryDomain As IGPCodedValueDomain = New GPCodedValueDomain
                 ' Each code uses the same string for its name and its value, so GetAsText in
                 ' Execute returns one of these three strings.
-                OutputGeometryDomain.AddStringCode(eX(59049), eX(59049))
-                OutputGeometryDomain.AddStringCode(eX(44027), eX(44027))
-                OutputGeometryDomain.AddStringCode(eX(44256), eX(44256))
+                OutputGeometryDomain.AddStringCode(ResourceText.GetText(59049), ResourceText.GetText(59049))
+                OutputGeometryDomain.AddStringCode(ResourceText.GetText(44027), ResourceText.GetText(44027))
+                OutputGeometryDomain.AddStringCode(ResourceText.GetText(44256), ResourceText.GetText(44256))
                 OutputGeometry.Domain = OutputGeometryDomain
                 [paramArray].Add(OutputGeometry)
 
@@ -150,9 +150,9 @@ Public Class LORBEVANPointGridExtents: Implements IGPFunction
                     .DataType = New GPFeatureLayerType
                     .Value = New GPFeatureLayer
                     .Direction = esriGPParameterDirection.esriGPParameterDirectionInput
-                    .DisplayName = eX(92064)
+                    .DisplayName = ResourceText.GetText(92064)
                     .Enabled = True
-                    .Name = eX(92097)
+                    .Name = ResourceText.GetText(92097)
                     .ParameterType = esriGPParameterType.esriGPParameterTypeOptional
                 End With
                 [paramArray].Add(ClipFeature)
@@ -163,10 +163,10 @@ Public Class LORBEVANPointGridExtents: Implements IGPFunction
                     .DataType = New GPEnvelopeType
                     .Value = New GPEnvelope
                     .Direction = esriGPParameterDirection.esriGPParameterDirectionInput
-                    .DisplayName = eX(92130)
+                    .DisplayName = ResourceText.GetText(92130)
                     .Enabled = True
                     ' Name and display name share one string here.
-                    .Name = eX(92130)
+                    .Name = ResourceText.GetText(92130)
                     .ParameterType = esriGPParameterType.esriGPParameterTypeRequired
                 End With
                 [paramArray].Add(ClipEnvelope)
@@ -176,9 +176,9 @@ Public Class LORBEVANPointGridExtents: Implements IGPFunction
                     .DataType = New GPDoubleType
                     .Value = New GPDouble
                     .Direction = esriGPParameterDirection.esriGPParameterDirectionInput
-                    .DisplayName = eX(94348)
+                    .DisplayName = ResourceText.GetText(94348)
                     .Enabled = True
-                    .Name = eX(94373)
+                    .Name = ResourceText.GetText(94373)
                     .ParameterType = esriGPParameterType.esriGPParameterTypeRequired
                 End With
                 [paramArray].Add(GridSpacingX)
@@ -189,9 +189,9 @@ Public Class LORBEVANPointGridExtents: Implements IGPFunction
                     .DataType = New GPDoubleType
                     .Value = New GPDouble
                     .Direction = esriGPParameterDirection.esriGPParameterDirectionInput
-                    .DisplayName = eX(94398)
+                    .DisplayName = ResourceText.GetText(94398)
                     .Enabled = True
-                    .Name = eX(94419)
+                    .Name = ResourceText.GetText(94419)
                     ' Y spacing can stay optional because Execute uses the X spacing when it is
                     ' empty.
                     .ParameterType = esriGPParameterType.esriGPParameterTypeOptional
@@ -252,9 +252,9 @@ Public Class LORBEVANPointGridExtents: Implements IGPFunction
                     Case 0  '<-- output feature class
                         'check if there is a path.
                         strValue = paramValue.GetAsText()
-                        ' A value containing eX(41678) is taken as a layer reference and turned
+                        ' A value containing ResourceText.GetText(41678) is taken as a layer reference and turned
                         ' into a dataset path before its name is checked.
-                        If strValue.Contains(eX(41678)) Then
+                        If strValue.Contains(ResourceText.GetText(41678)) Then
                             'get the path
                             strValue = ETBaglanti.ET_GetPathFromTOC(strValue)
                         End If
@@ -264,26 +264,26 @@ Public Class LORBEVANPointGridExtents: Implements IGPFunction
                         pFields = New Fields
 
                         'add the geometry field
-                        lngIndex = pFields.FindField(eX(92235))
+                        lngIndex = pFields.FindField(ResourceText.GetText(92235))
                         If lngIndex = -1 Then
                             pField = New Field
-                            pField.Name = eX(92235)
+                            pField.Name = ResourceText.GetText(92235)
                             pField.Type = esriFieldType.esriFieldTypeGeometry
                             pFields.AddField(pField)
                         End If
                         'add the integer field
-                        lngIndex = pFields.FindField(eX(69028))
+                        lngIndex = pFields.FindField(ResourceText.GetText(69028))
                         If lngIndex = -1 Then
                             pField = New Field
-                            pField.Name = eX(69028)
+                            pField.Name = ResourceText.GetText(69028)
                             pField.Type = esriFieldType.esriFieldTypeInteger
                             pFields.AddField(pField)
                         End If
                         'add the double field
-                        lngIndex = pFields.FindField(eX(92246))
+                        lngIndex = pFields.FindField(ResourceText.GetText(92246))
                         If lngIndex = -1 Then
                             pField = New Field
-                            pField.Name = eX(92246)
+                            pField.Name = ResourceText.GetText(92246)
                             pField.Type = esriFieldType.esriFieldTypeDouble
                             pFields.AddField(pField)
                         End If
@@ -349,7 +349,7 @@ Public Class LORBEVANPointGridExtents: Implements IGPFunction
                         ' index 6 would also get this check. Only negative values are rejected
                         ' here; a spacing of zero passes.
                         If CType(paramValue.GetAsText, Double) < 0.0# Then
-                            pMsgs.ReplaceError(intCounter, 2, (pGPParam.DisplayName & eX(72892)))
+                            pMsgs.ReplaceError(intCounter, 2, (pGPParam.DisplayName & ResourceText.GetText(72892)))
                         End If
                 End Select
 
@@ -358,7 +358,7 @@ Public Class LORBEVANPointGridExtents: Implements IGPFunction
 
         Catch exc As Exception
             ' Messages gathered before the exception are returned together with the added error.
-            pMsgs.AddError(2, eX(67432) + Err.Description + eX(67439))
+            pMsgs.AddError(2, ResourceText.GetText(67432) + Err.Description + ResourceText.GetText(67439))
             Return pMsgs
         End Try
     End Function
@@ -417,10 +417,10 @@ Public Class LORBEVANPointGridExtents: Implements IGPFunction
                 If pEnv.OverwriteOutput = True Then
                     'need to delete the layer.
                     'instance member for messages.
-                    message.AddWarning(strOutputGridFC + eX(68571))
+                    message.AddWarning(strOutputGridFC + ResourceText.GetText(68571))
                     gpUtlts.Delete(pGPValOutGridFC)
                 Else
-                    message.AddError(2, strOutputGridFC + eX(68634))
+                    message.AddError(2, strOutputGridFC + ResourceText.GetText(68634))
                     Return
                 End If
             End If
@@ -456,10 +456,10 @@ Public Class LORBEVANPointGridExtents: Implements IGPFunction
                 pGPValOutputGeometry = gpUtlts.UnpackGPValue(pGPValOutputGeometry)
             End If
             pOutputGeometry = pGPValOutputGeometry.GetAsText()
-            ' Any text outside the three coded values falls back to eX(44027), the second code in
+            ' Any text outside the three coded values falls back to ResourceText.GetText(44027), the second code in
             ' the domain, not the first.
-            If Not (pOutputGeometry = eX(44027) Or pOutputGeometry = eX(59049) Or pOutputGeometry = eX(44256)) Then
-                pOutputGeometry = eX(44027)
+            If Not (pOutputGeometry = ResourceText.GetText(44027) Or pOutputGeometry = ResourceText.GetText(59049) Or pOutputGeometry = ResourceText.GetText(44256)) Then
+                pOutputGeometry = ResourceText.GetText(44027)
             End If
             '------------------------------------------------------------------------------
 
@@ -514,12 +514,12 @@ Public Class LORBEVANPointGridExtents: Implements IGPFunction
             pOutGridFC = objETBB.PointGridExtents(strOutputGridFC, pClipEnv, pOutputSR, pOutputGeometry, pCellSizeX, pCellSizeY, pMsg)
 
             If pOutGridFC Is Nothing Then
-                message.AddError(2, eX(94440) + pMsg)
+                message.AddError(2, ResourceText.GetText(94440) + pMsg)
                 Return
             End If
 
         Catch exc As Exception
-            message.AddError(2, eX(94531) + Err.Description)
+            message.AddError(2, ResourceText.GetText(94531) + Err.Description)
         End Try
     End Sub
 

@@ -99,7 +99,6 @@ Partial Public Module StringLookups
     Public ReadOnly Property END_MSG_OUTPUTS_CREATED As String = Global.RaldeLia.ResourceText.GetText("END_MSG_OUTPUTS_CREATED")
     Public ReadOnly Property END_MSG_OUTPUTS_NOT_CREATED As String = Global.RaldeLia.ResourceText.GetText("END_MSG_OUTPUTS_NOT_CREATED")
     Public ReadOnly Property EngineString8 As String = Global.RaldeLia.ResourceText.GetText("EngineString8")
-    Public ReadOnly Ent3 As Func(Of Object, String) = AddressOf Global.RaldeLia.ResourceText.GetText
     Public ReadOnly Property ENV_IsEmpty As String = Global.RaldeLia.ResourceText.GetText("ENV_IsEmpty")
     Public ReadOnly Property ERDESC_GENERATED_LAYER As String = Global.RaldeLia.ResourceText.GetText("ERDESC_GENERATED_LAYER")
     Public ReadOnly Property ERMSG_ANALYSIS_STOPPED As String = Global.RaldeLia.ResourceText.GetText("ERMSG_ANALYSIS_STOPPED")
@@ -163,7 +162,6 @@ Partial Public Module StringLookups
     Public ReadOnly Property ETWZ_Parameter_NO As String = Global.RaldeLia.ResourceText.GetText("ETWZ_Parameter_NO")
     Public ReadOnly Property ETWZ_Parameter_NumberOfOutputVertices As String = Global.RaldeLia.ResourceText.GetText("ETWZ_Parameter_NumberOfOutputVertices")
     Public ReadOnly Property ETWZ_Parameter_YES As String = Global.RaldeLia.ResourceText.GetText("ETWZ_Parameter_YES")
-    Public ReadOnly eX As Func(Of Object, String) = AddressOf Global.RaldeLia.ResourceText.GetText
     Public ReadOnly Property Execute_inGP_Error As String = Global.RaldeLia.ResourceText.GetText("Execute_inGP_Error")
     Public ReadOnly Property ExtName As String = Global.RaldeLia.ResourceText.GetText("ExtName")
     Public ReadOnly Property FAILED_JOB As String = Global.RaldeLia.ResourceText.GetText("FAILED_JOB")
@@ -444,7 +442,6 @@ Partial Public Module StringLookups
     Public ReadOnly Property sFilterShape As String = Global.RaldeLia.ResourceText.GetText("sFilterShape")
     Public ReadOnly Property shptext As String = Global.RaldeLia.ResourceText.GetText("shptext")
     Public ReadOnly Property shpTextEnd As String = Global.RaldeLia.ResourceText.GetText("shpTextEnd")
-    Public ReadOnly sk As Func(Of Object, String) = AddressOf Global.RaldeLia.ResourceText.GetText
     Public ReadOnly Property sluitenOf As String = Global.RaldeLia.ResourceText.GetText("sluitenOf")
     Public ReadOnly Property SnapResultClassName As String = Global.RaldeLia.ResourceText.GetText("SnapResultClassName")
     Public ReadOnly Property Spiderize_Genauer As String = Global.RaldeLia.ResourceText.GetText("Spiderize_Genauer")
