@@ -185,7 +185,7 @@ Namespace RaldeLia
                         ' When the path contains this marker, only the file-name part is kept and
                         ' written back into the value.
                         If sFile.Contains(ET.LanguageFile.GetString(41678)) Then
-                            sFile = ET.TF.GetFileName(sFile)
+                            sFile = StripParameterPrefix(sFile)
                             m_value.SetAsText(sFile)
                         End If
                     End If
@@ -193,9 +193,9 @@ Namespace RaldeLia
                     If i = 1 Then
                         Dim sPath As String = m_value.GetAsText
                         If sPath.Contains(ET.LanguageFile.GetString(41678)) Then
-                            sPath = ET.TF.GetFileName(sPath)
+                            sPath = StripParameterPrefix(sPath)
                         End If
-                        Dim sDSParent As String = ET.TF.GetDirectoryName(sPath)
+                        Dim sDSParent As String = DatasetPaths.GeodatabaseOf(sPath)
                     End If
                     'Field Order
                     If i = 2 Then
@@ -206,10 +206,10 @@ Namespace RaldeLia
                         Dim oDataset As IGPValue = m_GPUtilities.UnpackGPValue(gpOutDataset)
                         Dim sOutputDataset As String = oDataset.GetAsText
                         If sOutputDataset.Contains(ET.LanguageFile.GetString(41678)) Then
-                            sOutputDataset = ET.TF.GetFileName(sOutputDataset)
+                            sOutputDataset = StripParameterPrefix(sOutputDataset)
                         End If
 
-                        Dim sOutDSName As String = ET.TF.GetDirectoryName(sOutputDataset)
+                        Dim sOutDSName As String = DatasetPaths.GeodatabaseOf(sOutputDataset)
 
                         Dim inFc As IDETable = m_GPUtilities.DecodeDETable(iDataset)
                         ' If the input cannot be decoded as a table, field-order checking stops
@@ -291,9 +291,9 @@ Namespace RaldeLia
                         ' other value puts an error on Field Order and ends validation.
                         Select Case sOutDSName
                             Case ET.LanguageFile.GetString(41110)
-                                savedFields = ET.TF.GetFieldOrderAllFieldOrderFieldsEdit(cNewFieldEdits)
+                                savedFields = DatasetPaths.ShapefileFields(cNewFieldEdits)
                             Case ET.LanguageFile.GetString(41129)
-                                savedFields = ET.TF.GetFieldOrderAutomaticEdit(cNewFieldEdits)
+                                savedFields = DatasetPaths.GeodatabaseFields(cNewFieldEdits)
                             Case Else
                                 ' i is always 2 here, so the error is attached to the Field Order
                                 ' parameter.

@@ -48,7 +48,7 @@ Public Class LORBEVANPolygonToPolylineAdvanced
     Private ReadOnly Property IGPFunction_HelpFile As String _
         Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.HelpFile
         Get
-            Return g_mod.DllINI.Info.DirectoryPath & "\VelriVan.chm"
+            Return My.Application.Info.DirectoryPath & "\VelriVan.chm"
         End Get
     End Property
 

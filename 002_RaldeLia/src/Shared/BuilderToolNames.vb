@@ -1,11 +1,10 @@
 ' The names under which the tools that build features from points and lines (points to polylines,
 ' polygons, multipoints and rectangles, polylines to polygons, build polygons, features to rectangles,
 ' split polylines, connect points) reach the shared layer: one-line delegates to DatasetPaths (a
-' dataset's name, the geodatabase a path lies in, the fields an output of a kind holds), to the
-' tools' name objects and to the spatial reference check. Written once here: RemoveInlineVariables
+' dataset's name, the geodatabase a path lies in, the fields an output of a kind holds) and to the
+' tools' name objects. Written once here: RemoveInlineVariables
 ' (a path without its inline variables) and GetCellSizeFromFeatCls (a feature class's cell size).
 Imports ESRI.ArcGIS.Geodatabase
-Imports ESRI.ArcGIS.Geometry
 Imports ESRI.ArcGIS.Geoprocessing
 
 Namespace RaldeLia
@@ -92,12 +91,6 @@ Namespace RaldeLia
             Return DatasetPaths.GeodatabaseFields(fields)
         End Function
     End Module
-
-    Friend NotInheritable Class gBase
-        Public Shared Function CheckgSR(ByVal a As ISpatialReference, ByVal b As ISpatialReference) As Boolean
-            Return SameSpatialReference(a, b)
-        End Function
-    End Class
 
     Friend NotInheritable Class ModGPFunctionFactory
         Public Shared Function _CreateFunctionName(ByVal index As Integer) As IGPName

@@ -27,22 +27,6 @@ Namespace RaldeLia
                 Return StripParameterPrefix(text)
             End Function
         End Class
-
-        ' LORBEVANOrderFields
-        Public NotInheritable Class TF
-            Public Shared Function GetFileName(ByVal text As String) As String
-                Return StripParameterPrefix(text)
-            End Function
-            Public Shared Function GetDirectoryName(ByVal path As String) As String
-                Return DatasetPaths.GeodatabaseOf(path)
-            End Function
-            Public Shared Function GetFieldOrderAllFieldOrderFieldsEdit(ByVal fields As IFields) As IFields
-                Return DatasetPaths.ShapefileFields(fields)
-            End Function
-            Public Shared Function GetFieldOrderAutomaticEdit(ByVal fields As IFields) As IFields
-                Return DatasetPaths.GeodatabaseFields(fields)
-            End Function
-        End Class
     End Class
 
     ' LORBEVANUngenerate

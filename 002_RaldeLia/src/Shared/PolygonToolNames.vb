@@ -191,14 +191,6 @@ Namespace RaldeLia
         End Function
     End Class
 
-    Friend NotInheritable Class g_mod
-        Public Shared ReadOnly Property DllINI As My.MyApplication
-            Get
-                Return My.Application
-            End Get
-        End Property
-    End Class
-
     ' LORBEVANSmoothTSpline
     Friend NotInheritable Class ET_BaseTools
         Friend NotInheritable Class ET_Base_File
