@@ -61,9 +61,7 @@ Public Class LORBEVANCleanPseudo
     Private ReadOnly Property IGPFunction_DialogCLSID() As ESRI.ArcGIS.esriSystem.UID Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.DialogCLSID
         Get
             'No tool dialog
-            Dim pUID As ESRI.ArcGIS.esriSystem.UID
-            pUID = Nothing
-            Return pUID
+            Return Nothing
         End Get
     End Property
 

@@ -61,8 +61,7 @@ Public Class LORBEVANMeasurePoints
 
     Private ReadOnly Property IGPFunction_HelpContext() As Integer Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.HelpContext
         Get
-            Dim HelpContext As Integer = 2250
-            Return HelpContext
+            Return 2250
         End Get
     End Property
 

@@ -40,8 +40,7 @@ Public Class LORBEVANPointsToRectangles
     Public ReadOnly Property HelpFile() As String Implements IGPFunction.HelpFile
         Get
             ' The help file is expected next to the application's executable.
-            Dim file As String = My.Application.Info.DirectoryPath & "\ET_Help_GP.chm"
-            Return file
+            Return My.Application.Info.DirectoryPath & "\ET_Help_GP.chm"
         End Get
     End Property
 

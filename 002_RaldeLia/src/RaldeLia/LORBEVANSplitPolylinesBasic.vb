@@ -19,8 +19,7 @@ Public Class LORBEVANSplitPolylinesBasic
     End Sub
     Private ReadOnly Property DisplayName() As String Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.DisplayName
         Get
-            Dim sNombre As String = st1070.ini1070(36015)
-            Return sNombre
+            Return st1070.ini1070(36015)
         End Get
     End Property
     Private ReadOnly Property FullName() As ESRI.ArcGIS.esriSystem.IName Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.FullName
@@ -31,8 +30,7 @@ Public Class LORBEVANSplitPolylinesBasic
     End Property
     Private ReadOnly Property HelpContext() As Integer Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.HelpContext
         Get
-            Dim iContextID As Integer = 6280
-            Return iContextID
+            Return 6280
         End Get
     End Property
     Private ReadOnly Property HelpFile() As String Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.HelpFile
@@ -48,8 +46,7 @@ Public Class LORBEVANSplitPolylinesBasic
     End Property
     Private ReadOnly Property Name() As String Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.Name
         Get
-            Dim sName As String = st1070.ini1070(5493)
-            Return sName
+            Return st1070.ini1070(5493)
         End Get
     End Property
     Private ReadOnly Property DialogCLSID() As ESRI.ArcGIS.esriSystem.UID Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.DialogCLSID
