@@ -118,12 +118,12 @@ Public Class DensifyWizard
         ' the focus map.
         Dim bRes As Boolean = pGConver.ET_Densify(prmInFL, prmOutFL, sAngle, prmMaxDeviation, prmMaxSeg, "Metros", prmOnlySel, theMap)
 
-        Dim frmF As New sos
+        Dim frmF As New WizardReport
         frmF.Text = prmName
 
         If bRes = True Then
 
-            frmF.TextBox1.Text = "Operación realizada con éxito." & vbCrLf
+            frmF.Box.Text = "Operación realizada con éxito." & vbCrLf
 
             MsgError(prmName & " - Operación realizada con éxito." & vbCrLf)
 
@@ -131,9 +131,9 @@ Public Class DensifyWizard
             ' prmOutputField is never assigned after its declaration, so the generic error text is
             ' shown here.
             If (prmOutputField = String.Empty) Then
-                frmF.TextBox1.Text = "Se produjeron errores en el proceso." & vbCrLf
+                frmF.Box.Text = "Se produjeron errores en el proceso." & vbCrLf
             Else
-                frmF.TextBox1.Text = prmOutputField
+                frmF.Box.Text = prmOutputField
             End If
             MsgError(prmName & " - Se produjeron errores en el proceso." & vbCrLf)
 

@@ -185,9 +185,6 @@ End Class
 Public Class ShowText : Inherits Global.RaldeLia.WizardReport
     Public ReadOnly Property txtShowText As TextBox = Box
 End Class
-Public Class sos : Inherits Global.RaldeLia.WizardReport
-    Public ReadOnly Property TextBox1 As TextBox = Box
-End Class
 Public Class SplitResults : Inherits Global.RaldeLia.WizardReport
     Public ReadOnly Property tbCont As TextBox = Box
 End Class
