@@ -229,7 +229,7 @@ Public Class ImportFromGoogleWizard
 #Region "Core method"
 
     ' The tool's name for the import; its workspace kinds (GEODB, PGDB_OR_SDE, none: a folder) as the wizard's categories.
-    Friend Function ddu(ByVal piFilePath As String, ByVal piOutFileText As String, ByVal piOutDStype As String, ByVal pioutLoadNewDS As Boolean, ByVal piMap As IMap) As Boolean
+    Friend Function ImportToWorkspaceKind(ByVal piFilePath As String, ByVal piOutFileText As String, ByVal piOutDStype As String, ByVal pioutLoadNewDS As Boolean, ByVal piMap As IMap) As Boolean
         Return ImportForeignXML(piFilePath, piOutFileText, If(piOutDStype = "GEODB", "File Geodatabase", If(piOutDStype = "", "Folder", "Personal Geodatabase")), pioutLoadNewDS, piMap)
     End Function
 

@@ -284,7 +284,7 @@ Public Class LORBEVANImportFromGoogle
             Dim formresult As Boolean
             ' The wizard does the actual import and reports success as a Boolean. On False the
             ' tool ends with an error rather than an exception.
-            formresult = fIGW.ddu(RZK, OutputLoc, wherefrom, False, Nothing)
+            formresult = fIGW.ImportToWorkspaceKind(RZK, OutputLoc, wherefrom, False, Nothing)
 
             If formresult = False Then
                 ' Nothing in this method writes to changelog, so the message carries only the
