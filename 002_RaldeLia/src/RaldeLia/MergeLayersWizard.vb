@@ -102,7 +102,7 @@ Public Class MergeLayersWizard
         Dim outl() As String
         Dim sAsgFC, asgFC1 As String
 
-        ' m_ET_Loc is filled by OAGxp in the result picker on page 2.
+        ' m_ET_Loc is filled by OutputDataset.Choose in the result picker on page 2.
         asgFC1 = m_ET_Loc.fullName
         DA = m_ET_Loc.classReplace
         ' When classReplace is set, the output class must already exist. Otherwise the wizard
@@ -175,7 +175,7 @@ Public Class MergeLayersWizard
         End If
 
         Dim b As Boolean
-        b = OAGxp(car(110739), m_ET_Loc, Me)
+        b = OutputDataset.Choose(car(110739), m_ET_Loc, Me)
         If b = True Then
             txtResult.Text = m_ET_Loc.fullName
         Else
@@ -266,7 +266,7 @@ Public Class MergeLayersWizard
         Dim b As Boolean
         ' txtResult is disabled, so this picker is the only way to set the path. A cancelled pick
         ' clears it.
-        b = OAGxp(car(110739), m_ET_Loc, Me)
+        b = OutputDataset.Choose(car(110739), m_ET_Loc, Me)
         If b = True Then
             txtResult.Text = m_ET_Loc.fullName
         Else

@@ -132,9 +132,6 @@ Partial Public Module OutputDatasets
         Return Global.RaldeLia.OutputDataset.Choose(CStr(title), record, owner)
     End Function
     Public ReadOnly NOTexists_FileNameInDirectory As Func(Of Object, Object, Object, Boolean) = Function(path, name, category) Not Global.RaldeLia.OutputDataset.Exists(path, name, category)
-    Public Function OAGxp(Of T As {Global.RaldeLia.OutputDataset, New})(ByVal title As Object, ByRef record As T, ByVal owner As Object) As Boolean
-        Return Global.RaldeLia.OutputDataset.Choose(CStr(title), record, owner)
-    End Function
     Public Function OpenForm(Of T As {Global.RaldeLia.OutputDataset, New})(ByVal title As Object, ByRef record As T, ByVal owner As Object) As Boolean
         Return Global.RaldeLia.OutputDataset.Choose(CStr(title), record, owner)
     End Function
