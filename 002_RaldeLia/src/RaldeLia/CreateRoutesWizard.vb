@@ -176,21 +176,21 @@ Public Class CreateRoutesWizard
                 feaRT = Me.oETBase.CreateRoutesTwoFields(lotDef, resShape, joinField, measureFrom, measureTo, pSpatialReference, sMessage)
         End Select
 
-        Dim dialog2 As New Inf3
+        Dim dialog2 As New WizardReport
 
         dialog2.Text = strTextForm
         ' A Nothing result means creation failed; sMessage holds the reason when it is not empty.
         If Not feaRT Is Nothing Then
-            dialog2.SR.Text = ModConstantesWeb_Batch.gcsCOMPLETE
+            dialog2.Box.Text = ModConstantesWeb_Batch.gcsCOMPLETE
             LogFile("", strTextForm, True)
             LogFile("", "", False)
             ModGeneral.showDataView_s(feaRT, mapROT)
         Else
             ' An empty message falls back to the generic error text.
             If sMessage = String.Empty Then
-                dialog2.SR.Text = ModConstantesWeb_Batch.gsERROR
+                dialog2.Box.Text = ModConstantesWeb_Batch.gsERROR
             Else
-                dialog2.SR.Text = sMessage
+                dialog2.Box.Text = sMessage
             End If
             LogFile("", strTextForm, True)
             LogFile("", "", False)

@@ -120,9 +120,6 @@ Public Class FrmStats : Inherits Global.RaldeLia.WizardReport : End Class
 Public Class frmTable : Inherits Global.RaldeLia.WizardReport
     Public ReadOnly Property labTitle As TextBox = Box
 End Class
-Public Class Inf3 : Inherits Global.RaldeLia.WizardReport
-    Public ReadOnly Property SR As TextBox = Box
-End Class
 Public Class LinearReport : Inherits Global.RaldeLia.WizardReport
     Public ReadOnly Property txtReport As TextBox = Box
 End Class
