@@ -103,7 +103,7 @@ Public Class RandomPointsOnPolylineWizard
 
         Dim pDoc As IMxDocument
 
-        pApp = IP0
+        pApp = m_application
         pDoc = pApp.Document
         inputLayerLine = pDoc.FocusMap
 

@@ -36,11 +36,6 @@ Namespace RaldeLia
         Public Sub DoEvents()
             Application.DoEvents()
         End Sub
-        Public ReadOnly Property IP0 As Object
-            Get
-                Return m_application
-            End Get
-        End Property
         Public ReadOnly Property CurrentApplication As Object
             Get
                 Return m_application
