@@ -40,12 +40,6 @@ Namespace RaldeLia
         End Function
     End Module
 
-    Friend NotInheritable Class Stuff
-        Public Shared Function GetFullName(ByVal index As Integer) As IGPName
-            Return GPFunctionNames.CreateFunctionName(index)
-        End Function
-    End Class
-
     Friend NotInheritable Class Globals
         Public Shared Function CreateFunctionName(ByVal index As Integer) As IGPName
             Return GPFunctionNames.CreateFunctionName(index)

@@ -26,7 +26,7 @@ Public Class LORBEVANGeneralize
 
     Private ReadOnly Property ETIGPFunction_FullName() As ESRI.ArcGIS.esriSystem.IName Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.FullName
         Get
-            Return CType(Stuff.GetFullName(11), ESRI.ArcGIS.esriSystem.IName) 'Do not localize
+            Return CType(GPFunctionNames.CreateFunctionName(11), ESRI.ArcGIS.esriSystem.IName) 'Do not localize
         End Get
     End Property
     Private ReadOnly Property ETIGPFunction_HelpContext() As Integer Implements ESRI.ArcGIS.Geoprocessing.IGPFunction.HelpContext
