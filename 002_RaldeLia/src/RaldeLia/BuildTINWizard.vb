@@ -113,11 +113,11 @@ End Sub
 
         tRes = wgtef.ET_TinRun(fLayer1Name, layerPrj, sfield, tMsg1, myMap, fLayer2Name)
 
-        Dim MsgLog As New FoLogesSelEss()
+        Dim MsgLog As New WizardReport()
         MsgLog.Text = formCaption
         If tRes = True Then
             'Inserta en formulario de los sms 
-            MsgLog.tbMessages.Text = SLang.NSName(53674)
+            MsgLog.Box.Text = SLang.NSName(53674)
             'Inserta en log
             logsel = SLang.NSName(109219)
             logResultados = True
@@ -131,9 +131,9 @@ End Sub
             ' otherwise the generic failure text is used.
             If fLayer2Name = String.Empty Then
                 'Inserta en formulario de los sms 
-                MsgLog.tbMessages.Text = SLang.NSName(109329)
+                MsgLog.Box.Text = SLang.NSName(109329)
             Else
-                MsgLog.tbMessages.Text = fLayer2Name
+                MsgLog.Box.Text = fLayer2Name
             End If
             'Inserts Initial log
             sfield = SLang.NSName(109519)

@@ -151,15 +151,15 @@ Public Class PointsToPolygonsWizard
         frmRes.Text = title
         '
         If ret = True Then
-            frmRes.gdeRes.Text = System.Configuration.ConfigurationManager.AppSettings.Item("W_wR3")
+            frmRes.Box.Text = System.Configuration.ConfigurationManager.AppSettings.Item("W_wR3")
             ETGWLog.WriteToLog("Diagnostic", title, True)
             ETGWLog.WriteToLog("For more details, consult the ArcMap log.", "", False)
         Else
             'the message returned by the tool is shown when there is one
             If (outPts = String.Empty) Then
-                frmRes.gdeRes.Text = System.Configuration.ConfigurationManager.AppSettings.Item("W_wR0")
+                frmRes.Box.Text = System.Configuration.ConfigurationManager.AppSettings.Item("W_wR0")
             Else
-                frmRes.gdeRes.Text = outPts
+                frmRes.Box.Text = outPts
             End If
             ETGWLog.WriteToLog("Process failed", title, True)
             ETGWLog.WriteToLog("For more details, consult the ArcMap log.", "", False)

@@ -43,9 +43,6 @@ End Class
 Public Class FinishDisplay : Inherits Global.RaldeLia.WizardReport
     Public ReadOnly Property txt1 As TextBox = Box
 End Class
-Public Class FoLogesSelEss : Inherits Global.RaldeLia.WizardReport
-    Public ReadOnly Property tbMessages As TextBox = Box
-End Class
 Public Class Form_Report : Inherits Global.RaldeLia.WizardReport
     Public ReadOnly Property txtSummary As TextBox = Box
 End Class
@@ -153,7 +150,6 @@ Public Class ReportForm : Inherits Global.RaldeLia.WizardReport
     Public ReadOnly Property txtReturnMessage As TextBox = Box
 End Class
 Public Class ResForm : Inherits Global.RaldeLia.WizardReport
-    Public ReadOnly Property gdeRes As TextBox = Box
 End Class
 Public Class resulterrordlg : Inherits Global.RaldeLia.WizardReport
     Public ReadOnly Property textresult As TextBox = Box
