@@ -174,7 +174,7 @@ Public Class ReverseGeocodeWizard
         ' output starts empty, so if it is still empty after the call, no text came back and
         ' msgNoFileCreated is shown instead.
         res = constEstadoOK
-        Dim res1 = NomErrLoO(codget_GeneralPath, strMsgTitle, True)
+        Dim res1 = ETGWLog.WriteToLog(codget_GeneralPath, strMsgTitle, True)
         resu = WGTEGeneralFR.ET_ReverseGeocode(vFeatureLayer_To_Append, _
                                                geocodeLayer1, _
                                                fullName, _
@@ -183,16 +183,16 @@ Public Class ReverseGeocodeWizard
         summary.Text = strMsgTitle
         If resu = True Then
             summary.Box.Text = cabWarning
-            Dim nLib As Boolean = NomErrLoO(msgNoFields, strMsgTitle, True)
-            Dim res2 = NomErrLoO(msgNoFieldsSelected, "", False)
+            Dim nLib As Boolean = ETGWLog.WriteToLog(msgNoFields, strMsgTitle, True)
+            Dim res2 = ETGWLog.WriteToLog(msgNoFieldsSelected, "", False)
         Else
             If output = String.Empty Then
                 summary.Box.Text = msgNoFileCreated
             Else
                 summary.Box.Text = output
             End If
-            Dim res5 = NomErrLoO(infoTitle, strMsgTitle, True)
-            Dim res4 = NomErrLoO(msgNoFieldsSelected, "", False)
+            Dim res5 = ETGWLog.WriteToLog(infoTitle, strMsgTitle, True)
+            Dim res4 = ETGWLog.WriteToLog(msgNoFieldsSelected, "", False)
         End If
 
         ' The summary opens at the wizard's top-left corner.

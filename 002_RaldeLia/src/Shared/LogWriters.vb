@@ -24,7 +24,6 @@ Partial Public Module LogWriters
     Public ReadOnly LogFileAddContent As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
     Public ReadOnly MsgError As Func(Of Object, Boolean) = Function(text) Global.RaldeLia.ETGWLog.WriteToLog(text, "", True)
     Public ReadOnly MsgValue As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
-    Public ReadOnly NomErrLoO As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
     Public ReadOnly pWriteLog As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
     Public ReadOnly sAddToLogfile As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
     Public ReadOnly setText As Func(Of Object, Object, Object, Boolean) = Function(text, title, stamp) Global.RaldeLia.ETGWLog.WriteToLog(text, title, stamp)
