@@ -1,7 +1,7 @@
 ' The attribute calculations that the area, length and polyline coordinates tools call
 ' (et_CalculateArea, et_CalculateLength, ETGWFunctions.PolylineCoordinates): each writes a measure or
-' the coordinates of a point of every feature's shape into fields of the feature class itself; the
-' application object that those tools reach as g_ET_Path, and their path helper XString.
+' the coordinates of a point of every feature's shape into fields of the feature class itself; and the
+' application object that those tools reach as g_ET_Path.
 Imports ESRI.ArcGIS.Geodatabase
 Imports ESRI.ArcGIS.Geometry
 
@@ -133,14 +133,6 @@ Namespace RaldeLia
                 errorMessage = ex.Message
                 Return False
             End Try
-        End Function
-    End Class
-
-    ''' <summary>The path helper that the polyline coordinates tool's Validate calls.</summary>
-    Friend NotInheritable Class XString
-        ''' <summary>A dataset's name from its path: the text after the last folder separator.</summary>
-        Public Shared Function strchopat(ByVal path As String) As String
-            Return path.Substring(path.LastIndexOfAny({"\"c, "/"c}) + 1)
         End Function
     End Class
 End Namespace

@@ -224,7 +224,7 @@ Public Class LORBEVANPolylineCoordinates
                             If gpUtilities.Exists(pValue) Then
                                 Dim tab As String = pValue.GetAsText()
                                 If tab.Contains(".shp") Then 'accounts for shapefiles by separating the table name from the basepath
-                                    tab = XString.strchopat(tab)
+                                    tab = DatasetPaths.DatasetName(tab)
                                     Dim gpstring As IGPMessage = pValue.SetAsText(tab)
                                 End If
                             End If
