@@ -175,7 +175,7 @@ Public Class BuildConvexHullWizard
         myFrm.Text = WizardName
         If run = True Then
 
-            myFrm.GDE_Help.Text = "The Convex Shape was created Successfully: " & ResultFeature
+            myFrm.Box.Text = "The Convex Shape was created Successfully: " & ResultFeature
 
             visibility = RaldeLia.modGeneralFunctions.SetDialogsToInvisible(WizardName, True)
             visibility = RaldeLia.modGeneralFunctions.SetDialogsToInvisible("", False)
@@ -188,9 +188,9 @@ Public Class BuildConvexHullWizard
         Else
 
             If (addedRes = String.Empty) Then
-                myFrm.GDE_Help.Text = "You have selected a feature class with a " & ET_CheckGeometryTypeNumberName(ET_CheckFeatureGeometry(getFeatureLayer(InputLayer)))
+                myFrm.Box.Text = "You have selected a feature class with a " & ET_CheckGeometryTypeNumberName(ET_CheckFeatureGeometry(getFeatureLayer(InputLayer)))
             Else
-                myFrm.GDE_Help.Text = addedRes
+                myFrm.Box.Text = addedRes
             End If
 
             visibility = RaldeLia.modGeneralFunctions.SetDialogsToInvisible(WizardName, False)

@@ -56,7 +56,6 @@ Public Class fResults : Inherits Global.RaldeLia.WizardReport
     Public ReadOnly Property ResultsText As TextBox = Box
 End Class
 Public Class frm_Help : Inherits Global.RaldeLia.WizardReport
-    Public ReadOnly Property GDE_Help As TextBox = Box
 End Class
 Public Class frmEndResult : Inherits Global.RaldeLia.WizardReport
     Public ReadOnly Property l1 As TextBox = Box
