@@ -123,16 +123,16 @@ Public Class MergeLayersWizard
         Next
         sAsgFC = String.Empty
         MsgError = car(109163)
-        hr = ET_Layer_Shape_Class(car(109206), sWizardName, True)
+        hr = ETGWLog.WriteToLog(car(109206), sWizardName, True)
         ' Only this hr decides which summary text is shown. The hr values from the
-        ' ET_Layer_Shape_Class calls are not used for that.
+        ' log writer calls are not used for that.
         hr = f.ET_AppendLayersRun(outl, layer, asgFC1, MsgError, m_Map, sAsgFC)
         frmStat = New FrmStats
         frmStat.Text = sWizardName
         If hr = False Then
             frmStat.Box.Text = car(53674)
-            hr = ET_Layer_Shape_Class(car(109219), sWizardName, True)
-            ET_Layer_Shape_Class(car(109238), "", False)
+            hr = ETGWLog.WriteToLog(car(109219), sWizardName, True)
+            ETGWLog.WriteToLog(car(109238), "", False)
         Else
             ' A successful run that leaves sAsgFC empty still shows a fixed message instead of a
             ' blank summary.
@@ -141,8 +141,8 @@ Public Class MergeLayersWizard
             Else
                 frmStat.Box.Text = sAsgFC
             End If
-            hr = ET_Layer_Shape_Class(car(109519), sWizardName, True)
-            hr = ET_Layer_Shape_Class(car(109238), "", False)
+            hr = ETGWLog.WriteToLog(car(109519), sWizardName, True)
+            hr = ETGWLog.WriteToLog(car(109238), "", False)
         End If
         ' Places the summary over the wizard instead of at the default position.
         frmStat.StartPosition = FormStartPosition.Manual
