@@ -123,15 +123,15 @@ Public Class GeneralizePolygonsWizard
         Dim Ffrm As New frmInfo
         Ffrm.Text = sWaiting
         If Resultado = True Then
-            Ffrm.CmdOK.Text = clsTranslatedText.GetText(53674)
+            Ffrm.Box.Text = clsTranslatedText.GetText(53674)
             ETGWLog.WriteToLog(clsTranslatedText.GetText(109219), sWaiting, True)
             ETGWLog.WriteToLog(clsTranslatedText.GetText(109238), "", False)
         Else
             ' An empty ErrorMessage after a failure falls back to the generic failure text.
             If ErrorMessage = String.Empty Then
-                Ffrm.CmdOK.Text = clsTranslatedText.GetText(109329)
+                Ffrm.Box.Text = clsTranslatedText.GetText(109329)
             Else
-                Ffrm.CmdOK.Text = ErrorMessage
+                Ffrm.Box.Text = ErrorMessage
             End If
             ETGWLog.WriteToLog(clsTranslatedText.GetText(109519), sWaiting, True)
             ETGWLog.WriteToLog(clsTranslatedText.GetText(109238), "", False)

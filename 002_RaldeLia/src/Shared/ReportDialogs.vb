@@ -67,7 +67,6 @@ Public Class frmIconView : Inherits Global.RaldeLia.WizardReport
     Public ReadOnly Property Label2 As TextBox = Box
 End Class
 Public Class frmInfo : Inherits Global.RaldeLia.WizardReport
-    Public ReadOnly Property CmdOK As TextBox = Box
 End Class
 Public Class frmInfoGW : Inherits Global.RaldeLia.WizardReport
     Public ReadOnly Property gbListaErrores As TextBox = Box
