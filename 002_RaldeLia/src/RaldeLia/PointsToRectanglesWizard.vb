@@ -38,11 +38,11 @@ Public Class PointsToRectanglesWizard
         ' A Nothing result and an empty collection are handled alike: there are no point layers to
         ' convert, so the form closes.
         If c Is Nothing Then
-            Dim msg As MsgBoxResult = MsgBox(ModGeneral.msgCML(109534), MsgBoxStyle.OkOnly, ModGeneral.msgCML(109593))
+            Dim msg As MsgBoxResult = MsgBox(ResourceText.GetText(109534), MsgBoxStyle.OkOnly, ResourceText.GetText(109593))
             Me.Close()
             Exit Sub
         ElseIf c.Count = 0 Then
-            Dim msg As MsgBoxResult = MsgBox(ModGeneral.msgCML(109534), MsgBoxStyle.OkOnly, ModGeneral.msgCML(109593))
+            Dim msg As MsgBoxResult = MsgBox(ResourceText.GetText(109534), MsgBoxStyle.OkOnly, ResourceText.GetText(109593))
             Me.Close()
             Exit Sub
 
@@ -60,7 +60,7 @@ Public Class PointsToRectanglesWizard
         'Set Help Descriptions
         'General Options
 
-        Me.WizardPage1.HelpText = ModGeneral.msgCML(179012)
+        Me.WizardPage1.HelpText = ResourceText.GetText(179012)
         ' All pages share page 1's help text. The validators copy CurrentPage.HelpText back into
         ' labDescription, so this text is what appears after a successful check.
         Me.WizardPage2.HelpText = WizardPage1.HelpText
@@ -72,19 +72,19 @@ Public Class PointsToRectanglesWizard
         Dim eventKeyCode As System.Windows.Forms.Keys = eventArgs.KeyCode
         Select Case eventKeyCode
             Case System.Windows.Forms.Keys.F1
-                modUtilities.HtmlHelp(Me.Handle.ToInt32, ModGeneral.msgCML(178967))
+                modUtilities.HtmlHelp(Me.Handle.ToInt32, ResourceText.GetText(178967))
         End Select
     End Sub
 
     Private Sub Wizard1_HelpClick() Handles Wizard1.HelpClick
-        modUtilities.HtmlHelp((Me.Handle.ToInt32), msgCML(178967))
+        modUtilities.HtmlHelp((Me.Handle.ToInt32), ResourceText.GetText(178967))
     End Sub
 
     Private Sub Wizard1_CancelClick() Handles Wizard1.CancelClick
         Dim msg As MsgBoxResult
 
 
-        msg = MsgBox(ModGeneral.msgCML(109046), MsgBoxStyle.YesNo Or MsgBoxStyle.Question, ModGeneral.msgCML(109131))
+        msg = MsgBox(ResourceText.GetText(109046), MsgBoxStyle.YesNo Or MsgBoxStyle.Question, ResourceText.GetText(109131))
         If msg = MsgBoxResult.Yes Then
             '----------------------------------------------------------
             'User selected "YES" to exit
@@ -141,7 +141,7 @@ Public Class PointsToRectanglesWizard
             ' shown in red, the result box is cleared and nothing is run.
             If layer.classReplace = True Then
                 If FileExistsCat(layer.locationPath, layer.baseName, layer.locationCategory) = False Then
-                    Me.Wizard1.labDescription.Text = msgCML(110463) & layer.fullName & msgCML(110498)
+                    Me.Wizard1.labDescription.Text = ResourceText.GetText(110463) & layer.fullName & ResourceText.GetText(110498)
                     Me.Wizard1.labDescription.ForeColor = Color.Red
                     Me.txtResult.Text = ""
                     Exit Sub
@@ -212,8 +212,8 @@ Public Class PointsToRectanglesWizard
             '-----------------------------------------------
 
 
-            sMsg = ModGeneral.msgCML(109163)
-            ShowMsgBox(msgCML(109206), sTitle, True)
+            sMsg = ResourceText.GetText(109163)
+            ShowMsgBox(ResourceText.GetText(109206), sTitle, True)
 
 
             success = m_FilterGeneral.ET_PointsToRectanglesRun(layerName, sShape, dObjW, bbWidth, _
@@ -225,15 +225,15 @@ Public Class PointsToRectanglesWizard
             frm.Text = sTitle
 
             If success = True Then
-                frm.lblDesc.Text = ModGeneral.msgCML(53674)
-                ShowMsgBox(msgCML(109219), sTitle, True)
-                ShowMsgBox(msgCML(109238), "", False)
+                frm.lblDesc.Text = ResourceText.GetText(53674)
+                ShowMsgBox(ResourceText.GetText(109219), sTitle, True)
+                ShowMsgBox(ResourceText.GetText(109238), "", False)
 
             Else
-                frm.lblDesc.Text = ModGeneral.msgCML(109329)
+                frm.lblDesc.Text = ResourceText.GetText(109329)
 
-                ShowMsgBox(msgCML(109519), sTitle, True)
-                ShowMsgBox(msgCML(109238), "", False)
+                ShowMsgBox(ResourceText.GetText(109519), sTitle, True)
+                ShowMsgBox(ResourceText.GetText(109238), "", False)
 
             End If
 
@@ -250,7 +250,7 @@ Public Class PointsToRectanglesWizard
 
         Catch ex As Exception
             'Error handler
-            ShowMsgBox(msgCML(109238), "", False)
+            ShowMsgBox(ResourceText.GetText(109238), "", False)
             MsgBox(ex.Message, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, Me.Text)
         Finally
             ' Runs on every path out of the Try, including the Exit Sub taken when the output
@@ -278,11 +278,11 @@ Public Class PointsToRectanglesWizard
 
         ' An output name can only be picked after a point layer is chosen.
         If cmbLay.SelectedIndex < 0 Then
-            MsgBox(ModGeneral.msgCML(110688), MsgBoxStyle.OkOnly, ModGeneral.msgCML(214))
+            MsgBox(ResourceText.GetText(110688), MsgBoxStyle.OkOnly, ResourceText.GetText(214))
             Exit Sub
         End If
 
-        sTitle = msgCML(110739)
+        sTitle = ResourceText.GetText(110739)
         ' On success the chosen output name is shown. On cancel the box is cleared, which keeps
         ' Next disabled.
         If ShapeFileName(sTitle, layer, Me) = True Then

@@ -1,6 +1,6 @@
 ' The point and polyline wizards' names for what the shared layer already does (the host's application,
 ' the layer listers, the output record, the existence checks, the help opener, the unit names, the
-' fuzzy tolerance, the string lookup), and the few things they need that nothing did before: the kind
+' fuzzy tolerance), and the few things they need that nothing did before: the kind
 ' of a field (text or number) under the codes each wizard compares, a feature class added to the map
 ' as a layer, the folder of the map's layers, the spatial reference dialog (a .prj file) with its
 ' conversion check, and the unit dialog of the point grid.
@@ -80,7 +80,6 @@ Namespace RaldeLia
     End Class
 
     Partial Public NotInheritable Class modGeneral
-        Public Shared ReadOnly msgCML As Func(Of Object, String) = AddressOf ResourceText.GetText
         Public Shared Sub showWebHelp(ByVal hWnd As Integer, ByVal topic As String)
             ETGWAppSc.NewHelp(hWnd, topic)
         End Sub
