@@ -248,9 +248,9 @@ Public Class LORBEVANCogoInverse
                         If pDataset = False Then Continue For
                         Dim tablepath = pGPVar.GetAsText()
                         ' When the path contains a single quote, it is passed through
-                        ' UFF.RemoveCharacterInString and written back to the value.
+                        ' VelriVan.ET.getTextStringParts and written back to the value.
                         If tablepath.Contains("'") Then
-                            tablepath = UFF.RemoveCharacterInString(tablepath)
+                            tablepath = VelriVan.ET.getTextStringParts(tablepath)
                             pEditMessage = pGPVar.SetAsText(tablepath)
                         End If
                     Case 1
@@ -258,9 +258,9 @@ Public Class LORBEVANCogoInverse
                         ' The output path gets the same quote handling before its base table name
                         ' is read, but the change is not written back.
                         If tablepath.Contains("'") Then
-                            tablepath = UFF.RemoveCharacterInString(tablepath)
+                            tablepath = VelriVan.ET.getTextStringParts(tablepath)
                         End If
-                        Dim tablename = UFF.GetBaseTableName(tablepath)
+                        Dim tablename = DatasetPaths.GeodatabaseOf(tablepath)
                         ' With no base table name there is nothing to build a schema for, so this
                         ' parameter is skipped.
                         If tablename = String.Empty Then Continue For
@@ -282,9 +282,9 @@ Public Class LORBEVANCogoInverse
                         ' stops checking the parameters after it.
                         Select Case tablename
                             Case "LINES"
-                                pFields2 = UFF.CreateLineOutputFields(pFieldPRS2)
+                                pFields2 = DatasetPaths.ShapefileFields(pFieldPRS2)
                             Case "POINTS"
-                                pFields2 = UFF.CreatePointOutputFields(pFieldPRS2)
+                                pFields2 = DatasetPaths.ShapefileFields(pFieldPRS2)
                             Case Else
                                 pMessages.ReplaceError(i, 2, param.DisplayName + " : Incorrect Input Table")
                                 Exit For

@@ -1,6 +1,6 @@
 ' The names under which the measure tools (point distance, point angle and position, measure points,
 ' station points, station lines, points along polylines, random points on polylines and in polygons,
-' perpendiculars to polylines, lines from point direction and distance, cogo inverse) reach the shared
+' perpendiculars to polylines, lines from point direction and distance) reach the shared
 ' layer: one-line delegates to the tools' name objects (GPFunctionNames), the running application, the
 ' hidden-string lookup (ResourceText), DatasetPaths (a dataset's name, the geodatabase a path lies in,
 ' the fields an output of a kind holds), LayerMeasures.FirstOfMultivalue, RemoveQuotes and
@@ -245,22 +245,6 @@ Namespace RaldeLia
     Friend NotInheritable Class ET_SpatialReferences
         Public Shared Function CheckSpatialReferences(ByVal a As ISpatialReference, ByVal b As ISpatialReference) As Boolean
             Return SameSpatialReference(a, b)
-        End Function
-    End Class
-
-    ' LORBEVANCogoInverse
-    Friend NotInheritable Class UFF
-        Public Shared Function RemoveCharacterInString(ByVal path As String) As String
-            Return path.Replace("'", "")
-        End Function
-        Public Shared Function GetBaseTableName(ByVal path As String) As String
-            Return DatasetPaths.GeodatabaseOf(path)
-        End Function
-        Public Shared Function CreateLineOutputFields(ByVal fields As IFields) As IFields
-            Return DatasetPaths.ShapefileFields(fields)
-        End Function
-        Public Shared Function CreatePointOutputFields(ByVal fields As IFields) As IFields
-            Return DatasetPaths.ShapefileFields(fields)
         End Function
     End Class
 End Namespace
