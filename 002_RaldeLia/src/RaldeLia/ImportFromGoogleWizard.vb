@@ -1099,7 +1099,7 @@ Public Class ImportFromGoogleWizard
                     ' The shapefile name is checked on disk, e.g. "C:\out" and "Trails" give
                     ' "C:\out\Trails.shp", then "Trails1.shp".
                     lzOutputFclass = piOutFileText & "\" & piFclassFqn & ".shp"
-                    laNameExists = isRvExist(lzOutputFclass)
+                    laNameExists = FileExistsAt(lzOutputFclass)
                     If laNameExists Then
                         Dim laNum As Integer = 0
                         Do While laNameExists
@@ -1107,7 +1107,7 @@ Public Class ImportFromGoogleWizard
                             laOutPathBdName = piFclassFqn & CType(laNum, String)
 
                             lzOutputFclass = piOutFileText & "\" & laOutPathBdName & ".shp"
-                            laNameExists = isRvExist(lzOutputFclass)
+                            laNameExists = FileExistsAt(lzOutputFclass)
                         Loop
 
 

@@ -1,6 +1,6 @@
 ' The names under which the Google Earth import wizard and tool reach the shared layer: the output
 ' workspace record ETDSName and its dialog SelectLayer (OutputWorkspaces.Choose), the file test
-' isRvExist (a path written with "\" separators), the user's application data folder, a point without height (IsZQNaN), the support
+' FileExistsAt (a path written with "\" separators), the user's application data folder, a point without height (IsZQNaN), the support
 ' address appended to errors (a hidden string, psGetAddress) and the tool's name object
 ' GlobalFunctions.GetGPFunctionName (GPFunctionNames).
 Imports ESRI.ArcGIS.Geometry
@@ -17,7 +17,7 @@ Namespace RaldeLia
             Return OutputWorkspaces.Choose(title, record.wsName, record.wsCategory, record.wsValid, owner)
         End Function
 
-        Public Function isRvExist(ByVal path As String) As Boolean
+        Public Function FileExistsAt(ByVal path As String) As Boolean
             Return IO.File.Exists(path.Replace("\"c, IO.Path.DirectorySeparatorChar))
         End Function
 
