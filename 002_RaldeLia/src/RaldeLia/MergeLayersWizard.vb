@@ -28,15 +28,15 @@ Public Class MergeLayersWizard
         Dim c As New Collection
         ' When cs returns Nothing or an empty collection, the form closes and construction stops
         ' before the combo is filled.
-        c = cs(car(49181))
+        c = cs(ResourceText.GetText(49181))
         If c Is Nothing Then
-            MsgBox(car(109534), MsgBoxStyle.OkOnly, car(109593))
+            MsgBox(ResourceText.GetText(109534), MsgBoxStyle.OkOnly, ResourceText.GetText(109593))
 
             Me.Close()
             Exit Sub
         Else
             If c.Count = 0 Then
-                MsgBox(car(109534), MsgBoxStyle.OkOnly, car(109593))
+                MsgBox(ResourceText.GetText(109534), MsgBoxStyle.OkOnly, ResourceText.GetText(109593))
                 Me.Close()
                 Exit Sub
             End If
@@ -47,7 +47,7 @@ Public Class MergeLayersWizard
         '****************************************
         'Instantiate the class
         f = New WGTEGeneralFRClass
-        WizardPage1.HelpText = car(134361)
+        WizardPage1.HelpText = ResourceText.GetText(134361)
 
     End Sub
 
@@ -58,17 +58,17 @@ Public Class MergeLayersWizard
             Case Keys.F1
                 ' F1 reaches this handler even when a child control has focus, because KeyPreview
                 ' is True.
-                HtmlHelp(Me.Handle.ToInt32, car(134148))
+                HtmlHelp(Me.Handle.ToInt32, ResourceText.GetText(134148))
         End Select
     End Sub
     Private Sub wizGral_HelpClick() Handles Wizard1.HelpClick
-        HtmlHelp(Me.Handle.ToInt32, car(134148))
+        HtmlHelp(Me.Handle.ToInt32, ResourceText.GetText(134148))
 
     End Sub
     Private Sub wizGral_CancelClick() Handles Wizard1.CancelClick
 
         Dim res As MsgBoxResult
-        res = MsgBox(car(109046), MsgBoxStyle.Question + MsgBoxStyle.YesNo, car(109131))
+        res = MsgBox(ResourceText.GetText(109046), MsgBoxStyle.Question + MsgBoxStyle.YesNo, ResourceText.GetText(109131))
         If res = MsgBoxResult.Yes Then
             Me.Close()
         End If
@@ -109,7 +109,7 @@ Public Class MergeLayersWizard
         ' stays open with a red message and nothing runs.
         If DA Then
             If ExistsFC(m_ET_Loc.locationPath, m_ET_Loc.baseName, m_ET_Loc.locationCategory) = False Then
-                Me.Wizard1.labDescription.Text = car(110463) + m_ET_Loc.fullName + car(110498)
+                Me.Wizard1.labDescription.Text = ResourceText.GetText(110463) + m_ET_Loc.fullName + ResourceText.GetText(110498)
                 Me.Wizard1.labDescription.ForeColor = Drawing.Color.Red
                 Me.txtResult.Text = ""
                 Exit Sub
@@ -122,27 +122,27 @@ Public Class MergeLayersWizard
             outl(m) = lst1.SelectedItems.Item(m)
         Next
         sAsgFC = String.Empty
-        MsgError = car(109163)
-        hr = ET_Layer_Shape_Class(car(109206), sWizardName, True)
+        MsgError = ResourceText.GetText(109163)
+        hr = ET_Layer_Shape_Class(ResourceText.GetText(109206), sWizardName, True)
         ' Only this hr decides which summary text is shown. The hr values from the
         ' ET_Layer_Shape_Class calls are not used for that.
         hr = f.ET_AppendLayersRun(outl, layer, asgFC1, MsgError, m_Map, sAsgFC)
         frmStat = New FrmStats
         frmStat.Text = sWizardName
         If hr = False Then
-            frmStat.Box.Text = car(53674)
-            hr = ET_Layer_Shape_Class(car(109219), sWizardName, True)
-            ET_Layer_Shape_Class(car(109238), "", False)
+            frmStat.Box.Text = ResourceText.GetText(53674)
+            hr = ET_Layer_Shape_Class(ResourceText.GetText(109219), sWizardName, True)
+            ET_Layer_Shape_Class(ResourceText.GetText(109238), "", False)
         Else
             ' A successful run that leaves sAsgFC empty still shows a fixed message instead of a
             ' blank summary.
             If sAsgFC = String.Empty Then
-                frmStat.Box.Text = car(109329)
+                frmStat.Box.Text = ResourceText.GetText(109329)
             Else
                 frmStat.Box.Text = sAsgFC
             End If
-            hr = ET_Layer_Shape_Class(car(109519), sWizardName, True)
-            hr = ET_Layer_Shape_Class(car(109238), "", False)
+            hr = ET_Layer_Shape_Class(ResourceText.GetText(109519), sWizardName, True)
+            hr = ET_Layer_Shape_Class(ResourceText.GetText(109238), "", False)
         End If
         ' Places the summary over the wizard instead of at the default position.
         frmStat.StartPosition = FormStartPosition.Manual
@@ -170,12 +170,12 @@ Public Class MergeLayersWizard
 
     Private Sub cmd0_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If cmbLay.SelectedIndex < 0 Then
-            MsgBox(car(110688), MsgBoxStyle.OkOnly, car(214))
+            MsgBox(ResourceText.GetText(110688), MsgBoxStyle.OkOnly, ResourceText.GetText(214))
             Exit Sub
         End If
 
         Dim b As Boolean
-        b = OutputDataset.Choose(car(110739), m_ET_Loc, Me)
+        b = OutputDataset.Choose(ResourceText.GetText(110739), m_ET_Loc, Me)
         If b = True Then
             txtResult.Text = m_ET_Loc.fullName
         Else
@@ -235,20 +235,20 @@ Public Class MergeLayersWizard
         opIn = laIn.FeatureClass
         tTyp = GeoType(opIn)
         ' Layers of this geometry type are refused, and the source list is left empty.
-        If tTyp = car(41516) Then
-            MsgBox(car(134179), MsgBoxStyle.OkOnly, car(214))
+        If tTyp = ResourceText.GetText(41516) Then
+            MsgBox(ResourceText.GetText(134179), MsgBoxStyle.OkOnly, ResourceText.GetText(214))
             Exit Sub
         End If
         colM = New Collection
         colM = cs(tTyp)
         If colM Is Nothing Then
-            MsgBox(car(134276) + cmbLay.Text, MsgBoxStyle.OkOnly, car(109593))
+            MsgBox(ResourceText.GetText(134276) + cmbLay.Text, MsgBoxStyle.OkOnly, ResourceText.GetText(109593))
             Exit Sub
         End If
         ' A count of 1 means only the target itself has this geometry type, so there is nothing to
         ' append.
         If colM.Count <= 1 Then
-            MsgBox(car(134276) + cmbLay.Text, MsgBoxStyle.OkOnly, car(109593))
+            MsgBox(ResourceText.GetText(134276) + cmbLay.Text, MsgBoxStyle.OkOnly, ResourceText.GetText(109593))
             Exit Sub
         End If
         For j = 1 To colM.Count
@@ -266,7 +266,7 @@ Public Class MergeLayersWizard
         Dim b As Boolean
         ' txtResult is disabled, so this picker is the only way to set the path. A cancelled pick
         ' clears it.
-        b = OutputDataset.Choose(car(110739), m_ET_Loc, Me)
+        b = OutputDataset.Choose(ResourceText.GetText(110739), m_ET_Loc, Me)
         If b = True Then
             txtResult.Text = m_ET_Loc.fullName
         Else

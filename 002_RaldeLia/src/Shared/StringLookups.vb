@@ -22,7 +22,6 @@ Partial Public Module StringLookups
     Public ReadOnly Property C_TRUE_FR As String = Global.RaldeLia.ResourceText.GetText("C_TRUE_FR")
     Public ReadOnly Property cabWarning As String = Global.RaldeLia.ResourceText.GetText("cabWarning")
     Public ReadOnly Property CalcChangedErrors_RM As String = Global.RaldeLia.ResourceText.GetText("CalcChangedErrors_RM")
-    Public ReadOnly car As Func(Of Object, String) = AddressOf Global.RaldeLia.ResourceText.GetText
     Public ReadOnly Property CategoryHelpFile As String = Global.RaldeLia.ResourceText.GetText("CategoryHelpFile")
     Public ReadOnly Property CCheckBovine As String = Global.RaldeLia.ResourceText.GetText("CCheckBovine")
     Public ReadOnly Property cCHooseAnExistingFieldLabel As String = Global.RaldeLia.ResourceText.GetText("cCHooseAnExistingFieldLabel")
