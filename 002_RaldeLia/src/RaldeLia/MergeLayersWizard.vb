@@ -26,9 +26,9 @@ Public Class MergeLayersWizard
         Dim j As Integer
         '*****************************
         Dim c As New Collection
-        ' When cs returns Nothing or an empty collection, the form closes and construction stops
+        ' When MapLayers.Names returns Nothing or an empty collection, the form closes and construction stops
         ' before the combo is filled.
-        c = cs(ResourceText.GetText(49181))
+        c = MapLayers.Names(ResourceText.GetText(49181))
         If c Is Nothing Then
             MsgBox(ResourceText.GetText(109534), MsgBoxStyle.OkOnly, ResourceText.GetText(109593))
 
@@ -240,7 +240,7 @@ Public Class MergeLayersWizard
             Exit Sub
         End If
         colM = New Collection
-        colM = cs(tTyp)
+        colM = MapLayers.Names(tTyp)
         If colM Is Nothing Then
             MsgBox(ResourceText.GetText(134276) + cmbLay.Text, MsgBoxStyle.OkOnly, ResourceText.GetText(109593))
             Exit Sub

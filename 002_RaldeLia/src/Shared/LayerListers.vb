@@ -12,7 +12,6 @@ Partial Public Module LayerListers
     Public ReadOnly CheckSelLayers As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(ESRI.ArcGIS.Geometry.esriGeometryType.esriGeometryPolyline)
     Public ReadOnly cLayersfromCombo As Func(Of Object, ESRI.ArcGIS.Carto.IFeatureLayer) = AddressOf Global.RaldeLia.MapLayers.Find
     Public ReadOnly CollLayersArc As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names("")
-    Public ReadOnly cs As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(filter)
     Public ReadOnly GeoType As Func(Of Object, String) = Function(fc) Global.RaldeLia.MapLayers.ET_CheckGeometryTypeNumberName(CType(fc, ESRI.ArcGIS.Geodatabase.IFeatureClass).ShapeType)
     Public ReadOnly DevuelveCapa_dePolig2 As Func(Of Object, ESRI.ArcGIS.Carto.IFeatureLayer) = AddressOf Global.RaldeLia.MapLayers.Find
     Public ReadOnly ESRISpatialReferenceDescription As Func(Of Object, String) = AddressOf Global.RaldeLia.MapLayers.UnitName
