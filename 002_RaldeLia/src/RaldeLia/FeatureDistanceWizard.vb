@@ -182,7 +182,7 @@ Public Class FeatureDistanceWizard
         Dim pGeoDataset As ESRI.ArcGIS.Geodatabase.IGeoDataset
         Dim pSpatialReference As ESRI.ArcGIS.Geometry.ISpatialReference2
 
-        pFeatureLayer = getJCL(Me.cmbLay.Text)
+        pFeatureLayer = MapLayers.Find(Me.cmbLay.Text)
         pFeatureClass = pFeatureLayer.FeatureClass
         ' Assigning to IGeoDataset relies on the feature class also implementing that interface.
         pGeoDataset = pFeatureClass

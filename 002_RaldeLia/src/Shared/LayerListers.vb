@@ -43,7 +43,6 @@ Partial Public Module LayerListers
     Public ReadOnly getFLayerFromString As Func(Of Object, ESRI.ArcGIS.Carto.IFeatureLayer) = AddressOf Global.RaldeLia.MapLayers.Find
     Public ReadOnly GetHauptWert As Func(Of Object, String) = AddressOf Global.RaldeLia.MapLayers.UnitName
     Public ReadOnly GetInputFCs As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names("")
-    Public ReadOnly getJCL As Func(Of Object, ESRI.ArcGIS.Carto.IFeatureLayer) = AddressOf Global.RaldeLia.MapLayers.Find
     Public ReadOnly GetLayer As Func(Of Object, ESRI.ArcGIS.Carto.IFeatureLayer) = AddressOf Global.RaldeLia.MapLayers.Find
     Public ReadOnly GetLayerBayName As Func(Of Object, ESRI.ArcGIS.Carto.IFeatureLayer) = AddressOf Global.RaldeLia.MapLayers.Find
     Public ReadOnly GetLayerByName As Func(Of Object, ESRI.ArcGIS.Carto.IFeatureLayer) = AddressOf Global.RaldeLia.MapLayers.Find
