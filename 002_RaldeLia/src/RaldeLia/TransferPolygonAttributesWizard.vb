@@ -17,7 +17,7 @@ Namespace RaldeLia
 Public Class TransferPolygonAttributesWizard
 
     ''' <summary>
-    ''' Filled by getFileO when the output is chosen, and read again on Finish.
+    ''' Filled by OutputDataset.Choose when the output is chosen, and read again on Finish.
     ''' </summary>
     Dim pTargetFeatureClass As OutputClassInfo
     Dim pWGTEGeneralFR As etgw_100_92.WGTEGeneralFR
@@ -245,9 +245,9 @@ Public Class TransferPolygonAttributesWizard
             Call MsgBox(ResourceText.GetText(110688), MsgBoxStyle.OkOnly, ResourceText.GetText(214))
         Else
 
-            ' getFileO fills pTargetFeatureClass. When it returns False, txtResult is emptied,
+            ' OutputDataset.Choose fills pTargetFeatureClass. When it returns False, txtResult is emptied,
             ' which keeps Next disabled.
-            If getFileO(ResourceText.GetText(110739), pTargetFeatureClass, Me) Then
+            If OutputDataset.Choose(ResourceText.GetText(110739), pTargetFeatureClass, Me) Then
                 Me.txtResult.Text = pTargetFeatureClass.fullName
             Else
                 Me.txtResult.Text = String.Empty

@@ -78,9 +78,6 @@ Partial Public Module OutputDatasets
     Public Function GETEnvironment(Of T As {Global.RaldeLia.OutputDataset, New})(ByVal title As Object, ByRef record As T, ByVal owner As Object) As Boolean
         Return Global.RaldeLia.OutputDataset.Choose(CStr(title), record, owner)
     End Function
-    Public Function getFileO(Of T As {Global.RaldeLia.OutputDataset, New})(ByVal title As Object, ByRef record As T, ByVal owner As Object) As Boolean
-        Return Global.RaldeLia.OutputDataset.Choose(CStr(title), record, owner)
-    End Function
     Public Function getFileToSave(Of T As {Global.RaldeLia.OutputDataset, New})(ByVal title As Object, ByRef record As T, ByVal owner As Object) As Boolean
         Return Global.RaldeLia.OutputDataset.Choose(CStr(title), record, owner)
     End Function
