@@ -340,7 +340,6 @@ Partial Public Module StringLookups
     Public ReadOnly Property msgChooseInputLayerFeature As String = Global.RaldeLia.ResourceText.GetText("msgChooseInputLayerFeature")
     Public ReadOnly Property msgCleanPolyline As String = Global.RaldeLia.ResourceText.GetText("msgCleanPolyline")
     Public ReadOnly Property msgCleanPolylineOverlap As String = Global.RaldeLia.ResourceText.GetText("msgCleanPolylineOverlap")
-    Public ReadOnly msgCML As Func(Of Object, String) = AddressOf Global.RaldeLia.ResourceText.GetText
     Public ReadOnly Property msgEverythingsFine As String = Global.RaldeLia.ResourceText.GetText("msgEverythingsFine")
     Public ReadOnly Property msgInvalidPath As String = Global.RaldeLia.ResourceText.GetText("msgInvalidPath")
     Public ReadOnly Property msgJobCancelled As String = Global.RaldeLia.ResourceText.GetText("msgJobCancelled")
@@ -837,9 +836,6 @@ Partial Public NotInheritable Class ModETGlobals
     Public Shared ReadOnly Property StrOverwrittenWarning As String = Global.RaldeLia.ResourceText.GetText("StrOverwrittenWarning")
     Public Shared ReadOnly Property strToOutput0128 As String = Global.RaldeLia.ResourceText.GetText("strToOutput0128")
     Public Shared ReadOnly Property strToOutput0129 As String = Global.RaldeLia.ResourceText.GetText("strToOutput0129")
-End Class
-Partial Public NotInheritable Class ModGeneral
-    Public Shared ReadOnly msgCML As Func(Of Object, String) = AddressOf Global.RaldeLia.ResourceText.GetText
 End Class
 Partial Public NotInheritable Class ModStringTable
     Public Shared ReadOnly StringGet As Func(Of Object, String) = AddressOf Global.RaldeLia.ResourceText.GetText
