@@ -113,11 +113,11 @@ End Sub
 
         tRes = wgtef.ET_TinRun(fLayer1Name, layerPrj, sfield, tMsg1, myMap, fLayer2Name)
 
-        Dim MsgLog As New FoLogesSelEss()
+        Dim MsgLog As New WizardReport()
         MsgLog.Text = formCaption
         If tRes = True Then
             'Inserta en formulario de los sms 
-            MsgLog.tbMessages.Text = SLang.NSName(53674)
+            MsgLog.Box.Text = SLang.NSName(53674)
             'Inserta en log
             logsel = SLang.NSName(109219)
             logResultados = True
@@ -131,9 +131,9 @@ End Sub
             ' otherwise the generic failure text is used.
             If fLayer2Name = String.Empty Then
                 'Inserta en formulario de los sms 
-                MsgLog.tbMessages.Text = SLang.NSName(109329)
+                MsgLog.Box.Text = SLang.NSName(109329)
             Else
-                MsgLog.tbMessages.Text = fLayer2Name
+                MsgLog.Box.Text = fLayer2Name
             End If
             'Inserts Initial log
             sfield = SLang.NSName(109519)
@@ -205,9 +205,9 @@ End Sub
         End If
         Me.Wizard1.CurrentPage.FinishEnabled = True
     End Sub
-    Private Sub get_Fields(ByVal llaay As String)
-        Dim pFLayer1 As IFeatureLayer = GetLayer(llaay)
-        Dim pFIelq As ESRI.ArcGIS.Geodatabase.IField = Nothing
+    Private Sub get_Fields(ByVal layerName As String)
+        Dim pFLayer1 As IFeatureLayer = GetLayer(layerName)
+        Dim pField As ESRI.ArcGIS.Geodatabase.IField = Nothing
         Dim pFClass As IFeatureClass = pFLayer1.FeatureClass
         Dim pFields As IFields = pFClass.Fields
         ' Any error while reading fields is ignored, so the list keeps whatever fields were added
@@ -215,12 +215,12 @@ End Sub
         Try
             cmbZ.Items.Clear()
             For i As Integer = 0 To pFields.FieldCount - 1
-                pFIelq = pFields.Field(i)
+                pField = pFields.Field(i)
                 ' Only field types ordered before esriFieldTypeString in the enum are listed,
                 ' which are the numeric ones (small integer, integer, single, double), so text,
                 ' date and geometry fields never appear as heights.
-                If pFIelq.Type < ESRI.ArcGIS.Geodatabase.esriFieldType.esriFieldTypeString Then
-                    cmbZ.Items.Add(pFIelq.Name)
+                If pField.Type < ESRI.ArcGIS.Geodatabase.esriFieldType.esriFieldTypeString Then
+                    cmbZ.Items.Add(pField.Name)
                 End If
             Next
         Catch
@@ -228,7 +228,7 @@ End Sub
             Call ComReleaser(pFLayer1)
             Call ComReleaser(pFClass)
             Call ComReleaser(pFields)
-            Call ComReleaser(pFIelq)
+            Call ComReleaser(pField)
         End Try
     End Sub
 

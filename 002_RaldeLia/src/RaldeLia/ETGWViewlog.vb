@@ -66,7 +66,7 @@ Public NotInheritable Class ETGWViewlog
 #End Region
 
 #Region "Local Variables"
-    Private cmo As IApplication
+    Private m_pApp As IApplication
 #End Region
 
 #Region "COM Class Constructor"
@@ -89,7 +89,7 @@ Public NotInheritable Class ETGWViewlog
         If Not hook Is Nothing Then
 
             'get handle to ArcMap Application
-            cmo = CType(hook, IApplication)
+            m_pApp = CType(hook, IApplication)
             'get handle to MxApplication
             Dim pmxApp As IMxApplication = TryCast(hook, IMxApplication)
             ' Hosts whose hook is not an IMxApplication leave the command disabled, so it only
@@ -106,7 +106,7 @@ Public NotInheritable Class ETGWViewlog
     Public Overrides Sub OnClick()
 
         ' A new form is built on every click, so nothing carries over between openings.
-        Dim viewLogForm As New a.REM_POLYGON_WIZARDS_LOG
+        Dim viewLogForm As New a.frmViewLog
         If Not viewLogForm Is Nothing And Not viewLogForm.IsDisposed Then
             ' ShowDialog is modal and blocks here until the log dialog closes.
             Dim result As DialogResult = viewLogForm.ShowDialog

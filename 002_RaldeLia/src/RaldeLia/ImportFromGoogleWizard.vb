@@ -229,7 +229,7 @@ Public Class ImportFromGoogleWizard
 #Region "Core method"
 
     ' The tool's name for the import; its workspace kinds (GEODB, PGDB_OR_SDE, none: a folder) as the wizard's categories.
-    Friend Function ddu(ByVal piFilePath As String, ByVal piOutFileText As String, ByVal piOutDStype As String, ByVal pioutLoadNewDS As Boolean, ByVal piMap As IMap) As Boolean
+    Friend Function ImportToWorkspaceKind(ByVal piFilePath As String, ByVal piOutFileText As String, ByVal piOutDStype As String, ByVal pioutLoadNewDS As Boolean, ByVal piMap As IMap) As Boolean
         Return ImportForeignXML(piFilePath, piOutFileText, If(piOutDStype = "GEODB", "File Geodatabase", If(piOutDStype = "", "Folder", "Personal Geodatabase")), pioutLoadNewDS, piMap)
     End Function
 
@@ -1099,7 +1099,7 @@ Public Class ImportFromGoogleWizard
                     ' The shapefile name is checked on disk, e.g. "C:\out" and "Trails" give
                     ' "C:\out\Trails.shp", then "Trails1.shp".
                     lzOutputFclass = piOutFileText & "\" & piFclassFqn & ".shp"
-                    laNameExists = isRvExist(lzOutputFclass)
+                    laNameExists = FileExistsAt(lzOutputFclass)
                     If laNameExists Then
                         Dim laNum As Integer = 0
                         Do While laNameExists
@@ -1107,7 +1107,7 @@ Public Class ImportFromGoogleWizard
                             laOutPathBdName = piFclassFqn & CType(laNum, String)
 
                             lzOutputFclass = piOutFileText & "\" & laOutPathBdName & ".shp"
-                            laNameExists = isRvExist(lzOutputFclass)
+                            laNameExists = FileExistsAt(lzOutputFclass)
                         Loop
 
 

@@ -5,7 +5,7 @@ Public Class LocatePointsWizard
 
     'Objeto para hacer localizacion lineal
     Dim LinearRef As etgw_100_92.ETLinearRef
-    Private outLayer As a.i.ar
+    Private outLayer As OutputDataset
     ' Nombre de capa de salida
 
     ''*****
@@ -18,19 +18,19 @@ Public Class LocatePointsWizard
 
         Dim Cont As New Collection
         Dim Lays0 As Collection
-        Cont = a.j.ct(a.an.afq(7680))
+        Cont = PointLayerNames(ResourceText.GetText(7680))
 
         Lays0 = Cont
 
         ' A missing collection and an empty one both abort with the same message.
         If Lays0 Is Nothing Then
-            Dim r As MsgBoxResult = MsgBox(a.an.afq(109534), MsgBoxStyle.OkOnly, a.an.afq(109593))
+            Dim r As MsgBoxResult = MsgBox(ResourceText.GetText(109534), MsgBoxStyle.OkOnly, ResourceText.GetText(109593))
             Me.Close()
             Exit Sub
         End If
 
         If Lays0.Count = 0 Then
-            MsgBox(a.an.afq(109534), MsgBoxStyle.OkOnly, a.an.afq(109593))
+            MsgBox(ResourceText.GetText(109534), MsgBoxStyle.OkOnly, ResourceText.GetText(109593))
             Me.Close()
             Exit Sub
         End If
@@ -43,7 +43,7 @@ Public Class LocatePointsWizard
         'Instanciar objetos
         LinearRef = New etgw_100_92.ETLinearRefClass
         ' Mensaje de  los nuevos controles
-        WizardPage1.HelpText = a.an.afq(160571)
+        WizardPage1.HelpText = ResourceText.GetText(160571)
         ' Page 2 reuses page 1's help text, replacing the designer value.
         WizardPage2.HelpText = WizardPage1.HelpText
     End Sub
@@ -55,17 +55,17 @@ Public Class LocatePointsWizard
         ' KeyPreview lets the form see F1 before any control does. It opens the same help as the
         ' help button.
         If KeyCode = System.Windows.Forms.Keys.F1 Then
-            a.ao.agc(Me.Handle.ToInt32, a.an.afq(160524))
+            ETGWAppSc.NewHelp(Me.Handle.ToInt32, ResourceText.GetText(160524))
         End If
     End Sub
 
     Private Sub Wizard1_HelpClick() Handles Wizard1.HelpClick
-        a.ao.agc(Me.Handle.ToInt32, a.an.afq(160524))
+        ETGWAppSc.NewHelp(Me.Handle.ToInt32, ResourceText.GetText(160524))
     End Sub
 
     Private Sub Wizard1_CancelClick() Handles Wizard1.CancelClick
         ' Only Yes closes. No leaves the wizard as it was.
-        Dim r As MsgBoxResult = MsgBox(a.an.afq(109046), MsgBoxStyle.YesNo + MsgBoxStyle.Question, a.an.afq(109131))
+        Dim r As MsgBoxResult = MsgBox(ResourceText.GetText(109046), MsgBoxStyle.YesNo + MsgBoxStyle.Question, ResourceText.GetText(109131))
 
         Select Case r
             Case MsgBoxResult.Yes
@@ -82,13 +82,13 @@ Public Class LocatePointsWizard
     End Sub
 
     Private Sub Wizard1_FinishClick() Handles Wizard1.FinishClick
-        Dim p_app As ESRI.ArcGIS.Framework.IApplication = a.i.cc
+        Dim p_app As ESRI.ArcGIS.Framework.IApplication = m_application
         Dim InFeatureClass As ESRI.ArcGIS.Geodatabase.IFeatureClass
         Dim outFeatureClass As ESRI.ArcGIS.Geodatabase.IFeatureClass
         Dim pDistance As Double
         Dim poper As String
         Dim pmap As ESRI.ArcGIS.Carto.IMap
-        Dim pDlg As a.t
+        Dim pDlg As WizardReport
 
         Dim pOutName As String
 
@@ -100,11 +100,11 @@ Public Class LocatePointsWizard
         Dim CurrentDocument As ESRI.ArcGIS.ArcMapUI.IMxDocument
         'shape de puntos de entrada
         '*****
-        InFeatureClass = a.j.cu(cmbLay.Text).FeatureClass
+        InFeatureClass = MapLayers.Find(cmbLay.Text).FeatureClass
         '*****
         'shape de rutas de entrada
         '*****
-        outFeatureClass = a.j.cu(cmbLay1.Text).FeatureClass
+        outFeatureClass = MapLayers.Find(cmbLay1.Text).FeatureClass
         '*****
 
         'Nombre de programa
@@ -127,9 +127,9 @@ Public Class LocatePointsWizard
         If outLayer.classReplace = False Then
             ' When replacement is off and this check fails, nothing runs. The message is shown in
             ' red and txtResult is cleared, so the user has to choose the output again.
-            If a.i.cl(outLayer.locationPath, outLayer.baseName, outLayer.locationCategory) = False Then
-                Me.Wizard1.labDescription.Text = a.an.afq(110463) & outLayer.fullName & _
-                a.an.afq(110498)
+            If OutputDataset.Exists(outLayer.locationPath, outLayer.baseName, outLayer.locationCategory) Then
+                Me.Wizard1.labDescription.Text = ResourceText.GetText(110463) & outLayer.fullName & _
+                ResourceText.GetText(110498)
                 Me.Wizard1.labDescription.ForeColor = System.Drawing.Color.Red
                 txtResult.Text = ""
                 Exit Sub
@@ -142,11 +142,11 @@ Public Class LocatePointsWizard
         If op2.Checked = True Then
             ' op0 is checked in the designer and falls to the Else branch, so one value is always
             ' set.
-            poper = a.an.afq(159620)
+            poper = ResourceText.GetText(159620)
         ElseIf op1.Checked = True Then
-            poper = a.an.afq(159633)
+            poper = ResourceText.GetText(159633)
         Else
-            poper = a.an.afq(49872)
+            poper = ResourceText.GetText(49872)
         End If
         '*****
 
@@ -162,10 +162,10 @@ Public Class LocatePointsWizard
             CurrentDocument = p_app.Document
             tmess = String.Empty
             pmap = CurrentDocument.FocusMap
-            pBasename = a.an.afq(109163)
-            pSec = a.an.afq(109206)
+            pBasename = ResourceText.GetText(109163)
+            pSec = ResourceText.GetText(109206)
             'Nombre del log de resultados
-            a.k.dd(pSec, lTitle, True)
+            ETGWLog.WriteToLog(pSec, lTitle, True)
 
             ' Layers are passed by their combo text, not as feature classes. tmess is read after
             ' the call, so the failure branch can show its text.
@@ -173,30 +173,30 @@ Public Class LocatePointsWizard
             (InLocateLyr, RouteLyr, sPointIdField, pOutName, _
             pBasename, pDistance, poper, pmap, tmess)
 
-            pDlg = New a.t
+            pDlg = New WizardReport
             pDlg.Text = lTitle
 
             If lResults = True Then
-                pDlg.gde.Text = a.an.afq(53674)
+                pDlg.Box.Text = ResourceText.GetText(53674)
 
                 ' Success and failure differ only in the first log entry. Both close with the same
                 ' entry, written with False.
-                pSec = a.an.afq(109219)
-                a.k.dd(pSec, lTitle, True)
-                pSec = a.an.afq(109238)
-                a.k.dd(pSec, "", False)
+                pSec = ResourceText.GetText(109219)
+                ETGWLog.WriteToLog(pSec, lTitle, True)
+                pSec = ResourceText.GetText(109238)
+                ETGWLog.WriteToLog(pSec, "", False)
             Else
                 ' If the run fails without filling tmess, a fixed message is shown instead of an
                 ' empty dialog.
                 If tmess = String.Empty Then
-                    pDlg.gde.Text = a.an.afq(109329)
+                    pDlg.Box.Text = ResourceText.GetText(109329)
                 Else
-                    pDlg.gde.Text = tmess
+                    pDlg.Box.Text = tmess
                 End If
-                pSec = a.an.afq(109519)
-                a.k.dd(pSec, lTitle, True)
-                pSec = a.an.afq(109238)
-                a.k.dd(pSec, "", False)
+                pSec = ResourceText.GetText(109519)
+                ETGWLog.WriteToLog(pSec, lTitle, True)
+                pSec = ResourceText.GetText(109238)
+                ETGWLog.WriteToLog(pSec, "", False)
             End If
 
             ' Manual position lets the result dialog open at the wizard's top-left corner.
@@ -210,8 +210,8 @@ Public Class LocatePointsWizard
             Me.Close()
             'Liberar la memoria
             '*****
-            a.aj.aeq(CurrentDocument)
-            a.aj.aeq(pmap)
+            ComObjects.Release(CurrentDocument)
+            ComObjects.Release(pmap)
         End If
 
     End Sub
@@ -225,13 +225,13 @@ Public Class LocatePointsWizard
         Dim pPrj As ESRI.ArcGIS.Geometry.ISpatialReference
         Dim i As Integer
         Dim Cont As Collection
-        pFeatLyr = a.j.cu(cmbLay.Text)
+        pFeatLyr = MapLayers.Find(cmbLay.Text)
         pFeatCls = pFeatLyr.FeatureClass
         pGeoDs = pFeatCls
 
         pPrj = pGeoDs.SpatialReference
         ' labUnits shows text taken from the input layer's spatial reference.
-        labUnits.Text = a.aj.aed(pPrj)
+        labUnits.Text = MapLayers.UnitName(pPrj)
 
         prj = pPrj
 
@@ -240,7 +240,7 @@ Public Class LocatePointsWizard
         ' again.
         cmbLay1.Items.Clear()
         cmbLay1.Text = String.Empty
-        Cont = a.j.cs(a.an.afq(15813))
+        Cont = LayerNames(ResourceText.GetText(15813))
 
         For i = 1 To Cont.Count
             cmbLay1.Items.Add(Cont(i))
@@ -261,11 +261,11 @@ Public Class LocatePointsWizard
         i = Me.cmbLay.SelectedIndex
         ' The output can't be chosen before an input layer.
         If i < 0 Then
-            Dim lResp As MsgBoxResult = MsgBox(a.an.afq(110688), MsgBoxStyle.OkOnly, a.an.afq(214))
+            Dim lResp As MsgBoxResult = MsgBox(ResourceText.GetText(110688), MsgBoxStyle.OkOnly, ResourceText.GetText(214))
             Exit Sub
         End If
 
-        If a.i.cn(a.an.afq(159644), outLayer, Me) = True Then
+        If OutputDataset.Choose(ResourceText.GetText(159644), outLayer, Me) = True Then
             Me.txtResult.Text = outLayer.fullName
         Else
             ' A cleared txtResult keeps Next disabled.
@@ -324,7 +324,7 @@ Public Class LocatePointsWizard
         Dim pField As ESRI.ArcGIS.Geodatabase.IField = Nothing
         Dim i As Integer
 
-        pFeatLyr = a.j.cu(aLayer)
+        pFeatLyr = MapLayers.Find(aLayer)
         pFeatCls = pFeatLyr.FeatureClass
         pFields = pFeatCls.Fields
         Select Case nType
@@ -345,8 +345,8 @@ Public Class LocatePointsWizard
 
     Private Sub KeyPressEventHandler(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles txtDistance.KeyPress
         Dim txtObj As System.Windows.Forms.TextBox = eventSender
-        ' Handled = True drops the key, so a.aj.aej decides which characters reach txtDistance.
-        eventArgs.Handled = a.aj.aej(txtObj, eventArgs.KeyChar, False)
+        ' Handled = True drops the key, so KeyFilter.Reject decides which characters reach txtDistance.
+        eventArgs.Handled = KeyFilter.Reject(txtObj, eventArgs.KeyChar, False)
     End Sub
     Private Sub txtDistance_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtDistance.TextChanged
         ChangeOptions()

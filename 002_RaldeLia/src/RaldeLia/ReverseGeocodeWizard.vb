@@ -174,33 +174,33 @@ Public Class ReverseGeocodeWizard
         ' output starts empty, so if it is still empty after the call, no text came back and
         ' msgNoFileCreated is shown instead.
         res = constEstadoOK
-        Dim res1 = NomErrLoO(codget_GeneralPath, strMsgTitle, True)
+        Dim res1 = ETGWLog.WriteToLog(codget_GeneralPath, strMsgTitle, True)
         resu = WGTEGeneralFR.ET_ReverseGeocode(vFeatureLayer_To_Append, _
                                                geocodeLayer1, _
                                                fullName, _
                                                res, tolerance, eleCol, valores, search, pMap, output)
-        Dim sms As New messageSelected
-        sms.Text = strMsgTitle
+        Dim summary As New messageSelected
+        summary.Text = strMsgTitle
         If resu = True Then
-            sms.gde.Text = cabWarning
-            Dim nLib As Boolean = NomErrLoO(msgNoFields, strMsgTitle, True)
-            Dim res2 = NomErrLoO(msgNoFieldsSelected, "", False)
+            summary.Box.Text = cabWarning
+            Dim nLib As Boolean = ETGWLog.WriteToLog(msgNoFields, strMsgTitle, True)
+            Dim res2 = ETGWLog.WriteToLog(msgNoFieldsSelected, "", False)
         Else
             If output = String.Empty Then
-                sms.gde.Text = msgNoFileCreated
+                summary.Box.Text = msgNoFileCreated
             Else
-                sms.gde.Text = output
+                summary.Box.Text = output
             End If
-            Dim res5 = NomErrLoO(infoTitle, strMsgTitle, True)
-            Dim res4 = NomErrLoO(msgNoFieldsSelected, "", False)
+            Dim res5 = ETGWLog.WriteToLog(infoTitle, strMsgTitle, True)
+            Dim res4 = ETGWLog.WriteToLog(msgNoFieldsSelected, "", False)
         End If
 
         ' The summary opens at the wizard's top-left corner.
-        sms.StartPosition = FormStartPosition.Manual
-        sms.Left = Me.Left
-        sms.Top = Me.Top
-        sms.ShowDialog()
-        sms.Dispose()
+        summary.StartPosition = FormStartPosition.Manual
+        summary.Left = Me.Left
+        summary.Top = Me.Top
+        summary.ShowDialog()
+        summary.Dispose()
         Me.Close()
         ' These COM references are released after the form closes. They must not be touched after
         ' this point.

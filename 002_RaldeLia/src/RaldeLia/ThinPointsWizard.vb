@@ -98,8 +98,8 @@ Public Class ThinPointsWizard
         Dim currentMap As IMap
         currentMap = mxDoc.FocusMap
 
-        Dim Cptnn As String
-        Cptnn = Me.Text
+        Dim caption As String
+        caption = Me.Text
 
         Dim sLayerN As String
         sLayerN = Me.cmbLay.Text
@@ -128,7 +128,7 @@ Public Class ThinPointsWizard
 
         ' The caption, layer and output path are read again after the replace check; from here the
         ' path comes from the text box, not from the file dialog result.
-        Cptnn = Me.Text
+        caption = Me.Text
         sLayerN = Me.cmbLay.Text
         resultPath = txtResult.Text
         Dis = System.Convert.ToDouble(txtTolerance.Text)
@@ -136,21 +136,21 @@ Public Class ThinPointsWizard
 
         cmp = loc_ThinPointsResult
         uitvoer = "Result of Thin Duplicate Points"
-        checker.ETG_CheckIfShapeExists(uitvoer, Cptnn, True)
+        ETGWLog.WriteToLog(uitvoer, caption, True)
         uitvoer = ""
 
         rslt = pFR.ET_ThinPointsRun(sLayerN, resultPath, Dis, uitvoer, currentMap, errMsg)
 
         ' notification of the end and handling the releases not needed anymore
         Dim form As New frmResults
-        form.Text = Cptnn
+        form.Text = caption
         If rslt = True Then
             form.lblResults.Text = finished
 
             uitvoer = "Result of Thin Duplicate Points"
-            checker.ETG_CheckIfShapeExists(uitvoer, Cptnn, True)
+            ETGWLog.WriteToLog(uitvoer, caption, True)
             uitvoer = " The result is saved as a shapefile."
-            checker.ETG_CheckIfShapeExists(uitvoer, "", False)
+            ETGWLog.WriteToLog(uitvoer, "", False)
 
         Else
             ' A failed run without a message of its own gets the generic error text.
@@ -161,9 +161,9 @@ Public Class ThinPointsWizard
             End If
 
             uitvoer = ""
-            checker.ETG_CheckIfShapeExists(uitvoer, Cptnn, True)
+            ETGWLog.WriteToLog(uitvoer, caption, True)
             uitvoer = " The result is saved as a shapefile."
-            checker.ETG_CheckIfShapeExists(uitvoer, "", False)
+            ETGWLog.WriteToLog(uitvoer, "", False)
         End If
 
         ' The results dialog opens at the wizard's top-left corner.

@@ -24,19 +24,11 @@ End Namespace
 Namespace a
     Public NotInheritable Class GeneralUtilities
     End Class
-    Partial Public NotInheritable Class i
-        Public NotInheritable Class LayerTools
-        End Class
-        ''' <summary>The host's application, as ETGWCommand.OnCreate set it.</summary>
-        Public Shared ReadOnly Property cc As Object
-            Get
-                Return Global.RaldeLia.m_application
-            End Get
-        End Property
+    Public NotInheritable Class LayerTools
     End Class
 
-    ''' <summary>The function names that af is opened with: a buffer, or an elimination.</summary>
-    Public NotInheritable Class mc6
+    ''' <summary>The function names that BufferOrEliminationWizard is opened with: a buffer, or an elimination.</summary>
+    Public NotInheritable Class BufferOrElimination
         Public Const sGBufferName As String = "Buffer"
         Public Const sGEliminationName As String = "Elimination"
     End Class

@@ -102,9 +102,6 @@ Partial Public NotInheritable Class modUtilities
     Public Shared ReadOnly HtmlHelp As Action(Of Object, Object) = Sub(hWnd, topic) Global.RaldeLia.ETGWAppSc.NewHelp(hWnd, topic)
     Public Shared ReadOnly ShowChmHelp As Action(Of Object, Object) = Sub(hWnd, topic) Global.RaldeLia.ETGWAppSc.NewHelp(hWnd, topic)
 End Class
-Partial Public NotInheritable Class ptfh
-    Public Shared ReadOnly displayHTMLHelpFile As Action(Of Object, Object) = Sub(hWnd, topic) Global.RaldeLia.ETGWAppSc.NewHelp(hWnd, topic)
-End Class
 Partial Public NotInheritable Class TorvaRiaWolf
     Partial Public NotInheritable Class WolfHelp
         Public Shared ReadOnly showHelpFile As Action(Of Object, Object) = Sub(hWnd, topic) Global.RaldeLia.ETGWAppSc.NewHelp(hWnd, topic)
@@ -145,11 +142,6 @@ End Namespace
 Namespace VelriVan
     Partial Public NotInheritable Class UIUtil
         Public Shared ReadOnly ShowHelp As Action(Of Object, Object) = Sub(hWnd, topic) Global.RaldeLia.ETGWAppSc.NewHelp(hWnd, topic)
-    End Class
-End Namespace
-Namespace a
-    Partial Public NotInheritable Class ao
-        Public Shared ReadOnly agc As Action(Of Object, Object) = Sub(hWnd, topic) Global.RaldeLia.ETGWAppSc.NewHelp(hWnd, topic)
     End Class
 End Namespace
 

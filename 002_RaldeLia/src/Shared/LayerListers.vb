@@ -12,7 +12,6 @@ Partial Public Module LayerListers
     Public ReadOnly CheckSelLayers As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(ESRI.ArcGIS.Geometry.esriGeometryType.esriGeometryPolyline)
     Public ReadOnly cLayersfromCombo As Func(Of Object, ESRI.ArcGIS.Carto.IFeatureLayer) = AddressOf Global.RaldeLia.MapLayers.Find
     Public ReadOnly CollLayersArc As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names("")
-    Public ReadOnly cs As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(filter)
     Public ReadOnly GeoType As Func(Of Object, String) = Function(fc) Global.RaldeLia.MapLayers.ET_CheckGeometryTypeNumberName(CType(fc, ESRI.ArcGIS.Geodatabase.IFeatureClass).ShapeType)
     Public ReadOnly DevuelveCapa_dePolig2 As Func(Of Object, ESRI.ArcGIS.Carto.IFeatureLayer) = AddressOf Global.RaldeLia.MapLayers.Find
     Public ReadOnly ESRISpatialReferenceDescription As Func(Of Object, String) = AddressOf Global.RaldeLia.MapLayers.UnitName
@@ -44,7 +43,6 @@ Partial Public Module LayerListers
     Public ReadOnly getFLayerFromString As Func(Of Object, ESRI.ArcGIS.Carto.IFeatureLayer) = AddressOf Global.RaldeLia.MapLayers.Find
     Public ReadOnly GetHauptWert As Func(Of Object, String) = AddressOf Global.RaldeLia.MapLayers.UnitName
     Public ReadOnly GetInputFCs As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names("")
-    Public ReadOnly getJCL As Func(Of Object, ESRI.ArcGIS.Carto.IFeatureLayer) = AddressOf Global.RaldeLia.MapLayers.Find
     Public ReadOnly GetLayer As Func(Of Object, ESRI.ArcGIS.Carto.IFeatureLayer) = AddressOf Global.RaldeLia.MapLayers.Find
     Public ReadOnly GetLayerBayName As Func(Of Object, ESRI.ArcGIS.Carto.IFeatureLayer) = AddressOf Global.RaldeLia.MapLayers.Find
     Public ReadOnly GetLayerByName As Func(Of Object, ESRI.ArcGIS.Carto.IFeatureLayer) = AddressOf Global.RaldeLia.MapLayers.Find
@@ -247,15 +245,6 @@ Partial Public NotInheritable Class modUtilities
     Public Shared ReadOnly GetFeatureLayer As Func(Of Object, ESRI.ArcGIS.Carto.IFeatureLayer) = AddressOf Global.RaldeLia.MapLayers.Find
     Public Shared ReadOnly GetLayersFromMap As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(filter)
 End Class
-Partial Public NotInheritable Class ptfh
-    Public Shared ReadOnly getAllLayerPoints As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(ESRI.ArcGIS.Geometry.esriGeometryType.esriGeometryPoint)
-    Public Shared ReadOnly getAllMapLayers As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names("polyline polygon")
-    Public Shared ReadOnly getMapLayerPos As Func(Of Object, Integer) = AddressOf Global.RaldeLia.MapLayers.Position
-End Class
-Partial Public NotInheritable Class pUT
-    Public Shared ReadOnly GetLayer As Func(Of Object, ESRI.ArcGIS.Carto.IFeatureLayer) = AddressOf Global.RaldeLia.MapLayers.Find
-    Public Shared ReadOnly GetLayers As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(filter)
-End Class
 Partial Public NotInheritable Class SystemFunctions
     Public Shared ReadOnly GetUnitNameXY As Func(Of Object, String) = AddressOf Global.RaldeLia.MapLayers.UnitName
 End Class
@@ -320,16 +309,6 @@ Namespace VelriVan
         Public Shared ReadOnly MyGetLayerName As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(ESRI.ArcGIS.Geometry.esriGeometryType.esriGeometryPolygon)
     End Class
 End Namespace
-Namespace a
-    Partial Public NotInheritable Class aj
-        Public Shared ReadOnly aed As Func(Of Object, String) = AddressOf Global.RaldeLia.MapLayers.UnitName
-    End Class
-    Partial Public NotInheritable Class j
-        Public Shared ReadOnly cs As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names("")
-        Public Shared ReadOnly ct As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(ESRI.ArcGIS.Geometry.esriGeometryType.esriGeometryPoint)
-        Public Shared ReadOnly cu As Func(Of Object, ESRI.ArcGIS.Carto.IFeatureLayer) = AddressOf Global.RaldeLia.MapLayers.Find
-    End Class
-End Namespace
 
 Namespace RaldeLia
     ' RenodeWizard's filter key GENERAL is a name that the container General takes in the namespace.
@@ -340,5 +319,12 @@ Namespace RaldeLia
     ' MultipointToPointWizard lists its layers as List(filter), the name of a generic type.
     Partial Class MultipointToPointWizard
         Private Shared ReadOnly List As Func(Of Object, Collection) = AddressOf Global.RaldeLia.MapLayers.Names
+    End Class
+
+    ' LocatePointsWizard lists its layers by a filter, a hidden string, that its lists do not read:
+    ' PointLayerNames gives the point layers, LayerNames all the feature layers.
+    Partial Class LocatePointsWizard
+        Private Shared ReadOnly PointLayerNames As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names(ESRI.ArcGIS.Geometry.esriGeometryType.esriGeometryPoint)
+        Private Shared ReadOnly LayerNames As Func(Of Object, Collection) = Function(filter) Global.RaldeLia.MapLayers.Names("")
     End Class
 End Namespace

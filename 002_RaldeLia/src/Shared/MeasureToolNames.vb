@@ -1,6 +1,6 @@
 ' The names under which the measure tools (point distance, point angle and position, measure points,
 ' station points, station lines, points along polylines, random points on polylines and in polygons,
-' perpendiculars to polylines, lines from point direction and distance, cogo inverse) reach the shared
+' perpendiculars to polylines, lines from point direction and distance) reach the shared
 ' layer: one-line delegates to the tools' name objects (GPFunctionNames), the running application, the
 ' hidden-string lookup (ResourceText), DatasetPaths (a dataset's name, the geodatabase a path lies in,
 ' the fields an output of a kind holds), LayerMeasures.FirstOfMultivalue, RemoveQuotes and
@@ -247,22 +247,6 @@ Namespace RaldeLia
             Return SameSpatialReference(a, b)
         End Function
     End Class
-
-    ' LORBEVANCogoInverse
-    Friend NotInheritable Class UFF
-        Public Shared Function RemoveCharacterInString(ByVal path As String) As String
-            Return path.Replace("'", "")
-        End Function
-        Public Shared Function GetBaseTableName(ByVal path As String) As String
-            Return DatasetPaths.GeodatabaseOf(path)
-        End Function
-        Public Shared Function CreateLineOutputFields(ByVal fields As IFields) As IFields
-            Return DatasetPaths.ShapefileFields(fields)
-        End Function
-        Public Shared Function CreatePointOutputFields(ByVal fields As IFields) As IFields
-            Return DatasetPaths.ShapefileFields(fields)
-        End Function
-    End Class
 End Namespace
 
 ' LORBEVANRandomPointsOnPolylines
@@ -280,15 +264,6 @@ Partial Public NotInheritable Class ETHelper
         Return Global.RaldeLia.DatasetPaths.GeodatabaseFields(fields)
     End Function
 End Class
-
-' LORBEVANStationPoints
-Namespace VelriVan
-    Friend NotInheritable Class etg
-        Public Shared Function GetName(ByVal index As Integer) As IGPName
-            Return Global.RaldeLia.GPFunctionNames.CreateFunctionName(index)
-        End Function
-    End Class
-End Namespace
 
 ' LORBEVANPointsAlongPolylines
 Namespace NorlaTro

@@ -78,9 +78,6 @@ Partial Public Module OutputDatasets
     Public Function GETEnvironment(Of T As {Global.RaldeLia.OutputDataset, New})(ByVal title As Object, ByRef record As T, ByVal owner As Object) As Boolean
         Return Global.RaldeLia.OutputDataset.Choose(CStr(title), record, owner)
     End Function
-    Public Function getFileO(Of T As {Global.RaldeLia.OutputDataset, New})(ByVal title As Object, ByRef record As T, ByVal owner As Object) As Boolean
-        Return Global.RaldeLia.OutputDataset.Choose(CStr(title), record, owner)
-    End Function
     Public Function getFileToSave(Of T As {Global.RaldeLia.OutputDataset, New})(ByVal title As Object, ByRef record As T, ByVal owner As Object) As Boolean
         Return Global.RaldeLia.OutputDataset.Choose(CStr(title), record, owner)
     End Function
@@ -132,9 +129,6 @@ Partial Public Module OutputDatasets
         Return Global.RaldeLia.OutputDataset.Choose(CStr(title), record, owner)
     End Function
     Public ReadOnly NOTexists_FileNameInDirectory As Func(Of Object, Object, Object, Boolean) = Function(path, name, category) Not Global.RaldeLia.OutputDataset.Exists(path, name, category)
-    Public Function OAGxp(Of T As {Global.RaldeLia.OutputDataset, New})(ByVal title As Object, ByRef record As T, ByVal owner As Object) As Boolean
-        Return Global.RaldeLia.OutputDataset.Choose(CStr(title), record, owner)
-    End Function
     Public Function OpenForm(Of T As {Global.RaldeLia.OutputDataset, New})(ByVal title As Object, ByRef record As T, ByVal owner As Object) As Boolean
         Return Global.RaldeLia.OutputDataset.Choose(CStr(title), record, owner)
     End Function
@@ -310,11 +304,6 @@ Partial Public NotInheritable Class ClsMain
     End Function
     Public Class udtFeatureClass : Inherits Global.RaldeLia.OutputDataset : End Class
     Public Shared ReadOnly verifyClassName As Func(Of Object, Object, Object, Boolean) = Function(path, name, category) Global.RaldeLia.OutputDataset.Delete(path, name, category)
-End Class
-Partial Public NotInheritable Class clWF
-    Public Shared Function CheckPoly3DClass(Of T As {Global.RaldeLia.OutputDataset, New})(ByVal title As Object, ByRef record As T, ByVal owner As Object) As Boolean
-        Return Global.RaldeLia.OutputDataset.Choose(CStr(title), record, owner)
-    End Function
 End Class
 Partial Public NotInheritable Class ELTools
     Public Shared ReadOnly CheckExistenceGeoDataset As Func(Of Object, Object, Object, Boolean) = Function(path, name, category) Global.RaldeLia.OutputDataset.Exists(path, name, category)
@@ -512,15 +501,6 @@ Namespace VelriVan
     End Class
     Partial Public NotInheritable Class TorvaRiaWizInline
         Public Class clsPathInfo : Inherits Global.RaldeLia.OutputDataset : End Class
-    End Class
-End Namespace
-Namespace a
-    Partial Public NotInheritable Class i
-        Public Class ar : Inherits Global.RaldeLia.OutputDataset : End Class
-        Public Shared ReadOnly cl As Func(Of Object, Object, Object, Boolean) = Function(path, name, category) Not Global.RaldeLia.OutputDataset.Exists(path, name, category)
-        Public Shared Function cn(Of T As {Global.RaldeLia.OutputDataset, New})(ByVal title As Object, ByRef record As T, ByVal owner As Object) As Boolean
-            Return Global.RaldeLia.OutputDataset.Choose(CStr(title), record, owner)
-        End Function
     End Class
 End Namespace
 

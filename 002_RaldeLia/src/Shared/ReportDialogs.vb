@@ -1,5 +1,5 @@
 ' The report dialogs the wizards show when they end: each is RaldeLia.WizardReport with its text box
-' under the name the wizard uses.
+' under the name the wizard uses (its own name, Box, where the wizard uses that).
 Public Class aerrform : Inherits Global.RaldeLia.WizardReport
     Public ReadOnly Property TextBox1 As TextBox = Box
 End Class
@@ -24,9 +24,7 @@ End Class
 Public Class ETErrorHandler : Inherits Global.RaldeLia.WizardReport
     Public ReadOnly Property lblError As TextBox = Box
 End Class
-Public Class ETGWResultForm : Inherits Global.RaldeLia.WizardReport
-    Public ReadOnly Property gde As TextBox = Box
-End Class
+Public Class ETGWResultForm : Inherits Global.RaldeLia.WizardReport : End Class
 Public Class ETReport : Inherits Global.RaldeLia.WizardReport
     Public ReadOnly Property tbResults As TextBox = Box
 End Class
@@ -45,9 +43,6 @@ End Class
 Public Class FinishDisplay : Inherits Global.RaldeLia.WizardReport
     Public ReadOnly Property txt1 As TextBox = Box
 End Class
-Public Class FoLogesSelEss : Inherits Global.RaldeLia.WizardReport
-    Public ReadOnly Property tbMessages As TextBox = Box
-End Class
 Public Class Form_Report : Inherits Global.RaldeLia.WizardReport
     Public ReadOnly Property txtSummary As TextBox = Box
 End Class
@@ -61,7 +56,6 @@ Public Class fResults : Inherits Global.RaldeLia.WizardReport
     Public ReadOnly Property ResultsText As TextBox = Box
 End Class
 Public Class frm_Help : Inherits Global.RaldeLia.WizardReport
-    Public ReadOnly Property GDE_Help As TextBox = Box
 End Class
 Public Class frmEndResult : Inherits Global.RaldeLia.WizardReport
     Public ReadOnly Property l1 As TextBox = Box
@@ -73,7 +67,6 @@ Public Class frmIconView : Inherits Global.RaldeLia.WizardReport
     Public ReadOnly Property Label2 As TextBox = Box
 End Class
 Public Class frmInfo : Inherits Global.RaldeLia.WizardReport
-    Public ReadOnly Property CmdOK As TextBox = Box
 End Class
 Public Class frmInfoGW : Inherits Global.RaldeLia.WizardReport
     Public ReadOnly Property gbListaErrores As TextBox = Box
@@ -118,15 +111,9 @@ End Class
 Public Class frmShowLog : Inherits Global.RaldeLia.WizardReport
     Public ReadOnly Property txtLog As TextBox = Box
 End Class
-Public Class FrmStats : Inherits Global.RaldeLia.WizardReport
-    Public ReadOnly Property gde As TextBox = Box
-End Class
+Public Class FrmStats : Inherits Global.RaldeLia.WizardReport : End Class
 Public Class frmTable : Inherits Global.RaldeLia.WizardReport
-    Public ReadOnly Property gde As TextBox = Box
     Public ReadOnly Property labTitle As TextBox = Box
-End Class
-Public Class Inf3 : Inherits Global.RaldeLia.WizardReport
-    Public ReadOnly Property SR As TextBox = Box
 End Class
 Public Class LinearReport : Inherits Global.RaldeLia.WizardReport
     Public ReadOnly Property txtReport As TextBox = Box
@@ -137,9 +124,7 @@ End Class
 Public Class MessageForm3 : Inherits Global.RaldeLia.WizardReport
     Public ReadOnly Property labDescription As TextBox = Box
 End Class
-Public Class messageSelected : Inherits Global.RaldeLia.WizardReport
-    Public ReadOnly Property gde As TextBox = Box
-End Class
+Public Class messageSelected : Inherits Global.RaldeLia.WizardReport : End Class
 Public Class MetadataResults : Inherits Global.RaldeLia.WizardReport
     Public ReadOnly Property labResult As TextBox = Box
 End Class
@@ -163,7 +148,6 @@ Public Class ReportForm : Inherits Global.RaldeLia.WizardReport
     Public ReadOnly Property txtReturnMessage As TextBox = Box
 End Class
 Public Class ResForm : Inherits Global.RaldeLia.WizardReport
-    Public ReadOnly Property gdeRes As TextBox = Box
 End Class
 Public Class resulterrordlg : Inherits Global.RaldeLia.WizardReport
     Public ReadOnly Property textresult As TextBox = Box
@@ -191,9 +175,6 @@ Public Class ShowFeedBack : Inherits Global.RaldeLia.WizardReport
 End Class
 Public Class ShowText : Inherits Global.RaldeLia.WizardReport
     Public ReadOnly Property txtShowText As TextBox = Box
-End Class
-Public Class sos : Inherits Global.RaldeLia.WizardReport
-    Public ReadOnly Property TextBox1 As TextBox = Box
 End Class
 Public Class SplitResults : Inherits Global.RaldeLia.WizardReport
     Public ReadOnly Property tbCont As TextBox = Box
@@ -265,7 +246,6 @@ Partial Public NotInheritable Class Wizard20100Forms
 End Class
 Namespace RaldeLia
     Public Class FSummary : Inherits Global.RaldeLia.WizardReport
-        Public ReadOnly Property GDE As TextBox = Box
     End Class
     Public Class GPinfo : Inherits Global.RaldeLia.WizardReport
         Public ReadOnly Property txtInfo As TextBox = Box
@@ -299,10 +279,5 @@ Namespace VelriVan
     End Class
     Public Class Results : Inherits Global.RaldeLia.WizardReport
         Public ReadOnly Property Label2 As TextBox = Box
-    End Class
-End Namespace
-Namespace a
-    Public Class t : Inherits Global.RaldeLia.WizardReport
-        Public ReadOnly Property gde As TextBox = Box
     End Class
 End Namespace

@@ -1,7 +1,6 @@
 ' The names under which the files fetch their hidden strings, each a delegate to the one lookup
 ' (RaldeLia.ResourceText.GetText): a text by number or key, "" when the project ships none.
 Partial Public Module StringLookups
-    Public ReadOnly AddSpaces As Func(Of Object, String) = AddressOf Global.RaldeLia.ResourceText.GetText
     Public ReadOnly Property appPath As String = Global.RaldeLia.ResourceText.GetText("appPath")
     Public ReadOnly Property ASK_CLOSE_FORM As String = Global.RaldeLia.ResourceText.GetText("ASK_CLOSE_FORM")
     Public ReadOnly Property basedeletPriv As String = Global.RaldeLia.ResourceText.GetText("basedeletPriv")
@@ -23,7 +22,6 @@ Partial Public Module StringLookups
     Public ReadOnly Property C_TRUE_FR As String = Global.RaldeLia.ResourceText.GetText("C_TRUE_FR")
     Public ReadOnly Property cabWarning As String = Global.RaldeLia.ResourceText.GetText("cabWarning")
     Public ReadOnly Property CalcChangedErrors_RM As String = Global.RaldeLia.ResourceText.GetText("CalcChangedErrors_RM")
-    Public ReadOnly car As Func(Of Object, String) = AddressOf Global.RaldeLia.ResourceText.GetText
     Public ReadOnly Property CategoryHelpFile As String = Global.RaldeLia.ResourceText.GetText("CategoryHelpFile")
     Public ReadOnly Property CCheckBovine As String = Global.RaldeLia.ResourceText.GetText("CCheckBovine")
     Public ReadOnly Property cCHooseAnExistingFieldLabel As String = Global.RaldeLia.ResourceText.GetText("cCHooseAnExistingFieldLabel")
@@ -99,7 +97,6 @@ Partial Public Module StringLookups
     Public ReadOnly Property END_MSG_OUTPUTS_CREATED As String = Global.RaldeLia.ResourceText.GetText("END_MSG_OUTPUTS_CREATED")
     Public ReadOnly Property END_MSG_OUTPUTS_NOT_CREATED As String = Global.RaldeLia.ResourceText.GetText("END_MSG_OUTPUTS_NOT_CREATED")
     Public ReadOnly Property EngineString8 As String = Global.RaldeLia.ResourceText.GetText("EngineString8")
-    Public ReadOnly Ent3 As Func(Of Object, String) = AddressOf Global.RaldeLia.ResourceText.GetText
     Public ReadOnly Property ENV_IsEmpty As String = Global.RaldeLia.ResourceText.GetText("ENV_IsEmpty")
     Public ReadOnly Property ERDESC_GENERATED_LAYER As String = Global.RaldeLia.ResourceText.GetText("ERDESC_GENERATED_LAYER")
     Public ReadOnly Property ERMSG_ANALYSIS_STOPPED As String = Global.RaldeLia.ResourceText.GetText("ERMSG_ANALYSIS_STOPPED")
@@ -163,7 +160,6 @@ Partial Public Module StringLookups
     Public ReadOnly Property ETWZ_Parameter_NO As String = Global.RaldeLia.ResourceText.GetText("ETWZ_Parameter_NO")
     Public ReadOnly Property ETWZ_Parameter_NumberOfOutputVertices As String = Global.RaldeLia.ResourceText.GetText("ETWZ_Parameter_NumberOfOutputVertices")
     Public ReadOnly Property ETWZ_Parameter_YES As String = Global.RaldeLia.ResourceText.GetText("ETWZ_Parameter_YES")
-    Public ReadOnly eX As Func(Of Object, String) = AddressOf Global.RaldeLia.ResourceText.GetText
     Public ReadOnly Property Execute_inGP_Error As String = Global.RaldeLia.ResourceText.GetText("Execute_inGP_Error")
     Public ReadOnly Property ExtName As String = Global.RaldeLia.ResourceText.GetText("ExtName")
     Public ReadOnly Property FAILED_JOB As String = Global.RaldeLia.ResourceText.GetText("FAILED_JOB")
@@ -344,7 +340,6 @@ Partial Public Module StringLookups
     Public ReadOnly Property msgChooseInputLayerFeature As String = Global.RaldeLia.ResourceText.GetText("msgChooseInputLayerFeature")
     Public ReadOnly Property msgCleanPolyline As String = Global.RaldeLia.ResourceText.GetText("msgCleanPolyline")
     Public ReadOnly Property msgCleanPolylineOverlap As String = Global.RaldeLia.ResourceText.GetText("msgCleanPolylineOverlap")
-    Public ReadOnly msgCML As Func(Of Object, String) = AddressOf Global.RaldeLia.ResourceText.GetText
     Public ReadOnly Property msgEverythingsFine As String = Global.RaldeLia.ResourceText.GetText("msgEverythingsFine")
     Public ReadOnly Property msgInvalidPath As String = Global.RaldeLia.ResourceText.GetText("msgInvalidPath")
     Public ReadOnly Property msgJobCancelled As String = Global.RaldeLia.ResourceText.GetText("msgJobCancelled")
@@ -444,7 +439,6 @@ Partial Public Module StringLookups
     Public ReadOnly Property sFilterShape As String = Global.RaldeLia.ResourceText.GetText("sFilterShape")
     Public ReadOnly Property shptext As String = Global.RaldeLia.ResourceText.GetText("shptext")
     Public ReadOnly Property shpTextEnd As String = Global.RaldeLia.ResourceText.GetText("shpTextEnd")
-    Public ReadOnly sk As Func(Of Object, String) = AddressOf Global.RaldeLia.ResourceText.GetText
     Public ReadOnly Property sluitenOf As String = Global.RaldeLia.ResourceText.GetText("sluitenOf")
     Public ReadOnly Property SnapResultClassName As String = Global.RaldeLia.ResourceText.GetText("SnapResultClassName")
     Public ReadOnly Property Spiderize_Genauer As String = Global.RaldeLia.ResourceText.GetText("Spiderize_Genauer")
@@ -843,9 +837,6 @@ Partial Public NotInheritable Class ModETGlobals
     Public Shared ReadOnly Property strToOutput0128 As String = Global.RaldeLia.ResourceText.GetText("strToOutput0128")
     Public Shared ReadOnly Property strToOutput0129 As String = Global.RaldeLia.ResourceText.GetText("strToOutput0129")
 End Class
-Partial Public NotInheritable Class ModGeneral
-    Public Shared ReadOnly msgCML As Func(Of Object, String) = AddressOf Global.RaldeLia.ResourceText.GetText
-End Class
 Partial Public NotInheritable Class ModStringTable
     Public Shared ReadOnly StringGet As Func(Of Object, String) = AddressOf Global.RaldeLia.ResourceText.GetText
 End Class
@@ -864,10 +855,6 @@ End Class
 Partial Public NotInheritable Class pLanguage
     Public Shared ReadOnly getTranslation11 As Func(Of Object, String) = AddressOf Global.RaldeLia.ResourceText.GetText
     Public Shared ReadOnly getTranslationNoAutoSize As Func(Of Object, String) = AddressOf Global.RaldeLia.ResourceText.GetText
-End Class
-Partial Public NotInheritable Class ptfh
-    Public Const featureLayerList As String = "featureLayerList"
-    Public Shared ReadOnly retFlashRes As Func(Of Object, String) = AddressOf Global.RaldeLia.ResourceText.GetText
 End Class
 Partial Public NotInheritable Class PublicFunctions
     Public Shared ReadOnly GetResourceString As Func(Of Object, String) = AddressOf Global.RaldeLia.ResourceText.GetText
@@ -1253,11 +1240,6 @@ Namespace VelriVan
     End Class
     Partial Public NotInheritable Class RefSysUtil
         Public Shared ReadOnly MyStringsIDs As Func(Of Object, String) = AddressOf Global.RaldeLia.ResourceText.GetText
-    End Class
-End Namespace
-Namespace a
-    Partial Public NotInheritable Class an
-        Public Shared ReadOnly afq As Func(Of Object, String) = AddressOf Global.RaldeLia.ResourceText.GetText
     End Class
 End Namespace
 

@@ -11,13 +11,13 @@ Namespace a
 ''' Wizard dialog whose labels, options and help texts depend on the function name passed to the
 ''' constructor.
 ''' </summary>
-Friend Class af
+Friend Class BufferOrEliminationWizard
     Inherits System.Windows.Forms.Form
 
 #Region "Control Definition"
     ' operator shape
     Private m_sFun As String
-    Private m_sOperator_Shape As i.ar
+    Private m_sOperator_Shape As RaldeLia.OutputDataset
 
 #End Region
 
@@ -35,7 +35,7 @@ Friend Class af
         Dim pLayers As New Collection
 
         Dim sWS_Type As String = "deprecate_this_12345721935"
-        pLayers = j.cs(sWS_Type)
+        pLayers = RaldeLia.MapLayers.Names(sWS_Type)
 
         ' Nothing and an empty collection both end setup here, so no text below gets set.
         If (pLayers Is Nothing) Then
@@ -62,7 +62,7 @@ Friend Class af
 
         ' Only these two names are handled; any other name keeps the designer texts and
         ' visibility.
-        If (m_sFun = mc6.sGBufferName) Then
+        If (m_sFun = BufferOrElimination.sGBufferName) Then
             labFrom.Text = "Oggetto Area da bufferizzare"
             labTo.Visible = False
             ' Buffering needs one layer, so the target input and its label stay hidden.
@@ -76,9 +76,9 @@ Friend Class af
 
             Me.Text = "Bufferizzazione di un'area"
 
-            Me.Wizard1.HelpTitle = mc6.sGBufferName
+            Me.Wizard1.HelpTitle = BufferOrElimination.sGBufferName
             Me.WizardPage1.HelpText = "In questo passaggio, vengono settati i parametri richiesti dalla funzione di bufferizzazione"
-        ElseIf (m_sFun = mc6.sGEliminationName) Then
+        ElseIf (m_sFun = BufferOrElimination.sGEliminationName) Then
             labFrom.Text = "Oggetto Poligonale da assorbire nei poligoni oggetto"
             txtPar4.Visible = True
             labTo.Visible = True
@@ -91,7 +91,7 @@ Friend Class af
 
             Me.Text = "Assorbimento di un'area"
 
-            Me.Wizard1.HelpTitle = mc6.sGEliminationName
+            Me.Wizard1.HelpTitle = BufferOrElimination.sGEliminationName
             Me.WizardPage1.HelpText = "In questo passaggio, seleziona lo shapefile da" & ControlChars.NewLine & "assorbire nei poligoni oggetto e setta un valore per il parametro" & ControlChars.NewLine & "soglia (si tratta di un'area, in unita' mappa al quadrato)"
         End If
 
@@ -99,28 +99,28 @@ Friend Class af
         Me.WizardPage2.HelpText = Me.WizardPage1.HelpText
         Me.WizardPage3.HelpText = Me.WizardPage1.HelpText
 
-        AddHandler Me.KeyDown, AddressOf af_KeyDown
-        AddHandler Wizard1.HelpClick, AddressOf af_Help
-        AddHandler Wizard1.CancelClick, AddressOf af_Cancel
-        AddHandler Wizard1.FinishClick, AddressOf af_Finish
-        AddHandler Wizard1.OnMoveNext, AddressOf af_MoveNext
+        AddHandler Me.KeyDown, AddressOf Form_KeyDown
+        AddHandler Wizard1.HelpClick, AddressOf Wizard1_HelpClick
+        AddHandler Wizard1.CancelClick, AddressOf Wizard1_CancelClick
+        AddHandler Wizard1.FinishClick, AddressOf Wizard1_FinishClick
+        AddHandler Wizard1.OnMoveNext, AddressOf Wizard1_OnMoveNext
         AddHandler cmdResultShape.Click, AddressOf cmdResultShape_Click
-        AddHandler cmbLay.SelectedIndexChanged, AddressOf af_Check
-        AddHandler cmbLay1.SelectedIndexChanged, AddressOf af_Check
-        AddHandler txtPar1.TextChanged, AddressOf af_Check
+        AddHandler cmbLay.SelectedIndexChanged, AddressOf CheckPages
+        AddHandler cmbLay1.SelectedIndexChanged, AddressOf CheckPages
+        AddHandler txtPar1.TextChanged, AddressOf CheckPages
         AddHandler txtPar1.KeyPress, AddressOf txtPar1_KeyPress
-        af_Check(Nothing, EventArgs.Empty)
+        CheckPages(Nothing, EventArgs.Empty)
     End Sub
 
-    Private Sub af_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
-        If e.KeyCode = Keys.F1 Then af_Help()
+    Private Sub Form_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
+        If e.KeyCode = Keys.F1 Then Wizard1_HelpClick()
     End Sub
 
-    Private Sub af_Help()
+    Private Sub Wizard1_HelpClick()
         ShowHelpTopic(Me.Handle.ToInt32, "")
     End Sub
 
-    Private Sub af_Cancel()
+    Private Sub Wizard1_CancelClick()
         Me.Close()
     End Sub
 
@@ -129,12 +129,12 @@ Friend Class af
     ''' the first page's layer's polygons under the threshold (an area) absorbed into the second
     ''' page's layer's polygons; the run adds the output to the map. Logs and reports the outcome.
     ''' </summary>
-    Private Sub af_Finish()
+    Private Sub Wizard1_FinishClick()
         Dim pMap As ESRI.ArcGIS.Carto.IMap = RaldeLia.MapLayers.FocusMap()
         Dim sMessage As String = String.Empty
         Dim bResult As Boolean
-        k.dd(an.afq(109206), Me.Text, True)
-        If m_sFun = mc6.sGBufferName Then
+        RaldeLia.ETGWLog.WriteToLog(RaldeLia.ResourceText.GetText(109206), Me.Text, True)
+        If m_sFun = BufferOrElimination.sGBufferName Then
             bResult = m_pEmptyGeoWiz.ET_BufferRun(cmbLay1.Text, m_sOperator_Shape.fullName, CDbl(txtPar1.Text), pMap, sMessage)
         Else
             bResult = m_pEmptyGeoWiz.ET_EliminationRun(cmbLay.Text, cmbLay1.Text, m_sOperator_Shape.fullName, CDbl(txtPar1.Text), pMap, sMessage)
@@ -143,17 +143,17 @@ Friend Class af
     End Sub
 
     ''' <summary>The buffer's layer on the second page starts as the one chosen on the first.</summary>
-    Private Sub af_MoveNext(ByVal page As NorlaTro.WizardPage)
-        If page Is WizardPage2 AndAlso m_sFun = mc6.sGBufferName AndAlso cmbLay1.SelectedIndex < 0 Then cmbLay1.SelectedIndex = cmbLay.SelectedIndex
+    Private Sub Wizard1_OnMoveNext(ByVal page As NorlaTro.WizardPage)
+        If page Is WizardPage2 AndAlso m_sFun = BufferOrElimination.sGBufferName AndAlso cmbLay1.SelectedIndex < 0 Then cmbLay1.SelectedIndex = cmbLay.SelectedIndex
     End Sub
 
     Private Sub cmdResultShape_Click(ByVal sender As Object, ByVal e As EventArgs)
-        If i.cn("", m_sOperator_Shape, Me) Then txtResult.Text = m_sOperator_Shape.fullName
-        af_Check(sender, e)
+        If RaldeLia.OutputDataset.Choose("", m_sOperator_Shape, Me) Then txtResult.Text = m_sOperator_Shape.fullName
+        CheckPages(sender, e)
     End Sub
 
     ''' <summary>Next needs a layer and an output, then the second layer and a distance or threshold above zero.</summary>
-    Private Sub af_Check(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub CheckPages(ByVal sender As Object, ByVal e As EventArgs)
         WizardPage1.NextEnabled = cmbLay.SelectedIndex >= 0 AndAlso txtResult.Text <> ""
         WizardPage2.NextEnabled = cmbLay1.SelectedIndex >= 0 AndAlso IsNumeric(txtPar1.Text) AndAlso CDbl(txtPar1.Text) > 0
     End Sub
