@@ -1,6 +1,6 @@
 ' Working replacement for the core component etgw_100_92: the builder runs of WGTEGeneralFR that the
-' builder wizards call (ET_PointToPolylineRun, ET_ConnectPointsRun, ET_PolylineToPolygonRun,
-' ET_PointToMultipointRun): each finds
+' builder wizards call (ET_PointToPolylineRun, ET_PointToPolygonRun, ET_ConnectPointsRun,
+' ET_PolylineToPolygonRun, ET_PointToMultipointRun): each finds
 ' its layer by name in the map it is given (InputFor, GeneralizeRuns.vb, which deletes an output the
 ' user confirmed to replace) and hands on to the matching operation of ETGW_Core (Builders.vb). Each
 ' returns True when the output was written, else False with the reason in its message.
@@ -17,6 +17,15 @@ Namespace etgw_100_92
         Public Function ET_PointToPolylineRun(ByVal layerName As String, ByVal outPath As String, ByVal idField As String, ByVal useOrder As Boolean, ByVal orderField As String, ByVal toolName As String, ByVal linkField As String, ByVal statusText As String, ByVal map As IMap, ByRef message As String) As Boolean
             Dim input = InputFor(map, layerName, outPath, message)
             Return input IsNot Nothing AndAlso New ETGW_CoreClass().PointToPolyline(input, outPath, idField, useOrder, orderField, message) IsNot Nothing
+        End Function
+
+        ''' <summary>
+        ''' Writes one polygon for each value of idField, its ring through the layer's points holding
+        ''' it (ETGW_Core.PointToPolygon), taken as ET_PointToPolylineRun takes them.
+        ''' </summary>
+        Public Function ET_PointToPolygonRun(ByVal layerName As String, ByVal outPath As String, ByVal idField As String, ByVal useOrder As Boolean, ByVal orderField As String, ByVal toolName As String, ByVal linkField As String, ByVal statusText As String, ByVal map As IMap, ByRef message As String) As Boolean
+            Dim input = InputFor(map, layerName, outPath, message)
+            Return input IsNot Nothing AndAlso New ETGW_CoreClass().PointToPolygon(input, outPath, idField, useOrder, orderField, message) IsNot Nothing
         End Function
 
         ''' <summary>Joins the layer's points into chains of nearest neighbours no farther apart than cutOff (any distance when 0) (ETGW_Core.ConnectPoints).</summary>

@@ -82,14 +82,16 @@ Namespace etgw_100_92
 
         ''' <summary>
         ''' An angle in the unit named converted to degrees: "radians"/"r", "gons"/"g" (400 a
-        ''' circle), "mils" (6400 a circle), "DMS"/"dm" (D.MMSS), any other ("degrees", "d") degrees.
+        ''' circle), "mils" (6400 a circle), "DMS" (D.MMSS), "dm" (D.MM, minutes with decimals), any
+        ''' other ("degrees", "d") degrees.
         ''' </summary>
         Private Shared Function Degrees(ByVal value As Double, ByVal unit As String) As Double
             Select Case If(unit, "").ToLowerInvariant()
                 Case "radians", "r" : Return value * 180 / Math.PI
                 Case "gons", "g" : Return value * 0.9
                 Case "mils" : Return value * 360 / 6400
-                Case "dms", "dm"
+                Case "dm" : Return Math.Truncate(value) + (value - Math.Truncate(value)) * 100 / 60
+                Case "dms"
                     Dim d = Math.Truncate(value)
                     Dim m = Math.Truncate((value - d) * 100 + 0.0000001)
                     Return d + m / 60 + ((value - d) * 100 - m) * 100 / 3600

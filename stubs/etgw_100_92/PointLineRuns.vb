@@ -154,9 +154,10 @@ Namespace etgw_100_92
         ''' <summary>
         ''' Writes a pie segment around each of the layer's points (ETGW_Core.PieSegments): radius
         ''' distanceField, centred on directionField, as wide as angleField, angles in unit ("d"
-        ''' degrees, "r" radians, "dm" DMS, "g" gons). orientation counts the direction as the lines
-        ''' wizard's four choices in the same order: "Valid" from north toward east, "Stretch" from
-        ''' south toward east, "Interrupted" from south toward west, "Invalid" from north toward west.
+        ''' degrees, "r" radians, "dms" DMS, "dm" degrees and minutes, "g" gons). orientation
+        ''' counts the direction as the lines wizard's four choices in the same order: "Valid" from
+        ''' north toward east, "Stretch" from south toward east, "Interrupted" from south toward west,
+        ''' "Invalid" from north toward west.
         ''' </summary>
         Public Function ET_PointsToCircularPieSegmentsRun(ByVal layerName As String, ByVal outPath As String, ByVal distanceField As String, ByVal directionField As String, ByVal angleField As String, ByVal orientation As String, ByVal unit As String, ByVal map As IMap, ByRef message As String) As Boolean
             Dim input = InputFor(map, layerName, outPath, message)

@@ -153,25 +153,27 @@ Public Class PointLineWizardsTests
         Assert.True(pie.Centroid.X > 5 AndAlso Math.Abs(pie.Centroid.Y - 5) < 0.000001)
     End Sub
 
-    ' The third unit, DMS, reads the direction 45.3 as 45 degrees 30 minutes: the pie opens toward
-    ' azimuth 45.5.
+    ' The unit buttons, picked by their labels: DMS reads the direction 45.3015 as 45 degrees 30
+    ' minutes 15 seconds, DM as 45 degrees 30.15 minutes; the pie opens toward that azimuth.
     <Fact>
-    Public Sub Points2Pies_DmsUnit_ReadsTheDirectionAsDegreesAndMinutes()
-        Write("bearings", {P(0, 0)}, Function(i) New Nts.AttributesTable From {{"ID", 1}, {"DIST", 10.0}, {"DIR", 45.3}, {"ANG", 90.0}})
+    Public Sub Points2Pies_DmsAndDmUnits_ReadTheDirectionAsDegreesAndMinutes()
+        Write("bearings", {P(0, 0)}, Function(i) New Nts.AttributesTable From {{"ID", 1}, {"DIST", 10.0}, {"DIR", 45.3015}, {"ANG", 90.0}})
         Project("bearings")
         AddLayers("bearings")
-        Using wiz = Open(Of Points2PiesWizard)(m_launcher.bndConvert)
-            wiz.cmbLay.SelectedItem = "bearings"
-            Answering(Sub() wiz.cmdResultShape.PerformClick(), Output("dmspies"))
-            wiz.cmbDir.SelectedItem = "DIR"
-            wiz.cmbDist.SelectedItem = "DIST"
-            wiz.cmbAng.SelectedItem = "ANG"
-            wiz.Wizard1.btnNext.PerformClick()
-            wiz.opUnit2.Checked = True
-            Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
-        End Using
-        Dim centre = Shapefile.ReadAllGeometries(Output("dmspies")).Single().Centroid
-        Assert.Equal(45.5, Math.Atan2(centre.X, centre.Y) * 180 / Math.PI, 2)
+        For Each unit In {("DMS", 45 + 30 / 60 + 15 / 3600), ("DM", 45 + 30.15 / 60)}
+            Using wiz = Open(Of Points2PiesWizard)(m_launcher.bndConvert)
+                wiz.cmbLay.SelectedItem = "bearings"
+                Answering(Sub() wiz.cmdResultShape.PerformClick(), Output(unit.Item1 & "pies"))
+                wiz.cmbDir.SelectedItem = "DIR"
+                wiz.cmbDist.SelectedItem = "DIST"
+                wiz.cmbAng.SelectedItem = "ANG"
+                wiz.Wizard1.btnNext.PerformClick()
+                wiz.fraDirUnits.Controls.OfType(Of RadioButton)().Single(Function(b) b.Text = unit.Item1).Checked = True
+                Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
+            End Using
+            Dim centre = Shapefile.ReadAllGeometries(Output(unit.Item1 & "pies")).Single().Centroid
+            Assert.Equal(unit.Item2, Math.Atan2(centre.X, centre.Y) * 180 / Math.PI, 4)
+        Next
     End Sub
 
     ' Rectangles 4 by 2 centred on each well.

@@ -144,8 +144,8 @@ Public Class PolygonWizardsTests
         Assert.Equal({500000.0, 500000.0, 1000000.0, 1000000.0}, Areas(Output("parts")))
     End Sub
 
-    ' The wizard's run is the points-to-polylines run (its tool id names it): one line through the
-    ' points of each TRACK, 10 + sqrt(125) and 10 long.
+    ' One polygon through the points of each TRACK: the three of track 1 span a triangle of area 25,
+    ' the two of track 2 no area.
     <Fact>
     Public Sub PointsToPolygons_FromTheLauncher_JoinsThePointsOfEachId()
         Using wiz = Open(Of PointsToPolygonsWizard)(m_launcher.bndConvert)
@@ -155,7 +155,7 @@ Public Class PolygonWizardsTests
             wiz.cmbID.SelectedItem = "TRACK"
             Answering(Sub() wiz.Wizard1.btnFinish.PerformClick())
         End Using
-        Assert.Equal({10 + Math.Sqrt(125), 10.0}, Shapefile.ReadAllGeometries(Output("tracks")).Select(Function(g) Math.Round(g.Length, 6)), New RoundedComparer)
+        Assert.Equal({25.0}, Areas(Output("tracks")))
     End Sub
 
     ' The closed cubic B-spline of the rectangle 100 x 10 (the defaults: degree 3, five vertices a
@@ -373,15 +373,5 @@ Public Class PolygonWizardsTests
         End Using
         Assert.Equal({1000000.0, 1000000.0}, Areas(Output("kept")))
     End Sub
-
-    Private Class RoundedComparer
-        Implements IEqualityComparer(Of Double)
-        Public Overloads Function Equals(ByVal a As Double, ByVal b As Double) As Boolean Implements IEqualityComparer(Of Double).Equals
-            Return Math.Abs(a - b) < 0.000001
-        End Function
-        Public Overloads Function GetHashCode(ByVal a As Double) As Integer Implements IEqualityComparer(Of Double).GetHashCode
-            Return 0
-        End Function
-    End Class
 End Class
 End Namespace

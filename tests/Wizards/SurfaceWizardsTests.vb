@@ -249,6 +249,13 @@ Public Class SurfaceWizardsTests
             AnsweringOpen(Sub() form.cmdResultShape.PerformClick(), Output("road"))
             form.cmbLay1.Text = Output("moved")
             form.Wizard1.btnNext.PerformClick()
+            ' Only Helmert sends the rotation and the scale: only it lets them be typed.
+            form.op1.PerformClick()
+            form.op3.PerformClick()
+            Assert.True(form.txtPar3.Enabled)
+            form.op2.PerformClick()
+            Assert.False(form.txtPar3.Enabled)
+            form.op3.PerformClick()
             form.txtPar1.Text = "100"
             form.txtPar2.Text = "200"
             form.txtPar3.Text = "90"

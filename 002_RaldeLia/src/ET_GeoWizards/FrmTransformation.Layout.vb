@@ -90,7 +90,7 @@ Partial Public Class FrmTransformation
         Me.op1.SetBounds(15, 8, 254, 20)
         Me.op1.Text = "Shift"
         Me.op2.SetBounds(15, 28, 254, 20)
-        Me.op2.Text = "Shift, rotation and scale typed"
+        Me.op2.Text = "Shift (rotation and scale 0)"
         Me.op3.SetBounds(15, 48, 254, 20)
         Me.op3.Text = "Helmert: shift, rotation and scale"
         Me.op3.Checked = True

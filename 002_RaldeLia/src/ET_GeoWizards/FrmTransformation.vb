@@ -140,7 +140,7 @@ Partial Public Class FrmTransformation
         Dim sec1 As Double
         Dim lQ As Integer
         Dim paramsI As System.String()
-        If Me.cmbLay.SelectedIndex Then
+        If Me.cmbLay.SelectedIndex >= 0 Then
             lQ = InStr(Me.cmbLay.Text & "|", "|")
             rsProj = Trim(Strings.Left(Me.cmbLay.Text, lQ - 1))
             mCoord_Sys_Env_Loaded = Get_ProjParams(rsProj)
@@ -186,7 +186,7 @@ Partial Public Class FrmTransformation
         Dim sec1 As Double
         Dim lQ As Integer
 
-        If Me.cmbLay1.SelectedIndex Then
+        If Me.cmbLay1.SelectedIndex >= 0 Then
             Me.labX.Text = ""
             Me.labY.Text = ""
             lQ = InStr(Me.cmbLay1.Text & "|", "|")
@@ -229,12 +229,12 @@ Partial Public Class FrmTransformation
         End If
     End Sub
     Private Sub Op1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles op2.Click, op3.Click, op1.Click
-        If op1.Checked Then
+        If op1.Checked Or op2.Checked Then
 
             Me.txtPar3.Enabled = False
             Me.txtPar4.Enabled = False
 
-        ElseIf Me.op2.Checked Then
+        ElseIf Me.op3.Checked Then
 
             Me.txtPar3.Enabled = True
             Me.txtPar4.Enabled = True

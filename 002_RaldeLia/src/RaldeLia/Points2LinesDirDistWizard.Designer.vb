@@ -318,7 +318,7 @@ Namespace RaldeLia
         Me.opUnit4.Name = "opUnit4"
         Me.opUnit4.Size = New System.Drawing.Size(46, 20)
         Me.opUnit4.TabIndex = 4
-        Me.opUnit4.Text = "mils"
+        Me.opUnit4.Text = "DMS"
         Me.opUnit4.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         Me.opUnit4.UseVisualStyleBackColor = True
         '

@@ -364,7 +364,7 @@ Partial Class Points2PiesWizard
         Me.opUnit3.Name = "opUnit3"
         Me.opUnit3.Size = New System.Drawing.Size(46, 20)
         Me.opUnit3.TabIndex = 3
-        Me.opUnit3.Text = "DMS"
+        Me.opUnit3.Text = "DM"
         Me.opUnit3.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         Me.opUnit3.UseVisualStyleBackColor = True
         '

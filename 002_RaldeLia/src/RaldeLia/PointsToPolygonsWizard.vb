@@ -142,10 +142,10 @@ Public Class PointsToPolygonsWizard
         oldSR = "1,0"
         ETGWLog.WriteToLog("Process started", title, True)
         Dim frmID As String
-        frmID = "WG10_Points_to_Polylines"
+        frmID = "WG10_Points_to_Polygons"
         ' The tool fills outPts with its own message when it fails. An empty string is passed in
         ' so that a leftover value is never shown as that message.
-        Dim ret As Boolean = btx.ET_PointToPolylineRun(inLayer, outLayer, ptsID, unicID, sort, frmID, link, oldSR, initMap, outPts)
+        Dim ret As Boolean = btx.ET_PointToPolygonRun(inLayer, outLayer, ptsID, unicID, sort, frmID, link, oldSR, initMap, outPts)
         '
         Dim frmRes As New ResForm
         frmRes.Text = title
